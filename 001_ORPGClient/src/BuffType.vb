@@ -1,0 +1,47 @@
+Public Module modBuffs
+
+    ''' <summary>
+    ''' Values follow declaration order from HEAL_HP = 1, so BLEED is 36 and Count 37. Inserting a
+    ''' member shifts every later value. No member is 0.
+    ''' </summary>
+    Public Enum BuffType As Integer
+        HEAL_HP = 1
+        HEAL_MP
+        defense
+        damage
+        magicDamage
+        confuse
+        blind
+        mute
+        BURN
+        FREEZE
+        tired
+        elementChance
+        POISON
+        electrocute
+        speedDown
+        speedUp
+        elementDamage
+        critical
+        dodge
+        magicDefense
+        inmuneStun
+        removePoison
+        criticalDamage
+        hide
+        nature
+        swapMagicToDefense
+        swapDefenseToMagicDefense
+        reduceDamage
+        reduceMagicDamage
+        increaseHP
+        increaseMP
+        inmuneBurn
+        death
+        warp
+        alternatePotion
+        BLEED
+        Count
+    End Enum
+
+End Module

@@ -1,0 +1,4 @@
+Partial Class frmNpc
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,14 @@
+using System.Net;
+using System.Security.Cryptography.X509Certificates;
+
+namespace dso_client_lib
+{
+
+    public class MyPolicy : ICertificatePolicy
+    {
+        public bool CheckValidationResult(ServicePoint srvPoint, X509Certificate certificate, WebRequest request, int certificateProblem)
+        {
+            return certificateProblem == 0;
+        }
+    }
+}
