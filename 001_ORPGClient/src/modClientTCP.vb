@@ -152,7 +152,7 @@ Module modClientTCP
     Sub SendNewAccount(ByVal Name As String, ByVal Password As String, ByVal rePassword As String, ByVal Email As String)
         Try
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CNewAccount)
+                BuildData.WriteLong(ClientPackets.CRegister)
                 CheckPacket(BuildData, Name, True)
                 CheckPacket(BuildData, Password, True)
                 CheckPacket(BuildData, rePassword, True)
@@ -227,7 +227,7 @@ Module modClientTCP
     Sub Send_ProfessionEnd()
         Try
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CProfessionEnd)
+                BuildData.WriteLong(ClientPackets.ProfessionEnd)
                 CheckPacket(BuildData, FishingCount, True)
                 CheckPacket(BuildData, FishingPos, True)
                 CheckPacket(BuildData, FishingFail, True)
@@ -249,7 +249,7 @@ Module modClientTCP
             If Not NotValid(invSlot, If(InvType, 400, 49)) Then
                 Using buffer = New ByteBuffer()
 
-                    buffer.WriteLong(ClientPackets.CDragItem)
+                    buffer.WriteLong(ClientPackets.DragItem)
 
                     buffer.WriteUShort(invSlot)
                     buffer.WriteBoolean(InvType)
@@ -270,7 +270,7 @@ Module modClientTCP
         ' Send the message
         Try
             Using buffer = New ByteBuffer()
-                buffer.WriteLong(ClientPackets.CBroadCast)
+                buffer.WriteLong(ClientPackets.CPlayerMsg)
                 buffer.WriteString(Text)
                 SendData(buffer.ToArray())
             End Using
@@ -364,7 +364,7 @@ Module modClientTCP
 
         Try
             Using buffer = New ByteBuffer()
-                buffer.WriteLong(ClientPackets.CSetPlayerHotkeys)
+                buffer.WriteLong(ClientPackets.CHotkeys)
                 For i = 0 To 63
                     buffer.WriteInteger(PlayerHotkeys(i).KeyCode)
                 Next
@@ -418,7 +418,7 @@ Module modClientTCP
             If GetPlayerAccess(MyIndex) = 0 Then Exit Sub
 
             Using buffer = New ByteBuffer()
-                buffer.WriteLong(ClientPackets.CAdminTask)
+                buffer.WriteLong(ClientPackets.AdminTask)
                 buffer.WriteByte(TaskNum)
                 buffer.WriteInteger(Var1)
                 buffer.WriteString(Var2)
@@ -432,7 +432,7 @@ Module modClientTCP
     Sub Send_ChangePassword(ByVal Username As String, ByVal PW As String, ByVal NPW As String)
         Try
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CChangePassword)
+                BuildData.WriteLong(ClientPackets.ChangePassword)
                 ClientInfoData(BuildData)
                 BuildData.WriteString(Username)
                 BuildData.WriteString(PW)
@@ -459,7 +459,7 @@ Module modClientTCP
 
 
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CUseItem_Megaphone)
+                BuildData.WriteLong(ClientPackets.UseMegaphone)
                 BuildData.WriteByte(Megaphone.Type)
                 BuildData.WriteString(Megaphone.Message)
                 BuildData.WriteByte(Megaphone.invItem)
@@ -490,7 +490,7 @@ Module modClientTCP
         Try
             CanMoveNow = False
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CSaveMap)
+                BuildData.WriteLong(ClientPackets.CMapData)
                 BuildData.WriteBytes(ServerMapData)
                 SendData(BuildData.ToArray)
             End Using
@@ -564,7 +564,7 @@ Module modClientTCP
                     MsgBox(GetText(436, Nothing))
                 Else
                     Using BuildData = New ByteBuffer()
-                        BuildData.WriteLong(ClientPackets.REPORTARJUGADOR)
+                        BuildData.WriteLong(ClientPackets.ReportPlayer)
                         BuildData.WriteString(Name)
                         BuildData.WriteString(reporte)
                         SendData(BuildData.ToArray)
@@ -594,7 +594,7 @@ Module modClientTCP
             If Item(GetPlayerInvItem(targetSlot).num).Type < 1 Or Item(GetPlayerInvItem(targetSlot).num).Type > 16 Then Exit Sub
 
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CEnhancedItem)
+                BuildData.WriteLong(ClientPackets.Enhancement)
                 CheckPacket(BuildData, inventoryIndex, True)
                 CheckPacket(BuildData, targetSlot, True)
                 SendData(BuildData.ToArray)
@@ -687,7 +687,7 @@ Module modClientTCP
 
         Try
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CTryOpenUI)
+                BuildData.WriteLong(ClientPackets.TryOpenUI)
                 SendData(BuildData.ToArray)
             End Using
         Catch ex As Exception
@@ -720,7 +720,7 @@ Module modClientTCP
 
         Try
             Using buffer = New ByteBuffer()
-                buffer.WriteLong(ClientPackets.CGetStats)
+                buffer.WriteLong(ClientPackets.GetStats)
 
                 buffer.WriteDate(New DateTime(fromDate.Year, fromDate.Month, fromDate.Day))
                 buffer.WriteDate(New DateTime(toDate.Year, toDate.Month, toDate.Day))
@@ -737,7 +737,7 @@ Module modClientTCP
 
             If IsNothing(Command) Then Exit Sub
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CPlayerCommand)
+                BuildData.WriteLong(ClientPackets.PlayerCommand)
                 BuildData.WriteString(Command)
                 BuildData.WriteUShort(emojiNum)
                 BuildData.WriteString(Variable)
@@ -755,7 +755,7 @@ Module modClientTCP
 
         Try
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.INTERFACE_CLICK)
+                BuildData.WriteLong(ClientPackets.CButton)
                 BuildData.WriteUShort(interfaceId)
                 BuildData.WriteByte(guiButton)
                 BuildData.WriteInteger(btnIntValue)
@@ -810,7 +810,7 @@ Module modClientTCP
             End If
 
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CTake_Captura)
+                BuildData.WriteLong(ClientPackets.TakeCapture)
                 BuildData.WriteVector2(Pos)
                 BuildData.WriteInteger(npcNum)
                 BuildData.WriteByte(InvestigationInvSlot)
@@ -829,7 +829,7 @@ Module modClientTCP
             If Not CanSwapSlots(Type, oldSlot, newSlot) Then Exit Sub
             ' Prepare the packet
             Using buffer = New ByteBuffer()
-                buffer.WriteLong(ClientPackets.CSwapSlots)
+                buffer.WriteLong(ClientPackets.SwapSlots)
                 buffer.WriteUShort(oldSlot)
                 buffer.WriteUShort(newSlot)
                 buffer.WriteByte(Type)
@@ -944,7 +944,7 @@ Module modClientTCP
 
         Try
             Using buffer = New ByteBuffer()
-                buffer.WriteLong(ClientPackets.CLevelUp)
+                buffer.WriteLong(ClientPackets.CRequestLevelUp)
                 SendData(buffer.ToArray())
             End Using
         Catch ex As Exception
@@ -957,7 +957,7 @@ Module modClientTCP
 
         Try
             Using buffer = New ByteBuffer()
-                buffer.WriteLong(ClientPackets.CPlayerStore_SetItem)
+                buffer.WriteLong(ClientPackets.CSetPlayerStoreItem)
                 buffer.WriteByte(pstSlot)
                 buffer.WriteBoolean(pstAction)
 
@@ -979,7 +979,7 @@ Module modClientTCP
         Try
             If InShop = 0 And InForge = 0 Then Exit Sub
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CCloseShop)
+                BuildData.WriteLong(ClientPackets.CloseShop)
                 BuildData.WriteBoolean(shopBool)
                 BuildData.WriteBoolean(forgeBool)
                 SendData(BuildData.ToArray)
@@ -1040,7 +1040,7 @@ Module modClientTCP
 
         Try
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CAdjustBankInv)
+                BuildData.WriteLong(ClientPackets.CChangeBankSlots)
                 BuildData.WriteByte(OldSlot)
                 BuildData.WriteByte(NewSlot)
                 SendData(BuildData.ToArray)
@@ -1103,7 +1103,7 @@ Module modClientTCP
         Try
             If NotAdmin() Then Exit Sub
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CAdmin_Warp)
+                BuildData.WriteLong(ClientPackets.CAdminWarp)
                 BuildData.WriteByte(X)
                 BuildData.WriteByte(Y)
                 SendData(BuildData.ToArray)
@@ -1207,7 +1207,7 @@ Module modClientTCP
             MontoAtenuar = 0
 
             Using buffer = New ByteBuffer()
-                buffer.WriteLong(ClientPackets.CUseChar)
+                buffer.WriteLong(ClientPackets.CRequestUseChar)
                 buffer.WriteByte(SelectedChar)
                 buffer.WriteString(Options.Lang)
                 buffer.WriteBoolean(IsSteam)
@@ -1222,7 +1222,7 @@ Module modClientTCP
 
         Try
             Using buffer = New ByteBuffer()
-                buffer.WriteLong(ClientPackets.CNewChar)
+                buffer.WriteLong(ClientPackets.CRequestNewChar)
                 buffer.WriteByte(SelectedChar)
                 SendData(buffer.ToArray())
             End Using
@@ -1235,7 +1235,7 @@ Module modClientTCP
 
         Try
             Using buffer = New ByteBuffer()
-                buffer.WriteLong(ClientPackets.CDelChar)
+                buffer.WriteLong(ClientPackets.CRequestDelChar)
                 buffer.WriteByte(SelectedChar)
                 SendData(buffer.ToArray())
             End Using
@@ -1250,7 +1250,7 @@ Module modClientTCP
             If Not Player(MyIndex).MagicShield.status Then Exit Sub
             Try
                 Using buffer = New ByteBuffer()
-                    buffer.WriteLong(ClientPackets.CStopMagicShield)
+                    buffer.WriteLong(ClientPackets.CDefensa)
                     buffer.WriteBoolean(False)
                     SendData(buffer.ToArray())
                 End Using
@@ -1267,7 +1267,7 @@ Module modClientTCP
         Try
 
             Using buffer = New ByteBuffer()
-                buffer.WriteLong(ClientPackets.CChangeSpellSlots)
+                buffer.WriteLong(ClientPackets.CSwapSpellSlots)
                 If SpellCD(OldSlot).CDTimer > 0 Then Exit Sub
                 buffer.WriteByte(OldSlot)
                 buffer.WriteByte(NewSlot)
@@ -1284,7 +1284,7 @@ Module modClientTCP
         Try
             Using buffer = New ByteBuffer()
 
-                buffer.WriteLong(ClientPackets.CPlayerHotbarChange)
+                buffer.WriteLong(ClientPackets.CHotbarChange)
                 buffer.WriteSByte(hotbarIndex)
                 buffer.WriteByte(CType(hotbarType, Byte))
                 buffer.WriteUShort(hotbarSlot)
@@ -1302,7 +1302,7 @@ Module modClientTCP
         Try
             Using buffer = New ByteBuffer()
 
-                buffer.WriteLong(ClientPackets.CPlayerHotbarUse)
+                buffer.WriteLong(ClientPackets.CHotBarUse)
 
                 SendData(buffer.ToArray())
 
@@ -1376,7 +1376,7 @@ Module modClientTCP
             End If
 
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CPlayerParty)
+                BuildData.WriteLong(ClientPackets.CPartyRequest)
                 CheckPacket(BuildData, Index, True)
                 SendData(BuildData.ToArray)
             End Using
@@ -1389,7 +1389,7 @@ Module modClientTCP
 
         Try
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CReplyPlayerInvitation)
+                BuildData.WriteLong(ClientPackets.ReplyPlayerInvitation)
                 BuildData.WriteByte(Type)
                 BuildData.WriteBoolean(Action)
                 SendData(BuildData.ToArray)
@@ -1415,7 +1415,7 @@ Module modClientTCP
 
         Try
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CMiniGameResult)
+                BuildData.WriteLong(ClientPackets.CGameResult)
                 BuildData.WriteByte(value)
                 SendData(BuildData.ToArray)
             End Using
@@ -1454,7 +1454,7 @@ Module modClientTCP
 
         Try
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CThrowProjectil)
+                BuildData.WriteLong(ClientPackets.CProjectilAttack)
                 BuildData.WriteByte(Selected)
                 BuildData.WriteByte(dir)
                 BuildData.WriteByte(spellSlot)
@@ -1553,7 +1553,7 @@ Module modClientTCP
             End If
             If tutorialIndex = 5 Then Call ClearTutorial()
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CCrafting)
+                BuildData.WriteLong(ClientPackets.CSendCrafting)
                 BuildData.WriteUShort(crfNum)
                 BuildData.WriteUShort(crfValue)
                 SendData(BuildData.ToArray)
@@ -1619,7 +1619,7 @@ Module modClientTCP
         If Not canPVP And type = 1 Then Exit Sub
 
         Using buffer = New ByteBuffer()
-            buffer.WriteLong(ClientPackets.CPvP)
+            buffer.WriteLong(ClientPackets.CCreatePVP)
             buffer.WriteLong(Victim)
             buffer.WriteLong(type)
             SendData(buffer.ToArray())
@@ -1656,7 +1656,7 @@ Module modClientTCP
         Try
             Using buffer = New ByteBuffer()
 
-                buffer.WriteLong(ClientPackets.CSteamOrderResult)
+                buffer.WriteLong(ClientPackets.CSendSteamTransaction)
                 buffer.WriteInteger(orderID)
                 buffer.WriteInteger(orderResult)
                 buffer.WriteLong(Steamworks.SteamUser.GetSteamID().m_SteamID)
@@ -1699,7 +1699,7 @@ Module modClientTCP
         Try
             If Choice.myChoice = 0 Or Choice.Max = 0 Then Exit Sub
             Using buffer = New ByteBuffer()
-                buffer.WriteLong(ClientPackets.CChoice)
+                buffer.WriteLong(ClientPackets.CSendChoice)
                 buffer.WriteBoolean(Choice.isCondition)
                 buffer.WriteByte(Choice.myChoice)
                 If Choice.isCondition Then
@@ -1724,7 +1724,7 @@ Module modClientTCP
 
             If Not Player(MyIndex).Interaction + 1000 < GetTickCount() Then Exit Sub
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CInteraction)
+                BuildData.WriteLong(ClientPackets.CSendInteraction)
                 BuildData.WriteBoolean(isClick)
                 BuildData.WriteByte(CurX)
                 BuildData.WriteByte(CurY)
@@ -1825,7 +1825,7 @@ Module modClientTCP
             AtenuarType = 1
             MontoAtenuar = 0
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CLoginBack)
+                BuildData.WriteLong(ClientPackets.LoginBack)
                 SendData(BuildData.ToArray)
             End Using
         Catch ex As Exception
@@ -1838,7 +1838,7 @@ Module modClientTCP
         Try
             If ServerOption.Clone Then Exit Sub
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CSetAccess)
+                BuildData.WriteLong(ClientPackets.SendWarpMap)
                 BuildData.WriteInteger(MapIndex)
                 SendData(BuildData.ToArray)
             End Using
@@ -1851,7 +1851,7 @@ Module modClientTCP
 
         Try
             Using buffer = New ByteBuffer()
-                buffer.WriteLong(ClientPackets.CLogOut)
+                buffer.WriteLong(ClientPackets.LogOut)
                 SendData(buffer.ToArray())
             End Using
         Catch ex As Exception
@@ -1862,7 +1862,7 @@ Module modClientTCP
     Sub SendUseCashItem(invNum As UShort)
         Try
             Using buffer = New ByteBuffer()
-                buffer.WriteLong(ClientPackets.CUseCashItem)
+                buffer.WriteLong(ClientPackets.UseCashItem)
                 buffer.WriteUShort(invNum)
                 SendData(buffer.ToArray())
             End Using
@@ -1875,7 +1875,7 @@ Module modClientTCP
 
         Try
             Using buffer = New ByteBuffer()
-                buffer.WriteLong(ClientPackets.CGetPlayerInfo)
+                buffer.WriteLong(ClientPackets.GetPlayerInfo)
                 buffer.WriteUShort(Index)
                 buffer.WriteByte(Cur.x)
                 buffer.WriteByte(Cur.y)
@@ -1909,7 +1909,7 @@ Module modClientTCP
             End If
 
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CUseHonorItem)
+                BuildData.WriteLong(ClientPackets.UpdatePlayerHonor)
                 BuildData.WriteString(Name)
                 BuildData.WriteUShort(playerTargetIndex)
                 SendData(BuildData.ToArray)
@@ -1924,7 +1924,7 @@ Module modClientTCP
 
         Try
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CRequestBuddyChange)
+                BuildData.WriteLong(ClientPackets.UIBuddies)
                 BuildData.WriteByte(Action)
                 Select Case Action
                     Case 1
@@ -1952,7 +1952,7 @@ Module modClientTCP
 
         Try
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CDropCalaveras)
+                BuildData.WriteLong(ClientPackets.DropCalaveras)
                 BuildData.WriteByte(Type)
                 BuildData.WriteLong(Amount)
                 SendData(BuildData.ToArray)
@@ -1975,7 +1975,7 @@ Module modClientTCP
             End If
 
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CCanjear)
+                BuildData.WriteLong(ClientPackets.Coupon)
                 BuildData.WriteString(UCase(code))
                 BuildData.WriteBoolean(WaitingCoupon)
                 SendData(BuildData.ToArray)
@@ -1999,7 +1999,7 @@ Module modClientTCP
             If InCashShop And Action Then Exit Sub
 
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CTradeCash)
+                BuildData.WriteLong(ClientPackets.UICashShop)
                 BuildData.WriteBoolean(Action)
                 SendData(BuildData.ToArray)
             End Using
@@ -2012,7 +2012,7 @@ Module modClientTCP
 
         Try
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CFavAwards)
+                BuildData.WriteLong(ClientPackets.FavAwards)
                 BuildData.WriteBoolean(Action)
                 BuildData.WriteUShort(achvnum)
                 SendData(BuildData.ToArray)
@@ -2026,7 +2026,7 @@ Module modClientTCP
 
         Try
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CMiniGameSelect)
+                BuildData.WriteLong(ClientPackets.SelectMinigames)
                 BuildData.WriteByte(selectedMinigames)
                 BuildData.WriteByte(selectedMenu)
                 SendData(BuildData.ToArray)
@@ -2041,7 +2041,7 @@ Module modClientTCP
 
         Try
             Using buffer = New ByteBuffer()
-                buffer.WriteLong(ClientPackets.CSaveDemoValues)
+                buffer.WriteLong(ClientPackets.DemoValue)
                 buffer.WriteByte(ValType)
                 buffer.WriteInteger(ValOne)
                 buffer.WriteInteger(ValTwo)
@@ -2056,7 +2056,7 @@ Module modClientTCP
         Try
             If NotValid(InForge, 350) Then Exit Sub
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CForgeAction)
+                BuildData.WriteLong(ClientPackets.ForgeAction)
                 BuildData.WriteByte(ForgeTimer)
                 SendData(BuildData.ToArray)
             End Using
@@ -2079,7 +2079,7 @@ Module modClientTCP
             End Select
 
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.CCancel)
+                BuildData.WriteLong(ClientPackets.CancelAction)
                 SendData(BuildData.ToArray)
             End Using
         Catch ex As Exception
@@ -2091,7 +2091,7 @@ Module modClientTCP
 
         Try
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.RECUPERAR_PASS)
+                BuildData.WriteLong(ClientPackets.CResetPassword)
                 ClientInfoData(BuildData)
                 BuildData.WriteString(Email)
                 SendData(BuildData.ToArray)
@@ -2105,7 +2105,7 @@ Module modClientTCP
 
         Try
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.GET_USUARIO)
+                BuildData.WriteLong(ClientPackets.CGetUsername)
                 ClientInfoData(BuildData)
                 BuildData.WriteString(Email)
                 SendData(BuildData.ToArray)
@@ -2119,7 +2119,7 @@ Module modClientTCP
 
         Try
             Using BuildData = New ByteBuffer()
-                BuildData.WriteLong(ClientPackets.MAISON_FRIENDS_SELECTED)
+                BuildData.WriteLong(ClientPackets.CFriendSelectionFromPrompt)
                 BuildData.WriteString([friend].name)
                 BuildData.WriteUShort(selectedInvSlot)
                 SendData(BuildData.ToArray)

@@ -602,8 +602,8 @@ Partial Module modGameLogic
 
             'Send a packet
             Using bf As New ByteBuffer
-                ' Packet layout: the CDefence id, then True to raise the shield.
-                bf.WriteLong(ClientPackets.CDefence)
+                ' Packet layout: the CDefensa id, then True to raise the shield.
+                bf.WriteLong(ClientPackets.CDefensa)
                 bf.WriteBoolean(True)
                 SendData(bf.ToArray())
             End Using

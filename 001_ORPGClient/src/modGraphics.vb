@@ -169,11 +169,6 @@ Partial Module modGraphics
         End Try
     End Sub
 
-    Public Enum _ExceptionType
-        none = 0
-        memory
-    End Enum
-
     ''' <summary>
     ''' value must hold at least two entries: value(0) is the texture number and value(1) is the
     ''' MyTexture type.

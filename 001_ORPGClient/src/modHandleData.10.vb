@@ -18,7 +18,7 @@ Partial Module modHandleData
 
                 ' A packet whose header does not match this handler is ignored without any state
                 ' change.
-                If buffer.ReadLong(True) <> ServerPackets.sBackground Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.OpenBackground Then Exit Sub
 
                 option_val = buffer.ReadUShort(True)
 
@@ -82,7 +82,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.sProfessionStart Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.ProfessionStart Then Exit Sub
 
                 ' This byte is read only to advance past it, so the fields after it line up.
                 tempByte = buffer.ReadByte(True)
@@ -111,7 +111,7 @@ Partial Module modHandleData
             Dim lasteventwb As Boolean
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.sMod Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.Modifier Then Exit Sub
                 ' One value and one timer are read for each MyServerMod member, 0 through the
                 ' maximum inclusive. The server must send them in enum order.
                 For i As Integer = 0 To GetEnumMax(Of MyServerMod)()
@@ -155,7 +155,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.sPlayerMaster Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.PlayerMaster Then Exit Sub
 
                 master = buffer.ReadUShort(True)
                 For n As Integer = 1 To 30
@@ -179,7 +179,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.sUrl Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.URL Then Exit Sub
 
                 PromotionURL = buffer.ReadString(True)
             End Using
@@ -241,7 +241,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.sPlayerConnected Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.PlayerConnected Then Exit Sub
 
                 playerCount = buffer.ReadInteger(True)
                 showList = buffer.ReadBoolean(True)
@@ -290,7 +290,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.sGetModInfo Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.GetModInfo Then Exit Sub
 
                 Select Case buffer.ReadByte(True)
 
@@ -369,7 +369,7 @@ Partial Module modHandleData
             Dim mycheck As Boolean
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.sShowEmoticon Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.ShowEmoticon Then Exit Sub
 
                 mycheck = buffer.ReadBoolean(True)
                 ' Visual Basic evaluates arguments left to right, so the first UShort read goes to
@@ -434,7 +434,7 @@ Partial Module modHandleData
             Dim blockedName As String
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.sGetPlayerBlocklist Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SBlockList Then Exit Sub
 
                 isBlocking = buffer.ReadBoolean(True)
                 index = buffer.ReadByte(True)
@@ -465,7 +465,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.sConstantsData Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SConstantData Then Exit Sub
 
                 MAX_PLAYERS = buffer.ReadUShort(True)
                 MAX_LEVELS = buffer.ReadUShort(True)

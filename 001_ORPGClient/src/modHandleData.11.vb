@@ -2,11 +2,6 @@ Imports ORPGCore.Extensions
 
 Partial Module modHandleData
 
-    ''' <summary>
-    ''' Shape shared by the handlers below; each receives the raw bytes of one message.
-    ''' </summary>
-    Private Delegate Sub Packet_(ByVal data() As Byte)
-
 #Region "Incoming Packets"
 
     Private Sub Packet_OpenCashShop(ByVal data() As Byte)

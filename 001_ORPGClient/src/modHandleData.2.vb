@@ -540,7 +540,7 @@ Partial Module modHandleData
                 buffer.WriteBytes(data)
 
                 ' Check Packet
-                If buffer.ReadLong() <> ServerPackets.SCheckMap Then Exit Sub
+                If buffer.ReadLong() <> ServerPackets.SCheckForMap Then Exit Sub
 
                 mapNum = buffer.ReadUShort()
                 revision = buffer.ReadUShort()

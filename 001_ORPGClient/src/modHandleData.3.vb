@@ -429,7 +429,7 @@ Partial Module modHandleData
 
             Using Buffer = New ByteBuffer()
                 Buffer.WriteBytes(data)
-                If Buffer.ReadLong() <> ServerPackets.SPlayerSpells Then Exit Sub
+                If Buffer.ReadLong() <> ServerPackets.SSpells Then Exit Sub
 
                 PolymorphSpells = Buffer.ReadBoolean()
                 spellnum = Buffer.ReadUShort()
@@ -473,7 +473,7 @@ Partial Module modHandleData
         Try
             Using Buffer = New ByteBuffer()
                 Buffer.WriteBytes(data)
-                If Buffer.ReadLong() <> ServerPackets.SPlayerTimer Then Exit Sub
+                If Buffer.ReadLong() <> ServerPackets.PlayerTimer Then Exit Sub
                 ServerTimer = Buffer.ReadInteger
                 Onoff = Buffer.ReadByte()
             End Using

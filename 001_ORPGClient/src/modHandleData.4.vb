@@ -20,7 +20,7 @@ Partial Module modHandleData
 
                 ' A packet whose leading id is not sNpcVital is ignored. Every read below must
                 ' follow the server's write order exactly, or every later field is misread.
-                If buffer.ReadLong(True) <> ServerPackets.sNpcVital Then
+                If buffer.ReadLong(True) <> ServerPackets.SMapNpcVitals Then
                     Exit Sub
                 End If
 
@@ -211,7 +211,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.sSayMessage Then
+                If buffer.ReadLong(True) <> ServerPackets.SSayMsg Then
                     Exit Sub
                 End If
 
@@ -457,7 +457,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.smapWornEquipment Then
+                If buffer.ReadLong(True) <> ServerPackets.SMapWornEq Then
                     Exit Sub
                 End If
 

@@ -202,7 +202,7 @@ Partial Module modHandleData
             Using bf As New ByteBuffer
                 bf.WriteBytes(data)
                 buffer = bf
-                If Not buffer.ReadLong = ServerPackets.SPlayerHighIndex Then Exit Sub
+                If Not buffer.ReadLong = ServerPackets.SHighIndex Then Exit Sub
 
                 Player_HighIndex = buffer.ReadUShort
             End Using
@@ -333,7 +333,7 @@ Partial Module modHandleData
 
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If Not buffer.ReadLong = ServerPackets.SPlayerDefensa Then Exit Sub
+                If Not buffer.ReadLong = ServerPackets.SDefensa Then Exit Sub
 
                 index = buffer.ReadUShort
                 ' Shield HP is always applied. For other players the status is taken as sent.
@@ -582,7 +582,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If Not buffer.ReadLong = ServerPackets.SSolarEXP Then Exit Sub
+                If Not buffer.ReadLong = ServerPackets.SSolar Then Exit Sub
 
                 solar = buffer.ReadByte
                 ' The byte indexes PlayerSolar, so only 0 to 255 can be addressed.
@@ -603,7 +603,7 @@ Partial Module modHandleData
             Using bf As New ByteBuffer
                 bf.WriteBytes(data)
 
-                If Not bf.ReadLong = ServerPackets.SPlayerInvitation Then Exit Sub
+                If Not bf.ReadLong = ServerPackets.SPlayerInvite Then Exit Sub
 
                 o = bf.ReadByte
                 name = bf.ReadString
@@ -636,7 +636,7 @@ Partial Module modHandleData
             Using bf As New ByteBuffer
                 bf.WriteBytes(data)
 
-                If Not bf.ReadLong = ServerPackets.SPlayerGroupUpdate Then Exit Sub
+                If Not bf.ReadLong = ServerPackets.SPartyUpdate Then Exit Sub
 
                 ' False means the party ended, so local party state and the chat signal are
                 ' cleared.

@@ -25,7 +25,7 @@ Partial Module modHandleData
         Try
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.SWeaponArrow Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SArrow Then Exit Sub
 
                 For i = 0 To 3
                     PlayerClasses.Hunter.Arrow(i).Num = buffer.ReadUShort(True)
@@ -219,7 +219,7 @@ Partial Module modHandleData
 
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.SPVP Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SSendPvP Then Exit Sub
 
                 state = buffer.ReadLong(True)
                 index = buffer.ReadLong(True)
@@ -318,7 +318,7 @@ Partial Module modHandleData
             Dim action As Byte
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.STopoDrill Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.STopo Then Exit Sub
 
                 n = buffer.ReadUShort(True)
                 action = buffer.ReadByte(True)
@@ -403,7 +403,7 @@ Partial Module modHandleData
             Dim rgba As SFML.Graphics.Color
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.SServerMessage Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SServerMsg Then Exit Sub
                 LangNum = buffer.ReadShort(True)
 
                 msg = buffer.ReadString(True)
@@ -530,7 +530,7 @@ Partial Module modHandleData
 
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.SPlayerStore Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SOpenPlayerStore Then Exit Sub
 
                 ID = (buffer.ReadUShort(True))
                 isInv = buffer.ReadBoolean(True)
@@ -565,7 +565,7 @@ Partial Module modHandleData
 
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.SDateAfk Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SSendHour Then Exit Sub
 
                 hr = buffer.ReadInteger(True)
 
@@ -598,7 +598,7 @@ Partial Module modHandleData
 
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.SReceiveBubble Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SSendBubble Then Exit Sub
                 index = buffer.ReadUShort(True)
                 dir = buffer.ReadByte(True)
                 rgba = ConvStringToRGBA(buffer.ReadString(True))

@@ -14,7 +14,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.SChoice Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SSendChoice Then Exit Sub
                 Choice.isCondition = buffer.ReadBoolean(True)
                 With Choice
                     .ConditionLine = New Vector2(0, 0)
@@ -182,7 +182,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.SAdminInfo Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SGetAdminInfo Then Exit Sub
 
                 Dim i As Integer
                 Select Case buffer.ReadByte(True)
@@ -235,7 +235,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.SPlayBreakPoint Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SBreakPoint Then Exit Sub
                 Line = buffer.ReadInteger(True)
                 CallStack = buffer.ReadString(True)
             End Using
@@ -255,7 +255,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.SMapEvent Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SUpdateMapEvent Then Exit Sub
 
                 ' ReDim Preserve keeps the existing events, and a smaller count drops those above
                 ' it. The event index read next must not exceed this count.
@@ -291,7 +291,7 @@ Partial Module modHandleData
         Using buffer As New ByteBuffer
             buffer.WriteBytes(data)
 
-            If buffer.ReadLong(True) <> ServerPackets.SConditionVar Then Exit Sub
+            If buffer.ReadLong(True) <> ServerPackets.SSendConditionVar Then Exit Sub
 
             For i = 1 To 100
                 ConditionVars(i) = buffer.ReadString(True)
@@ -305,7 +305,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.SPlayerVar Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SSendPlayerVars Then Exit Sub
 
                 ' A value of 0 means a full update of all 100 variables. Any other value updates
                 ' only that single variable.
@@ -357,7 +357,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.SPlayPuzzle Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SUpdatePuzzle Then Exit Sub
 
                 CheckPacket(buffer, i, False)
 
@@ -376,7 +376,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.SPlayPuzzleCache Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SUpdatePuzzleCache Then Exit Sub
 
                 CheckPacket(buffer, n, False)
                 CheckPacket(buffer, i, False)
@@ -460,7 +460,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.SSendCombo Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SCombo Then Exit Sub
 
                 Player(MyIndex).pComboCount = buffer.ReadByte(True)
 
@@ -493,7 +493,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.SSendTutStep Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.STutorial Then Exit Sub
                 Index = buffer.ReadUShort(True)
             End Using
             CreateTutorial(Index)
@@ -515,7 +515,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.SPlayElement Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SPlayerElement Then Exit Sub
 
                 i = buffer.ReadUShort(True)
 
@@ -552,7 +552,7 @@ Partial Module modHandleData
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
-                If buffer.ReadLong(True) <> ServerPackets.SGetPlayerRank Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SPlayerRank Then Exit Sub
 
                 Dim RankType As Byte = buffer.ReadByte(True)
                 Dim Newspaper As Boolean = buffer.ReadBoolean(True)

@@ -11,7 +11,7 @@ Partial Module modHandleData
         Try
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.S_EARTHQUAKE Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.Earthquake Then Exit Sub
                 showEarthQuake = buffer.ReadByte(True)
             End Using
             ' A value of 4 is stored as 2, so the rest of the client never sees 4 in
@@ -95,7 +95,7 @@ Partial Module modHandleData
             Dim award As UShort
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.SPlayerAwards Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SPlayerUpdateAchievement Then Exit Sub
                 award = buffer.ReadUShort(True)
                 Player(MyIndex).achievement.points = buffer.ReadUShort(True)
                 PlayerAwards(award).Level = buffer.ReadUShort(True)
@@ -179,7 +179,7 @@ Partial Module modHandleData
 
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.SCHARACCONFIRM Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SCharacterConfirm Then Exit Sub
             End Using
 
             lastDailyCheckAccount = ""
@@ -321,7 +321,7 @@ Partial Module modHandleData
             Dim showQuest As Boolean
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.SDemoQuestUpdate Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SDemoUpdateQuest Then Exit Sub
                 DemoQuest.QuestTask = buffer.ReadInteger(True)
                 DemoQuest.ItemCount = buffer.ReadInteger(True)
                 DemoQuest.NpcCount = buffer.ReadInteger(True)
@@ -369,7 +369,7 @@ Partial Module modHandleData
         Try
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.SPlayerInfo Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SPlayerInfoGet Then Exit Sub
                 index = buffer.ReadUShort(True)
                 ' Favourite awards are reset and rebuilt only when the profile is the local
                 ' player's own.
@@ -501,7 +501,7 @@ Partial Module modHandleData
         Try
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.SBuddiesAction Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SPlayerBuddiesAction Then Exit Sub
                 CheckPacket(buffer, action, False)
                 CheckPacket(buffer, index, False)
                 ' Actions 1 and 3 write the entry and any other action clears it. The field order
@@ -552,7 +552,7 @@ Partial Module modHandleData
         Try
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.SDrillBreak Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.STopoBreak Then Exit Sub
             End Using
             canDrill = True
         Catch ex As Exception
@@ -564,7 +564,7 @@ Partial Module modHandleData
         Try
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.SSendCouponStatus Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.SCouponStatus Then Exit Sub
             End Using
 
         Catch ex As Exception
@@ -578,7 +578,7 @@ Partial Module modHandleData
             Dim period As Byte
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.STossArenaBonus Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.arenaBonus Then Exit Sub
                 success = buffer.ReadBoolean(True)
                 period = buffer.ReadByte(True)
             End Using
@@ -595,7 +595,7 @@ Partial Module modHandleData
             Dim i As Byte
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.SNpcBuffInfo Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.NpcBuffInfo Then Exit Sub
                 ' Both the NPC slot and the buff index arrive as single bytes, so each ranges from
                 ' 0 to 255.
                 j = buffer.ReadByte(True)
@@ -611,7 +611,7 @@ Partial Module modHandleData
         Try
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
-                If buffer.ReadLong(True) <> ServerPackets.SAnnouncer Then Exit Sub
+                If buffer.ReadLong(True) <> ServerPackets.Announcer Then Exit Sub
 
             End Using
         Catch ex As Exception

@@ -6,7 +6,7 @@ Module modUI_Dungeon
     ''' <summary>
     ''' Banners and level ranges are fixed text at fixed offsets; they do not depend on any state.
     ''' </summary>
-    Public Sub drawUI_Dungeon(ByVal x As Integer, y As Integer, Size As modGeneral.Vector2)
+    Public Sub drawUI_Dungeon(ByVal x As Integer, y As Integer, Size As Vector2)
         Dim topLeftPosition As Vector2 = New Vector2(x, y)
 
         RenderTexture(Tex_UI(GUIWindow(GUIWindowEnum.DUNGEON).pic).graphic.texture, topLeftPosition.x, topLeftPosition.y, 0, 0, Size.x, Size.y, Size.x, Size.y, dfColor, GameWindow)

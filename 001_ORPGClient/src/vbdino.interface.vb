@@ -186,6 +186,7 @@ End Enum
 ''' Mask is 1 and Mount is 16, so count (17) is one past the last slot rather than the slot total.
 ''' </summary>
 Public Enum Equipment
+    None = 0
     Mask = 1
     Cape
     Helmet

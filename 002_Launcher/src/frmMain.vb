@@ -343,7 +343,6 @@ Public Class frmMain
             WhileExtract = True
             Dim s As Int32
             Dim stream = New ICSharpCode.SharpZipLib.Zip.ZipInputStream(New FileStream(zipFileName, FileMode.Open, FileAccess.Read))
-            stream.Position = 0
             Dim strmWriter As FileStream
             Dim theEntry As ICSharpCode.SharpZipLib.Zip.ZipEntry = stream.GetNextEntry
             System.IO.Directory.CreateDirectory(ExtractDir)

@@ -13,12 +13,49 @@ Module modFile
     End Structure
 
     ''
-    ' Writes a var to a text file
-    Private Declare Unicode Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringW" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
+    ' Writes a var to a text file (in place of the kernel32 call of the same name); Nothing deletes the key
+    Private Function WritePrivateProfileString(ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
+        Dim lines As New List(Of String)
+        If File.Exists(lpFileName) Then lines.AddRange(File.ReadAllLines(lpFileName))
+        Dim iSection As Integer = -1, iInsert As Integer = lines.Count
+        For i As Integer = 0 To lines.Count - 1
+            Dim sLine As String = lines(i).Trim()
+            If sLine.StartsWith("[") AndAlso sLine.EndsWith("]") Then
+                If iSection >= 0 Then Exit For
+                If String.Equals(sLine.Substring(1, sLine.Length - 2), lpApplicationName, StringComparison.OrdinalIgnoreCase) Then iSection = i : iInsert = i + 1
+            ElseIf iSection >= 0 AndAlso sLine.Contains("=") AndAlso String.Equals(sLine.Split("="c)(0).Trim(), lpKeyName, StringComparison.OrdinalIgnoreCase) Then
+                lines.RemoveAt(i)
+                iInsert = i
+                Exit For
+            ElseIf iSection >= 0 AndAlso sLine <> "" Then
+                iInsert = i + 1
+            End If
+        Next
+        If iSection < 0 Then lines.Add("[" & lpApplicationName & "]") : iInsert = lines.Count
+        If lpString IsNot Nothing Then lines.Insert(iInsert, lpKeyName & "=" & lpString)
+        File.WriteAllLines(lpFileName, lines)
+        Return 1
+    End Function
 
     ''
-    ' Gets a var from a text file
-    Private Declare Unicode Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringW" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+    ' Gets a var from a text file (in place of the kernel32 call of the same name)
+    Private Function GetPrivateProfileString(ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByRef lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+        Dim sSection As String = ""
+        lpReturnedString = If(lpDefault, "")
+        If File.Exists(lpFileName) Then
+            For Each sLine As String In File.ReadAllLines(lpFileName)
+                sLine = sLine.Trim()
+                If sLine.StartsWith("[") AndAlso sLine.EndsWith("]") Then
+                    sSection = sLine.Substring(1, sLine.Length - 2)
+                ElseIf sLine.Contains("=") AndAlso String.Equals(sSection, lpApplicationName, StringComparison.OrdinalIgnoreCase) AndAlso String.Equals(sLine.Split("="c)(0).Trim(), lpKeyName, StringComparison.OrdinalIgnoreCase) Then
+                    lpReturnedString = sLine.Substring(sLine.IndexOf("="c) + 1).Trim()
+                    Exit For
+                End If
+            Next
+        End If
+        If lpReturnedString.Length >= nSize Then lpReturnedString = lpReturnedString.Substring(0, nSize - 1)
+        Return lpReturnedString.Length
+    End Function
 
     ''
     ' Load the version file
@@ -270,6 +307,19 @@ Module modFile
     Sub PutVar(ByVal INIPath As String, ByVal SectionName As String, ByVal KeyName As String, ByVal TheValue As String)
         ' The API result is not checked. Passing Nothing as TheValue makes the API delete the key.
         WritePrivateProfileString(SectionName, KeyName, TheValue, INIPath)
+    End Sub
+
+    ''
+    ' Appends a line to the error log that data.ini names ([LAUNCHER] ErrorDir)
+    '
+    ' @param Text The text to be written
+    Sub AddTextToFile(ByVal Text As String)
+        Try
+            Dim FilePath As String = String.Format("{0}{1}", modLanguage.GetAppPath, Launcher.ErrorDir)
+            Directory.CreateDirectory(Path.GetDirectoryName(FilePath))
+            File.AppendAllText(FilePath, Text & Environment.NewLine)
+        Catch
+        End Try
     End Sub
 
 End Module

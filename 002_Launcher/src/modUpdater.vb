@@ -10,8 +10,9 @@ Module modUpdater
         Try
 
             Using webClient As WebClient = New WebClient
-                Dim Reader As StreamReader = New StreamReader(webClient.OpenRead(Url))
-                Load_WebHTML = Reader.ReadToEnd
+                Using Reader As StreamReader = New StreamReader(webClient.OpenRead(Url))
+                    Load_WebHTML = Reader.ReadToEnd
+                End Using
             End Using
 
             Return Load_WebHTML

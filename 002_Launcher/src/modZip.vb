@@ -9,7 +9,6 @@ Module modZip
             ' Counts by reading every entry; a read error midway ends the count with the entries
             ' seen so far.
             Dim s As New ZipInputStream(New IO.FileStream(zipFileName, IO.FileMode.Open, IO.FileAccess.Read))
-            s.Position = 0
             Dim curF As ZipEntry = s.GetNextEntry
             While Not curF Is Nothing
                 z += 1
