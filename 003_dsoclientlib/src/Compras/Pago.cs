@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Configuration;
 using System.Diagnostics;
 using System.Net.Http;
 using System.Threading.Tasks;
@@ -29,9 +30,9 @@ namespace dso_client_lib.Compras
 
     class CONST
     {
-        public const string SteamURL = "https://partner.steam-api.com/ISteamMicroTxn";
+        public static string SteamURL => ConfigurationManager.AppSettings["dso_client_lib.SteamURL"] ?? "https://partner.steam-api.com/ISteamMicroTxn";
         public static string DSOProceso = "DarkStory";
-        public const string BWOficina = "https://office.example/main/office/api/steam/dso";
+        public static string BWOficina => ConfigurationManager.AppSettings["dso_client_lib.BWOficina"] ?? "https://office.example/main/office/api/steam/dso";
     }
 
     class RespuestaSteam
