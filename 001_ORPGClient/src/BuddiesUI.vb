@@ -20,7 +20,7 @@ Public Class BuddiesUI
             Case modEnumerations.InputTypes.MouseDown
                 Dim button As UShort
                 If HandleMouseDownByWindow(UIEnum.BUDDIES, modTypes.MAX_LIST, button) = False Then
-                    If msButton = MOUSE_LEFT Then
+                    If msButton = MOUSE.Left Then
                         ' set new selected friend
                         ' Gather a list of all friends that are online and all friends that are offline
                         For i As Integer = 1 To modPlayer.MAX_FRIENDS
@@ -64,11 +64,11 @@ Public Class BuddiesUI
                 End If
             Case modEnumerations.InputTypes.MouseUp
                 ' Left Mouse
-                If msButton = MOUSE_LEFT Then
+                If msButton = MOUSE.Left Then
                     If Input_CloseButton(UIEnum.BUDDIES) Then Return
                     For i As Integer = 1 To MAX_LIST
-                        Dim buttonSelector As UShort = HandleMouseUpByWindow(GUIWindowEnum.BUDDIES, i, buttonID)
-                        If buttonSelector = CUShort(GUIWindow(GUIWindowEnum.BUDDIES).button(1)) Then
+                        Dim buttonSelector As UShort = HandleMouseUpByWindow(UIEnum.BUDDIES, i, buttonID)
+                        If buttonSelector = CUShort(GUIWindow(UIEnum.BUDDIES).button(1)) Then
                             ' With a player targeted, the target is added directly; otherwise chat
                             ' opens prefilled with "/addfriend " for the name to be typed.
                             If MyTargetType = TargetType.Player Then
@@ -81,15 +81,15 @@ Public Class BuddiesUI
                                     sDialogue = UnicodeText
                                 End If
                             End If
-                        ElseIf buttonSelector = CUShort(GUIWindow(GUIWindowEnum.BUDDIES).button(2)) Then
+                        ElseIf buttonSelector = CUShort(GUIWindow(UIEnum.BUDDIES).button(2)) Then
                             modUI_Buddies.DelPlayerBuddies()
-                        ElseIf buttonSelector = CUShort(GUIWindow(GUIWindowEnum.BUDDIES).button(3)) Then
+                        ElseIf buttonSelector = CUShort(GUIWindow(UIEnum.BUDDIES).button(3)) Then
                             modUI.UI_Buddies.MouseWheel(False)
-                        ElseIf buttonSelector = CUShort(GUIWindow(GUIWindowEnum.BUDDIES).button(4)) Then
+                        ElseIf buttonSelector = CUShort(GUIWindow(UIEnum.BUDDIES).button(4)) Then
                             modUI.UI_Buddies.MouseWheel(True)
-                        ElseIf buttonSelector = CUShort(GUIWindow(GUIWindowEnum.BUDDIES).button(5)) Then
+                        ElseIf buttonSelector = CUShort(GUIWindow(UIEnum.BUDDIES).button(5)) Then
                             modUI_Buddies.FindPlayerBuddies()
-                        ElseIf buttonSelector = CUShort(GUIWindow(GUIWindowEnum.BUDDIES).button(6)) Then
+                        ElseIf buttonSelector = CUShort(GUIWindow(UIEnum.BUDDIES).button(6)) Then
                             modUI_Buddies.PartyPlayerBuddies()
                         End If
                         If buttonID = True Then Exit For
@@ -97,7 +97,7 @@ Public Class BuddiesUI
                 End If
             Case modEnumerations.InputTypes.MouseWheel
                 ' Mouse Wheel
-                If Not msButton = MOUSE_MIDDLE Then Return
+                If Not msButton = MOUSE.Middle Then Return
                 MouseWheel(msWheelDown)
         End Select
 

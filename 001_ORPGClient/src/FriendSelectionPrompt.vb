@@ -62,9 +62,9 @@ Partial Public Class FriendSelectionPrompt
         ' Left Mouse
         If button = SFML.Window.Mouse.Button.Left Then
             For i As Integer = 1 To MAX_LIST
-                Dim buttonID As UShort = HandleMouseUpByWindow(GUIWindowEnum.FRIENDSELECTIONPROMPT, i, buttonPressed)
+                Dim buttonID As UShort = HandleMouseUpByWindow(UIEnum.FRIENDSELECTIONPROMPT, i, buttonPressed)
                 ' "Ok" button
-                If buttonID = CUShort(GUIWindow(GUIWindowEnum.FRIENDSELECTIONPROMPT).button(1)) Then
+                If buttonID = CUShort(GUIWindow(UIEnum.FRIENDSELECTIONPROMPT).button(1)) Then
                     If Not IsNothing(callbackFunction) Then
                         ' Ok needs a friend with a non-empty name; otherwise message 741 is logged
                         ' in red and the prompt stays open.
@@ -77,13 +77,13 @@ Partial Public Class FriendSelectionPrompt
                             CheckLogMsg(GetText(741), getColor.Red)
                         End If
                     End If
-                ElseIf buttonID = CUShort(GUIWindow(GUIWindowEnum.FRIENDSELECTIONPROMPT).button(2)) Then
+                ElseIf buttonID = CUShort(GUIWindow(UIEnum.FRIENDSELECTIONPROMPT).button(2)) Then
                     HandleClose()
-                ElseIf buttonID = CUShort(GUIWindow(GUIWindowEnum.FRIENDSELECTIONPROMPT).button(3)) Then
+                ElseIf buttonID = CUShort(GUIWindow(UIEnum.FRIENDSELECTIONPROMPT).button(3)) Then
                     ' A positive value moves the list toward the top, so button 3 scrolls up and
                     ' button 4 scrolls down.
                     SetScrollPosition(1)
-                ElseIf buttonID = CUShort(GUIWindow(GUIWindowEnum.FRIENDSELECTIONPROMPT).button(4)) Then
+                ElseIf buttonID = CUShort(GUIWindow(UIEnum.FRIENDSELECTIONPROMPT).button(4)) Then
                     SetScrollPosition(-1)
                 End If
                 If buttonPressed Then
@@ -99,7 +99,7 @@ Partial Public Class FriendSelectionPrompt
         Dim realMouseY As Integer = mouseY * ScreenZoom
         Dim button As UShort
         ' A friend is picked only when the click did not land on one of the window's own controls.
-        If HandleMouseDownByWindow(GUIWindowEnum.FRIENDSELECTIONPROMPT, MAX_LIST, button) = False Then
+        If HandleMouseDownByWindow(UIEnum.FRIENDSELECTIONPROMPT, MAX_LIST, button) = False Then
             SelectFriend()
         End If
     End Sub
@@ -115,6 +115,16 @@ Partial Public Class FriendSelectionPrompt
         End If
     End Sub
 
+    ''' <summary>
+    ''' Mouse presses on the game window while the prompt is open: a window button first, else a
+    ''' friend row.
+    ''' </summary>
+    Private Sub HandleInput(sender As Object, buttonEvent As SFML.Window.MouseButtonEventArgs)
+        If Not HandleButtonPress(CByte(buttonEvent.Button)) Then
+            HandleFriendSelection(buttonEvent.X, buttonEvent.Y)
+        End If
+    End Sub
+
     Private Sub HandleClose()
         friendList.Clear()
         selectedFriend = Nothing
@@ -125,7 +135,7 @@ Partial Public Class FriendSelectionPrompt
         ' prompt.
         RemoveHandler GameWindow.MouseWheelScrolled, AddressOf HandleWheelMove
         RemoveHandler GameWindow.MouseButtonPressed, AddressOf HandleInput
-        CloseUI(GUIWindowEnum.FRIENDSELECTIONPROMPT)
+        CloseUI(UIEnum.FRIENDSELECTIONPROMPT)
     End Sub
 
     ''' <summary>
@@ -172,8 +182,8 @@ Partial Public Class FriendSelectionPrompt
 
     Public Sub Draw(ByVal x As Integer, ByVal y As Integer, ByVal size As Vector2)
         ' background window
-        RenderTexture(Tex_UI(GUIWindow(GUIWindowEnum.FRIENDSELECTIONPROMPT).pic).graphic.texture, x, y, 0, 0, size.x, size.y, size.x, size.y, dfColor, GameWindow)
-        DrawUITitle(GUIWindowEnum.FRIENDSELECTIONPROMPT, New Vector2(x, y))
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.FRIENDSELECTIONPROMPT).pic).graphic.texture, x, y, 0, 0, size.x, size.y, size.x, size.y, dfColor, GameWindow)
+        DrawUITitle(UIEnum.FRIENDSELECTIONPROMPT, New Vector2(x, y))
         ' scroll bar
         DrawScrollBar(New Vector2(x + 151, y + 57), ColorRGBA(90, 20, 77, 255), scrollPosition, friendList.Count - 16, 187)
         ' Load up promptPosition

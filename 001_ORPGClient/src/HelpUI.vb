@@ -9,7 +9,7 @@ Public Class HelpUI
                 ' Left Mouse
                 Dim button As UShort
                 If HandleMouseDownByWindow(UIEnum.HELP, MAX_LIST, button) = False Then
-                    If msButton = MOUSE_LEFT Then
+                    If msButton = MOUSE.Left Then
                         For i As Integer = 1 To modUI_Help.MaxHelpItems
                             ' The first test reduces to i > Scroll, so the first visible topic is
                             ' Scroll + 1.
@@ -36,21 +36,21 @@ Public Class HelpUI
                 End If
             Case modEnumerations.InputTypes.MouseUp
                 ' Left Mouse
-                If Not msButton = MOUSE_LEFT Then Return
+                If Not msButton = MOUSE.Left Then Return
                 If Input_CloseButton(UIEnum.HELP) Then Return
                 For i As Integer = 1 To MAX_LIST
-                    Dim buttonSelector As UShort = HandleMouseUpByWindow(GUIWindowEnum.HELP, i, buttonPressed)
+                    Dim buttonSelector As UShort = HandleMouseUpByWindow(UIEnum.HELP, i, buttonPressed)
                     ' Button 1 scrolls up and button 2 scrolls down.
-                    If buttonSelector = CUShort(GUIWindow(GUIWindowEnum.HELP).button(1)) Then
+                    If buttonSelector = CUShort(GUIWindow(UIEnum.HELP).button(1)) Then
                         MouseWheel(False)
-                    ElseIf buttonSelector = CUShort(GUIWindow(GUIWindowEnum.HELP).button(2)) Then
+                    ElseIf buttonSelector = CUShort(GUIWindow(UIEnum.HELP).button(2)) Then
                         MouseWheel(True)
                     End If
                     If buttonPressed Then Exit For
                 Next
             Case modEnumerations.InputTypes.MouseWheel
                 ' Mouse Wheel
-                If Not msButton = MOUSE_MIDDLE Then Return
+                If Not msButton = MOUSE.Middle Then Return
                 MouseWheel(msWheelDown)
         End Select
 

@@ -1,6 +1,8 @@
 Module modTypes
     ' General
     Public Connection As ConnectionRec
+    ' Buttons a window's input handler scans, as many as HandleMouseDownByWindow checks by default.
+    Public Const MAX_LIST As Integer = 50
     ''' <summary>
     ''' Array bounds here are inclusive. Player(MAX_PLAYERS) has MAX_PLAYERS + 1 slots, numbered 0
     ''' to MAX_PLAYERS, and Item(2000) has 2001. Loops over these tables should run To the bound
@@ -1152,6 +1154,9 @@ Module modTypes
             follower = 5
             script = 6
             insect = 7
+            shopkeeper = 8
+            questFriendly = 9
+            healer = 10
         End Enum
 
         Public Structure NpcLocation

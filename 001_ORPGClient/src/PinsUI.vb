@@ -24,7 +24,7 @@ Public Class PinsUI
         Try
 
 
-            RenderTexture(Tex_UI(GUIWindow(GuiEnum.Pins).pic).graphic.texture, x, y, 0, 0, size.x, size.y, size.x, size.y, dfColor, GameWindow)
+            RenderTexture(Tex_UI(GUIWindow(UIEnum.PINS).pic).graphic.texture, x, y, 0, 0, size.x, size.y, size.x, size.y, dfColor, GameWindow)
 
             DrawUITitle(UIEnum.Pins, New Vector2(x, y), Lang.Custom)
 
@@ -89,8 +89,8 @@ Public Class PinsUI
 
         Try
 
-            Dim WindowX As Integer = GUIWindow(GuiEnum.Pins).X
-            Dim WindowY As Integer = GUIWindow(GuiEnum.Pins).Y
+            Dim WindowX As Integer = GUIWindow(UIEnum.PINS).X
+            Dim WindowY As Integer = GUIWindow(UIEnum.PINS).Y
 
             If PinPage > 1 Then
                 StartPin = ((PinPage - 1) * 30) + 1
@@ -106,7 +106,7 @@ Public Class PinsUI
 
                 ' Unlike Draw, this skips empty pins instead of stopping at the first one.
                 If Pins(i - 1).Item > 0 Then
-                    With GUIWindow(GuiEnum.Pins)
+                    With GUIWindow(UIEnum.PINS)
                         If .Zoom Then
                             tempX = WindowX + (16 * ScreenZoom) + ((((4 * ScreenZoom) + (32 * ScreenZoom))) * (((i - (StartPin - 1)) - 1) Mod 6))
                             tempY = WindowY + (67 * ScreenZoom) + ((((4 * ScreenZoom) + (32 * ScreenZoom))) * (((i - (StartPin - 1)) - 1) \ 6))
@@ -130,8 +130,8 @@ Public Class PinsUI
     Public Sub Input(ByVal myButton As Byte, ByVal Handle As Byte)
 
         Select Case Handle
-            Case MInput.MouseDown
-                If Not HandleMouseDownByWindow(GuiEnum.Pins, 50) Then
+            Case InputTypes.MouseDown
+                If Not HandleMouseDownByWindow(UIEnum.PINS, 50) Then
 
                     Dim IndexSelected As Integer = UI_Pins.CheckSlot(GlobalX, GlobalY)
                     If IndexSelected > 0 Then
@@ -140,14 +140,14 @@ Public Class PinsUI
                     End If
 
                 End If
-            Case MInput.MouseUp
+            Case InputTypes.MouseUp
                 If Input_CloseButton(UIEnum.Pins) Then Exit Sub
                 Dim B As Boolean
 
                 If myButton = 1 Then
                     For i As Integer = 1 To 50
-                        Select Case HandleMouseUpByWindow(GuiEnum.Pins, i, B)
-                            Case GUIWindow(GuiEnum.Pins).button(ButtonEnum.pin_joinCall)
+                        Select Case HandleMouseUpByWindow(UIEnum.PINS, i, B)
+                            Case GUIWindow(UIEnum.PINS).button(ButtonEnum.pin_joinCall)
                                 ' 0 means nothing is selected. The UInt16 minus 1 becomes an
                                 ' Integer, so -1 compares as negative here.
                                 If PinSelectedIndex - 1 < 0 Then Exit Sub
@@ -160,7 +160,7 @@ Public Class PinsUI
                                     ' equipped pin, with a 0-based index.
                                     Send_Button(UIEnum.Pins, 1, PinSelectedIndex - 1)
                                 End If
-                            Case GUIWindow(GuiEnum.Pins).button(ButtonEnum.pin_delete)
+                            Case GUIWindow(UIEnum.PINS).button(ButtonEnum.pin_delete)
                                 If PinSelectedIndex - 1 < 0 Then Exit Sub
                                 If Not PlayerPin(PinSelectedIndex - 1) Then
                                     CheckLogMsg(GetText(292), getColor.Red)
@@ -172,11 +172,11 @@ Public Class PinsUI
                                     Exit Sub
                                 End If
                                 Send_Button(UIEnum.Pins, 2, PinSelectedIndex - 1)
-                            Case GUIWindow(GuiEnum.Pins).button(ButtonEnum.pin_backward)
+                            Case GUIWindow(UIEnum.PINS).button(ButtonEnum.pin_backward)
                                 If PinPage > 1 Then
                                     PinPage -= 1
                                 End If
-                            Case GUIWindow(GuiEnum.Pins).button(ButtonEnum.pin_forward)
+                            Case GUIWindow(UIEnum.PINS).button(ButtonEnum.pin_forward)
                                 ' Forward needs a pin at the next page's first 0-based index: page
                                 ' 1 checks Pins(30), and page 2 (60) is blocked.
                                 If ((PinPage * PinPerPage)) <= 50 Then

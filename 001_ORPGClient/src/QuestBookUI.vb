@@ -47,11 +47,11 @@ Public Class QuestBookUI
         Try
 
             Select Case msAction
-                Case MInput.MouseDown, MInput.DblClick
-                    If HandleMouseDownByWindow(GuiEnum.Quests, 50) Then Exit Sub
+                Case InputTypes.MouseDown, InputTypes.DoubleClick
+                    If HandleMouseDownByWindow(UIEnum.QUESTBOOK, 50) Then Exit Sub
 
                     Select Case msButton
-                        Case MouseButton.Left
+                        Case MOUSE.Left
                             Dim X, Y, CW As Integer
                             ' Refreshed before hit-testing so row indexes match the current quest
                             ' statuses.
@@ -81,7 +81,7 @@ Public Class QuestBookUI
                                     ' The hit box is the name's text width by 10 high.
                                     If IsTriggerBox(New Vector2(GlobalX, GlobalY), New Vector2(X, Y), New Vector2((CW * ScreenZoom), 10 * ScreenZoom)) Then
                                         Select Case msAction
-                                            Case MInput.MouseDown
+                                            Case InputTypes.MouseDown
                                                 ' QuestSelectedIndex is the row in the current tab's
                                                 ' list, not a quest number.
                                                 QuestSelectedIndex = i
@@ -89,7 +89,7 @@ Public Class QuestBookUI
                                                 ShowQuestDialog = False
                                                 If tutorialIndex = 4 Then ClearTutorial()
                                                 Exit For
-                                            Case MInput.DblClick
+                                            Case InputTypes.DoubleClick
                                                 If QuestTabSelected = QuestTab.inprogress Then
                                                     ' A double-click logs an in-progress quest only when
                                                     ' QuestInProgress confirms it.
@@ -104,20 +104,20 @@ Public Class QuestBookUI
                             Next
                     End Select
 
-                Case MInput.MouseUp
+                Case InputTypes.MouseUp
                     If Input_CloseButton(UIEnum.QuestBook) Then Exit Sub
                     Dim B As Boolean
 
 
                     For i = 1 To 50
-                        Select Case HandleMouseUpByWindow(GuiEnum.Quests, i, B)
+                        Select Case HandleMouseUpByWindow(UIEnum.QUESTBOOK, i, B)
                             ' 78 scrolls up and 79 scrolls down, the same as the wheel.
                             Case 78
                                 MouseWheel(False)
                             Case 79
                                 MouseWheel(True)
                             Case 82 ' show dialog
-                                If GUIWindow(GuiEnum.Quests).Visible Then
+                                If GUIWindow(UIEnum.QUESTBOOK).Visible Then
                                     CheckQuestDialog()
                                 End If
                             Case 95
@@ -130,27 +130,27 @@ Public Class QuestBookUI
                                 QuestTabSelected = QuestTab.inprogress
                                 QuestSelectedIndex = Nothing
                                 Scroll = 0
-                            Case GUIWindow(GuiEnum.Quests).button(5)
+                            Case GUIWindow(UIEnum.QUESTBOOK).button(5)
                                 ' The world map opens only with a valid selection and outside text
                                 ' input.
                                 If NotValid(QuestSelectedIndex, 255) Then Exit Sub
                                 If Not inString() Then
-                                    If GUIWindow(GuiEnum.Maps).Visible Or MapAnimation(Player(MyIndex).GetMap).World > 0 Then
+                                    If GUIWindow(UIEnum.WORLDMAP).Visible Or MapAnimation(Player(MyIndex).GetMap).World > 0 Then
                                         If CanQuestWorldMap Then
                                             OpenWorldmap(MapAnimation(Player(MyIndex).GetMap).World)
                                         End If
                                     End If
                                 End If
-                            Case GUIWindow(GuiEnum.Quests).button(6)
+                            Case GUIWindow(UIEnum.QUESTBOOK).button(6)
                                 QuestTabSelected = QuestTab.completed
                                 QuestSelectedIndex = Nothing
                                 Scroll = 0
                         End Select
                         If B Then Exit For
                     Next
-                Case MInput.MouseScroll
+                Case InputTypes.MouseWheel
                     ' Only middle-button scroll events move the list.
-                    If msButton <> MouseButton.Middle Then Exit Sub
+                    If msButton <> MOUSE.Middle Then Exit Sub
                     MouseWheel(msWheelDown)
             End Select
 

@@ -3,7 +3,7 @@ Public Class clsUI_Currency
     ''' <summary>
     ''' Type 9 does not store curValue: it caps on the player's stat points, not an item slot.
     ''' </summary>
-    Public Function Open(ByVal curType As Byte, ByVal curValue As UShort, ByVal curValueType As Boolean) As Boolean
+    Public Function Open(ByVal curType As Byte, Optional ByVal curValue As UShort = 0, Optional ByVal curValueType As Boolean = False) As Boolean
         CurrencyMenu = curType
         Select Case curType
             Case 9

@@ -32,12 +32,12 @@ Public Class frmEditor_Condition
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click
 
-        SaveEditorData(EditorType.Conditions, False, False)
+        SaveEditorData(EDITOR_CONDITION, False, False)
     End Sub
 
     Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
 
-        SaveEditorData(EditorType.Conditions, True, False)
+        SaveEditorData(EDITOR_CONDITION, True, False)
 
     End Sub
 
@@ -56,7 +56,7 @@ Public Class frmEditor_Condition
     Private Sub cmbVoid_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbVoid.SelectedIndexChanged
         Dim myEnabled As Boolean
         With cmbAction.Items
-            ' The order of the items added in each case must match the ConditionType and Action
+            ' The order of the items added in each case must match the Condition_Action
             ' values. cmbAction_SelectedIndexChanged and cmbVarType1_SelectedIndexChanged compare
             ' cmbAction.SelectedIndex against those values.
             Select Case cmbVoid.SelectedIndex
@@ -229,162 +229,162 @@ Public Class frmEditor_Condition
 
         If cmbVoid.SelectedIndex = ActionType.Condition Then
             Select Case cmbAction.SelectedIndex
-                Case ConditionType.GetPlayerEquipment
+                Case Condition_Action.GetPlayerEquipment
                     ' Type indices follow the cmbVarType items: 1 INT, 2 STR, 3 BOL, 4 VEC.
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType2.SelectedIndex = 1 'Integer
                     txt = "Function(Index, Var1) == Var2"
 
-                Case ConditionType.GetPlayerClass
+                Case Condition_Action.GetPlayerClass
                     cmbVarType1.SelectedIndex = 1 'Integer
                     txt = "GetPlayerClass(Index) == Var1"
-                Case ConditionType.GetPlayerItem
+                Case Condition_Action.GetPlayerItem
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType2.SelectedIndex = 1 'Integer
                     txt = "GetPlayerItem(Var1) == Var2"
-                Case ConditionType.GetPlayerLevel
+                Case Condition_Action.GetPlayerLevel
                     cmbVarType1.SelectedIndex = 1 'Integer
                     txt = "Player(index).GetLevel == Var1"
-                Case ConditionType.GetVariable
+                Case Condition_Action.GetPlayerPVP
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType2.SelectedIndex = 3 'Boolean
                     cmbVarType3.SelectedIndex = 1 'Integer
                     txt = "GetVariable{Var3 0:Global, 1:Local}(Index,Var1) = Var2"
-                Case ConditionType.GetMapNpcAlive
+                Case Condition_Action.GetMapNpcAlive
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType2.SelectedIndex = 3 'Boolean
                     txt = "Pregunta si un Npc en el mapa esta vivo o muerto - If(NpcNum,Bool)"
-                Case ConditionType.GetScriptBoolean
+                Case Condition_Action.GetScriptBoolean
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType2.SelectedIndex = 2 'String
-                Case ConditionType.GetServerVariable
+                Case Condition_Action.GetServerVariable
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType2.SelectedIndex = 3 'Boolean
                     txt = "Verificar una variable del Servidor - (INT, BOL)"
-                Case ConditionType.GetPlayerLanguage
+                Case Condition_Action.GetPlayerLanguage
                     cmbVarType1.SelectedIndex = 2 'String
                     txt = "Compara el lenguaje seleccionado del jugador Function==INT"
-                Case ConditionType.GetPlayerCard
+                Case Condition_Action.GetPlayerCard
                     cmbVarType1.SelectedIndex = 1 'Integer
-                Case ConditionType.GetPlayerTemp
+                Case Condition_Action.GetPlayerTemp
                     cmbVarType1.SelectedIndex = 2 'String
                     txt = "Usalo para llamar valores del TempPlayer"
-                Case ConditionType.IsFreeSlot
+                Case Condition_Action.isFreeInvSlot
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType2.SelectedIndex = 1 'Integer
-                Case ConditionType.GetPlayerItemValue
-                Case ConditionType.GetMapPlayers
+                Case Condition_Action.GetPlayerItemValue
+                Case Condition_Action.GetMapPlayers
             End Select
             lblParameters.Text = txt
         ElseIf cmbVoid.SelectedIndex = ActionType.Action Then
             Select Case cmbAction.SelectedIndex
-                Case Action.Msg
+                Case Condition_Action.Msg
                     txt = "Envia un mensaje en al chat del jugador - Then(Message)"
                     cmbVarType1.SelectedIndex = 2 'String
-                Case Action.Stats
+                Case Condition_Action.GiveVitals
                     txt = "Incrementa o decrementa la vida del jugador - Then(Index, HP/MP/EXP, comboSlot, Increase/Decrease)"
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType2.SelectedIndex = 1 'Integer
                     cmbVarType3.SelectedIndex = 3 'Boolean
-                Case Action.Items
+                Case Condition_Action.Give_Del_Item
                     txt = "Give/Delete a item to a player or map, usage:" & vbCrLf & "                Action(Index, Int[1], Int[2], Int[3]) Item, comboSlot, Give[0]|Delete[1]"
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType2.SelectedIndex = 1 'Integer
                     cmbVarType3.SelectedIndex = 1 'Integer
-                Case Action.Skills
+                Case Condition_Action.Give_Del_Skill
                     txt = "Give/Delete a spell to a player, usage:" & vbCrLf & "                Action(Index, Int[1], Int[2]) Spell, Give[0]|Delete[1]"
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType2.SelectedIndex = 1 'Integer
-                Case Action.Shop
+                Case Condition_Action.OpenShop
                     lblParameters.Text = "Open/Close a shop to a player, usage:" & vbCrLf & "                Action(Index, Int[1], Int[2]) Shop, Open[0]|Close[1]"
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType2.SelectedIndex = 1 'Integer
-                Case Action.Sound
+                Case Condition_Action.PlaySound
                     txt = "Play a sound to a player or map, usage:" & vbCrLf & "                Action(Index, Int[1], Int[2], Int[3]) Sound, X, Y" & vbCrLf & "NOTE: Use -1 on X and Y to send a 2D Sound."
                     cmbVarType1.SelectedIndex = 2 'String
                     cmbVarType2.SelectedIndex = 1 'Integer
                     cmbVarType3.SelectedIndex = 1 'Integer
-                Case Action.Timer
+                Case Condition_Action.SetTimer
                     txt = "Set a timer to a player or map, usage:" & vbCrLf & "                Action(Index, Int[1]) Time in miliseconds"
                     cmbVarType1.SelectedIndex = 1 'Integer
-                Case Action.SetVariable
+                Case Condition_Action.SetVariable
                     txt = "Set a variable to player, usage:" & vbCrLf & "                Action(Index, Int[1], Bol[2], Int[3]) LocalVar, Boolean, Perma/Temp"
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType2.SelectedIndex = 3 'Boolean
                     cmbVarType3.SelectedIndex = 1 'Integer
-                Case Action.PlayerWarp
+                Case Condition_Action.PlayerWarp
                     txt = "Warp a player to map, usage:" & vbCrLf & "                Action(Index, Int[1], Vec[2]) Map, Position(X;Y)"
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType2.SelectedIndex = 4 'Vector
-                Case Action.Quest
+                Case Condition_Action.Give_TakeQuest
                     txt = "Add/Del a quest to a player, usage:" & vbCrLf & "                Action(Index, Int[1], Vec[2]) Map, Position(X;Y)"
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType2.SelectedIndex = 1 'Integer
-                Case Action.SetSprite
+                Case Condition_Action.SetConditionSprite
                     txt = "Set Sprite"
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType2.SelectedIndex = 1 'Integer
                     cmbVarType3.SelectedIndex = 1 'Integer
-                Case Action.ShowBubble
+                Case Condition_Action.ShowBubble
                     txt = "Create a bubble msg"
                     cmbVarType1.SelectedIndex = 2 'String
-                Case Action.Crafting
+                Case Condition_Action.GiveRecipe
                     txt = "Give or take a recipe: Var1#Recipe, Var2#Mode"
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType2.SelectedIndex = 1 'Integer
-                Case Action.Animations
+                Case Condition_Action.ShowAnimation
                     txt = "Show an animation: Var1#Animation, Var2#CustomPosition(Player position by default)"
                     cmbVarType1.SelectedIndex = 1
                     cmbVarType2.SelectedIndex = 4
-                Case Action.PZReset
+                Case Condition_Action.ResetPuzzle
                     txt = "Reset a puzzle of current map: Var1#Puzzle"
                     cmbVarType1.SelectedIndex = 1
-                Case Action.SpawnMob
+                Case Condition_Action.SpawnMob
                     txt = "Spawn a NPC on current map: Var1#NPC, Var2#CustomPosition"
                     cmbVarType1.SelectedIndex = 1
                     cmbVarType2.SelectedIndex = 4
-                Case Action.SlideTo
+                Case Condition_Action.Slide
                     txt = "Force to move player to a direction: Var1#Direction"
                     cmbVarType1.SelectedIndex = 1
-                Case Action.JoinPQ
+                Case Condition_Action.Join_PQ
                     txt = "Join in a Party Quest: Var1#PartyQuest"
                     cmbVarType1.SelectedIndex = 1
-                Case Action.WarpPQ
+                Case Condition_Action.Party_Quest_Warp
                     txt = "Warp a entire Party in a Party Quest: Var1#Map, Var2#CustomPosition"
                     cmbVarType1.SelectedIndex = 1
                     cmbVarType2.SelectedIndex = 4 'Vector
-                Case Action.NextstagePQ
+                Case Condition_Action.NextPQStage
                     txt = "Move to next stage in a Party Quest: Var1#PQStage"
                     cmbVarType1.SelectedIndex = 1
-                Case Action.LeaderPos
+                Case Condition_Action.Leader_Warp
                     txt = "Warp the leader of Party: Var1#Map, Var2#CustomPosition"
                     cmbVarType1.SelectedIndex = 1
                     cmbVarType2.SelectedIndex = 4 'Vector
-                Case Action.ShowTutorial
+                Case Condition_Action.TutorialMsg
                     txt = "Show a tutorial guide: Var1#Sprite, Var2#Text"
                     cmbVarType1.SelectedIndex = 1
                     cmbVarType2.SelectedIndex = 2 'String
-                Case Action.AddDelElement
+                Case Condition_Action.AddElement
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType1.SelectedIndex = 3
-                Case Action.Dialogue
+                Case Condition_Action.ShowDialogue
                     cmbVarType1.SelectedIndex = 4 'Vector
                     txt = "Muestra la interfaz de dialogo: Var1 VEC, STR"
-                Case Action.OpenBackground
+                Case Condition_Action.ChangeBackground
                     cmbVarType1.SelectedIndex = 1 'Integer
-                Case Action.OpenUI
+                Case Condition_Action.OpenInterface
                     cmbVarType1.SelectedIndex = 1 'Integer
-                Case Action.FestivalTime
+                Case Condition_Action.FestivalBoss
                     cmbVarType1.SelectedIndex = 1 'Integer
                     txt = "Cambia el timer de la zona Festival: Var1 INT"
-                Case Action.AddDelCard
+                Case Condition_Action.GiveCard
                     cmbVarType1.SelectedIndex = 1 'Integer
                     cmbVarType1.SelectedIndex = 3 'Boolean
                     txt = "Agregar/Quitar una Carta"
-                Case Action.MasterSkill
+                Case Condition_Action.MasterSkill
                     cmbVarType1.SelectedIndex = 1 'Integer
                     txt = "Masterizar una Skill: Var1 INT"
-                Case Action.Givepin
+                Case Condition_Action.GivePin
                     cmbVarType1.SelectedIndex = 1 'Integer
                     txt = "Give Pin: Var1 INT"
                 Case Else
@@ -541,7 +541,7 @@ Public Class frmEditor_Condition
         ' Only the Character type sets a maximum. Other types keep whatever maximum was last set.
         Select Case cmbTexture.SelectedIndex
             Case 0 '=Character
-                numTexture.Maximum = GraphicFiles(Graphic.Character).Max
+                numTexture.Maximum = GraphicFiles(MyTexture.npc).Max
         End Select
     End Sub
 
@@ -669,7 +669,7 @@ Public Class frmEditor_Condition
                 cmbVarValue1.Items.Add("None")
                 If cmbVoid.SelectedIndex = ActionType.Condition Then
                     Select Case cmbAction.SelectedIndex
-                        Case ConditionType.GetPlayerEquipment
+                        Case Condition_Action.GetPlayerEquipment
                             For i As Integer = 1 To 16
                                 ' Str adds a leading space to positive numbers, so slot 5 shows as
                                 ' "# 5 " followed by the equipment name.
@@ -678,35 +678,35 @@ Public Class frmEditor_Condition
                     End Select
                 ElseIf cmbVoid.SelectedIndex = ActionType.Action Then
                     Select Case cmbAction.SelectedIndex
-                        Case Action.Msg
-                        Case Action.Items
+                        Case Condition_Action.Msg
+                        Case Condition_Action.Give_Del_Item
                             For i As Integer = 1 To 2000
                                 ' The list stops at the first empty name. Ids after a gap are not
                                 ' listed, which keeps the index-to-id mapping intact.
                                 If Item(i).Name = "" Then Exit For
                                 cmbVarValue1.Items.Add(String.Format("#{0} {1}", Str(i), Item(i).Name))
                             Next
-                        Case Action.Skills
+                        Case Condition_Action.Give_Del_Skill
                             For i As Integer = 1 To 255
                                 If Spell(i).Name = "" Then Exit For
                                 cmbVarValue1.Items.Add("#" & Str(i) & " " & Spell(i).Name)
                             Next
-                        Case Action.Shop
+                        Case Condition_Action.OpenShop
                             For i As Integer = 1 To 255
                                 If Shop(i).Name = "" Then Exit For
                                 cmbVarValue1.Items.Add("#" & Str(i) & " " & Shop(i).Name)
                             Next
-                        Case Action.Quest
+                        Case Condition_Action.Give_TakeQuest
                             For i As Integer = 1 To 255
                                 If Quest(i).Name = "" Then Exit For
                                 cmbVarValue1.Items.Add("#" & Str(i) & " " & Quest(i).Name)
                             Next
-                        Case Action.Crafting
+                        Case Condition_Action.GiveRecipe
                             For i As Long = 1 To 255
                                 If Crafting(i).Name = "" Then Exit For
                                 cmbVarValue1.Items.Add("#" & Str(i) & " " & Crafting(i).Name)
                             Next
-                        Case Action.Stats
+                        Case Condition_Action.GiveVitals
                     End Select
                 End If
             Case Else
@@ -722,13 +722,13 @@ Public Class frmEditor_Condition
             Case 1
                 If cmbVoid.SelectedIndex = ActionType.Action Then
                     Select Case cmbAction.SelectedIndex
-                        Case Action.Items, Action.Skills, Action.Shop, Action.Quest, Action.Crafting
+                        Case Condition_Action.Give_Del_Item, Condition_Action.Give_Del_Skill, Condition_Action.OpenShop, Condition_Action.Give_TakeQuest, Condition_Action.GiveRecipe
                             ' Choosing "None" writes 0.
                             txtVarValue1.Text = cmbVarValue1.SelectedIndex
                     End Select
                 ElseIf cmbVoid.SelectedIndex = ActionType.Condition Then
                     Select Case cmbAction.SelectedIndex
-                        Case ConditionType.GetPlayerEquipment
+                        Case Condition_Action.GetPlayerEquipment
                             txtVarValue1.Text = cmbVarValue1.SelectedIndex
                     End Select
                 End If
@@ -818,7 +818,7 @@ Public Class frmEditor_Condition
             Exit Sub
         End If
 
-        Send_AdminTask(AdminTasks.Clone, EditorIndex, strIndex)
+        Send_AdminTask(AdminTask.CloneEvent, EditorIndex, strIndex)
     End Sub
 
     Private Sub cmbNpc_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbNpc.SelectedIndexChanged

@@ -9,11 +9,11 @@ Public Class frmEditor_QuestTalk
     End Structure
 
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
-        SaveEditorData(EditorType.QuestTalk, True, False)
+        SaveEditorData(EDITOR_QUESTTALK, True, False)
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
-        SaveEditorData(EditorType.QuestTalk, False, True)
+        SaveEditorData(EDITOR_QUESTTALK, False, True)
     End Sub
 
     Private Sub tmrQuestTalk_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrQuestTalk.Tick
@@ -54,7 +54,7 @@ Public Class frmEditor_QuestTalk
     End Sub
 
     Private Sub btnSaveClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveClose.Click
-        SaveEditorData(EditorType.QuestTalk, True, True)
+        SaveEditorData(EDITOR_QUESTTALK, True, True)
     End Sub
 
     Private Sub btnSaveJSON_Click(sender As Object, e As EventArgs) Handles btnSaveJSON.Click

@@ -230,7 +230,7 @@ Public Class frmEditor_Staff
 
     Private Sub BtnArtApplyPaperdoll_Click(sender As Object, e As EventArgs) Handles btnArtApplyPaperdoll.Click
         ' The combo position is used as the equipment slot.
-        Dim equip As InvItemRec = GetPlayerEquip(MyIndex, cmbArtPaperdoll.SelectedIndex)
+        Dim equip As clsItem.InvItemRec = GetPlayerEquip(MyIndex, cmbArtPaperdoll.SelectedIndex)
 
         If equip.num > 0 Then
             If Item(equip.num).Paperdoll.sprite > 0 Then
@@ -267,12 +267,12 @@ Public Class frmEditor_Staff
             ' Doubled braces in the interpolated string give a literal "{{" and "}}".
             sMyString.Append($"|  {{{{:ico_guard.png|}}}}  ||{vbNewLine}")
             sMyString.Append($"^Info^^{vbNewLine}")
-            sMyString.Append($"|**LVL:** {Npc(tmpNpc).int(NpcStats.Level)}|**TYPE:** {IIf(Npc(tmpNpc).int(NpcStats.MAG) > 0, "<wrap danger>PHYSICAL</wrap>", "<wrap danger>PHYSICAL</wrap>")}|{vbNewLine}")
-            sMyString.Append($"|**HP:** {Npc(tmpNpc).int(NpcStats.HP)}|**SPEED:** {Npc(tmpNpc).int(NpcStats.EVA)}|{vbNewLine}")
-            sMyString.Append($"|**EXP:** {Npc(tmpNpc).int(NpcStats.Exp)}|**AGGRESIVE:** {IIf(Npc(tmpNpc).behaviour = NPCBehavior.AttackOnSight, "YES", "NO")}|{vbNewLine}")
+            sMyString.Append($"|**LVL:** {Npc(tmpNpc).int(MyNpcInt._level)}|**TYPE:** {IIf(Npc(tmpNpc).int(MyNpcInt.Magic) > 0, "<wrap danger>PHYSICAL</wrap>", "<wrap danger>PHYSICAL</wrap>")}|{vbNewLine}")
+            sMyString.Append($"|**HP:** {Npc(tmpNpc).int(MyNpcInt._hp)}|**SPEED:** {Npc(tmpNpc).int(MyNpcInt._movespeed)}|{vbNewLine}")
+            sMyString.Append($"|**EXP:** {Npc(tmpNpc).int(MyNpcInt._exp)}|**AGGRESIVE:** {IIf(Npc(tmpNpc).behaviour = NPC_BEHAVIOUR_ATTACKONSIGHT, "YES", "NO")}|{vbNewLine}")
             sMyString.Append($"^Stats^^{vbNewLine}")
-            sMyString.Append($"|**ATK:** {Npc(tmpNpc).int(NpcStats.STR)}|**M.ATK:** {Npc(tmpNpc).int(NpcStats.MAG)}|{vbNewLine}")
-            sMyString.Append($"|**DEF:** {Npc(tmpNpc).int(NpcStats.DEF)}|**M.DEF:** {Npc(tmpNpc).int(NpcStats.MDEF)}|{vbNewLine}")
+            sMyString.Append($"|**ATK:** {Npc(tmpNpc).int(MyNpcInt.damage)}|**M.ATK:** {Npc(tmpNpc).int(MyNpcInt.Magic)}|{vbNewLine}")
+            sMyString.Append($"|**DEF:** {Npc(tmpNpc).int(MyNpcInt.Defense)}|**M.DEF:** {Npc(tmpNpc).int(MyNpcInt.MagicDefense)}|{vbNewLine}")
 
             sMyString.Append($"^Drops^^{vbNewLine}")
 
@@ -292,9 +292,9 @@ Public Class frmEditor_Staff
             ' break close it. Code 10 is the line feed that vbNewLine ends with.
             If Asc(sMyString.ToString.Chars(sMyString.ToString.Length - 1)) <> 10 Then sMyString.Append($"|{vbNewLine}")
 
-            If Npc(tmpNpc).int(NpcStats.ACUERDO) > 0 Then
+            If Npc(tmpNpc).int(MyNpcInt.Achievement) > 0 Then
                 sMyString.Append($"^Logros^^{vbNewLine}")
-                sMyString.Append($"|X|[[achievements|{Awards(Npc(tmpNpc).int(NpcStats.ACUERDO)).Name}]]|")
+                sMyString.Append($"|X|[[achievements|{Awards(Npc(tmpNpc).int(MyNpcInt.Achievement)).Name}]]|")
             End If
 
             Clipboard.SetText(sMyString.ToString)

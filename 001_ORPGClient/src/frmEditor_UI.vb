@@ -6,11 +6,11 @@
 Public Class frmEditor_UI
 
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSave.Click
-        SaveEditorData(SaveTypes.UI, True, False)
+        SaveEditorData(EDITOR_GUI, True, False)
     End Sub
 
     Private Sub cmdClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdClose.Click
-        SaveEditorData(SaveTypes.UI, False, False)
+        SaveEditorData(EDITOR_GUI, False, False)
     End Sub
 
     Private Sub txtName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtName.TextChanged
@@ -78,7 +78,7 @@ Public Class frmEditor_UI
             Me.lblGUIButtonPic.Text = "Pic: " & CStr(scrlGUIButtonPic.Value)
             ' The size labels are refreshed only for pictures that exist. PicNum is stored either
             ' way.
-            If scrlGUIButtonPic.Value <= GraphicFiles(GraphicType.Buttons).Max Then
+            If scrlGUIButtonPic.Value <= GraphicFiles(MyTexture.Button).Max Then
                 Me.lblButtonWidth.Text = "Width(" & CStr(Tex_Buttons(scrlGUIButtonPic.Value).Size.X) & ")"
                 Me.lblButtonHeight.Text = "Height(" & CStr(Tex_Buttons(scrlGUIButtonPic.Value).Size.Y) & ")"
             End If
@@ -106,7 +106,7 @@ Public Class frmEditor_UI
     Private Sub scrlGUISprite_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles scrlGUISprite.ValueChanged
         ' A sprite above the loaded count, or one with no texture, returns before the assignment
         ' at the end, so the window keeps its old pic.
-        If scrlGUISprite.Value > GraphicFiles(GraphicType.Gui).Max Then Exit Sub
+        If scrlGUISprite.Value > GraphicFiles(MyTexture.UI).Max Then Exit Sub
 
         If scrlGUISprite.Value > 0 Then
             Me.lblGUISprite.Text = "Pic: " & CStr(scrlGUISprite.Value)

@@ -64,6 +64,31 @@ Public Class frmEditor_World
 
     End Sub
 
+    ''' <summary>
+    ''' Shows the map and status of the chosen slot; cmbMap's index is the map number (0 = None).
+    ''' </summary>
+    Private Sub cmbSelect_SelectedIndexChanged(sender As Object, e As EventArgs)
+        Dim i As Integer = lstIndex.SelectedIndex + 1
+        Dim slot As Integer = cmbSelect.SelectedIndex + 1
+        If i < 1 Or i > 30 Or slot < 1 Then Exit Sub
+        If IsNothing(World(i).Map) OrElse slot > UBound(World(i).Map) Then Exit Sub
+        cmbMap.SelectedIndex = World(i).Map(slot).Num
+        cmbStatus.SelectedIndex = World(i).Map(slot).Status
+    End Sub
+
+    ''' <summary>
+    ''' Puts the chosen map into the selected slot and renames the slot's entry to match.
+    ''' </summary>
+    Private Sub cmbMap_SelectedIndexChanged(sender As Object, e As EventArgs)
+        Dim i As Integer = lstIndex.SelectedIndex + 1
+        Dim slot As Integer = cmbSelect.SelectedIndex + 1
+        If i < 1 Or i > 30 Or slot < 1 Or cmbMap.SelectedIndex < 0 Then Exit Sub
+        If IsNothing(World(i).Map) OrElse slot > UBound(World(i).Map) Then Exit Sub
+        If World(i).Map(slot).Num = cmbMap.SelectedIndex Then Exit Sub
+        World(i).Map(slot).Num = cmbMap.SelectedIndex
+        cmbSelect.Items(slot - 1) = "#" & slot & " " & AdminInfo.Map(World(i).Map(slot).Num)
+    End Sub
+
     Private Sub numSprite_ValueChanged(sender As Object, e As EventArgs) Handles numSprite.ValueChanged
         World(lstIndex.SelectedIndex + 1).Sprite = numSprite.Value
     End Sub

@@ -160,17 +160,17 @@ Partial Public Class frmItem
 
     Private Sub numLight_ValueChanged(sender As Object, e As EventArgs) Handles numLight.ValueChanged
         If EditorIndex = 0 Or EditorIndex > 2000 Then Exit Sub
-        Item(EditorIndex).Int(ItemInteger.Light) = numLight.Value
+        Item(EditorIndex).Int(MyItemInt.Light) = numLight.Value
     End Sub
 
     Private Sub numSpeed_ValueChanged(sender As Object, e As EventArgs) Handles numSpeed.ValueChanged
         If EditorIndex = 0 Or EditorIndex > 2000 Then Exit Sub
-        Item(EditorIndex).Int(ItemInteger.Speed) = numSpeed.Value
+        Item(EditorIndex).Int(MyItemInt.Speed) = numSpeed.Value
     End Sub
 
     Private Sub numCritical_ValueChanged(sender As Object, e As EventArgs) Handles numCritical.ValueChanged
         If EditorIndex = 0 Or EditorIndex > 2000 Then Exit Sub
-        Item(EditorIndex).Int(ItemInteger.WeaponCriticalMultiplier) = numCritical.Value
+        Item(EditorIndex).Int(MyItemInt.Critical) = numCritical.Value
     End Sub
 
     Private Sub cmbRarity_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbRarity.SelectedIndexChanged
@@ -200,67 +200,67 @@ Partial Public Class frmItem
     End Sub
 
     Private Sub cmbAchievements_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbAchievements.SelectedIndexChanged
-        Item(EditorIndex).Int(ItemInteger.Achievements) = cmbAchievements.SelectedIndex
+        Item(EditorIndex).Int(MyItemInt.Achievement) = cmbAchievements.SelectedIndex
     End Sub
 
     Private Sub cmbSexReq_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbSexReq.SelectedIndexChanged
-        Item(EditorIndex).Int(ItemInteger.Gender) = cmbSexReq.SelectedIndex
+        Item(EditorIndex).Int(MyItemInt.SexReq) = cmbSexReq.SelectedIndex
     End Sub
 
     Private Sub cmbBuffs_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbBuffs.SelectedIndexChanged
-        Item(EditorIndex).Int(ItemInteger.SpellGroup) = cmbBuffs.SelectedIndex
+        Item(EditorIndex).Int(MyItemInt.Buff) = cmbBuffs.SelectedIndex
     End Sub
 
     Private Sub chkCanSpell_CheckedChanged(sender As Object, e As EventArgs) Handles chkNoCast.CheckedChanged
-        Item(EditorIndex).Bool(ItemBoolean.NoCast) = chkNoCast.Checked
+        Item(EditorIndex).Bool(MyItemBool.noCast) = chkNoCast.Checked
     End Sub
 
     Private Sub cmbNpc_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbNpc.SelectedIndexChanged
-        Item(EditorIndex).Int(ItemInteger.NpcResource) = cmbNpc.SelectedIndex
+        Item(EditorIndex).Int(MyItemInt.Npc) = cmbNpc.SelectedIndex
     End Sub
 
     Private Sub cmbSpecial_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbSpecial.SelectedIndexChanged
-        Item(EditorIndex).Int(ItemInteger.SpecialTypes) = cmbSpecial.SelectedIndex
+        Item(EditorIndex).Int(MyItemInt.Special) = cmbSpecial.SelectedIndex
     End Sub
 
     Private Sub numBuffDuration_ValueChanged(sender As Object, e As EventArgs) Handles numBuffDuration.ValueChanged
-        Item(EditorIndex).Int(ItemInteger.SpellGroupTime) = numBuffDuration.Value
+        Item(EditorIndex).Int(MyItemInt.buffDuration) = numBuffDuration.Value
     End Sub
 
     Private Sub numBuffInterval_ValueChanged(sender As Object, e As EventArgs) Handles numBuffInterval.ValueChanged
-        Item(EditorIndex).Int(ItemInteger.SpellGroupPower) = numBuffInterval.Value
+        Item(EditorIndex).Int(MyItemInt.buffInterval) = numBuffInterval.Value
     End Sub
 
     Private Sub numHonorReq_ValueChanged(sender As Object, e As EventArgs) Handles numHonorReq.ValueChanged
-        Item(EditorIndex).Int(ItemInteger.Honor) = numHonorReq.Value
+        Item(EditorIndex).Int(MyItemInt.HonorReq) = numHonorReq.Value
     End Sub
 
     Private Sub numHPRegen_ValueChanged(sender As Object, e As EventArgs) Handles numHPRegen.ValueChanged
-        Item(EditorIndex).Int(ItemInteger.HpRegen) = numHPRegen.Value
+        Item(EditorIndex).Int(MyItemInt.HPRegen) = numHPRegen.Value
     End Sub
 
     Private Sub numMPRegen_ValueChanged(sender As Object, e As EventArgs) Handles numMpRegen.ValueChanged
-        Item(EditorIndex).Int(ItemInteger.MpRegen) = numMpRegen.Value
+        Item(EditorIndex).Int(MyItemInt.MPRegen) = numMpRegen.Value
     End Sub
 
     Private Sub NumEnhancement_ValueChanged(sender As Object, e As EventArgs) Handles numEnhancement.ValueChanged
-        Item(EditorIndex).Int(ItemInteger.Enhancement) = numEnhancement.Value
+        Item(EditorIndex).Int(MyItemInt.Enhancement) = numEnhancement.Value
     End Sub
 
     Private Sub NumDefense_ValueChanged(sender As Object, e As EventArgs) Handles numDefense.ValueChanged
-        Item(EditorIndex).Int(ItemInteger.PhysicalDefense) = numDefense.Value
+        Item(EditorIndex).Int(MyItemInt.Defense) = numDefense.Value
     End Sub
 
     Private Sub NumMagicDefense_ValueChanged(sender As Object, e As EventArgs) Handles numMagicDefense.ValueChanged
-        Item(EditorIndex).Int(ItemInteger.MagicDefense) = numMagicDefense.Value
+        Item(EditorIndex).Int(MyItemInt.MagicDefense) = numMagicDefense.Value
     End Sub
 
     Private Sub numTexture_ValueChanged(sender As Object, e As EventArgs) Handles numTexture.ValueChanged
-        Item(EditorIndex).Int(ItemInteger.Index) = numTexture.Value
+        Item(EditorIndex).Int(MyItemInt.Texture) = numTexture.Value
     End Sub
 
     Private Sub cmbMaterial_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbMaterial.SelectedIndexChanged
-        Item(EditorIndex).Int(ItemInteger.Material) = cmbMaterial.SelectedIndex
+        Item(EditorIndex).Int(MyItemInt.Material) = cmbMaterial.SelectedIndex
     End Sub
 
     Private Sub cmbElement_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbElement.SelectedIndexChanged
@@ -282,35 +282,35 @@ Partial Public Class frmItem
     End Sub
 
     Private Sub cmbAnimatedPaperdoll_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbAnimatedPaperdoll.SelectedIndexChanged
-        Item(EditorIndex).Int(ItemInteger.AnimatedPaperdoll) = cmbAnimatedPaperdoll.SelectedIndex
+        Item(EditorIndex).Int(MyItemInt.animated_paperdoll) = cmbAnimatedPaperdoll.SelectedIndex
     End Sub
 
     Private Sub numLuck_ValueChanged(sender As Object, e As EventArgs) Handles numLuck.ValueChanged
-        Item(EditorIndex).Int(ItemInteger.Luck) = numLuck.Value
+        Item(EditorIndex).Int(MyItemInt.luck) = numLuck.Value
     End Sub
 
     Private Sub numEXPPenaltyReduction_ValueChanged(sender As Object, e As EventArgs) Handles numEXPPenaltyReduction.ValueChanged
-        Item(EditorIndex).Int(ItemInteger.PenaltyReduce) = numEXPPenaltyReduction.Value
+        Item(EditorIndex).Int(MyItemInt.exp_lost) = numEXPPenaltyReduction.Value
     End Sub
 
     Private Sub cmbMentorReq_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbMentorReq.SelectedIndexChanged
-        Item(EditorIndex).UInt16(ItemUInteger.mentorReq) = cmbMentorReq.SelectedIndex
+        Item(EditorIndex).UInt16(MyItemUInt16.reqMentor) = cmbMentorReq.SelectedIndex
     End Sub
 
     Private Sub numMPReduction_ValueChanged(sender As Object, e As EventArgs) Handles numMPReduction.ValueChanged
-        Item(EditorIndex).UInt16(ItemUInteger.reducedMpCost) = numMPReduction.Value
+        Item(EditorIndex).UInt16(MyItemUInt16.mpReduce) = numMPReduction.Value
     End Sub
 
     Private Sub chkHPConsume_CheckedChanged(sender As Object, e As EventArgs) Handles chkHPConsume.CheckedChanged
-        Item(EditorIndex).UInt16(ItemUInteger.hpConsume) = chkHPConsume.Checked
+        Item(EditorIndex).Bool(MyItemBool.hpConsume) = chkHPConsume.Checked
     End Sub
 
     Private Sub numMoleHp_ValueChanged(sender As Object, e As EventArgs) Handles numMoleHp.ValueChanged
-        Item(EditorIndex).UInt16(ItemUInteger.hpConsume) = numMoleHp.Value
+        Item(EditorIndex).UInt16(MyItemUInt16.hpMole) = numMoleHp.Value
     End Sub
 
     Private Sub numLootMagnet_ValueChanged(sender As Object, e As EventArgs) Handles numLootMagnet.ValueChanged
-        Item(EditorIndex).extraStat(ItemExtraStat.LootMagnet) = numLootMagnet.Value
+        Item(EditorIndex).extraStat(_ItemExtraStat.treecut_LootMagnet) = numLootMagnet.Value
     End Sub
 
     Private Sub TxtColor_TextChanged(sender As Object, e As EventArgs) Handles txtColor.TextChanged
@@ -319,11 +319,11 @@ Partial Public Class frmItem
     End Sub
 
     Private Sub numFishingLuck_ValueChanged(sender As Object, e As EventArgs) Handles numFishingLuck.ValueChanged
-        Item(EditorIndex).extraStat(ItemExtraStat.FishingLuck) = numFishingLuck.Value
+        Item(EditorIndex).extraStat(_ItemExtraStat.fishing_Luck) = numFishingLuck.Value
     End Sub
 
     Private Sub numAvoidDodge_ValueChanged(sender As Object, e As EventArgs) Handles numAvoidDodge.ValueChanged
-        Item(EditorIndex).extraStat(ItemExtraStat.AvoidDodge) = numAvoidDodge.Value
+        Item(EditorIndex).extraStat(_ItemExtraStat.exploring_AvoidDodge) = numAvoidDodge.Value
     End Sub
 
     Private Sub txtPaperdollOffset_TextChanged(sender As Object, e As EventArgs) Handles txtPaperdollOffset.TextChanged
@@ -332,7 +332,7 @@ Partial Public Class frmItem
     End Sub
 
     Private Sub cmbRemoveIf_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbRemoveIf.SelectedIndexChanged
-        Item(EditorIndex).UInt16(ItemUInteger.RemoveIfFunctionId) = cmbRemoveIf.SelectedIndex
+        Item(EditorIndex).UInt16(MyItemUInt16.removeif) = cmbRemoveIf.SelectedIndex
     End Sub
 
     Private Sub txtPaperdollColor_TextChanged(sender As Object, e As EventArgs) Handles txtPaperdollColor.TextChanged

@@ -700,7 +700,7 @@ Public Class frmMainGame
 
     Private Function StringToArray(s As String, Optional style As NumberStyles = NumberStyles.None) As Byte()
         ' ASCIIEncoding turns each non-ASCII character into "?" (63).
-        Dim encoding As New Text.ASCIIEncoding
+        Dim encoding As New System.Text.ASCIIEncoding
         StringToArray = encoding.GetBytes(s)
     End Function
 
@@ -722,7 +722,7 @@ Public Class frmMainGame
         If IsConnected() Then
             If CanGetPing And minuteElapsed >= 5 Then
                 'Check the ping every 5 ticks
-                GetPing()
+                SendPing()
                 minuteElapsed = 0
             End If
             ServerStatus = "Online"

@@ -106,15 +106,15 @@ Partial Public Class frmNpc
 
     Private Sub numFire_ValueChanged(sender As Object, e As EventArgs) Handles numFire.ValueChanged
         ' Convert.ToInt16 throws if the box allows values outside -32768..32767.
-        Npc(EditorIndex).Element(NpcElement.Fire) = Convert.ToInt16(numFire.Value)
+        Npc(EditorIndex).Element(Elements.Fire) = Convert.ToInt16(numFire.Value)
     End Sub
 
     Private Sub numHerb_ValueChanged(sender As Object, e As EventArgs) Handles numHerb.ValueChanged
-        Npc(EditorIndex).Element(NpcElement.Herb) = Convert.ToInt16(numHerb.Value)
+        Npc(EditorIndex).Element(Elements.Nature) = Convert.ToInt16(numHerb.Value)
     End Sub
 
     Private Sub numIce_ValueChanged(sender As Object, e As EventArgs) Handles numIce.ValueChanged
-        Npc(EditorIndex).Element(NpcElement.Water) = Convert.ToInt16(numIce.Value)
+        Npc(EditorIndex).Element(Elements.Ice) = Convert.ToInt16(numIce.Value)
     End Sub
 
     Private Sub numExp_ValueChanged(sender As Object, e As EventArgs) Handles numExp.ValueChanged

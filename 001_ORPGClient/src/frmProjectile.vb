@@ -74,11 +74,11 @@ Public Class frmProjectile
     Private Sub cmbType_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbType.SelectedIndexChanged
         ' The stored value is the row position in the designer's item list, so reordering those
         ' items changes what saved values mean.
-        Projectil(EditorIndex).Int(ProjectilOrder.Type) = cmbType.SelectedIndex
+        Projectil(EditorIndex).Int(MyProjectilInt.Type) = cmbType.SelectedIndex
     End Sub
 
     Private Sub cmbBuff_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbBuff.SelectedIndexChanged
-        Projectil(EditorIndex).Int(ProjectilOrder.Buff) = cmbBuff.SelectedIndex
+        Projectil(EditorIndex).Int(MyProjectilInt.Buff) = cmbBuff.SelectedIndex
     End Sub
 
     Private Sub cmbAnimation_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbAnimation.SelectedIndexChanged
@@ -87,14 +87,14 @@ Public Class frmProjectile
 
     Private Sub numShieldBreaker_ValueChanged(sender As Object, e As EventArgs) Handles numShieldBreaker.ValueChanged
         ' The control allows 0 to 32767 only, so the conversion cannot overflow.
-        Projectil(EditorIndex).Int(ProjectilOrder.ShieldBreaker) = CInt(numShieldBreaker.Value)
+        Projectil(EditorIndex).Int(MyProjectilInt.ShieldBreaker) = CInt(numShieldBreaker.Value)
     End Sub
 
     Private Sub cmbItem_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbItem.SelectedIndexChanged
-        Projectil(EditorIndex).Int(ProjectilOrder.Item) = cmbItem.SelectedIndex
+        Projectil(EditorIndex).Int(MyProjectilInt.projectile) = cmbItem.SelectedIndex
     End Sub
 
     Private Sub cmbSkill_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbSkill.SelectedIndexChanged
-        Projectil(EditorIndex).Int(ProjectilOrder.Skill) = cmbSkill.SelectedIndex
+        Projectil(EditorIndex).Int(MyProjectilInt.skill) = cmbSkill.SelectedIndex
     End Sub
 End Class

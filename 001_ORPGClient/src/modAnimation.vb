@@ -8,7 +8,7 @@ Module modAnimation
     ''' Claims the first free slot among 1 to 300; slot 0 is never used. With all 300 busy, nothing
     ''' plays and nothing is recorded.
     ''' </summary>
-    Public Sub PlayAnimation(ByVal animationId As UInt16, ByVal Duration As Integer, ByVal Pos As Vector2, ByVal Prefix As String, ByVal Type As Byte, ByVal Target As Integer, Optional ByVal Sprite As Integer = 0)
+    Public Sub PlayAnimation(ByVal animationId As UInt16, ByVal Duration As Integer, ByVal Pos As Vector2, Optional ByVal Prefix As String = "", Optional ByVal Type As Byte = 0, Optional ByVal Target As Integer = 0, Optional ByVal Sprite As Integer = 0)
         Dim MySfx As String
         Dim SoundNumber As Integer
         Dim AnimNum As Integer

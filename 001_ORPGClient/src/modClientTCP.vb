@@ -855,7 +855,7 @@ Module modClientTCP
         End Try
     End Sub
 
-    Sub GetPing()
+    Sub SendPing()
 
         Try
             PingStart = GetTickCount()
@@ -1127,7 +1127,7 @@ Module modClientTCP
                 CheckLogMsg(GetText(685, Nothing), getColor.Red)
                 Exit Sub
             End If
-            If Not Moral(Map.Moral).bool(MoralType.CanTrade) Then
+            If Not Moral(Map.Moral).bool(_MapMoralBool.trade) Then
                 CheckLogMsg(GetText(730, Nothing), getColor.Red)
                 Exit Sub
             End If
@@ -1278,8 +1278,8 @@ Module modClientTCP
         End Try
     End Sub
 
-    Sub SendHotbarChange(ByVal hotbarIndex As SByte, ByVal hotbarType As PlayerLocal.CharHotbar.Hotbar.HotbarSlotType,
-                         ByVal hotbarSlot As UShort)
+    Sub SendHotbarChange(ByVal hotbarIndex As SByte, Optional ByVal hotbarType As PlayerLocal.CharHotbar.Hotbar.HotbarSlotType = PlayerLocal.CharHotbar.Hotbar.HotbarSlotType.none,
+                         Optional ByVal hotbarSlot As UShort = 0)
 
         Try
             Using buffer = New ByteBuffer()
@@ -1359,7 +1359,7 @@ Module modClientTCP
     Sub SendPartyRequest(Optional ByVal Index As UShort = Nothing)
 
         Try
-            If Not Moral(Map.Moral).bool(MoralType.CanParty) Then
+            If Not Moral(Map.Moral).bool(_MapMoralBool.Party) Then
                 CheckLogMsg(GetText(646, Nothing), getColor.Red)
                 Exit Sub
             End If
@@ -1576,7 +1576,7 @@ Module modClientTCP
                 Exit Sub
             End If
             If Not ServerOption.Demo Then
-                If Not Moral(Map.Moral).bool(MoralType.CanRespawn) Then
+                If Not Moral(Map.Moral).bool(_MapMoralBool.canRespawn) Then
                     CheckLogMsg(GetText(139, Nothing), getColor.Red)
                     Exit Sub
                 End If

@@ -41,7 +41,7 @@ Module modConfig
     Public Sub CheckClientSettingVersion()
         ' Each pass raises the version by one and applies only that version's change, so a file
         ' several versions behind gets every step once and in order.
-        While Options.clientSettingVersion < alteredClientSettingVersion
+        While Options.clientSettingVersion < modTemp.clientSettingVersion
             Options.clientSettingVersion += Convert.ToUInt16(1)
 
             Select Case Options.clientSettingVersion

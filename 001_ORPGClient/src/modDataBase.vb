@@ -304,17 +304,17 @@ Module modDataBase
     End Sub
 
     Public Sub RedimTileTexture(ByVal tileNum As UShort, Optional ByVal tileSuperior As Boolean = False)
-        If NotValid(tileNum, GraphicFiles(GraphicType.Tilesets).Max) Then Exit Sub
+        If NotValid(tileNum, GraphicFiles(MyTexture.Tileset).Max) Then Exit Sub
         ' Slot 0 is the base tileset and slot 1 is the upper one (tileSuperior converts to 1).
         ' With False, ReDim Preserve cuts the array back to one slot and drops slot 1.
         ReDim Preserve Tex_Tileset(Convert.ToByte(tileSuperior))
         ' The highest suffix found sets the count: _d gives 4 textures (0-3), _c 3, _b 2, and no
         ' suffix file 1. The checks go from _d down so the highest wins.
-        If File.Exists($"{GetAppPath()}{GraphicsDir}{LoadGraphicPath(GraphicType.Tilesets, tileNum)}_d.DSO") Then
+        If File.Exists($"{GetAppPath()}{GraphicsDir}{LoadGraphicPath(MyTexture.Tileset, tileNum)}_d.DSO") Then
             ReDim Tex_Tileset(Convert.ToByte(tileSuperior)).TileTexture(3)
-        ElseIf File.Exists($"{GetAppPath()}{GraphicsDir}{LoadGraphicPath(GraphicType.Tilesets, tileNum)}_c.DSO") Then
+        ElseIf File.Exists($"{GetAppPath()}{GraphicsDir}{LoadGraphicPath(MyTexture.Tileset, tileNum)}_c.DSO") Then
             ReDim Tex_Tileset(Convert.ToByte(tileSuperior)).TileTexture(2)
-        ElseIf File.Exists($"{GetAppPath()}{GraphicsDir}{LoadGraphicPath(GraphicType.Tilesets, tileNum)}_b.DSO") Then
+        ElseIf File.Exists($"{GetAppPath()}{GraphicsDir}{LoadGraphicPath(MyTexture.Tileset, tileNum)}_b.DSO") Then
             ReDim Tex_Tileset(Convert.ToByte(tileSuperior)).TileTexture(1)
         Else
             ReDim Tex_Tileset(Convert.ToByte(tileSuperior)).TileTexture(0)
@@ -770,8 +770,8 @@ Module modDataBase
             ' 7, so the multiplier is 1.175, and a base of 100 becomes 117.5, stored as 118.
             GetPlayerCritical = GetPlayerDamage(Index, DamageType.Magical, value) * (1.0 + Int(Math.Sqrt(agili)) * 0.025)
             For i = 1 To 16
-                If Item(Player(Index).GetEquipmentId(i)).Int(ItemData.Critical) > 0 Then
-                    GetPlayerCritical += Item(Player(Index).GetEquipmentId(i)).Int(ItemData.Critical)
+                If Item(Player(Index).GetEquipmentId(i)).Int(MyItemInt.Critical) > 0 Then
+                    GetPlayerCritical += Item(Player(Index).GetEquipmentId(i)).Int(MyItemInt.Critical)
                 End If
             Next
             'Adding Buff critical damage boosts what player is wearing
@@ -857,7 +857,7 @@ Module modDataBase
                         If Item(.id).Add_Stat(Stat) > 0 Then GetPlayerStat += Item(.id).Add_Stat(Stat) 'Fragmentos de item
                         ' The upgrade array is indexed by Stat - 1, one below the stat number. It
                         ' counts only for items whose upgrade flag is above 0.
-                        If Not IsNothing(.enhancement.upgrade) And Item(.id).Int(ItemData.upgrade) > 0 Then GetPlayerStat += .enhancement.upgrade(Stat - 1) 'Upgrade ocasionador de enhance te da mais boost
+                        If Not IsNothing(.enhancement.upgrade) And Item(.id).Int(MyItemInt.Enhancement) > 0 Then GetPlayerStat += .enhancement.upgrade(Stat - 1) 'Upgrade ocasionador de enhance te da mais boost
                     End With
                 Next
             End If
@@ -1971,12 +1971,12 @@ Module modDataBase
         ' A single Try wraps the whole loop, so the first file that fails to load ends the loop
         ' and later demo textures stay unset.
         Try
-            ReDim Tex_Demo(GraphicFiles(GraphicType.Demo).Max)
+            ReDim Tex_Demo(GraphicFiles(MyTexture.demo).Max)
             ' General
             Dim i As Integer
             Dim filePath As String
             Dim image As Drawing.Bitmap
-            For i = 1 To GraphicFiles(GraphicType.Demo).Max
+            For i = 1 To GraphicFiles(MyTexture.demo).Max
                 filePath = $"{GetAppPath()}{GraphicsDir}GUI\demo\{i}.DSO"
                 image = GetImageFromFile(ReadFile(filePath))
 
@@ -1996,7 +1996,7 @@ Module modDataBase
             Dim i As Integer
             Dim filePath As String
             Dim image As Drawing.Bitmap
-            For i = 1 To GraphicFiles(GraphicType.Gifs).Max
+            For i = 1 To GraphicFiles(MyTexture.Gif).Max
                 filePath = $"{GetAppPath()}{GraphicsDir}GUI\gif\{i}.DSO"
                 ' Missing files and textures already loaded are both skipped, so repeated calls
                 ' only add new gif textures.
@@ -2024,7 +2024,7 @@ Module modDataBase
         Dim image As Drawing.Bitmap
         Dim data As String = vbNullString
         Dim fileName As String = vbNullString
-        For i = 1 To GraphicFiles(GraphicType.Misc).Max
+        For i = 1 To GraphicFiles(MyTexture.Misc).Max
             data = Nothing
             fileName = Application.StartupPath & "\data files\graphics\misc\" & i & ".DSO"
             data = ReadFile(fileName)
@@ -2040,7 +2040,7 @@ Module modDataBase
         ' Loads lazily, once per texture number. Numbers above the Items graphic count are ignored
         ' and leave the slot Nothing.
         If IsNothing(Tex_Item(textureNum)) Then
-            If textureNum > GraphicFiles(GraphicType.Items).Max Then Exit Sub
+            If textureNum > GraphicFiles(MyTexture.item).Max Then Exit Sub
             Dim data As String
             Dim fileName As String
 
@@ -2072,7 +2072,7 @@ Module modDataBase
             filename = {"#", "#_h"}
 
             For j = 0 To UBound(filename)
-                For i = 1 To GraphicFiles(GraphicType.Mounts).Max
+                For i = 1 To GraphicFiles(MyTexture.mount).Max
                     PicFileName = $"{Application.StartupPath}{GraphicsDir}sprites\sprite_mount\{filename(j).Replace("#", i)}.DSO"
 
                     If Not System.IO.File.Exists(path:=PicFileName) Then Continue For
@@ -2108,7 +2108,7 @@ Module modDataBase
 
             ' Load Characters
             For j = 0 To UBound(filename)
-                For i = 1 To GraphicFiles(GraphicType.PlayerSprite).Max
+                For i = 1 To GraphicFiles(MyTexture.Player).Max
                     ' An empty suffix loads the body texture and "_head" loads the head, e.g.
                     ' 7.DSO and 7_head.DSO for sprite 7. Missing files are skipped.
                     PicFileName = $"{Application.StartupPath}{GraphicsDir}sprites\sprite_player\{i}{filename(j)}.DSO"
@@ -2130,7 +2130,7 @@ Module modDataBase
             Next j
             ' Custom player textures use the "_b" suffix and are counted by the PlayerCustom
             ' graphic type, not by PlayerSprite.
-            For i = 1 To GraphicFiles(GraphicType.PlayerCustom).Max
+            For i = 1 To GraphicFiles(MyTexture.PlayerPortrait).Max
                 PicFileName = $"{Application.StartupPath}{GraphicsDir}sprites\sprite_player\{i}_b.DSO"
 
                 If Not System.IO.File.Exists(path:=PicFileName) Then Continue For
@@ -2159,7 +2159,7 @@ Module modDataBase
             filename(0) = ""
             filename(1) = "_b"
 
-            For i = 1 To GraphicFiles(GraphicType.Hair).Max
+            For i = 1 To GraphicFiles(MyTexture.hair).Max
                 For j = 0 To 1
                     PicFileName = $"{GetAppPath()}{GraphicsDir}sprites\sprite_hair\{i}{filename(j)}.DSO"
                     ' check we've got the file, then load it and render it
@@ -2204,7 +2204,7 @@ Module modDataBase
         ' dirSuffix is indexed by the enum value n, so TextureButtonType default, hovering and
         ' current must stay 0, 1 and 2 in that order to match "", "_h" and "_c".
         For n = TextureButtonType.default To TextureButtonType.current
-            For i = 1 To GraphicFiles(GraphicType.ButtonGui).Max
+            For i = 1 To GraphicFiles(MyTexture.Button).Max
                 Dim myTextures As Texture() = {Tex_Buttons(i), Tex_Buttons_H(i), Tex_Buttons_C(i)}
                 Dim fileData As String = Nothing
                 ' Example: button 4 in the hovering pass reads GUI\buttons\4_h.DSO. There is no
@@ -2955,7 +2955,7 @@ Module modDataBase
             Case "Transaction could not be saved in our database"
                 ' A failed save is reported with a zero order id, a zero result and the flag set.
                 Send_SteamTransaction(0, 0, True)
-            Case "Transaction could n't be initialized"
+            Case "Transaction could not be initialized"
                 UI_Coupon = 12
             ' Unknown messages only clear WaitingCoupon; UI_Coupon is not changed.
             Case Else

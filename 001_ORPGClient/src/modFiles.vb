@@ -13,6 +13,7 @@ Module modFiles
     Public GraphicFiles(MyTexture.Count) As GraphicFileRec
 
     Public Enum MyTexture
+        Tex_View = 0
         Tileset = 1
         Player
         PlayerPortrait

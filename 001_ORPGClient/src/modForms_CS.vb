@@ -207,7 +207,7 @@ Public Class CharacterSprite
                 If Player(CInt(Me.Index)).Attacking = 0 Then
                     If Player(CInt(Me.Index)).SpellBuffer.SpellAnimNum = 0 Then
                         If Player(CInt(Me.Index)).IsFishing = 0 Then
-                            If Item(modPlayer.GetPlayerMountSkin(Me.Index)).Int(ItemData.MountType) = MountTypes.Gryphon Then
+                            If Item(modPlayer.GetPlayerMountSkin(Me.Index)).Int(MyItemInt.Special) = MountTypes.Gryphon Then
                                 yOffset = IIf(modGlobals.breathingMove, 1, 0)
                             Else
                                 yOffset = IIf(modGlobals.breathingMove, 1, 0)
@@ -519,20 +519,20 @@ Public Class ChatUI
             If Not OnChat Then Exit Sub
 
             Select Case msAction
-                Case MouseStatus.Down
-                    HandleMouseDownByWindow(UIEnum.ChatWindow, 50)
+                Case HANDLE_MOUSE_DOWN
+                    HandleMouseDownByWindow(UIEnum.CHAT, 50)
 
-                Case MouseStatus.Up
+                Case HANDLE_MOUSE_UP
                     If msButton = 1 Then
                         ' Control ids 1 to 50 are tried until the handler sets dummy, which marks
                         ' that a control took the click.
                         For i = 1 To 50
-                            Select Case HandleMouseUpByWindow(UIEnum.ChatWindow, i, dummy)
-                                Case GUIWindow(UIEnum.ChatWindow).Button(1)
+                            Select Case HandleMouseUpByWindow(UIEnum.CHAT, i, dummy)
+                                Case GUIWindow(UIEnum.CHAT).Button(1)
                                     MouseWheel(False)
-                                Case GUIWindow(UIEnum.ChatWindow).Button(2)
+                                Case GUIWindow(UIEnum.CHAT).Button(2)
                                     MouseWheel(True)
-                                Case GUIWindow(UIEnum.ChatWindow).Button(3) To GUIWindow(UIEnum.ChatWindow).Button(9)
+                                Case GUIWindow(UIEnum.CHAT).Button(3) To GUIWindow(UIEnum.CHAT).Button(9)
                                     ' Switching to another tab resets the scroll to 1, and
                                     ' clicking the current tab keeps it.
                                     If i - 3 <> MoveChat Then UI_Chat.Scroll = 1
@@ -547,15 +547,15 @@ Public Class ChatUI
                                         End If
                                     End If
                                     ' Opening a tab clears its unread signal.
-                                    If MoveChat = ChatTabType.Party Then signalChatParty = 0
-                                    If MoveChat = ChatTabType.Trade Then signalChatTrade = 0
-                                    If MoveChat = ChatTabType.PVP Then signalChatCombat = 0
+                                    If MoveChat = ChatMod.Party Then signalChatParty = 0
+                                    If MoveChat = ChatMod.Trade Then signalChatTrade = 0
+                                    If MoveChat = ChatMod.Combat Then signalChatCombat = 0
                             End Select
                             If dummy = True Then Exit For
                         Next
                     End If
 
-                Case MouseStatus.Wheel
+                Case HANDLE_MOUSE_WHEEL
                     If msButton = 3 Then
                         MouseWheel(msWheelDown)
                     End If

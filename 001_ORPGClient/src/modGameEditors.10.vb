@@ -43,7 +43,7 @@ Partial Module modGameEditors
 
         ' The paperdoll is drawn over the body only when its index lies in 1..Max of the paperdoll
         ' files. It uses the body's row LeftN with its own column PFrameN.
-        If PaperSprite > 0 And PaperSprite <= GraphicFiles(FileMap.Paperdoll).Max Then
+        If PaperSprite > 0 And PaperSprite <= GraphicFiles(MyTexture.Paperdoll).Max Then
             RenderTexture(PaperDollGFX(PaperSprite), 0, 0, (64 * Frames(EditorIndex).PFrame1), (64 * Frames(EditorIndex).Left1), 64, 64, 64, 64, dfColor, EditorFrames_Frames)
             RenderTexture(PaperDollGFX(PaperSprite), 64, 0, (64 * Frames(EditorIndex).PFrame2), (64 * Frames(EditorIndex).Left2), 64, 64, 64, 64, dfColor, EditorFrames_Frames)
             RenderTexture(PaperDollGFX(PaperSprite), 128, 0, (64 * Frames(EditorIndex).PFrame3), (64 * Frames(EditorIndex).Left3), 64, 64, 64, 64, dfColor, EditorFrames_Frames)
@@ -67,7 +67,7 @@ Partial Module modGameEditors
         If Timer(16) < Frames(EditorIndex).Timer1 Then
             RenderTexture(Tex_Player(Sprite).body, 256, 0, (64 * Frames(EditorIndex).Frame1), (64 * Frames(EditorIndex).Left1), 64, 64, 64, 64, dfColor, EditorFrames_Frames)
 
-            If PaperSprite > 0 And PaperSprite <= GraphicFiles(FileMap.Paperdoll).Max Then
+            If PaperSprite > 0 And PaperSprite <= GraphicFiles(MyTexture.Paperdoll).Max Then
                 RenderTexture(PaperDollGFX(PaperSprite), 256, 0, (64 * Frames(EditorIndex).PFrame1), (64 * Frames(EditorIndex).Left1), 64, 64, 64, 64, dfColor, EditorFrames_Frames)
             End If
         End If
@@ -75,7 +75,7 @@ Partial Module modGameEditors
         If Timer(16) < Frames(EditorIndex).Timer2 And Timer(16) >= Frames(EditorIndex).Timer1 Then
             RenderTexture(Tex_Player(Sprite).body, 256, 0, (64 * Frames(EditorIndex).Frame2), (64 * Frames(EditorIndex).Left2), 64, 64, 64, 64, dfColor, EditorFrames_Frames)
 
-            If PaperSprite > 0 And PaperSprite <= GraphicFiles(FileMap.Paperdoll).Max Then
+            If PaperSprite > 0 And PaperSprite <= GraphicFiles(MyTexture.Paperdoll).Max Then
                 RenderTexture(PaperDollGFX(PaperSprite), 256, 0, (64 * Frames(EditorIndex).PFrame2), (64 * Frames(EditorIndex).Left2), 64, 64, 64, 64, dfColor, EditorFrames_Frames)
             End If
         End If
@@ -83,7 +83,7 @@ Partial Module modGameEditors
         If Timer(16) < Frames(EditorIndex).Timer3 And Timer(16) >= Frames(EditorIndex).Timer2 Then
             RenderTexture(Tex_Player(Sprite).body, 256, 0, (64 * Frames(EditorIndex).Frame3), (64 * Frames(EditorIndex).Left3), 64, 64, 64, 64, dfColor, EditorFrames_Frames)
 
-            If PaperSprite > 0 And PaperSprite <= GraphicFiles(FileMap.Paperdoll).Max Then
+            If PaperSprite > 0 And PaperSprite <= GraphicFiles(MyTexture.Paperdoll).Max Then
                 RenderTexture(PaperDollGFX(PaperSprite), 256, 0, (64 * Frames(EditorIndex).PFrame3), (64 * Frames(EditorIndex).Left3), 64, 64, 64, 64, dfColor, EditorFrames_Frames)
             End If
         End If
@@ -91,7 +91,7 @@ Partial Module modGameEditors
         If Timer(16) < Frames(EditorIndex).Timer4 And Timer(16) >= Frames(EditorIndex).Timer3 Then
             RenderTexture(Tex_Player(Sprite).body, 256, 0, (64 * Frames(EditorIndex).Frame4), (64 * Frames(EditorIndex).Left4), 64, 64, 64, 64, dfColor, EditorFrames_Frames)
 
-            If PaperSprite > 0 And PaperSprite <= GraphicFiles(FileMap.Paperdoll).Max Then
+            If PaperSprite > 0 And PaperSprite <= GraphicFiles(MyTexture.Paperdoll).Max Then
                 RenderTexture(PaperDollGFX(PaperSprite), 256, 0, (64 * Frames(EditorIndex).PFrame4), (64 * Frames(EditorIndex).Left4), 64, 64, 64, 64, dfColor, EditorFrames_Frames)
             End If
         End If
@@ -140,7 +140,7 @@ Partial Module modGameEditors
 
             ' A layer whose sprite is outside 1..Max is skipped, so its preview keeps its last
             ' picture.
-            If sprite <= 0 Or sprite > GraphicFiles(FileMultimedia.Animation).Max Then Continue For
+            If sprite <= 0 Or sprite > GraphicFiles(MyTexture.animation).Max Then Continue For
 
             If I = 1 Then
                 looptime = frmAnimation.scrlLoopTime1.Value
@@ -385,7 +385,7 @@ Partial Module modGameEditors
                         .cmbAttributes.Items.Add("X")
                     Case .rdbNpcSprite.Text
                         .scrlAttributes.Enabled = True
-                        .scrlAttributes.Maximum = GraphicFiles(FileTexture.CharacterSet).Max
+                        .scrlAttributes.Maximum = GraphicFiles(MyTexture.npc).Max
                         .lblAttributes.Enabled = True
                         .txtAttributes.Enabled = True
                 End Select
@@ -442,18 +442,18 @@ Partial Module modGameEditors
 
             ' fSet takes Sprite(1) whenever optDialog is unchecked, so with neither option checked
             ' the face comes from Sprite(1). It is drawn only when fSet is in 1..Max.
-            If j <= GraphicFiles(FileTexture.Faceset).Max Then
+            If j <= GraphicFiles(MyTexture.Faceset).Max Then
                 If frmQuest.optDialog.Checked Then
                     fSet = Quest(EditorIndex).Task(frmQuest.scrlTotalTasks.Value).Sprite(0)
                 Else
                     fSet = Quest(EditorIndex).Task(frmQuest.scrlTotalTasks.Value).Sprite(1)
                 End If
 
-                If Not (fSet <= 0 Or fSet > GraphicFiles(FileTexture.Faceset).Max) Then
+                If Not (fSet <= 0 Or fSet > GraphicFiles(MyTexture.Faceset).Max) Then
                     EditorQuest_Box.Clear(getColor.Black)
                     ' Item tasks use the item sheet, with five 96 x 96 icons per row, so row and
                     ' column are recomputed. Image 7 gives row 1, column 1.
-                    If Quest(EditorIndex).Task(frmQuest.scrlTotalTasks.Value).Order = QuestObj.OrderType.use_item Then
+                    If Quest(EditorIndex).Task(frmQuest.scrlTotalTasks.Value).Order = QuestTaskType.use Then
                         row = (ICO - 1) \ 5
                         column = (ICO - 1) Mod 5
                         RenderTexture(tex_UI(FileUI.Item).graphic.texture, 330, 0, 96 * column, 96 * row, 96, 96, 96, 96, dfColor, EditorQuest_Box)

@@ -14,7 +14,7 @@ Partial Module modGameEditors
 
         ' With an image outside the Misc range, the box is cleared and presented without drawing
         ' cubes.
-        If PuzzleImg <= 0 Or PuzzleImg > GraphicFiles(EntypeFile.Misc).Max Then
+        If PuzzleImg <= 0 Or PuzzleImg > GraphicFiles(MyTexture.Misc).Max Then
             'Clear Puzzle Img
             EditorPuzzle_Box.Clear(getColor.Black)
             ' The box must be presented on the early exit too, or the cleared frame is never
@@ -116,7 +116,7 @@ Partial Module modGameEditors
     ''' nor read, which shifts every later field. On read, the result is assigned back through the
     ''' ByRef parameter.
     ''' </summary>
-    Public Sub CheckPacket(ByRef _buffer As ByteBuffer, ByRef _value As Object, ByVal _send As Boolean)
+    Public Sub CheckPacket(ByRef _buffer As ByteBuffer, ByRef _value As Object, Optional ByVal _send As Boolean = False)
         Dim value As String = Trim(_value.GetType.Name)
         If value = GetType(Byte()).Name Then
             If _send Then
@@ -249,7 +249,7 @@ Partial Module modGameEditors
     ''' Field order here is the wire format. Inserting, removing or reordering a field breaks
     ''' reading data written in the old order.
     ''' </summary>
-    Public Sub ItemData(ByRef buffer As ByteBuffer, ByVal itemId As UShort, ByVal _send As Boolean)
+    Public Sub ItemData(ByRef buffer As ByteBuffer, ByVal itemId As UShort, Optional ByVal _send As Boolean = False)
         With Item(itemId)
             ' Strings are set to empty so the type dispatch has an object to inspect. The same
             ' applies to Desc and stringList below.

@@ -6,7 +6,7 @@ Imports ORPGCore
 
 Partial Module modGameEditors
 
-    Public Sub QuestData(ByRef Buffer As ByteBuffer, ByVal Num As Integer, ByVal SendPacket As Boolean)
+    Public Sub QuestData(ByRef Buffer As ByteBuffer, ByVal Num As Integer, Optional ByVal SendPacket As Boolean = False)
         With modQuests.Quest(Num)
             If modQuests.Quest(Num).Name = Nothing Then modQuests.Quest(Num).Name = ""
             If modQuests.Quest(Num).ESName = Nothing Then modQuests.Quest(Num).ESName = ""
@@ -46,7 +46,7 @@ Partial Module modGameEditors
         End With
     End Sub
 
-    Public Sub EmoticonData(ByRef Buffer As ByteBuffer, Num As Integer, ByVal SendPacket As Boolean)
+    Public Sub EmoticonData(ByRef Buffer As ByteBuffer, Num As Integer, Optional ByVal SendPacket As Boolean = False)
         With modTypes.Emoticons(Num)
             If String.IsNullOrEmpty(.Command) Then .Command = ""
             For i As Integer = 0 To 2

@@ -193,7 +193,7 @@ Partial Module modGameEditors
             GetExceptionInfo(ex, "", False)
         End Try
     End Sub
-    Public Sub AnimationData(ByRef buffer As ByteBuffer, Num As Integer, SendPacket As Boolean)
+    Public Sub AnimationData(ByRef buffer As ByteBuffer, Num As Integer, Optional ByVal SendPacket As Boolean = False)
         Dim i As Integer
 
         Try

@@ -3,7 +3,7 @@ Option Explicit On
 
 Partial Module modGameEditors
 
-    Public Sub NpcData(ByRef Buffer As ByteBuffer, Num As Integer, SendPacket As Boolean)
+    Public Sub NpcData(ByRef Buffer As ByteBuffer, Num As Integer, Optional ByVal SendPacket As Boolean = False)
         Try
             Dim d As Integer, c As Integer, i As Integer, intIndex As Integer, vecIndex As Integer, questIndex As Integer
             With Npc(Num)
@@ -81,7 +81,7 @@ Partial Module modGameEditors
         End Try
     End Sub
 
-    Public Sub ShopData(ByRef Buffer As ByteBuffer, Num As Integer, SendPacket As Boolean)
+    Public Sub ShopData(ByRef Buffer As ByteBuffer, Num As Integer, Optional ByVal SendPacket As Boolean = False)
         Try
             Dim i As Integer
             With Shop(Num)
@@ -106,7 +106,7 @@ Partial Module modGameEditors
         End Try
     End Sub
 
-    Public Sub CardData(ByRef Buffer As ByteBuffer, Num As Integer, SendPacket As Boolean)
+    Public Sub CardData(ByRef Buffer As ByteBuffer, Num As Integer, Optional ByVal SendPacket As Boolean = False)
         Try
             With Card(Num)
                 If .Name Is Nothing OrElse .Name = "" Then .Name = ""
@@ -126,7 +126,7 @@ Partial Module modGameEditors
         End Try
     End Sub
 
-    Public Sub ProjectileData(ByRef Buffer As ByteBuffer, Num As UShort, SendPacket As Boolean)
+    Public Sub ProjectileData(ByRef Buffer As ByteBuffer, Num As UShort, Optional ByVal SendPacket As Boolean = False)
         Try
             Dim i As Integer
             With Projectil(Num)
@@ -147,7 +147,7 @@ Partial Module modGameEditors
         End Try
     End Sub
 
-    Public Sub CraftingData(ByRef Buffer As ByteBuffer, Num As Integer, SendPacket As Boolean)
+    Public Sub CraftingData(ByRef Buffer As ByteBuffer, Num As Integer, Optional ByVal SendPacket As Boolean = False)
         Try
             Dim i As Long
             With Crafting(Num)
@@ -167,7 +167,7 @@ Partial Module modGameEditors
         End Try
     End Sub
 
-    Public Sub PuzzleData(ByRef Buffer As ByteBuffer, Num As Integer, SendPacket As Boolean)
+    Public Sub PuzzleData(ByRef Buffer As ByteBuffer, Num As Integer, Optional ByVal SendPacket As Boolean = False)
         Dim x As Integer, y As Integer
         With Puzzle(Num)
             Dim temp As Vector2 = .Size

@@ -6,7 +6,7 @@ Imports SFML.Window
 
 Partial Module modGameEditors
 
-    Public Sub SpellData(ByRef Buffer As ByteBuffer, ByVal Num As Integer, ByVal SendPacket As Boolean)
+    Public Sub SpellData(ByRef Buffer As ByteBuffer, ByVal Num As Integer, Optional ByVal SendPacket As Boolean = False)
         Dim i As Integer
         Try
 
@@ -72,7 +72,7 @@ Partial Module modGameEditors
         End Try
     End Sub
 
-    Public Sub ProfessionData(ByRef Buffer As ByteBuffer, ByVal SendPacket As Boolean)
+    Public Sub ProfessionData(ByRef Buffer As ByteBuffer, Optional ByVal SendPacket As Boolean = False)
         Dim i As Integer, x As Integer, n As Integer
         Try
 
@@ -165,7 +165,7 @@ Partial Module modGameEditors
             For i = 1 To w / rX * (iy / rY)
                 ix = Y + (rY / 2 * ((i - 1) \ (w / rX)))
                 iy = X + (rX / 2 * ((i - 1) Mod (w / rX)))
-                DrawFonte(i, dfColor, iy, ix, 0, modGraphics.GameWindow)
+                DrawFonte(i, dfColor, iy, ix, 0, modGlobals.GameWindow)
             Next
 
 
@@ -212,7 +212,7 @@ Partial Module modGameEditors
         End With
     End Sub
 
-    Public Sub PlayerEquipData(ByRef buffer As ByteBuffer, playerIndex As UShort, eqSlot As Equipment, ByVal SendPacket As Boolean)
+    Public Sub PlayerEquipData(ByRef buffer As ByteBuffer, playerIndex As UShort, eqSlot As Equipment, Optional ByVal SendPacket As Boolean = False)
         Dim i As Integer
 
         Try
@@ -259,7 +259,7 @@ Partial Module modGameEditors
         End Try
     End Sub
 
-    Public Sub MoralData(ByRef Buffer As ByteBuffer, playerIndex As Integer, ByVal SendPacket As Boolean)
+    Public Sub MoralData(ByRef Buffer As ByteBuffer, playerIndex As Integer, Optional ByVal SendPacket As Boolean = False)
         Try
             With Moral(playerIndex)
                 Call .Packet(Buffer, SendPacket)

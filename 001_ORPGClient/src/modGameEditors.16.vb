@@ -3,7 +3,7 @@ Partial Module modGameEditors
 
 #Region "Data Handlers"
 
-    Public Sub PlayerInvData(ByRef buffer As ByteBuffer, ByRef inventoryData As clsItem.InventorySlot, ByVal SendPacket As Boolean)
+    Public Sub PlayerInvData(ByRef buffer As ByteBuffer, ByRef inventoryData As clsItem.InventorySlot, Optional ByVal SendPacket As Boolean = False)
         Try
             ' The slot ID goes first. An ID of 0 marks an empty slot, so no further fields follow
             ' it and the local slot is cleared instead.
@@ -30,7 +30,7 @@ Partial Module modGameEditors
         End Try
     End Sub
 
-    Public Sub ResourceData(ByRef Buffer As ByteBuffer, ByVal Num As Integer, ByVal SendPacket As Boolean)
+    Public Sub ResourceData(ByRef Buffer As ByteBuffer, ByVal Num As Integer, Optional ByVal SendPacket As Boolean = False)
         Try
             With Resource(Num)
                 ' Text fields left as Nothing are set to empty text before they are read or
@@ -74,7 +74,7 @@ Partial Module modGameEditors
         End Try
     End Sub
 
-    Public Sub ConditionData(ByRef Buffer As ByteBuffer, ByVal Num As Integer, ByVal SendPacket As Boolean)
+    Public Sub ConditionData(ByRef Buffer As ByteBuffer, ByVal Num As Integer, Optional ByVal SendPacket As Boolean = False)
         Try
             With Condition(Num)
                 If .Name = Nothing Then .Name = ""

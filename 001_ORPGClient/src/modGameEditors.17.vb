@@ -25,6 +25,8 @@ Partial Module modGameEditors
         WarpMeTo
         WarpToMe
         remove_Item
+        [GoTo] = WarpMeTo
+        Bring = WarpToMe
     End Enum
 
     Public Structure EditorDataRec

@@ -44,25 +44,25 @@ Partial Module modGameEditors
                 .cmbConditions.SelectedIndex = Npc(EditorIndex).int(NpcInt.Conditions)
                 .cmbTileEffect.SelectedIndex = Npc(EditorIndex).int(NpcInt.MoveEffect)
                 .cmbAchievements.SelectedIndex = Npc(EditorIndex).int(NpcInt.Achievements)
-                .chkEvent.Checked = Npc(EditorIndex).bool(BooleanNpcName.IsEventNpc)
-                .chkNotBasicAttack.Checked = Npc(EditorIndex).bool(BooleanNpcName.PlayAttackAnimation)
-                .chkChest.Checked = Npc(EditorIndex).bool(BooleanNpcName.IsChest)
-                .chkBlacksmith.Checked = Npc(EditorIndex).bool(BooleanNpcName.IsBlacksmith)
-                .chkMasterSkill.Checked = Npc(EditorIndex).bool(BooleanNpcName.IsSkillMaster)
-                .chkClick.Checked = Npc(EditorIndex).bool(BooleanNpcName.IsClick)
-                .chkMount.Checked = Npc(EditorIndex).bool(BooleanNpcName.IsMount)
-                .chkDummy.Checked = Npc(EditorIndex).bool(BooleanNpcName.IsDummy)
-                .chkDojo.Checked = Npc(EditorIndex).bool(BooleanNpcName.IsDojoNPC)
-                .chkFestival.Checked = Npc(EditorIndex).bool(BooleanNpcName.IsFestivalNPC)
-                .chkLootToInventory.Checked = Npc(EditorIndex).bool(BooleanNpcName.LootToInventory)
-                .chkStaticDefense.Checked = Npc(EditorIndex).bool(BooleanNpcName.IsStaticDefense)
+                .chkEvent.Checked = Npc(EditorIndex).bool(_NpcBool._event)
+                .chkNotBasicAttack.Checked = Npc(EditorIndex).bool(_NpcBool.notBasicAttack)
+                .chkChest.Checked = Npc(EditorIndex).bool(_NpcBool.Chest)
+                .chkBlacksmith.Checked = Npc(EditorIndex).bool(_NpcBool.Blacksmith)
+                .chkMasterSkill.Checked = Npc(EditorIndex).bool(_NpcBool.MasterSkill)
+                .chkClick.Checked = Npc(EditorIndex).bool(_NpcBool.Click)
+                .chkMount.Checked = Npc(EditorIndex).bool(_NpcBool.MountSeller)
+                .chkDummy.Checked = Npc(EditorIndex).bool(_NpcBool.Dummy)
+                .chkDojo.Checked = Npc(EditorIndex).bool(_NpcBool.Dojo)
+                .chkFestival.Checked = Npc(EditorIndex).bool(_NpcBool.Festival)
+                .chkLootToInventory.Checked = Npc(EditorIndex).bool(_NpcBool.lootInventory)
+                .chkStaticDefense.Checked = Npc(EditorIndex).bool(_NpcBool.staticDefense)
                 .cmbSwitchVariable.SelectedIndex = Npc(EditorIndex).int(NpcInt.SwitchVariable)
                 .numMagicDefense.Value = Npc(EditorIndex).int(NpcInt.MDEF)
                 .cmbSpawnAtDeath.SelectedIndex = Npc(EditorIndex).int(NpcInt.SpawnWhenDeath)
                 .numRange.Value = Npc(EditorIndex).Range
-                .numFire.Text = Npc(EditorIndex).element(NpcElement.Fire)
-                .numIce.Text = Npc(EditorIndex).element(NpcElement.Ice)
-                .numHerb.Text = Npc(EditorIndex).element(NpcElement.Herb)
+                .numFire.Text = Npc(EditorIndex).element(Elements.Fire)
+                .numIce.Text = Npc(EditorIndex).element(Elements.Ice)
+                .numHerb.Text = Npc(EditorIndex).element(Elements.Nature)
 
                 .numDamage.Text = Npc(EditorIndex).int(NpcInt.Damage)
                 .numMagic.Value = Npc(EditorIndex).int(NpcInt.Magic)
@@ -78,13 +78,13 @@ Partial Module modGameEditors
                 .dudDeathAnimation.SelectedIndex = Npc(EditorIndex).int(NpcInt.DeathAnimation)
                 .numSpawnSecs.Value = Npc(EditorIndex).int(NpcInt.SpawnSeconds)
 
-                .chkNoShade.Checked = Npc(EditorIndex).bool(BooleanNpcName.NoShade)
-                .chkWorldBoss.Checked = Npc(EditorIndex).bool(BooleanNpcName.IsWorldBoss)
-                .chkLootShared.Checked = Npc(EditorIndex).bool(BooleanNpcName.LootShared)
-                .chkScript.Checked = Npc(EditorIndex).bool(BooleanNpcName.LoadScript)
-                .chkNoName.Checked = Npc(EditorIndex).bool(BooleanNpcName.NoName)
-                .chkIgnoreDamage.Checked = Npc(EditorIndex).bool(BooleanNpcName.IgnoreDamage)
-                .chkInmortal.Checked = Npc(EditorIndex).bool(BooleanNpcName.IsInmortal)
+                .chkNoShade.Checked = Npc(EditorIndex).bool(_NpcBool.noshade)
+                .chkWorldBoss.Checked = Npc(EditorIndex).bool(_NpcBool.worldBoss)
+                .chkLootShared.Checked = Npc(EditorIndex).bool(_NpcBool.lootShared)
+                .chkScript.Checked = Npc(EditorIndex).bool(_NpcBool.Script)
+                .chkNoName.Checked = Npc(EditorIndex).bool(_NpcBool.hideName)
+                .chkIgnoreDamage.Checked = Npc(EditorIndex).bool(_NpcBool.IgnoreDamage)
+                .chkInmortal.Checked = Npc(EditorIndex).bool(_NpcBool._inmortal)
 
                 .numXOffset.Value = Npc(EditorIndex).offset.x
                 .numYOffset.Value = Npc(EditorIndex).offset.y
@@ -297,8 +297,8 @@ Partial Module modGameEditors
 
             ' The maxima come from the resource graphic count and are set before the pictures are
             ' assigned, so stored image numbers stay within range.
-            .scrlExhaustedPic.Maximum = GraphicFiles(GraphicType.Resource).Max
-            .scrlNormalPic.Maximum = GraphicFiles(GraphicType.Resource).Max
+            .scrlExhaustedPic.Maximum = GraphicFiles(MyTexture.resource).Max
+            .scrlNormalPic.Maximum = GraphicFiles(MyTexture.resource).Max
 
             .txtName.Text =                         Resource(EditorIndex).Name
             .txtMessage.Text =                      Resource(EditorIndex).SuccessMessage
@@ -308,11 +308,11 @@ Partial Module modGameEditors
             .scrlExhaustedPic.Value =               Resource(EditorIndex).ExhaustedImage
             .chkNormalAnim.Checked =                Resource(EditorIndex).NormalAnim
             .chkNormalRandom.Checked =              Resource(EditorIndex).NormalRandom
-            .cmbAchievements.SelectedIndex =        Resource(EditorIndex).Int(ResourceInt.Achievements)
-            .numManaCost.Value =                    Resource(EditorIndex).Int(ResourceInt.ManaCost)
-            .numExp.Value =                         Resource(EditorIndex).Int(ResourceInt.Exp)
-            .numLevelReq.Value =                    Resource(EditorIndex).Int(ResourceInt.RequiredLevel)
-            .cmbLighting.SelectedIndex =            Resource(EditorIndex).Int(ResourceInt.Lighting)
+            .cmbAchievements.SelectedIndex =        Resource(EditorIndex).Int(MyResourceInt.Achievement)
+            .numManaCost.Value =                    Resource(EditorIndex).Int(MyResourceInt.ManaCost)
+            .numExp.Value =                         Resource(EditorIndex).Int(MyResourceInt.EXP)
+            .numLevelReq.Value =                    Resource(EditorIndex).Int(MyResourceInt.levelReq)
+            .cmbLighting.SelectedIndex =            Resource(EditorIndex).Int(MyResourceInt.lighting)
             ' A toolType of 8 or more leaves the combo on its previous selection.
             If Resource(EditorIndex).toolType < 8 Then .cmbToolType.SelectedIndex = Resource(EditorIndex).toolType
             .cmbToolRequired.SelectedIndex =        Resource(EditorIndex).toolRequired
@@ -393,24 +393,24 @@ Partial Module modGameEditors
             .scrlDir.Value = Spell(EditorIndex).Dir
             .numVital.Value = Spell(EditorIndex).Vital
             .cmbFrame.SelectedIndex = Spell(EditorIndex).Frame
-            .cmbProjectil.SelectedIndex = Spell(EditorIndex).Int(SpellI.Projectile)
-            .numEffectChance.Value = Spell(EditorIndex).Int(SpellI.EffectChance)
-            .chkMaster.Checked = Spell(EditorIndex).Bool(SpellB.IsMaster)
-            .cmbMaster.SelectedIndex = Spell(EditorIndex).Int(SpellI.Master)
-            .cmbMasterCard.SelectedIndex = Spell(EditorIndex).Int(SpellI.MasterCard)
-            .cmbAchievement.SelectedIndex = Spell(EditorIndex).Int(SpellI.Achievement)
-            .cmbSpellLink.SelectedIndex = Spell(EditorIndex).Int(SpellI.SpellLink)
-            .cmbFrameCast.SelectedIndex = Spell(EditorIndex).Int(SpellI.FrameCast)
-            .numChanceValue.Value = Spell(EditorIndex).Int(SpellI.SpellLinkChanceValue)
-            .cmbChanceType.SelectedIndex = Spell(EditorIndex).Int(SpellI.SpellLinkChanceType)
-            .numMasterAP.Value = Spell(EditorIndex).Int(SpellI.MasterAp)
-            .cmbMasterStar.SelectedIndex = Spell(EditorIndex).Int(SpellI.MasterStar)
-            .cmbDamageCount.SelectedIndex = Spell(EditorIndex).Int(SpellI.DamageCount)
-            .numProjectilCost.Value = Spell(EditorIndex).Int(SpellI.ProjectilCost)
-            .numStopDuration.Value = Spell(EditorIndex).Int(SpellI.StopDuration)
-            .chkCutGrass.Checked = Spell(EditorIndex).Bool(SpellB.CutGrass)
-            .chkDirBased.Checked = Spell(EditorIndex).Bool(SpellB.DirBased)
-            .chkCanUseWithTools.Checked = Spell(EditorIndex).Bool(SpellB.CanUseWithTools)
+            .cmbProjectil.SelectedIndex = Spell(EditorIndex).Int(MySpellInt.Projectil)
+            .numEffectChance.Value = Spell(EditorIndex).Int(MySpellInt.EffectChance)
+            .chkMaster.Checked = Spell(EditorIndex).Bool(MySpellBool.Master)
+            .cmbMaster.SelectedIndex = Spell(EditorIndex).Int(MySpellInt.Master)
+            .cmbMasterCard.SelectedIndex = Spell(EditorIndex).Int(MySpellInt.MasterCard)
+            .cmbAchievement.SelectedIndex = Spell(EditorIndex).Int(MySpellInt.Achievement)
+            .cmbSpellLink.SelectedIndex = Spell(EditorIndex).Int(MySpellInt.SpellLink)
+            .cmbFrameCast.SelectedIndex = Spell(EditorIndex).Int(MySpellInt.frame_cast)
+            .numChanceValue.Value = Spell(EditorIndex).Int(MySpellInt.ChanceValue)
+            .cmbChanceType.SelectedIndex = Spell(EditorIndex).Int(MySpellInt.ChanceType)
+            .numMasterAP.Value = Spell(EditorIndex).Int(MySpellInt.MasterAP)
+            .cmbMasterStar.SelectedIndex = Spell(EditorIndex).Int(MySpellInt.MasterStar)
+            .cmbDamageCount.SelectedIndex = Spell(EditorIndex).Int(MySpellInt.DamageCount)
+            .numProjectilCost.Value = Spell(EditorIndex).Int(MySpellInt.ProjectilCost)
+            .numStopDuration.Value = Spell(EditorIndex).Int(MySpellInt.StopDuration)
+            .chkCutGrass.Checked = Spell(EditorIndex).Bool(MySpellBool.CutGrass)
+            .chkDirBased.Checked = Spell(EditorIndex).Bool(MySpellBool.dir_based)
+            .chkCanUseWithTools.Checked = Spell(EditorIndex).Bool(MySpellBool.canUseWithTools)
 
             .scrlDuration.Value = Spell(EditorIndex).Duration
             .scrlInterval.Value = Spell(EditorIndex).Interval
@@ -506,7 +506,7 @@ Partial Module modGameEditors
 
                             ' For use-once items, ItemValue is read as a Crafting index and the
                             ' name of that recipe's reward item is shown.
-                            Case ItemCategory.ItemTypeUseOnce
+                            Case ITEM_TYPE_CONSUME
                                 frmShop.lstTradeItem.Items.Add($"{i}: x1 {Item(.Item).Name} {Item(Crafting(.ItemValue).Reward).Name} for {.CostValue} x{Item(.CostItem).Name}")
 
                             Case Else

@@ -49,16 +49,16 @@ Partial Module modGameEditors
     End Sub
 
     Public Sub ClearChanged_Frames()
-        For I = 1 To MAX_FRAMES
+        For I = 1 To MAX_FRAME
             Frames_Changed(I) = False
         Next I
-        ' ReDim without Preserve allocates a new array for indices 0..MAX_FRAMES with every entry
+        ' ReDim without Preserve allocates a new array for indices 0..MAX_FRAME with every entry
         ' False.
-        ReDim Frames_Changed(MAX_FRAMES)
+        ReDim Frames_Changed(MAX_FRAME)
     End Sub
 
     Public Sub CheckFrames()
-        For x = 1 To MAX_FRAMES
+        For x = 1 To MAX_FRAME
             ' Writes a frame file only for slots that have none yet, so existing files are never
             ' overwritten here.
             If Not FileExist(GetAppPath & "\data files\data\frames\frame" & x & ".dat") Then
@@ -81,19 +81,19 @@ Partial Module modGameEditors
     End Sub
 
     Public Sub ClearChanged_Moral()
-        For I = 1 To MAX_MORALS
+        For I = 1 To MAX_MAPMORAL
             Moral_Changed(I) = False
         Next
-        ReDim Moral_Changed(MAX_MORALS)
+        ReDim Moral_Changed(MAX_MAPMORAL)
     End Sub
 
     Public Sub ClearChanged_Card()
         Dim i As Integer
 
-        For i = 1 To MAX_CARD
+        For i = 1 To MAX_CARDS
             Card_Changed(i) = False
         Next
-        ReDim Card_Changed(MAX_CARD)
+        ReDim Card_Changed(MAX_CARDS)
     End Sub
 
     ''' <summary>
@@ -120,7 +120,7 @@ Partial Module modGameEditors
                     ReDim MapTopo_Changed(50)
                     frmEditor_MapTopo.Visible = False
 
-                Case EDITOR_TEXT
+                Case EDITOR_LANGUAGE
                     If OK Then
                         Save_FileLanguage()
                     Else
@@ -128,7 +128,7 @@ Partial Module modGameEditors
                     End If
                     frmEditor_Language.Visible = False
 
-                Case EDITOR_ANIMATION_MAP
+                Case EDITOR_MAPANIMATION
                     If OK Then
                         SaveAllMapAnimation()
                     Else
@@ -186,7 +186,7 @@ Partial Module modGameEditors
 
                 Case EDITOR_RESOURCE
                     If OK Then
-                        For i = 1 To MAX_RESOURCES
+                        For i = 1 To MAX_RESOURCE
                             If Resource_Changed(i) Then
                                 SendSaveResource(i)
                             End If
@@ -194,7 +194,7 @@ Partial Module modGameEditors
                     Else
                         ClearResources()
                     End If
-                    ReDim Resource_Changed(MAX_RESOURCES)
+                    ReDim Resource_Changed(MAX_RESOURCE)
                     frmResource.Visible = False
 
                 Case EDITOR_QUESTTALK
@@ -239,7 +239,7 @@ Partial Module modGameEditors
 
                 Case EDITOR_NPC
                     If OK Then
-                        For i = 1 To MAX_NPCS
+                        For i = 1 To MAX_NPC
                             If NPC_Changed(i) Then
                                 SendSaveNpc(i)
                             End If
@@ -247,11 +247,11 @@ Partial Module modGameEditors
                     Else
                         ClearNpcs()
                     End If
-                    ReDim NPC_Changed(MAX_NPCS)
+                    ReDim NPC_Changed(MAX_NPC)
                     frmNpc.Visible = False
 
                 Case EDITOR_MORAL
-                    For i = 1 To MAX_MORALS
+                    For i = 1 To MAX_MAPMORAL
                         If OK Then
                             If Moral_Changed(i) Then
                                 Send_SaveMoral(i)
@@ -260,12 +260,12 @@ Partial Module modGameEditors
                             ClearMoral(i)
                         End If
                     Next
-                    ReDim Moral_Changed(MAX_MORALS)
+                    ReDim Moral_Changed(MAX_MAPMORAL)
                     frmMap_Moral.Visible = False
 
                 Case EDITOR_FRAMES
                     If OK Then
-                        For i = 1 To MAX_FRAMES
+                        For i = 1 To MAX_FRAME
                             If Frames_Changed(i) Then
                                 SaveFrames(i)
                             End If
@@ -277,7 +277,7 @@ Partial Module modGameEditors
                         Frames = CacheFrames
                     End If
                     CacheFrames = Nothing
-                    ReDim Frames_Changed(MAX_FRAMES)
+                    ReDim Frames_Changed(MAX_FRAME)
                     frmFrames.Visible = False
 
                 Case EDITOR_CRAFTING
@@ -294,7 +294,7 @@ Partial Module modGameEditors
                     frmEditor_Crafting.Visible = False
 
                 Case EDITOR_CONDITION
-                    For i = 1 To MAX_CONDITIONS
+                    For i = 1 To MAX_CONDITION
                         If OK Then
                             If Condition_Changed(i) Then
                                 SendSaveCondition(i)
@@ -309,7 +309,7 @@ Partial Module modGameEditors
                         Send_SaveConditionVar()
                     End If
                     frmEditor_Condition.Visible = False
-                    ReDim Condition_Changed(MAX_CONDITIONS)
+                    ReDim Condition_Changed(MAX_CONDITION)
 
                 Case EDITOR_ITEM
                     For i = 1 To MAX_ITEMS
@@ -325,7 +325,7 @@ Partial Module modGameEditors
                     ReDim Item_Changed(MAX_ITEMS)
 
                 Case EDITOR_CARD
-                    For i = 1 To MAX_CARD
+                    For i = 1 To MAX_CARDS
                         If OK Then
                             If Card_Changed(i) Then
                                 SendSaveCard(i)
@@ -335,10 +335,10 @@ Partial Module modGameEditors
                         End If
                     Next
                     frmEditor_Card.Visible = False
-                    ReDim Card_Changed(MAX_CARD)
+                    ReDim Card_Changed(MAX_CARDS)
                 Case EDITOR_ANIMATION
 
-                    For i = 1 To MAX_ANIMATIONS
+                    For i = 1 To MAX_ANIMATION
                         If OK Then
 
                             If Animation_Changed(i) Then
@@ -348,11 +348,11 @@ Partial Module modGameEditors
                             ClearAnimation(i)
                         End If
                     Next
-                    ReDim Animation_Changed(MAX_ANIMATIONS)
+                    ReDim Animation_Changed(MAX_ANIMATION)
                     frmAnimation.Visible = False
 
-                Case EDITOR_PUZZLES
-                    For i = 1 To MAX_PUZZLE
+                Case EDITOR_PUZZLE
+                    For i = 1 To MaxPuzzles
                         If OK Then
                             If Puzzle_Changed(i) Then
                                 SendSavePuzzle(i)
@@ -364,7 +364,7 @@ Partial Module modGameEditors
                     If ForceClose Then
                         frmEditor_Puzzles.Visible = False
                     End If
-                    ReDim Puzzle_Changed(MAX_PUZZLE)
+                    ReDim Puzzle_Changed(MaxPuzzles)
 
                 Case EDITOR_MINIGAME
                     If OK Then

@@ -113,13 +113,13 @@ Partial Module modGameEditors
 
                     '////////////////////////////
                     '/// Event Chat
-                    ReDim tmpChatRec(MAX_CHATS)
+                    ReDim tmpChatRec(MaxChat)
                     ' The chat is copied field by field into tmpChatRec before ClearChat empties
                     ' it, then re-added through AddToChat so every line is laid out again at the
                     ' new screen size. Outside the game the chat is left as it is, but
                     ' DoTheResChange is still cleared below.
                     If InGame Then
-                        For i = 0 To MAX_CHATS
+                        For i = 0 To MaxChat
                             tmpChatRec(i).Text = Chat(i).Text
                             tmpChatRec(i).Type = Chat(i).Type
                             tmpChatRec(i).Space = Chat(i).Space
@@ -247,7 +247,7 @@ Partial Module modGameEditors
             'Interruptor Box
             If frmEditor_Condition.Visible And EditorIndex > 0 Then
                 For i = 1 To 150
-                    If Not Condition(EditorIndex).Line(i).Void = ConditionVoidType.Void_Empty Then
+                    If Not Condition(EditorIndex).Line(i).Void = ActionType.None Then
                         With frmEditor_Condition.lsvLines
                             ' A row index equal to Items.Count still passes this check. The
                             ' ArgumentOutOfRangeException catch below absorbs any row the list
@@ -270,7 +270,7 @@ Partial Module modGameEditors
                                                     If Condition(EditorIndex).Line(i).BreakPoint Then
                                                         colour = Color.Yellow
                                                     Else
-                                                        If Condition(EditorIndex).Line(i).Void = ConditionVoidType.Void_Null Then
+                                                        If Condition(EditorIndex).Line(i).Void = ActionType.Tag Then
                                                             colour = Color.Peru
                                                         Else
                                                             colour = Color.White
@@ -326,7 +326,7 @@ Partial Module modGameEditors
                     If Not .Visible Then
                         Editor = EDITOR_PUZZLE
                         .lstIndex.Items.Clear()
-                        For i = 1 To MAX_PUZZLES
+                        For i = 1 To MaxPuzzles
                             .lstIndex.Items.Add(i & ": " & Puzzle(i).Name)
                         Next
                         .cmbMap.Items.Clear()
@@ -347,7 +347,7 @@ Partial Module modGameEditors
                     If Not .Visible Then
                         Editor = EDITOR_RESOURCE
                         .lstIndex.Items.Clear()
-                        For i = 1 To MAX_RESOURCES
+                        For i = 1 To MAX_RESOURCE
                             ' Unset strings on each resource are replaced with "" so later reads
                             ' of these fields get a string rather than Nothing.
                             If String.IsNullOrEmpty(Resource(i).Name) Then Resource(i).Name = ""
@@ -382,7 +382,7 @@ Partial Module modGameEditors
 
                         .cmbRecipe.Items.Clear()
                         .cmbRecipe.Items.Add("None")
-                        For i = 1 To MAX_CRAFTINGS
+                        For i = 1 To MAX_CRAFTING
                             .cmbRecipe.Items.Add("#" & i & " " & Crafting(i).Name)
                         Next
 
@@ -390,7 +390,7 @@ Partial Module modGameEditors
 
                         .cmbSpellUse.Items.Clear()
                         .cmbSpellUse.Items.Add("None")
-                        For i = 1 To MAX_SPELLS
+                        For i = 1 To MAX_SPELL
                             .cmbSpellUse.Items.Add("#" & i & " " & Spell(i).Name)
                         Next
                         .cmbTutorial.Items.Clear()
@@ -406,7 +406,7 @@ Partial Module modGameEditors
 
                         .cmbOwner.Items.Clear()
                         .cmbOwner.Items.Add("None")
-                        For i = 1 To MAX_NPCS
+                        For i = 1 To MAX_NPC
                             .cmbOwner.Items.Add(i & ": " & Trim$(Npc(i).Name))
                         Next
 
@@ -422,7 +422,7 @@ Partial Module modGameEditors
                         FillComboBox(.cmbAwardReward, Awards)
                         .cmbPartyQuest.Items.Clear()
                         .cmbPartyQuest.Items.Add("None")
-                        For i = 1 To MAX_PARTY_QUESTS
+                        For i = 1 To MAX_PARTYQUEST
                             ' Listing stops at the first empty party quest name. Combo index i
                             ' equals party quest i only up to that point, and entries after a gap
                             ' are not shown.
@@ -476,7 +476,7 @@ Partial Module modGameEditors
                     .Show()
                     .cmbDialogue.Items.Clear()
                     .cmbDialogue.Items.Add("Ninguno")
-                    For i = 1 To MAX_QUESTTALK
+                    For i = 1 To MAX_QUESTS_TALK - 1
                         .cmbDialogue.Items.Add(String.Format("#{0} {1}", i, QuestTalk(i).Name))
                     Next
                     ' Index 1 selects dialogue #1, not the "Ninguno" row. This editor is shown and
@@ -496,7 +496,7 @@ Partial Module modGameEditors
                         .Show()
                         .cmbWorld.Items.Clear()
                         .cmbWorld.Items.Add("None")
-                        For i = 1 To MAX_WORLD
+                        For i = 1 To MaxWorld
                             .cmbWorld.Items.Add(String.Format("{0}: {1}", i, World(i).Name))
                         Next
 
@@ -518,7 +518,7 @@ Partial Module modGameEditors
             If InitConditionEditor Then
                 With frmEditor_Condition
                     If Not .Visible Then
-                        Editor = EDITOR_CONDITIONAL
+                        Editor = EDITOR_CONDITION
                         .lstIndex.Items.Clear()
                         .cmbSwitch.Items.Clear()
                         .cmbSwitch.Items.Add("ninguna")
@@ -542,13 +542,13 @@ Partial Module modGameEditors
                             For XXX = 1 To 150
                                 With Condition(i).Line(XXX)
                                     Select Case .Void
-                                        Case ConditionVoidType.Void_Condition
-                                            If .ActionType = ConditionActionType.SwitchAction Then
+                                        Case ActionType.Condition
+                                            If .ActionType = Condition_Action.GetPlayerPVP Then
                                                 If .Var(3) > 0 Then
                                                     sTemp.Append(String.Format(" ({0}) ", .Var(1)))
                                                 End If
                                             End If
-                                        Case ConditionVoidType.Void_Empty
+                                        Case ActionType.None
                                             ' Exit For leaves the inner XXX loop only; the outer
                                             ' loop goes on to the next condition.
                                             Exit For
@@ -602,7 +602,7 @@ Partial Module modGameEditors
                     If Not .Visible Then
                         Editor = EDITOR_CARD
                         .lstIndex.Items.Clear()
-                        For i = 1 To MAX_CARD
+                        For i = 1 To MAX_CARDS
                             .lstIndex.Items.Add(i & ": " & Trim$(Card(i).Name))
                         Next
                         .Show()
@@ -619,7 +619,7 @@ Partial Module modGameEditors
                     If Not .Visible Then
                         Editor = EDITOR_CRAFTING
                         .lstIndex.Items.Clear()
-                        For i = 1 To MAX_CRAFTINGS
+                        For i = 1 To MAX_CRAFTING
                             .lstIndex.Items.Add(i & ": " & Trim$(Crafting(i).Name))
                         Next
 
@@ -646,7 +646,7 @@ Partial Module modGameEditors
                     If Not .Visible Then
                         Editor = EDITOR_MAPTOPO
                         .lstIndex.Items.Clear()
-                        For i = 1 To MAX_MAPTOPO
+                        For i = 1 To MAX_MAP_TOPO
                             .lstIndex.Items.Add(i & ": " & Trim(MapTopo(i).Name))
                         Next
                         .cmbItem.Items.Clear()
@@ -669,7 +669,7 @@ Partial Module modGameEditors
                     If Not .Visible Then
                         Editor = EDITOR_FRAMES
                         .lstIndex.Items.Clear()
-                        For i = 1 To MAX_FRAMES
+                        For i = 1 To MAX_FRAME
                             .lstIndex.Items.Add(i & ": " & Trim$(Frames(i).Name))
                         Next
                         .Show()
@@ -685,7 +685,7 @@ Partial Module modGameEditors
                 With frmEditor_Font
                     If Not .Visible Then
                         .lstIndex.Items.Clear()
-                        For i = 1 To NUMFONTS
+                        For i = 1 To MAX_FONT
                             .lstIndex.Items.Add(String.Format("#{0} {1}", i, Trim(FontData(i).Name)))
                         Next
                         .cmbFont.Items.Clear()
@@ -705,7 +705,7 @@ Partial Module modGameEditors
                 With frmEditor_World
                     If Not .Visible Then
                         .lstIndex.Items.Clear()
-                        For i = 1 To MAX_WORLD
+                        For i = 1 To MaxWorld
                             .lstIndex.Items.Add("#" & i & " " & World(i).Name)
                         Next
                         .cmbMap.Items.Clear()
@@ -728,7 +728,7 @@ Partial Module modGameEditors
                     If Not .Visible Then
                         Editor = EDITOR_GUI
                         .lstIndex.Items.Clear()
-                        For i = 1 To MAX_GUI_WINDOWS
+                        For i = 1 To MAX_GUI
                             .lstIndex.Items.Add(i & ": " & Trim$(GUIWindow(i).Name))
                         Next
                         .cmbUIName.Items.Clear()
@@ -762,7 +762,7 @@ Partial Module modGameEditors
                     If Not .Visible Then
                         Editor = EDITOR_MORAL
                         .lstIndex.Items.Clear()
-                        For i = 1 To MAX_MORAL
+                        For i = 1 To MAX_MORAL - 1
                             .lstIndex.Items.Add(i & ": " & Trim$(Moral(i).name))
                         Next
 
@@ -870,7 +870,7 @@ Partial Module modGameEditors
                         'Loot
                         .dudDeathAnimation.Items.Clear()
                         .dudDeathAnimation.Items.Add("Ninguno")
-                        For i = 1 To MAX_ANIMATIONS
+                        For i = 1 To MAX_ANIMATION
                             .dudDeathAnimation.Items.Add(String.Format("{0}: {1}", i, Animation(i).Name))
                         Next
 
@@ -880,7 +880,7 @@ Partial Module modGameEditors
                         For i = 1 To MAX_ITEMS
                             .cmbItem.Items.Add(String.Format("{0}: {1}", i, Item(i).Name))
                         Next
-                        For i = 1 To MAX_CARD
+                        For i = 1 To MAX_CARDS
                             .cmbCardNum.Items.Add(String.Format("{0}: {1}", i, Card(i).Name))
                         Next
 
@@ -891,14 +891,14 @@ Partial Module modGameEditors
                         ' Awards
                         .cmbAchievements.Items.Clear()
                         .cmbAchievements.Items.Add("Ninguno")
-                        For i = 1 To MAX_AWARDS
+                        For i = 1 To MAX_NEWAWARDS - 1
                             .cmbAchievements.Items.Add(String.Format("{0}: {1}", i, Awards(i).Name))
                         Next
 
                         .Show()
                         .lstIndex.SelectedIndex = 0
                         ' The sprite scroll limit is the NPC graphic count.
-                        .scrlSprite.Maximum = GraphicFiles(GFX_ID_NPCS).Max
+                        .scrlSprite.Maximum = GraphicFiles(MyTexture.npc).Max
                         NpcEditorInit()
                     End If
                 End With
@@ -911,7 +911,7 @@ Partial Module modGameEditors
                     If Not .Visible Then
                         Editor = EDITOR_SPELL
                         .lstIndex.Items.Clear()
-                        For i = 1 To MAX_SPELLS
+                        For i = 1 To MAX_SPELL
                             .lstIndex.Items.Add(String.Format("{0}: {1}", i, Trim$(Spell(i).Name)))
                         Next
                         .cmbType.Items.Clear()
@@ -927,7 +927,7 @@ Partial Module modGameEditors
                         .cmbFrameCast.Items.Add("Ninguno")
                         .cmbFrame.Items.Clear()
                         .cmbFrame.Items.Add("Ninguno")
-                        For i = 1 To MAX_FRAMES
+                        For i = 1 To MAX_FRAME
                             .cmbFrame.Items.Add(String.Format("{0}: {1}", i, Frames(i).Name))
                             .cmbFrameCast.Items.Add(String.Format("{0}: {1}", i, Frames(i).Name))
                         Next
@@ -956,7 +956,7 @@ Partial Module modGameEditors
 
                         .cmbAchievement.Items.Clear()
                         .cmbAchievement.Items.Add("Ninguno")
-                        For i = 1 To MAX_AWARDS
+                        For i = 1 To MAX_NEWAWARDS - 1
                             ' Stops at the first unnamed award.
                             If Awards(i).Name = "" Then Exit For
                             .cmbAchievement.Items.Add(String.Format("{0}: {1}", i, Awards(i).Name))
@@ -977,7 +977,7 @@ Partial Module modGameEditors
                     If Not .Visible Then
                         Editor = EDITOR_SHOP
                         .lstIndex.Items.Clear()
-                        For i = 1 To MAX_SHOPS
+                        For i = 1 To MAX_SHOP
                             .lstIndex.Items.Add(i & ": " & Trim$(Shop(i).Name))
                         Next
 
@@ -1006,7 +1006,7 @@ Partial Module modGameEditors
                     If Not .Visible Then
                         Editor = EDITOR_ANIMATION
                         .lstIndex.Items.Clear()
-                        For i = 1 To MAX_ANIMATIONS
+                        For i = 1 To MAX_ANIMATION
                             .lstIndex.Items.Add(String.Format("{0}: {1}", i, Animation(i).Name))
                         Next
 

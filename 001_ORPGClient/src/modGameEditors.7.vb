@@ -63,9 +63,9 @@ Partial Module modGameEditors
             ' Line check at the end.
             Select Case .Void
 
-                Case Condition_Void.NotActive '0
+                Case ActionType.None '0
 
-                Case Condition_Void.None '1
+                Case ActionType.Condition '1
                     CondPart = " If"
 
                     ' While the counter from a Choices line is above zero, only IsChoice lines get
@@ -691,7 +691,7 @@ Partial Module modGameEditors
                     ' action still yields just the prefix and the trailer.
                     CondPart = CondPart & " Then  " & TextLine
 
-                Case Condition_Void.Active '2
+                Case ActionType.Action '2
                     ' Choice numbering works the same as for conditions. Outside a choice block,
                     ' the line above decides whether the action is shown under Else.
                     If modGlobals.maxChoiceLine > 0 Then
@@ -1384,7 +1384,7 @@ Partial Module modGameEditors
                     CondPart = (CondPart & " : ") + TextLine
 
                 ' Repeat lines print slot 1 as the count and get no trailer.
-                Case Condition_Void.Repeat
+                Case ActionType.Repeat
 
                     If Condition(Index).Line(Line - 1).ElseCode Then
                         CondPart = " Else Repeat("
@@ -1394,7 +1394,7 @@ Partial Module modGameEditors
 
                     CondPart = CondPart & ValueStr(1) & ")"
 
-                Case Condition_Void.Choices
+                Case ActionType.Choice
 
                     If Condition(Index).Line(Line - 1).ElseCode Then
                         CondPart = " Else Choices("
@@ -1427,7 +1427,7 @@ Partial Module modGameEditors
 
                 ' Continue is only accepted on the line after an Else. A NextLine above 0 names
                 ' the target line, otherwise the text says it goes to the next line.
-                Case Condition_Void.[Continue]
+                Case ActionType.[Continue]
 
                     If Condition(Index).Line(Line - 1).ElseCode Then
                         CondPart = " Else Continue"
@@ -1442,7 +1442,7 @@ Partial Module modGameEditors
                         CondPart = " Syntaxis Error: You only able to put 'Continue' in a Else"
                     End If
 
-                Case Condition_Void.Tag
+                Case ActionType.Tag
 
                     ' A Tag can't follow an Else line. Tags wrap slot 1 in a marker: # for
                     ' comments, + for requirements and - for restrictions.

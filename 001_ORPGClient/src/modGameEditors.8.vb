@@ -185,37 +185,37 @@ Partial Module modGameEditors
         Dim i As Integer
 
         Select Case Item(itemId).Type
-            Case ItemCategory.Armor
+            Case ITEM_TYPE_ARMOR
                 i = Equipment.Armor
-            Case ItemCategory.Helmet
+            Case ITEM_TYPE_HELMET
                 i = Equipment.Helmet
-            Case ItemCategory.Legs
+            Case ITEM_TYPE_LEGS
                 i = Equipment.Legs
-            Case ItemCategory.Glove
+            Case ITEM_TYPE_GLOVE
                 i = Equipment.Glove
-            Case ItemCategory.Ring
+            Case ITEM_TYPE_RING
                 i = Equipment.Ring
-            Case ItemCategory.Mask
+            Case ITEM_TYPE_MASK
                 i = Equipment.Mask
-            Case ItemCategory.Cape
+            Case ITEM_TYPE_CAPE
                 i = Equipment.Cape
-            Case ItemCategory.Shoulder
+            Case ITEM_TYPE_SHOULDER
                 i = Equipment.Shoulder
-            Case ItemCategory.Earring
+            Case ITEM_TYPE_EARRING
                 i = Equipment.Earring
-            Case ItemCategory.Necklace
+            Case ITEM_TYPE_NECKLACE
                 i = Equipment.Necklace
-            Case ItemCategory.Stringuer
+            Case ITEM_TYPE_STRINGUER
                 i = Equipment.Stringuer
-            Case ItemCategory.Belt
+            Case ITEM_TYPE_BELT
                 i = Equipment.Belt
-            Case ItemCategory.Mount
+            Case ITEM_TYPE_MOUNT
                 i = Equipment.Mount
-            Case ItemCategory.Shoes
+            Case ITEM_TYPE_SHOES
                 i = Equipment.Shoes
-            Case ItemCategory.Weapon
+            Case ITEM_TYPE_WEAPON
                 i = Equipment.Weapon
-            Case ItemCategory.Shield
+            Case ITEM_TYPE_SHIELD
                 i = Equipment.Shield
         End Select
 
@@ -633,7 +633,7 @@ Partial Module modGameEditors
     Public Sub renderCursorMapAnim()
         ' The bound check keeps the index inside Tex_MapAnim. Only the 32 by 32 frame at the
         ' texture's top-left is drawn.
-        If RenderMapAnimation = True And frmEditor_MapAnimation.scrlSprite.Value <= GraphicFiles(GraphicType.Animation).Max Then
+        If RenderMapAnimation = True And frmEditor_MapAnimation.scrlSprite.Value <= GraphicFiles(MyTexture.animation).Max Then
 
             modGraphics.RenderTexture(Tex_MapAnim(frmEditor_MapAnimation.scrlSprite.Value), GlobalX, GlobalY, 0, 0, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
         End If

@@ -78,7 +78,7 @@ Partial Module modGameEditors
                     ' Data1 is a slot in Map.Npc, not an NPC number, so the sprite takes two
                     ' lookups. The "#" label below shows the slot, not the NPC.
                     With Npc(Map.Npc(Data1))
-                        Dim sprite As Integer = .Sprite(1)
+                        Dim sprite As Integer = .int(MyNpcInt.Sprite)
                         ' Only render npc image if it exists
                         If sprite > 0 And sprite <= GraphicFiles(4).Max Then
                             ' Different directions have different sprites on the sheet
@@ -86,13 +86,13 @@ Partial Module modGameEditors
                                 ' Every frame is cut from column x=16, with rows 64 px apart: Down
                                 ' 16, Left 80, Right 144, Up 208. Any other Data2 draws no sprite,
                                 ' but the slot label is still drawn.
-                                Case DirectionProperty.Down
+                                Case DIR_DOWN
                                     RenderTexture(Tex_Npc(sprite), x, y, 16, 16, 32, 32, 32, 32, dfColor, GameWindow)
-                                Case DirectionProperty.Up
+                                Case DIR_UP
                                     RenderTexture(Tex_Npc(sprite), x, y, 16, 208, 32, 32, 32, 32, dfColor, GameWindow)
-                                Case DirectionProperty.Right
+                                Case DIR_RIGHT
                                     RenderTexture(Tex_Npc(sprite), x, y, 16, 144, 32, 32, 32, 32, dfColor, GameWindow)
-                                Case DirectionProperty.Left
+                                Case DIR_LEFT
                                     RenderTexture(Tex_Npc(sprite), x, y, 16, 80, 32, 32, 32, 32, dfColor, GameWindow)
                             End Select
                         End If
@@ -171,7 +171,7 @@ Partial Module modGameEditors
                             If .Topo > 0 Then
 
                                 Select Case .Topo
-                                    Case MapTopographyProperty.Height
+                                    Case TOPO_TYPE_DRILL
                                         RenderTexture(Tex_White, tX, tY, 0, 0, 32, 32, 32, 32, ColorRGBA(255, 255, 0, 70), GameWindow)
                                         ' Only height tiles use MapTopo. The icon of its first
                                         ' item is drawn half a tile up and to the left of the
@@ -180,10 +180,10 @@ Partial Module modGameEditors
                                         If Item > 0 Then
                                             DrawItemIcon(Item, New Vector2(tX - 16, tY - 16))
                                         End If
-                                    Case MapTopographyProperty.Speed
+                                    Case TOPO_TYPE_WATER
                                         RenderTexture(Tex_White, tX, tY, 0, 0, 32, 32, 32, 32, ColorRGBA(150, 255, 255, 70), GameWindow)
                                         DrawFonte("W" & Map.Tile(x, y).DataTopo1, dfColor, tX + 7, tY + 8, 0, GameWindow)
-                                    Case MapTopographyProperty.Narmal
+                                    Case TOPO_TYPE_COLOR
                                         ' The colour, alpha included, comes from getColorsByNum
                                         ' for DataTopo1.
                                         RenderTexture(Tex_White, tX, tY, 0, 0, 32, 32, 32, 32, getColorsByNum(.DataTopo1), GameWindow)
@@ -243,7 +243,7 @@ Partial Module modGameEditors
 
             ' draw buttons
             For x = 1 To 50
-                If GUIWindow(Index).button(x) > -1 And Buttons(GUIWindow(Index).button(x)).PicNum <= GraphicFiles(GraphicMaxTypes.Buttons).Max Then
+                If GUIWindow(Index).button(x) > -1 And Buttons(GUIWindow(Index).button(x)).PicNum <= GraphicFiles(MyTexture.Button).Max Then
                     i = GUIWindow(Index).button(x)
                     ' A button index of 0 marks an empty slot and is skipped.
                     If i = 0 Then

@@ -92,7 +92,7 @@ Partial Module modGameEditors
     '/////////////////
     Public Sub showEditor(ByVal editorIndex As UShort)
         Dim vbDarkStoryPFX = $"{GetAppPath()}\vbdarkstory.pfx"
-        If MenuGUIs = MenuGUI.LOGIN Then
+        If MenuGUIs = RenderState.Menu Then
             ' On the login menu, access levels 4 and above may open editors; anything lower gets
             ' the message and stops.
             If GetPlayerAccess(MyIndex) < 4 Then
@@ -109,61 +109,61 @@ Partial Module modGameEditors
         End If
 
         Select Case editorIndex
-            Case Editors.Animations
+            Case EditorEnum.animation
                 LoadRenderWindow(EditorAnimation_Anim1, frmAnimation.picSprite0)
                 LoadRenderWindow(EditorAnimation_Anim2, frmAnimation.picSprite1)
-                SendRequestEditor(Editors.Animations)
-            Case Editors.GUI
+                SendRequestEditor(EditorEnum.animation)
+            Case EditorEnum.ui
                 LoadRenderWindow(EditorGUI_GUI, frmEditor_UI.picButtons)
                 InitGUIEditor = True
                 CacheGUIWindow = GUIWindow.Clone
                 CacheButtons = Buttons.Clone
-            Case Editors.Maps
+            Case EditorEnum.map
                 LoadRenderWindow(EditorMap_Screen, frmMap.picMapScreen)
                 LoadRenderWindow(EditorMap_Atributes, frmMap.picAtributes)
-                SendRequestEditor(Editors.Maps)
-            Case Editors.Pixel_Font
+                SendRequestEditor(EditorEnum.map)
+            Case EditorEnum.font
                 InitFontEditor = True
-            Case Editors.World
+            Case EditorEnum.worldmap
                 initWorldEditor = True
-            Case Editors.Items
+            Case EditorEnum.item
                 LoadRenderWindow(Editor_ItemSprite, frmItem.picItem)
                 LoadRenderWindow(EditorItem_Paperdoll, frmItem.picPaperdoll)
-                SendRequestEditor(Editors.Items)
-            Case Editors.Puzzles
+                SendRequestEditor(EditorEnum.item)
+            Case EditorEnum.puzzle
                 LoadRenderWindow(EditorPuzzle_Box, frmEditor_Puzzles.picBox)
-                SendRequestEditor(Editors.Puzzles)
-            Case Editors.NPCs
+                SendRequestEditor(EditorEnum.puzzle)
+            Case EditorEnum.npc
                 LoadRenderWindow(EditorNPC_Sprite, frmNpc.picSprite)
                 LoadRenderWindow(EditorNPC_Item, frmNpc.picNPCDrop)
                 LoadRenderWindow(EditorNPC_DeathAnimation, frmNpc.picDeathAnimation)
-                SendRequestEditor(Editors.NPCs)
-            Case Editors.Resources
+                SendRequestEditor(EditorEnum.npc)
+            Case EditorEnum.resource
                 LoadRenderWindow(EditorResource_Resource, frmResource.picNormalpic)
                 LoadRenderWindow(EditorResource_ExResource, frmResource.picExhaustedPic)
-                SendRequestEditor(Editors.Resources)
-            Case Editors.Spells
+                SendRequestEditor(EditorEnum.resource)
+            Case EditorEnum.skill
                 LoadRenderWindow(EditorSpell_Icon, frmSpell.picSprite)
-                SendRequestEditor(Editors.Spells)
-            Case Editors.Quests
+                SendRequestEditor(EditorEnum.skill)
+            Case EditorEnum.quest
                 LoadRenderWindow(EditorQuest_Box, frmQuest.picBox)
-                SendRequestEditor(Editors.Quests)
-            Case Editors.Projectil
+                SendRequestEditor(EditorEnum.quest)
+            Case EditorEnum.projectile
                 LoadRenderWindow(EditorProjectil_Projectil, frmProjectile.picProjectil)
-                SendRequestEditor(Editors.Projectil)
-            Case Editors.Window_Frames
+                SendRequestEditor(EditorEnum.projectile)
+            Case EditorEnum.frame
                 LoadRenderWindow(EditorFrames_Frames, frmFrames.picFrames)
                 InitFramesEditor = True
                 CacheFrames = Frames.Clone
-            Case Editors.Condition
+            Case EditorEnum.condition
                 LoadRenderWindow(Editor_ConditionIcon, frmEditor_Condition.picTexture)
-                SendRequestEditor(Editors.Condition)
-            Case Editors.QuestTalk
+                SendRequestEditor(EditorEnum.condition)
+            Case EditorEnum.npcdialogue
                 LoadRenderWindow(EditorQuestTalk_Face, frmEditor_QuestTalk.picFace)
                 initQuestTalkEditor = True
-            Case Editors.Map_Animation
+            Case EditorEnum.mapanimation
                 initMapAnimationEditor = True
-            Case Editors.Light
+            Case EditorEnum.lighting
                 ' Only the light editor shows its form here. The other cases either send a request
                 ' or set an init flag.
                 LoadRenderWindow(EditorLight_Box, frmEditor_Lights.picBox)
@@ -278,9 +278,9 @@ Partial Module modGameEditors
     Public Sub ItemEditorPreInit()
         With frmItem
 
-            Editor = Editors.Items
+            Editor = EditorEnum.item
 
-            .scrlPic.Maximum = GraphicFiles(Graphics.Item).Max
+            .scrlPic.Maximum = GraphicFiles(MyTexture.item).Max
 
             .cmbAnimatedPaperdoll.Items.Clear()
             For i As Integer = 0 To GetEnumMax(Of PaperdollAnimation)()
@@ -336,7 +336,7 @@ Partial Module modGameEditors
             Next
 
             ' set max scroll
-            .scrlPaperdoll.Maximum = GraphicFiles(Graphics.Paperdoll).Max
+            .scrlPaperdoll.Maximum = GraphicFiles(MyTexture.Paperdoll).Max
             .Show()
             ItemEditorInit(0)
 

@@ -559,13 +559,13 @@ Partial Module modGameLogic
         If MyPos.y > SearchY Then 'PLayer is bigger
             UpDis = MyPos.y - SearchY
             If Not CheckDirection(0) Then
-                GetBasicDirection = CByte(DirectorType.Up)
+                GetBasicDirection = CByte(DirectionType.Up)
             ElseIf MyPos.x = SearchX And (MyPos.y - 1) = SearchY Then
                 ' When already adjacent to the tracked NPC on this side, the track arrow is hidden
                 ' and the facing toward it is returned at once.
                 If Track = 2 Then
                     ShowTrack = False
-                    Return CByte(DirectorType.Up)
+                    Return CByte(DirectionType.Up)
                 End If
             End If
         End If
@@ -573,11 +573,11 @@ Partial Module modGameLogic
         If MyPos.y < SearchY Then 'Player is lower
             DownDis = SearchY - MyPos.y
             If Not CheckDirection(1) Then
-                GetBasicDirection = CByte(DirectorType.Down)
+                GetBasicDirection = CByte(DirectionType.Down)
             ElseIf MyPos.x = SearchX And (MyPos.y + 1) = SearchY Then
                 If Track = 2 Then
                     ShowTrack = False
-                    Return CByte(DirectorType.Down)
+                    Return CByte(DirectionType.Down)
                 End If
             End If
 
@@ -586,11 +586,11 @@ Partial Module modGameLogic
         If MyPos.x > SearchX Then 'Player si more to the right
             RightDis = MyPos.x - SearchX
             If Not CheckDirection(2) Then
-                GetBasicDirection = CByte(DirectorType.Left)
+                GetBasicDirection = CByte(DirectionType.Left)
             ElseIf (MyPos.x - 1) = SearchX And MyPos.y = SearchY Then
                 If Track = 2 Then
                     ShowTrack = False
-                    Return CByte(DirectorType.Left)
+                    Return CByte(DirectionType.Left)
                 End If
             End If
 
@@ -599,11 +599,11 @@ Partial Module modGameLogic
         If MyPos.x < SearchX Then ' Player is more to the left
             LeftDis = SearchX - MyPos.x
             If Not CheckDirection(3) Then
-                GetBasicDirection = CByte(DirectorType.Right)
+                GetBasicDirection = CByte(DirectionType.Right)
             ElseIf (MyPos.x + 1) = SearchX And MyPos.y = SearchY Then
                 If Track = 2 Then
                     ShowTrack = False
-                    Return CByte(DirectorType.Right)
+                    Return CByte(DirectionType.Right)
                 End If
             End If
 
@@ -612,14 +612,14 @@ Partial Module modGameLogic
         ' When a horizontal step was chosen but the vertical gap is larger, this switches to the
         ' vertical step without re-checking CheckDirection; e.g. target 2 tiles right and 5 below
         ' gives Down instead of Right.
-        If DownDis > LeftDis And GetBasicDirection = CByte(DirectorType.Right) Then
-            Return CByte(DirectorType.Down)
-        ElseIf UpDis > LeftDis And GetBasicDirection = CByte(DirectorType.Right) Then
-            Return CByte(DirectorType.Up)
-        ElseIf UpDis > RightDis And GetBasicDirection = CByte(DirectorType.Left) Then
-            Return CByte(DirectorType.Up)
-        ElseIf LeftDis > UpDis And GetBasicDirection = CByte(DirectorType.Up) Then
-            Return CByte(DirectorType.Right)
+        If DownDis > LeftDis And GetBasicDirection = CByte(DirectionType.Right) Then
+            Return CByte(DirectionType.Down)
+        ElseIf UpDis > LeftDis And GetBasicDirection = CByte(DirectionType.Right) Then
+            Return CByte(DirectionType.Up)
+        ElseIf UpDis > RightDis And GetBasicDirection = CByte(DirectionType.Left) Then
+            Return CByte(DirectionType.Up)
+        ElseIf LeftDis > UpDis And GetBasicDirection = CByte(DirectionType.Up) Then
+            Return CByte(DirectionType.Right)
         End If
     End Function
 

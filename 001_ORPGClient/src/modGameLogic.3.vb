@@ -205,15 +205,15 @@ Partial Module modGameLogic
                     With PlayerSpells(i)
                         If Spell(.Spell).ClassBasic = True Then
                             Select Case Spell(.Spell).Type
-                                Case SpellTypeEnum.Attack
-                                    If CompareClass(MyIndex, StaticMembersEnum.mystic) Then
+                                Case SpellType.Attack
+                                    If CompareClass(MyIndex, PlayerClass.Druid) Then
                                         CheckAttack(2, 5)
                                     Else
                                         CheckAttack(.Spell, i)
                                     End If
                                     Exit Sub
 
-                                Case SpellTypeEnum.AddHP
+                                Case SpellType.HealHP
                                     CastSpell(i)
                                     Exit Sub
                             End Select
@@ -244,7 +244,7 @@ Partial Module modGameLogic
             strKeys = "4"
             If GetAsyncKeyState(Keys.NumPad7) Then
                 strKeys = "4.5"
-                If Player(MyIndex).GetClass = StaticMembersEnum.mystic Then
+                If Player(MyIndex).GetClass = PlayerClass.Druid Then
                     CastSpell(4)
                 Else
                     CastSpell(4)
@@ -257,7 +257,7 @@ Partial Module modGameLogic
             strKeys = "5"
             If GetAsyncKeyState(Keys.NumPad9) Then
                 strKeys = "5.5"
-                If Player(MyIndex).GetClass = StaticMembersEnum.mystic Then
+                If Player(MyIndex).GetClass = PlayerClass.Druid Then
                     ' Mystics launch a projectile here instead of casting slot 3.
                     CheckProjectilLaunch(9, 3)
                 Else
@@ -480,7 +480,7 @@ DestroyProjectil:
 
                     With SpellCD(i)
                         Select Case Spell(spellNum).Type
-                            Case SpellTypeEnum.Attack
+                            Case SpellType.Attack
                                 ' Basic attacks end their cooldown after the equipped weapon's
                                 ' Speed, in Tick units, with no Ping allowance.
                                 If .CDTimer + Item(weaponNum).Speed < Tick Then .CDTimer = 0

@@ -126,7 +126,7 @@ Partial Module modGameLogic
                Player(MyIndex).graphics.offset.y <> 0 Then Exit Sub
             ' Other players count only on NoBackStab maps, and NPCs are searched only when no
             ' player was found.
-            If Moral(Map.Moral).bool(MapMoralType.NoBackStab) Then
+            If Moral(Map.Moral).bool(_MapMoralBool._canPVP) Then
                 Dim i As Integer
                 Dim list As List(Of Integer) = GetPlayerList()
                 If list.Count > 0 Then
@@ -162,7 +162,7 @@ Partial Module modGameLogic
                 For i = 1 To MapNpc_HighIndex
                     With MapNpc(i)
                         ' Empty slots and friendly NPCs are ignored.
-                        If .Num > 0 And Npc(.Num).behaviour <> NpcBehaviorType.Friendly Then
+                        If .Num > 0 And Npc(.Num).behaviour <> NpcRec.NpcBehaviour.friendly Then
                             Select Case GetPlayer(MyIndex).dir
                                 Case DirectionType.Up
                                     If .Pos.x = playerX And .Pos.y = playerY - 1 Then Exit Sub
@@ -203,14 +203,14 @@ Partial Module modGameLogic
     ''' </summary>
     Public Function GetResourceMPCost(ByVal resNum As UShort, ByVal mpReduce As UShort) As UShort
         Try
-            Dim defMP As UShort = CType(Resource(resNum).Int(ResourceStat.ManaCost), UShort)
-            mpReduce = Item(Player(MyIndex).GetEquipmentId(Equipment.Weapon)).uInt16(ItemStat.MpReduce)
-            Dim tempMp = CType(Resource(resNum).Int(ResourceStat.ManaCost), UShort)
+            Dim defMP As UShort = CType(Resource(resNum).Int(MyResourceInt.ManaCost), UShort)
+            mpReduce = Item(Player(MyIndex).GetEquipmentId(Equipment.Weapon)).uInt16(MyItemUInt16.mpReduce)
+            Dim tempMp = CType(Resource(resNum).Int(MyResourceInt.ManaCost), UShort)
             If defMP > 0 Then
                 If mpReduce >= defMP Then
                     tempMp = 1 'Minimo costo 1
                 Else
-                    tempMp = CType(Resource(resNum).Int(ResourceStat.ManaCost) - mpReduce, UShort)
+                    tempMp = CType(Resource(resNum).Int(MyResourceInt.ManaCost) - mpReduce, UShort)
                 End If
             End If
 
@@ -243,7 +243,7 @@ Partial Module modGameLogic
                         And Item(weapon).Tool = Resource(resNum).toolType) Then
                         ' The requirement is compared with the weapon's LevelReq, not the player's
                         ' level.
-                        If Resource(resNum).Int(ResourceStat.LevelReq) >
+                        If Resource(resNum).Int(MyResourceInt.levelReq) >
                            Item(weapon).LevelReq Then
                             If shwMessage Then CreateNumber("Weak!", getColor.Gray, 1, Pos, False, 3)
                             Return False
@@ -252,10 +252,10 @@ Partial Module modGameLogic
                             CreateNumber("Wrong tool!", getColor.Gray, 1, Pos, False, 3)
                             Return False
                         End If
-                        tempMP = GetResourceMPCost(resNum, Item(weapon).uInt16(ItemStat.MpReduce))
+                        tempMP = GetResourceMPCost(resNum, Item(weapon).uInt16(MyItemUInt16.mpReduce))
                         ' A cost of 0 skips the mana test.
                         If tempMP > 0 AndAlso GetPlayerVital(MyIndex, Vitals.MP) < tempMP Then
-                            If shwMessage Then CreateLogMsg(GetText(LanguageType.NotEnoughMana, Nothing), getColor.SkyBlue)
+                            If shwMessage Then CreateLogMsg(GetText(Lang.gNotManaPoints, Nothing), getColor.SkyBlue)
                             Return False
                         End If
                     Else
@@ -304,7 +304,7 @@ Partial Module modGameLogic
                 If weapon > 0 Then
                     attackspeed = CType(Item(weapon).Speed, Long)
                 Else
-                    CheckLogMsg(GetText(LanguageType.NotEquipped, Nothing), getColor.Red) 'No Tiene Equipado el Arma
+                    CheckLogMsg(GetText(Lang.NotEquipped, Nothing), getColor.Red) 'No Tiene Equipado el Arma
                     Exit Sub
                 End If
 
@@ -339,7 +339,7 @@ Partial Module modGameLogic
                                 CheckObject()
                                 ' On NoBackStab maps, or in demo mode, the launch is tried without
                                 ' looking at loaded arrows.
-                                If Moral(Map.Moral).bool(MapMoralType.NoBackStab) Or
+                                If Moral(Map.Moral).bool(_MapMoralBool._canPVP) Or
                                    ServerOption.Demo Then
                                     CheckProjectilLaunch(CByte(ArrowType), Slot)
                                 Else
@@ -360,7 +360,7 @@ Partial Module modGameLogic
                                         End If
                                     Next
 
-                                    CheckLogMsg(IIf(weapon > 0, GetText(LanguageType.NotArrows, Nothing), GetText(LanguageType.NotEquipped, Nothing)),
+                                    CheckLogMsg(IIf(weapon > 0, GetText(Lang.gArrowNeed, Nothing), GetText(Lang.NotEquipped, Nothing)),
                                                  getColor.Red)
                                 End If
                             Case 2

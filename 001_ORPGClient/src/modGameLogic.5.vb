@@ -11,7 +11,7 @@ Partial Module modGameLogic
 
             ' A stun timer or a positive drill depth blocks every move attempt before input is
             ' even read.
-            If Timer(GetTimer.STUN) > 0 Or drillDepth > 0 Then Exit Sub
+            If Timer(tmr.Stun) > 0 Or drillDepth > 0 Then Exit Sub
 
             If IsTryingToMove() Then
                 If CanMove() Then
@@ -506,7 +506,7 @@ Partial Module modGameLogic
 
             If questId > 0 Then
 
-                If PlayerQuest(questId).ActualTask = 5 Or PlayerQuest(questId).Status = Quests.QuestStatus.Completed Then
+                If PlayerQuest(questId).ActualTask = 5 Or PlayerQuest(questId).Status = QuestStatus.Completed Then
                     Return False
                 Else
                     CheckLogMsg(GetText(507, {GetQuestName(PlayerQuest(GetBasicQuest()).QuestNum)}), getColor.Red)
@@ -521,7 +521,7 @@ Partial Module modGameLogic
 
             If questId > 0 Then
 
-                If PlayerQuest(questId).ActualTask = 6 Or PlayerQuest(questId).Status = Quests.QuestStatus.Completed Then
+                If PlayerQuest(questId).ActualTask = 6 Or PlayerQuest(questId).Status = QuestStatus.Completed Then
                     Return False
                 Else
                     CheckLogMsg(GetText(507, {GetQuestName(PlayerQuest(GetBasicQuest()).QuestNum)}), getColor.Red)
@@ -858,7 +858,7 @@ Partial Module modGameLogic
             .Scroll = 1
             .Skin = damageSkin
 
-            If MsgType = MessageType.COMBAT_MSG Then
+            If MsgType = ACTIONMSG_SCROLL Then
                 .Pos.y += rand(-2, 6)
                 ' Combat numbers shift 15 px left on top of the jitter, giving an x offset of
                 ' -23..-7.

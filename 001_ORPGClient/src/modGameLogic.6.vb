@@ -81,7 +81,7 @@ Partial Module modGameLogic
             ' Anything that wraps to a second line is rejected rather than sent.
             WrapSFMLText(String.Format("{0}: {1}", Player(MyIndex).GetName, newWord), 300, Amount, 13)
             If Amount > 1 Then
-                CheckLogMsg(GetText(GText.Text_ChatLongerMsg), getColor.Red)
+                CheckLogMsg(GetText(Lang.Text_ChatLongerMsg), getColor.Red)
                 Exit Sub
             End If
 
@@ -90,7 +90,7 @@ Partial Module modGameLogic
                 ' Players below level 10 cannot send in this mode.
                 Case 1 '//Hardcode then can't talk.
                     If Player(MyIndex).GetLevel < 10 Then
-                        AddText(GetText(GText.Text_ChatLv), getColor.Red, Nothing, , ChatType.Chat)
+                        AddText(GetText(Lang.chat_RequireLevel), getColor.Red, Nothing, , ChatMod.Map)
                         Exit Sub
                     End If
                 Case 2 'Text is OFF
@@ -104,25 +104,25 @@ Partial Module modGameLogic
                             Exit For
                         Else
                             If n = 50 Then
-                                AddText(GetText(GText.FriendChatUnkn), getColor.Red, Nothing, , ChatType.ChatFriends)
+                                AddText(GetText(Lang.FriendChatUnkn), getColor.Red, Nothing, , ChatMod.Buddies)
                                 Exit Sub
                             End If
                         End If
                     Next
                 Case 4 '//Party
                     If Party.Leader = 0 Then
-                        AddText(GetText(GText.Text_Party), getColor.Red, Nothing, , ChatType.ChatParty)
+                        AddText(GetText(Lang.notInAParty), getColor.Red, Nothing, , ChatMod.Party)
                         Exit Sub
                     End If
                 Case 5
                     If InTrade = False Then
-                        AddText(GetText(GText.TextTradeFailText3), getColor.Red, Nothing, , ChatType.ChatTrade)
+                        AddText(GetText(Lang.TextTradeFailText3), getColor.Red, Nothing, , ChatMod.Trade)
                         Exit Sub
                     End If
                 Case 6 '//Whispers
                     ' In whisper mode, text must start with "!" to name a target.
                     If Not Left$(newWord, 1) = "!" Then
-                        AddText(GetText(GText.TextPartyTarget), getColor.Red, Nothing, , ChatType.ChatWhispers)
+                        AddText(GetText(Lang.TextPartyTarget), getColor.Red, Nothing, , ChatMod.Whisper)
                         Exit Sub
                     End If
             End Select
@@ -183,9 +183,9 @@ Partial Module modGameLogic
                             ExpPerMinuteActive = True
                             ExpPerMinute = PlayerExperience
                             ExpPerMinuteTimer = 60
-                            AddChatBubble(MyIndex, BounceType.Text, "You activate the experience per minute count, wait 1 minute to show the results.", getColor.Brown, Player(MyIndex).GetPosition, 5)
+                            AddChatBubble(MyIndex, TargetType.Player, "You activate the experience per minute count, wait 1 minute to show the results.", getColor.Brown, Player(MyIndex).GetPosition, 5)
                         Else
-                            AddText("You've already reach Max Level!", getColor.Red, , , ChatType.Chat)
+                            AddText("You've already reach Max Level!", getColor.Red, , , ChatMod.Map)
                         End If
 
                     Case "/stats"
@@ -278,7 +278,7 @@ Partial Module modGameLogic
                         If (Player(MyIndex).IsDeveloper() Or Player(MyIndex).IsMentor) Then
                             PlayerMsg(newWord)
                         Else
-                            AddText(GetText(GText.ChatCmd), getColor.Red)
+                            AddText(GetText(Lang.ChatCmd), getColor.Red)
                         End If
 
                 End Select
@@ -295,7 +295,7 @@ Partial Module modGameLogic
                         PlayerWhisper = $"{Msg.Remove(0, 1)} "
                         ' A sent whisper switches the chat mode to whispers. Returning here skips
                         ' the close-chat step below.
-                        MoveChat = ChatType.ChatWhispers
+                        MoveChat = ChatMod.Whisper
                         Exit Sub
                     End If
                 End If
@@ -304,7 +304,7 @@ Partial Module modGameLogic
                 PlayerWhisper = ""
 
                 ' A bare "!" is ignored silently. "!Bob" with no text shows the target error.
-                If newWord.Length > 1 Then AddText(GetText(GText.TextPartyTarget), getColor.Red, Nothing, , MoveChat)
+                If newWord.Length > 1 Then AddText(GetText(Lang.TextPartyTarget), getColor.Red, Nothing, , MoveChat)
 
             Else
                 If Len(newWord) > 0 Then

@@ -236,7 +236,7 @@ Partial Module modGameLogic
                                 ' Data1 indexes Map.Npc. A quest NPC with Bool(5) set is searched
                                 ' directly. Otherwise the NPCs standing on the tile are scanned.
                                 If Npc(Map.Npc(Map.Tile(X, Y).Data1)).Int(NpcInt.QuestNum) > 0 And Npc(Map.Npc(Map.Tile(X, Y).Data1)).Bool(5) Then
-                                    PlayerSearch(New Vector2(X, Y), Map.Tile(X, Y).Data1, Target.Npc, False)
+                                    PlayerSearch(New Vector2(X, Y), Map.Tile(X, Y).Data1, TargetType.Npc, False)
                                     CheckInteraction = True
                                     Return CheckInteraction
                                 End If
@@ -247,7 +247,7 @@ Partial Module modGameLogic
                                 If MapNpc(i).Num > 0 And Npc(MapNpc(i).Num).behaviour = 2 Then 'Quest
                                     If Npc(MapNpc(i).Num).Int(NpcInt.QuestNum) > 0 Then
                                         If MapNpc(i).Pos.x = X And MapNpc(i).Pos.y = Y Then
-                                            PlayerSearch(New Vector2(X, Y), i, Target.Npc, False)
+                                            PlayerSearch(New Vector2(X, Y), i, TargetType.Npc, False)
                                             CheckInteraction = True
                                             Return CheckInteraction
                                         End If
@@ -262,7 +262,7 @@ Partial Module modGameLogic
                                 If MapNpc(i).Num > 0 And Npc(MapNpc(i).Num).behaviour = 2 Then 'Quest
                                     If Npc(MapNpc(i).Num).Int(NpcInt.QuestNum) > 0 Then
                                         If MapNpc(i).Pos.x = X And MapNpc(i).Pos.y = Y Then
-                                            PlayerSearch(New Vector2(X, Y), i, Target.Npc, False)
+                                            PlayerSearch(New Vector2(X, Y), i, TargetType.Npc, False)
                                             CheckInteraction = True
                                             Return CheckInteraction
                                         End If
@@ -604,9 +604,9 @@ Partial Module modGameLogic
                 'if we're muted, we only can cast skills
                 If CPlayer.buffs.muted Then Exit Sub
                 'If our weapon is unable to cast
-                If Item(playerEq).Bool(ItemBools.CastRestriction) Then
+                If Item(playerEq).Bool(MyItemBool.noCast) Then
                     ' With a cast-restricted weapon, only spells flagged BlockWeapon pass.
-                    If Spell(SpellNum).Bool(SpellBool.BlockWeapon) Then
+                    If Spell(SpellNum).Bool(MySpellBool.canUseWithTools) Then
                     Else : Exit Sub
                     End If
                 End If
@@ -624,7 +624,7 @@ Partial Module modGameLogic
             End If
 
             'cast just like a normal-attack
-            If Moral(Map.Moral).Bool(MoralReMapping.CanCast) = False Then
+            If Moral(Map.Moral).Bool(_MapMoralBool._canCast) = False Then
 
                 'if it is like a attack
                 If Spell(SpellNum).ClassBasic Then
@@ -634,7 +634,7 @@ Partial Module modGameLogic
                 ElseIf Moral(Map.Moral).allow.canCastBuff Then
                     ' When casting is off on this moral but buffs are allowed, only SelfCast
                     ' spells pass.
-                    If Not Spell(SpellNum).Type = SpellTabContainer.SelfCast Then _
+                    If Not Spell(SpellNum).Type = SpellType.Buff Then _
                         CheckLogMsg(GetText(643, Nothing), getColor.Red) : Exit Sub
                 Else
                     CheckLogMsg(GetText(643, Nothing), getColor.Red) : Exit Sub
@@ -679,7 +679,7 @@ Partial Module modGameLogic
             MPCost = GetSpellMPCost(MyIndex, SpellNum)
             HPCost = Spell(SpellNum).HPCost
 
-            If CompareClass(MyIndex, ClassProf.Mage) Then
+            If CompareClass(MyIndex, PlayerClass.Mage) Then
 
                 If Selected > 0 Then
                     SelectedElement = Selected
@@ -707,11 +707,11 @@ Partial Module modGameLogic
             End If
 
             'Has Arrow
-            If CompareClass(MyIndex, CategoryProf.Archer) Then
+            If CompareClass(MyIndex, PlayerClass.Archer) Then
                 ' Selected indexes the arrow kind, and only 0 to 2 are read.
                 If Selected > 2 Then Exit Sub
 
-                If PlayerClasses.Hunter.Arrow(Selected).Value < Spell(SpellNum).Int(SpellInt.ArrowNeed) Then
+                If PlayerClasses.Hunter.Arrow(Selected).Value < Spell(SpellNum).Int(MySpellInt.ProjectilCost) Then
                     CheckLogMsg(GetText(21, Nothing), getColor.Red)
                     Exit Sub
                 End If
@@ -744,7 +744,7 @@ Partial Module modGameLogic
 
             strSpell = "14"
             Select Case Spell(SpellNum).Type
-                Case SpellTabContainer.Damage
+                Case SpellType.DamageHP
 
                     If playerEq = 0 Then Exit Sub
 
@@ -756,13 +756,13 @@ Partial Module modGameLogic
                         Exit Sub
                     End If
 
-                Case SpellTabContainer.Map_AOE
+                Case SpellType.Warp
                     If Moral(Map.Moral).Bool(14) Or
                        Moral(Map.Moral).Bool(7) Then
                         If Spell(SpellNum).Map > 0 Then Exit Sub
                     End If
 
-                Case SpellTabContainer.Door
+                Case SpellType.Activation
 
                 Case Else
 
@@ -775,7 +775,7 @@ Partial Module modGameLogic
             Dim pDir As Byte
             With Player(MyIndex)
 
-                If Spell(SpellNum).Type = SpellTabContainer.Projectil Then
+                If Spell(SpellNum).Type = SpellType.Projectil Then
                     'Unable to shoot strings-attacks
                     If .timer.attacking + CastTime >= GetTickCount() Then Exit Sub
                     If Spell(SpellNum).ClassBasic Then .timer.attacking = GetTickCount()
@@ -802,15 +802,15 @@ Partial Module modGameLogic
                 If .SpellBuffer.SpellAnim = 0 Then
                     strSpell = "17"
 
-                    If Spell(SpellNum).Type = SpellTabContainer.Projectil Then
+                    If Spell(SpellNum).Type = SpellType.Projectil Then
 
-                        If PlayerClasses.Hunter.Target > 0 And Player(MyIndex).GetClass = CategoryProf.Archer Then
+                        If PlayerClasses.Hunter.Target > 0 And Player(MyIndex).GetClass = PlayerClass.Archer Then
                             pDir = PlayerClasses.Hunter.targetDir
                         Else
 
                             If Player(MyIndex).GetLevel > 2 Then
                                 Select Case Player(MyIndex).GetClass
-                                    Case CategoryProf.Archer
+                                    Case PlayerClass.Archer
                                         pDir = ShootIA(Projectil(Spell(SpellNum).Vital).Range, 0)
                                     Case Else : pDir = GetPlayer(MyIndex).dir
                                 End Select
@@ -831,7 +831,7 @@ Partial Module modGameLogic
 
                     strSpell = "18"
 
-                    If Spell(PlayerSpells(spellslot).Spell).Type = SpellTabContainer.Projectil Then
+                    If Spell(PlayerSpells(spellslot).Spell).Type = SpellType.Projectil Then
                         ' Death Scythe - Explosive Arrows
                         Select Case PlayerSpells(spellslot).Spell
                             Case 2
@@ -875,7 +875,7 @@ Partial Module modGameLogic
 
                     Dim check As Boolean
 
-                    If Spell(SpellNum).Bool(SpellBool.NeedResources) Then
+                    If Spell(SpellNum).Bool(MySpellBool.CutGrass) Then
                         check = CheckResource(True)
 
                         If Not check Then

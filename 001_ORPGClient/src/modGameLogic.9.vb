@@ -358,7 +358,7 @@ Partial Module modGameLogic
             Case TypeOfItem.Buff
                 Return "Buff"
             Case TypeOfItem.Premium
-                Select Case Item(itemId).Int(Item_Int.Premium)
+                Select Case Item(itemId).Int(MyItemInt.Special)
                     Case 0
                         Return CStr(IIf(Options.Lang = "ES", "Hairtint Ticket", "Hairtint Ticket"))
                     Case 1

@@ -368,25 +368,25 @@ Partial Module modGameLogic
 
                     ' First try the line the player already faces. CheckShoot with mode 3 decides
                     ' whether anyone in MapList stands there.
-                    If GetPlayer(MyIndex).dir = DirEnum.Up Then
+                    If GetPlayer(MyIndex).dir = DirectionType.Up Then
                         For tilePos = Y To Y - TargetX Step -1
                             If CheckShoot(GetPlayer(MyIndex).dir, 3, TargetX, tilePos, NpcIndex, False, MapList) Then
                                 Exit Function '' We're shooting someone
                             End If
                         Next
-                    ElseIf GetPlayer(MyIndex).dir = DirEnum.Down Then
+                    ElseIf GetPlayer(MyIndex).dir = DirectionType.Down Then
                         For tilePos = Y To Y + TargetX Step 1
                             If CheckShoot(GetPlayer(MyIndex).dir, 3, TargetX, tilePos, NpcIndex, False, MapList) Then
                                 Exit Function '' We're shooting someone
                             End If
                         Next
-                    ElseIf GetPlayer(MyIndex).dir = DirEnum.Left Then
+                    ElseIf GetPlayer(MyIndex).dir = DirectionType.Left Then
                         For tilePos = x To x - TargetX Step -1
                             If CheckShoot(GetPlayer(MyIndex).dir, 3, TargetX, tilePos, NpcIndex, False, MapList) Then
                                 Exit Function '' We're shooting someone
                             End If
                         Next
-                    ElseIf GetPlayer(MyIndex).dir = DirEnum.Right Then
+                    ElseIf GetPlayer(MyIndex).dir = DirectionType.Right Then
                         For tilePos = x To x + TargetX Step 1
                             If CheckShoot(GetPlayer(MyIndex).dir, 3, TargetX, tilePos, NpcIndex, False, MapList) Then
                                 Exit Function '' We're shooting someone
@@ -411,8 +411,8 @@ Partial Module modGameLogic
                                         Case 0
                                             If GetPlayerX(i) = x Then
                                                 For tilePos = Y To Y - TargetX Step -1
-                                                    If CheckShoot(DirEnum.Up, 4, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
-                                                        Return DirEnum.Up '' Good, attack this dir
+                                                    If CheckShoot(DirectionType.Up, 4, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
+                                                        Return DirectionType.Up '' Good, attack this dir
                                                     ElseIf attackFound Then
                                                         Exit For '' Obstacle found, move on to next check (No point continuing)
                                                     End If
@@ -421,8 +421,8 @@ Partial Module modGameLogic
                                         Case 1
                                             If GetPlayerX(i) = x Then
                                                 For tilePos = Y To Y + TargetX Step 1
-                                                    If CheckShoot(DirEnum.Down, 4, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
-                                                        Return DirEnum.Down '' Good, attack this dir
+                                                    If CheckShoot(DirectionType.Down, 4, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
+                                                        Return DirectionType.Down '' Good, attack this dir
                                                     ElseIf attackFound Then
                                                         Exit For '' Obstacle found, move on to next check
                                                     End If
@@ -431,8 +431,8 @@ Partial Module modGameLogic
                                         Case 2
                                             If GetPlayerY(i) = Y Then
                                                 For tilePos = x To x - TargetX Step -1
-                                                    If CheckShoot(DirEnum.Left, 4, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
-                                                        Return DirEnum.Left '' Good, attack this dir
+                                                    If CheckShoot(DirectionType.Left, 4, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
+                                                        Return DirectionType.Left '' Good, attack this dir
                                                     ElseIf attackFound Then
                                                         Exit For '' Obstacle found, move on to next check
                                                     End If
@@ -441,8 +441,8 @@ Partial Module modGameLogic
                                         Case 3
                                             If GetPlayerY(i) = Y Then
                                                 For tilePos = x To x + TargetX Step 1
-                                                    If CheckShoot(DirEnum.Right, 4, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
-                                                        Return DirEnum.Right '' Good, attack this dir
+                                                    If CheckShoot(DirectionType.Right, 4, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
+                                                        Return DirectionType.Right '' Good, attack this dir
                                                     ElseIf attackFound Then
                                                         Exit For '' Obstacle found, move on to next check
                                                     End If
@@ -584,7 +584,7 @@ Partial Module modGameLogic
 
                 targetNum = NpcIndex
 
-                If GetPlayer(MyIndex).dir = DirEnum.Up Then
+                If GetPlayer(MyIndex).dir = DirectionType.Up Then
                     For tilePos = Y To Y - TargetX Step -1
                         If CheckShoot(GetPlayer(MyIndex).dir, 1, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
                             ' An NPC found straight ahead ends the search with the current result.
@@ -595,7 +595,7 @@ Partial Module modGameLogic
                             Exit Function
                         End If
                     Next
-                ElseIf GetPlayer(MyIndex).dir = DirEnum.Down Then
+                ElseIf GetPlayer(MyIndex).dir = DirectionType.Down Then
                     For tilePos = Y To Y + TargetX Step 1
                         If CheckShoot(GetPlayer(MyIndex).dir, 1, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
                             If attackFound Then
@@ -604,7 +604,7 @@ Partial Module modGameLogic
                             Exit Function
                         End If
                     Next
-                ElseIf GetPlayer(MyIndex).dir = DirEnum.Left Then
+                ElseIf GetPlayer(MyIndex).dir = DirectionType.Left Then
                     For tilePos = x To x - TargetX Step -1
                         If CheckShoot(GetPlayer(MyIndex).dir, 1, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
                             If attackFound Then
@@ -613,7 +613,7 @@ Partial Module modGameLogic
                             Exit Function
                         End If
                     Next
-                ElseIf GetPlayer(MyIndex).dir = DirEnum.Right Then
+                ElseIf GetPlayer(MyIndex).dir = DirectionType.Right Then
                     For tilePos = x To x + TargetX Step 1
                         If CheckShoot(GetPlayer(MyIndex).dir, 1, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
                             If attackFound Then
@@ -640,8 +640,8 @@ Partial Module modGameLogic
                                         Case 0
                                             If MapNpc(i).Pos.x = x Then
                                                 For tilePos = Y To Y - TargetX Step -1
-                                                    If CheckShoot(DirEnum.Up, 2, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
-                                                        Return DirEnum.Up '' Good, attack this dir
+                                                    If CheckShoot(DirectionType.Up, 2, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
+                                                        Return DirectionType.Up '' Good, attack this dir
                                                     ElseIf attackFound Then
                                                         Exit For '' Obstacle found, move on to next check (No point continuing)
                                                     End If
@@ -650,8 +650,8 @@ Partial Module modGameLogic
                                         Case 1
                                             If MapNpc(i).Pos.x = x Then
                                                 For tilePos = Y To Y + TargetX Step 1
-                                                    If CheckShoot(DirEnum.Down, 2, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
-                                                        Return DirEnum.Down '' Good, attack this dir
+                                                    If CheckShoot(DirectionType.Down, 2, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
+                                                        Return DirectionType.Down '' Good, attack this dir
                                                     ElseIf attackFound Then
                                                         Exit For '' Obstacle found, move on to next check
                                                     End If
@@ -660,8 +660,8 @@ Partial Module modGameLogic
                                         Case 2
                                             If MapNpc(i).Pos.y = Y Then
                                                 For tilePos = x To x - TargetX Step -1
-                                                    If CheckShoot(DirEnum.Left, 2, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
-                                                        Return DirEnum.Left '' Good, attack this dir
+                                                    If CheckShoot(DirectionType.Left, 2, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
+                                                        Return DirectionType.Left '' Good, attack this dir
                                                     ElseIf attackFound Then
                                                         Exit For '' Obstacle found, move on to next check
                                                     End If
@@ -670,8 +670,8 @@ Partial Module modGameLogic
                                         Case 3
                                             If MapNpc(i).Pos.y = Y Then
                                                 For tilePos = x To x + TargetX Step 1
-                                                    If CheckShoot(DirEnum.Right, 2, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
-                                                        Return DirEnum.Right '' Good, attack this dir
+                                                    If CheckShoot(DirectionType.Right, 2, TargetX, tilePos, NpcIndex, attackFound, Nothing) Then
+                                                        Return DirectionType.Right '' Good, attack this dir
                                                     ElseIf attackFound Then
                                                         Exit For '' Obstacle found, move on to next check
                                                     End If

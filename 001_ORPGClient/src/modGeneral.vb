@@ -270,7 +270,7 @@ Module modGeneral
             ClearMoral(CUShort(i))
         Next
 
-        For i = 0 To MAX_PUZZLE
+        For i = 0 To MaxPuzzles
             ClearPuzzle(i)
         Next
 
@@ -283,14 +283,14 @@ Module modGeneral
 
     ''' <summary>
     ''' allFriends and each friend's paperdoll are sized inclusively, holding MAX_FRIENDS + 1 and
-    ''' PaperdollEnum.no + 1 entries. The blacklist holds 51 names (0 to 50). The hotbar selection
+    ''' (Equipment.count - 1) + 1 entries. The blacklist holds 51 names (0 to 50). The hotbar selection
     ''' goes back to slot 0.
     ''' </summary>
     Public Sub ClearCPlayer()
         ReDim CPlayer.friends.allFriends(MAX_FRIENDS)
         ReDim CPlayer.friends.blacklist(50)
         For j As Integer = 0 To MAX_FRIENDS
-            ReDim CPlayer.friends.allFriends(j).paperdoll(PaperdollEnum.no)
+            ReDim CPlayer.friends.allFriends(j).paperdoll((Equipment.count - 1))
         Next
 
         CPlayer.hotbar.selected = 0
@@ -332,14 +332,14 @@ Module modGeneral
             ReDim Emoticons(i).Name(0 To 2)
         Next
 
-        ReDim Forge(MAX_FORGE)
-        For i = 1 To MAX_FORGE
+        ReDim Forge(MaxForge)
+        For i = 1 To MaxForge
             ReDim Forge(i).requirement(0 To 10)
         Next
 
-        ReDim RandomItem(MAX_RANDOMITEM)
+        ReDim RandomItem(MAX_RANDOM_ITEM)
 
-        For i = 0 To MAX_RANDOMITEM
+        For i = 0 To MAX_RANDOM_ITEM
             ReDim RandomItem(i).item(0 To 10)
         Next
 
@@ -348,16 +348,16 @@ Module modGeneral
         ReDim Events.Players(10)
         ReDim Events.Name(0 To 2)
 
-        ReDim PlayerWear(EquipmentEnum.no)
+        ReDim PlayerWear((Equipment.count - 1))
 
         ' Player Awards
         ReDim PlayerAwards(MAX_AWARD_INTERFACE - 1)
 
         ' Player Vars
-        ReDim PlayerVars(MAX_PLAYERVARS)
+        ReDim PlayerVars(MAX_PLAYER_VARIABLE)
 
         ' Player Combo
-        ReDim PlayerCombo(MAX_COMBO)
+        ReDim PlayerCombo(MAX_PLAYER_COMBO)
 
         ReDim PlayerQuest(MAX_QUESTS - 1)
 
@@ -368,10 +368,10 @@ Module modGeneral
         ReDim PlayerCraft(MAX_CRAFTING - 1)
 
         ' Player Elements to Mage
-        ReDim PlayerElement(ElementEnum.no - 1)
+        ReDim PlayerElement(Elements.Count - 1)
 
         ' Player Solar
-        ReDim PlayerSolar(SolarAlignment.counter)
+        ReDim PlayerSolar(MaxPlayerSolar)
 
         ' Player Buffs
         ReDim PlayerBuffs(MAX_BUFFS - 1)
@@ -383,11 +383,11 @@ Module modGeneral
         ReDim PlayerEmoji(MAX_EMOJIS - 1)
 
         'PlayerCalaveras
-        ReDim PlayerCalaveras(CalaveraType.counter)
+        ReDim PlayerCalaveras(MySkulls.Bronze)
 
         ' Each bank slot gets six stat values, 0 to 5.
-        ReDim PlayerBank.Item(MAX_BANK)
-        For i = 0 To MAX_BANK
+        ReDim PlayerBank.Item(MAX_BANK_SLOTS)
+        For i = 0 To MAX_BANK_SLOTS
             ReDim PlayerBank.Item(i).stat(5)
         Next
 
@@ -407,8 +407,8 @@ Module modGeneral
             AnimatedText(i).GetPos = New Vector2(0, 0)
         Next
 
-        ReDim Puzzle(MAX_PUZZLE)
-        For i = 0 To MAX_PUZZLE
+        ReDim Puzzle(MaxPuzzles)
+        For i = 0 To MaxPuzzles
             Puzzle(i).Point = New Vector2(0, 0)
             Puzzle(i).Size = New Vector2(0, 0)
             Puzzle(i).SwitchPos = New Vector2(0, 0)
@@ -418,8 +418,8 @@ Module modGeneral
         Map.Drill = New QuadVector(0, 0, 0, 0)
         ReDim Map.Npc(MAX_MAP_NPCS)
 
-        ReDim Light(MAX_LIGHT)
-        For i = 0 To MAX_LIGHT
+        ReDim Light(MAX_LIGHTS)
+        For i = 0 To MAX_LIGHTS
             Light(i).OffSet = New Vector2(0, 0)
         Next
 
@@ -452,7 +452,7 @@ Module modGeneral
 
         ReDim Projectil(MAX_PROJECTILES - 1)
         For i = 0 To MAX_PROJECTILES - 1
-            ReDim Projectil(i).Int(ProjectilElement.Angle - 1)
+            ReDim Projectil(i).Int(MyProjectilInt.Count - 1)
         Next
 
         ReDim Moral(MAX_MORAL - 1)
@@ -483,8 +483,8 @@ Module modGeneral
 
         ReDim MapAnimation(MAX_ANIMINSTANCE)
         For i = 0 To MAX_ANIMINSTANCE
-            ReDim MapAnimation(i).Anim(MAX_MAP_FRAMES)
-            For j As Integer = 0 To MAX_MAP_FRAMES
+            ReDim MapAnimation(i).Anim(MAX_MAP_ANIMATIONS)
+            For j As Integer = 0 To MAX_MAP_ANIMATIONS
                 MapAnimation(i).Anim(j).CustomSize = New Vector2(0, 0)
             Next
         Next
@@ -520,9 +520,9 @@ Module modGeneral
 
         ReDim MapTopo(MAX_MAPS)
         For i = 0 To MAX_MAPS
-            ReDim MapTopo(i).Item(MAX_MAP_ITEM)
-            ReDim MapTopo(i).ItemVal(MAX_MAP_ITEM)
-            ReDim MapTopo(i).Luck(MAX_MAP_ITEM)
+            ReDim MapTopo(i).Item(MAX_MAP_TOPO_ITEMS)
+            ReDim MapTopo(i).ItemVal(MAX_MAP_TOPO_ITEMS)
+            ReDim MapTopo(i).Luck(MAX_MAP_TOPO_ITEMS)
         Next
 
         ReDim WeatherParticle(255)
@@ -532,30 +532,30 @@ Module modGeneral
         Next
 
         ReDim Buttons(500)
-        ReDim Condition(MAX_CONDITIONS)
+        ReDim Condition(MAX_CONDITION)
 
-        For i = 0 To MAX_CONDITIONS
+        For i = 0 To MAX_CONDITION
             ClearCondition(CUShort(i))
         Next
 
         ReDim AdminInfo.Map(300)
-        ReDim AdminInfo.Puzzle(MAX_PUZZLE)
+        ReDim AdminInfo.Puzzle(MaxPuzzles)
         ReDim AdminInfo.PlayersOfMap(300)
 
         ReDim PlayerRank.Rank(MAX_RANK_SECTION)
         For i = 0 To MAX_RANK_SECTION
-            ReDim PlayerRank.Rank(i).Players(MAX_SUB_RANK)
-            For j As Integer = 0 To MAX_SUB_RANK
-                ReDim PlayerRank.Rank(i).Players(j).paperdoll(PaperdollEnum.no)
+            ReDim PlayerRank.Rank(i).Players(MaxPlayerRank)
+            For j As Integer = 0 To MaxPlayerRank
+                ReDim PlayerRank.Rank(i).Players(j).paperdoll((Equipment.count - 1))
             Next
         Next
 
-        ReDim PlayerRank.newspaper.paperdoll(PaperdollEnum.no)
-        ReDim PlayerRank.ByPVP.Players(MAX_PVP_RANKING)
+        ReDim PlayerRank.newspaper.paperdoll((Equipment.count - 1))
+        ReDim PlayerRank.ByPVP.Players(MaxPVPRank)
 
         ReDim PlayerRank.MapRank(GetEnumMax(Of MapRankEnum))
         For i = 0 To GetEnumMax(Of MapRankEnum)
-            ReDim PlayerRank.MapRank(i).Players(MAX_PVP_RANKING)
+            ReDim PlayerRank.MapRank(i).Players(MaxPVPRank)
         Next
 
         ' Resetting the whole structure drops Hunter.Arrow, so it is re-dimensioned right after.
@@ -600,11 +600,11 @@ Module modGeneral
         ReDim Newspaper.WorldBoss(1)
 
 
-        ReDim ContentGuide(MAX_CONTENT_GUIDE_INDEX)
+        ReDim ContentGuide(MAX_CONTENTGUIDE)
 
-        For i = 0 To MAX_CONTENT_GUIDE_INDEX
-            ReDim ContentGuide(i).Category(MAX_CONTENT_GUIDE_CATEGORY)
-            For j = 0 To MAX_CONTENT_GUIDE_CATEGORY
+        For i = 0 To MAX_CONTENTGUIDE
+            ReDim ContentGuide(i).Category(MAX_CONTENTGUIDE_CATEGORY)
+            For j = 0 To MAX_CONTENTGUIDE_CATEGORY
                 ContentGuide(i).Category(j).MapPosition = New Vector2(0, 0)
                 ReDim ContentGuide(i).Category(j).Reward(15)
             Next
@@ -833,7 +833,7 @@ Module modGeneral
                                 Case 5, 6, 7, 9, 17, 18, 19, 23, 24, 25, 30, 38, 53, 55, 60, 61, 65, 74, 75, 76, 77, 78
                                     ' Windows whose picture index is 0 or beyond the loaded GUI
                                     ' textures are skipped, since their size cannot be read.
-                                    If .pic > 0 And .pic <= GraphicFiles(Texture.GUI).Max Then
+                                    If .pic > 0 And .pic <= GraphicFiles(MyTexture.UI).Max Then
                                         ' defaultScreenPosition picks an anchor, and defaultX and
                                         ' defaultY are offsets scaled by ScreenZoom.
                                         If .defaultScreenPosition > 0 Then
@@ -1014,23 +1014,23 @@ Module modGeneral
                 End If
             Next
 
-            If Len(Username) < MAX_MIN_LETTER_NAME Then
-                CreateGameNotify(GetText(Lang.Account_MinLetter, {IIf(GetClientLanguage() = MyLanguage.EN, "account", "cuenta"), CStr(MAX_MIN_LETTER_NAME)}), False)
+            If Len(Username) < MIN_USERNAME_LENGTH Then
+                CreateGameNotify(GetText(Lang.Account_MinLetter, {IIf(GetClientLanguage() = MyLanguage.EN, "account", "cuenta"), CStr(MIN_USERNAME_LENGTH)}), False)
                 Return False
             End If
 
-            If Len(Username) > MAX_NAME_LENGTH Then
-                CreateGameNotify(GetText(Lang.Account_MaxLetter, {IIf(GetClientLanguage() = MyLanguage.EN, "account", "cuenta"), CStr(MAX_NAME_LENGTH)}), False)
+            If Len(Username) > MAX_USERNAME_LENGTH Then
+                CreateGameNotify(GetText(Lang.Account_MaxLetter, {IIf(GetClientLanguage() = MyLanguage.EN, "account", "cuenta"), CStr(MAX_USERNAME_LENGTH)}), False)
                 Return False
             End If
 
-            If Len(Password) < MAX_MIN_LETTER_PASSWORD Then
-                CreateGameNotify(GetText(Lang.Account_MinLetter, {IIf(GetClientLanguage() = MyLanguage.EN, "password", "contraseña"), CStr(MAX_MIN_LETTER_PASSWORD)}), False)
+            If Len(Password) < MIN_PASSWORD_LENGTH Then
+                CreateGameNotify(GetText(Lang.Account_MinLetter, {IIf(GetClientLanguage() = MyLanguage.EN, "password", "contraseña"), CStr(MIN_PASSWORD_LENGTH)}), False)
                 Return False
             End If
 
-            If Len(Password) > MAX_MAX_LETTER_PASSWORD Then
-                CreateGameNotify(GetText(Lang.Account_MaxLetter, {IIf(GetClientLanguage() = MyLanguage.EN, "password", "contraseña"), CStr(MAX_MAX_LETTER_PASSWORD)}), False)
+            If Len(Password) > MAX_PASSWORD_LENGTH Then
+                CreateGameNotify(GetText(Lang.Account_MaxLetter, {IIf(GetClientLanguage() = MyLanguage.EN, "password", "contraseña"), CStr(MAX_PASSWORD_LENGTH)}), False)
                 Return False
             End If
 
@@ -1197,6 +1197,7 @@ Module modGeneral
         Return String.Format("{0};{1};{2};{3};", color.R, color.G, color.B, color.A)
     End Function
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function ConvStringToRGBA(Str As String) As SFML.Graphics.Color
         Dim s() As String
         Dim ConvRGBA As SFML.Graphics.Color
@@ -1325,7 +1326,7 @@ Module modGeneral
                     charDialogue = ""
                     createChar.SexSelect = 0
                     LoadGifsTextures()
-                    MenuGUIs = MenuStates.NewChar
+                    MenuGUIs = RenderState.NewChar
                     SendRequestNewChar()
                 Else
                     BackToMenu()
@@ -1334,7 +1335,7 @@ Module modGeneral
 
             Case 7 'Load Character
                 If IsConnected() Then
-                    MenuGUIs = MenuStates.LoadChar
+                    MenuGUIs = RenderState.UseChar
                     SendRequestUseChar()
                 Else
                     BackToMenu()
@@ -1510,7 +1511,7 @@ Module modGeneral
         If OnChat Then Return True
         If GUIWindow(15).Visible Then Return True
         If GUIWindow(56).Visible Then Return True
-        If GUIWindow(UIEnum.CHOICE).Visible And Choice.Code Then Return True
+        If GUIWindow(UIEnum.DIALOG).Visible And Choice.Code Then Return True
         If GUIWindow(68).Visible Then Return True
         Return False
     End Function
@@ -1594,13 +1595,13 @@ Module modGeneral
                 If Player(MyIndex).GetStatPoints > 0 Then CanDrawButton = True
             Case UIEnum.SHOP
                 Select Case Shop(InShop).Type
-                    Case ShopTypeEnum.Characters
+                    Case ShopType.Characters
                         buttonIdx = New Integer() {97, 189, 190}
                         If Not Array.IndexOf(buttonIdx, numButton) < 0 Then Return True
-                    Case ShopTypeEnum.Exchanger
+                    Case ShopType.Exchanger
                         buttonIdx = New Integer() {97, 189, 190}
                         If Not Array.IndexOf(buttonIdx, numButton) < 0 Then Return True
-                    Case ShopTypeEnum.Cica
+                    Case ShopType.Cica
                         buttonIdx = New Integer() {GUIWindow(windowUI).button(6), GUIWindow(windowUI).button(7)}
                         If Not Array.IndexOf(buttonIdx, numButton) < 0 Then Return True
                     Case Else
@@ -1769,7 +1770,7 @@ Module modGeneral
         loadingTextures += 1
 
         fadeOut = True
-        MenuState(MenuStates.Home)
+        MenuState(RenderState.Menu)
 
         'done loading
         AddTextToFile((GetTickCount - TimeToStart) / 1000, "\logs\errors.txt")
@@ -1848,10 +1849,10 @@ Module modGeneral
     ''' overwrites a normal item in the same wear slot. Slot 16 is always left at 0.
     ''' </summary>
     Public Sub ResetPlayerWear()
-        ReDim PlayerWear(EquipmentEnum.no)
+        ReDim PlayerWear((Equipment.count - 1))
         Dim x As Byte
 
-        For i As Integer = 1 To EquipmentEnum.no
+        For i As Integer = 1 To (Equipment.count - 1)
             If Player(MyIndex).equipment.normal(i).id > 0 Then
 
                 x = CByte(GetEquipmentByNum(Player(MyIndex).equipment.normal(i).id))
@@ -1862,7 +1863,7 @@ Module modGeneral
 
         Next
 
-        For i As Integer = 1 To CashEquipmentEnum.No
+        For i As Integer = 1 To (CashEquipment.Equipment_Count - 1)
             If Player(MyIndex).CashEquipment(i).num > 0 Then
                 x = CByte(GetEquipmentByNum(Player(MyIndex).CashEquipment(i).num))
                 PlayerWear(x) = Player(MyIndex).CashEquipment(i).num
@@ -1891,7 +1892,7 @@ Module modGeneral
                     Else
 
                         For i = 1 To 255
-                            If Spell(PlayerSpells(i).Spell).Type = SpellTypeEnum.SummonPet Then
+                            If Spell(PlayerSpells(i).Spell).Type = SpellType.Summon Then
                                 Exit For
                             Else
 
@@ -1904,7 +1905,7 @@ Module modGeneral
                         Next
 
                         For i = 1 To MAX_HOTBAR - 1
-                            If CPlayer.hotbar.allHotbar(i).type = PlayerLocal.CharHotbar.Hotbar.HotbarSlotType.spell And Spell(CPlayer.hotbar.allHotbar(i).slot).Type = SpellTypeEnum.SummonPet Then
+                            If CPlayer.hotbar.allHotbar(i).type = PlayerLocal.CharHotbar.Hotbar.HotbarSlotType.spell And Spell(CPlayer.hotbar.allHotbar(i).slot).Type = SpellType.Summon Then
                                 Result = True
                                 Exit For
                             End If
@@ -2073,7 +2074,7 @@ Module modGeneral
         If IsPlaying(Index) = False Then Return Nothing
 
         Dim tempGet As Integer = Nothing, i As Integer
-        For i = 1 To EquipmentEnum.no
+        For i = 1 To (Equipment.count - 1)
             If GetPlayerEquip(Index, i).num > 0 Then
                 tempGet += Item(GetPlayerEquip(Index, i).num).Int(0)
             End If
@@ -2122,7 +2123,7 @@ Module modGeneral
         Try
             ' Tile set indexes above the loaded count abort the reload. ReloadingTiles is cleared
             ' on every path, including an exception.
-            If Map.tileA > GraphicFiles(Texture.Tile).Max Or Map.tileB > GraphicFiles(Texture.Tile).Max Then
+            If Map.tileA > GraphicFiles(MyTexture.Tileset).Max Or Map.tileB > GraphicFiles(MyTexture.Tileset).Max Then
                 ReloadingTiles = False
                 Exit Sub
             End If
@@ -2250,16 +2251,16 @@ Module modGeneral
             ClearChar(CByte(i))
         Next
 
-        ReDim PlayerWear(EquipmentEnum.no)
+        ReDim PlayerWear((Equipment.count - 1))
 
         ' Player Awards
         ReDim PlayerAwards(MAX_AWARD_INTERFACE - 1)
 
         ' Player Vars
-        ReDim PlayerVars(MAX_PLAYERVARS)
+        ReDim PlayerVars(MAX_PLAYER_VARIABLE)
 
         ' Player Combo
-        ReDim PlayerCombo(MAX_COMBO)
+        ReDim PlayerCombo(MAX_PLAYER_COMBO)
 
         ReDim PlayerQuest(MAX_QUESTS - 1)
 
@@ -2270,10 +2271,10 @@ Module modGeneral
         ReDim PlayerCraft(MAX_CRAFTING - 1)
 
         ' Player Elements to Mage
-        ReDim PlayerElement(ElementEnum.no - 1)
+        ReDim PlayerElement(Elements.Count - 1)
 
         ' Player Solar
-        ReDim PlayerSolar(SolarAlignment.counter)
+        ReDim PlayerSolar(MaxPlayerSolar)
 
         ' Player Cash Item
         ReDim PlayerCashInv(400)
@@ -2291,7 +2292,7 @@ Module modGeneral
 
         'BLOCKLIST
         ReDim PlayerBlocklist(PLAYER_BLOCKLIST_LIMIT)
-        ReDim PlayerCalaveras(CalaveraType.counter)
+        ReDim PlayerCalaveras(MySkulls.Bronze)
         ReDim PlayerMaster(MAX_MASTERIES - 1)
         'PlayerEmojis
         ReDim PlayerEmoji(MAX_EMOJIS - 1)

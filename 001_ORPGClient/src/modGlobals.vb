@@ -92,9 +92,9 @@ Module modGlobals
     Public projectilMoveAnimation As Byte = 15
     Public Pins(50) As PinsRec
     ''' <summary>
-    ''' 25 timers, 0 to 24.
+    ''' Indexed by tmr and TimerType; TimerType.Count is past both.
     ''' </summary>
-    Public Timer(24) As Long
+    Public Timer(TimerType.Count) As Long
     ''' <summary>
     ''' Two entries each, 0 and 1; a frame and its timer share the same index.
     ''' </summary>

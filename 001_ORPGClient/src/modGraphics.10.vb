@@ -105,7 +105,7 @@ Partial Module modGraphics
         Return Math.Truncate(Percentage(CInt((PlayerExperience / 100) / CDbl(TNL / 100) * 100), 100))
     End Function
 
-    Public Sub DrawUI_Bar(textureNum As Integer, Value As Integer, maxValue As Integer, Pos As Vector2, Color As Color, Width As Integer, ByRef animatedValue As Long, ByRef animatedMaxValue As Long)
+    Public Sub DrawUI_Bar(textureNum As Integer, Value As Integer, maxValue As Integer, Pos As Vector2, Color As Color, Width As Integer, Optional ByRef animatedValue As Long = 0, Optional ByRef animatedMaxValue As Long = 0)
         If Value < maxValue Then
             ' Value / maxValue * Width, rounded; e.g. 40 of 160 with Width 200 gives 50.
             ' animatedMaxValue is left unchanged below the maximum.
@@ -133,7 +133,7 @@ Partial Module modGraphics
             barsAlpha = ColorRGBA(25, 25, 25, 255) ' Alpha doesn't exist, don't need BarsAlpha.
         End If
 
-        RenderTexture(Tex_UI(GUIWindow(GUI.Bars).pic).graphic.texture, X, Y, 0, 0, 351, 105, 351, 105, windowAlpha, GameWindow, 0, False, False, 0, False, Flip.Normal)
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.GUI_BARS).pic).graphic.texture, X, Y, 0, 0, 351, 105, 351, 105, windowAlpha, GameWindow, 0, False, False, 0, False, Flip.Normal)
 
         ' Full-width grey track; the experience fill from drawBarByVital is drawn over it at the
         ' same spot.
@@ -174,7 +174,7 @@ Partial Module modGraphics
                 If ToggleUI Then
                     ' The cursor sheet holds two 32 px frames: x 0 while the button is down, x 32
                     ' otherwise.
-                    RenderTexture(Tex_UI(223).graphic.texture, GlobalX, GlobalY, IIf(mouseState2 = MouseState.Down, 0, 32), 0, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                    RenderTexture(Tex_UI(223).graphic.texture, GlobalX, GlobalY, IIf(mouseState2 = InputTypes.MouseDown, 0, 32), 0, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                 End If
             End If
         End If
@@ -191,6 +191,7 @@ Partial Module modGraphics
         End If
     End Sub
 
+    <System.Runtime.CompilerServices.Extension()>
     Public Function ToSFMLColor(ToConvert As System.Drawing.Color) As SFML.Graphics.Color
         Return New SFML.Graphics.Color(ToConvert.R, ToConvert.G, ToConvert.B, ToConvert.A)
     End Function
@@ -279,7 +280,7 @@ Partial Module modGraphics
 
     Public Sub DrawTarget(x As Long, y As Long, Optional WithoutConvert As Boolean = False)
 
-        If GraphicFiles(EnumGraphics.Target).Max = 0 Then Exit Sub
+        If GraphicFiles(MyTexture.Target).Max = 0 Then Exit Sub
 
         Dim W As Long
         Dim H As Long
@@ -342,7 +343,7 @@ Partial Module modGraphics
 
         Try
 
-            If GraphicFiles(EnumGraphics.Target).Max = 0 Then Exit Sub
+            If GraphicFiles(MyTexture.Target).Max = 0 Then Exit Sub
 
             ' Only NPC targets numbered 50 or below are checked against CanDrawNpc.
             If tType = 2 And Target <= 50 Then
@@ -408,7 +409,7 @@ Partial Module modGraphics
 
             ' fogType must be 1 to the fog graphic count. The fog tint is the inverse of fogAlpha:
             ' 0 draws the fog opaque and 255 hides it; e.g. 55 gives 200.
-            If I <= 0 OrElse I > GraphicFiles(EnumGraphics.Fog).Max Then
+            If I <= 0 OrElse I > GraphicFiles(MyTexture.Fog).Max Then
                 Exit Sub
             End If
 
@@ -440,7 +441,7 @@ Partial Module modGraphics
                 ' filltmr2 is the alpha of a full-screen black overlay, drawn even while the fog
                 ' texture is still loading.
                 If filltmr2 > 0 Then
-                    RenderTexture(Tex_UI(EnumGraphics.Black).graphic.texture, 0, 0, 0, 0, ScreenWidth, ScreenHeight, Tex_UI(EnumGraphics.Black).graphic.texture.Size.X, Tex_UI(EnumGraphics.Black).graphic.texture.Size.Y, ColorRGBA(255, 255, 255, filltmr2), GameWindow, 0,
+                    RenderTexture(Tex_UI(UI_BLACK).graphic.texture, 0, 0, 0, 0, ScreenWidth, ScreenHeight, Tex_UI(UI_BLACK).graphic.texture.Size.X, Tex_UI(UI_BLACK).graphic.texture.Size.Y, ColorRGBA(255, 255, 255, filltmr2), GameWindow, 0,
                                   False, False, 0, False, Flip.Normal)
                 End If
             End If
@@ -499,7 +500,7 @@ Partial Module modGraphics
         End If
 
         ' Any icon outside 1 to the item graphic count becomes 0.
-        If GetItemIcon < 1 Or GetItemIcon > GraphicFiles(EnumGraphics.items).Max Then GetItemIcon = 0
+        If GetItemIcon < 1 Or GetItemIcon > GraphicFiles(MyTexture.item).Max Then GetItemIcon = 0
         Return GetItemIcon
     End Function
 
@@ -511,7 +512,7 @@ Partial Module modGraphics
         Try
             With Player(Index).Temp.PickUp
                 If IsNothing(.Item.Num) Or IsNothing(.Pos) Then Exit Sub
-                If NotValid(Item(.Item.Num).Pic, GraphicFiles(EnumGraphics.items).Max) Then Exit Sub
+                If NotValid(Item(.Item.Num).Pic, GraphicFiles(MyTexture.item).Max) Then Exit Sub
                 If .Timer = 0 Then Exit Sub
                 Select Case .Timer
                 ' Below 20, alpha keeps its default of 0, so the icon is invisible in the first

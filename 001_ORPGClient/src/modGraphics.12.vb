@@ -315,13 +315,22 @@ Partial Module modGraphics
     Public Sub DrawFonte(ByVal Message As String, _
                          ByVal Color As SFML.Graphics.Color, _
                          ByVal X As Integer, ByVal Y As Integer, _
-                         ByVal Leng As Long, _
-                         ByVal target As SFML.Graphics.RenderWindow, _
+                         Optional ByVal Leng As Long = 0, _
+                         Optional ByVal target As SFML.Graphics.RenderWindow = Nothing, _
                          Optional ByVal isChat As Boolean = False, _
                          Optional ByVal FontType As Integer = 1, _
                          Optional ByVal breakHeight As Integer = 0, _
                          Optional ByVal jumpLine As Integer = 0, _
-                         Optional ByVal fontZoom As Single = 1.0F)
+                         Optional ByVal fontZoom As Single = 1.0F, _
+                         Optional ByVal render As SFML.Graphics.RenderWindow = Nothing, _
+                         Optional ByVal requester As SFML.Graphics.RenderWindow = Nothing, _
+                         Optional ByVal font As Integer = 0, _
+                         Optional ByVal Ratio As Single = 0)
+
+        ' render and requester name the target window, font the FontType and Ratio the fontZoom.
+        If target Is Nothing Then target = If(render, If(requester, GameWindow))
+        If font > 0 Then FontType = font
+        If Ratio > 0 Then fontZoom = Ratio
 
         Try
 

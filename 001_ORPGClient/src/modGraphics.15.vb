@@ -28,20 +28,20 @@ Partial Module modGraphics
         Dim Y As Integer
         Dim text As String
 
-        Width = GUIWindow(UIEnum.GUI_GAME_NOTIFY).Width
-        Height = GUIWindow(UIEnum.GUI_GAME_NOTIFY).Height
+        Width = GUIWindow(UIEnum.BUG).Width
+        Height = GUIWindow(UIEnum.BUG).Height
 
-        X = getScreenPositionX(UIEnum.GUI_GAME_NOTIFY)
-        Y = getScreenPositionY(UIEnum.GUI_GAME_NOTIFY)
+        X = getScreenPositionX(UIEnum.BUG)
+        Y = getScreenPositionY(UIEnum.BUG)
 
         ' This dims the whole screen at alpha 230 behind the dialog.
         RenderTexture(Tex_White, 0, 0, 0, 0, ScreenWidth, ScreenHeight, ScreenWidth, ScreenHeight, ColorRGBA(0, 0, 0, 230), GameWindow)
 
         'Render box
-        RenderTexture(Tex_UI(GUIWindow(UIEnum.GUI_GAME_NOTIFY).pic).graphic.texture, X, Y, 0, 0, Width, Height, Width, Height, dfColor, GameWindow)
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.BUG).pic).graphic.texture, X, Y, 0, 0, Width, Height, Width, Height, dfColor, GameWindow)
 
         'Draw title
-        DrawUITitle(UIEnum.BUG, New Vector2(X, Y - 12), Lang.Custom, Nothing, TextAlign.eAlignCenter)
+        DrawUITitle(UIEnum.BUG, New Vector2(X, Y - 12), Lang.Custom, Nothing, TextAlignment.Center)
 
         RenderTexture(Tex_White, X + 23, Y + 28, 0, 0, 255, 20, 255, 20, ColorRGBA(213, 165, 117, 255), GameWindow)
         'Redraw
@@ -49,7 +49,7 @@ Partial Module modGraphics
 
         DrawFonte(text, dfColor, X + 30, Y + 30, Nothing, GameWindow, 0, 5, 16, 210)
 
-        DrawButtonByWindow(UIEnum.GUI_GAME_NOTIFY)
+        DrawButtonByWindow(UIEnum.BUG)
 
         'Draw box nome char
         If MenuGUIs = 10 Then
@@ -192,7 +192,7 @@ Partial Module modGraphics
 
             'If given a weird Projectil number, clear it and don't bother trying to draw
             Dim pic = Projectil(ProjectilNum).Pic
-            If NotValid(pic, GraphicFiles(Data.Projectil).Max) Then
+            If NotValid(pic, GraphicFiles(MyTexture.Projectil).Max) Then
                 GoTo clean
             Else
                 ' OrElse keeps Map.Tile from being indexed when the point is off the map. Block
@@ -289,7 +289,7 @@ clean:
             If IsSteam And SteamAPI.IsSteamRunning = True Then
                 ' Under Steam, with the EditorMinimap hotkey bound to F12, this returns without
                 ' saving.
-                If PlayerHotkeys(UIHotkey.EditorMinimap).KeyCode = dsoFileHelper.Keys.F12 Then Exit Sub
+                If PlayerHotkeys(UIHotkey.EditorMinimap).KeyCode = Keys.F12 Then Exit Sub
             End If
             Dim path1 As String = String.Format("{0}\screenshots\DarkStory", GetAppPath)
 
@@ -315,12 +315,12 @@ clean:
     End Sub
 
     Public Sub drawTopoID()
-        Dim w = GUIWindow(UIEnum.GUI_TOPOID).Width
-        Dim h = GUIWindow(UIEnum.GUI_TOPOID).Height
-        Dim x As Integer = getScreenPositionX(UIEnum.GUI_TOPOID)
-        Dim y As Integer = getScreenPositionY(UIEnum.GUI_TOPOID)
+        Dim w = GUIWindow(UIEnum.GUI_TOPO).Width
+        Dim h = GUIWindow(UIEnum.GUI_TOPO).Height
+        Dim x As Integer = getScreenPositionX(UIEnum.GUI_TOPO)
+        Dim y As Integer = getScreenPositionY(UIEnum.GUI_TOPO)
 
-        RenderTexture(Tex_UI(GUIWindow(UIEnum.GUI_TOPOID).pic).graphic.texture, x, y, 0, 0, w, h, w, h, dfColor, GameWindow)
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.GUI_TOPO).pic).graphic.texture, x, y, 0, 0, w, h, w, h, dfColor, GameWindow)
 
         DrawFonte("Mole", dfColor, x + 23, y + 45, Nothing, GameWindow)
     End Sub

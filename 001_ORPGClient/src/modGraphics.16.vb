@@ -586,7 +586,7 @@ Partial Module modGraphics
 
     End Sub
 
-    Public Sub DrawItemIcon(ByVal itemId As UInt16, ByVal itemPos As Vector2, ByVal itemColor As Color, Optional ByVal itemIcon As Integer = 0, Optional ByVal itemSize As Vector2 = Nothing, Optional ByVal itemAngle As Long = 0, Optional ByVal itemFlip As Flip = Flip.Normal, Optional itemSmooth As Boolean = False)
+    Public Sub DrawItemIcon(ByVal itemId As UInt16, ByVal itemPos As Vector2, Optional ByVal itemColor As Color? = Nothing, Optional ByVal itemIcon As Integer = 0, Optional ByVal itemSize As Vector2 = Nothing, Optional ByVal itemAngle As Long = 0, Optional ByVal itemFlip As Flip = Flip.Normal, Optional itemSmooth As Boolean = False)
 
         ' Default drawn size is 32 by 32.
         If IsNothing(itemSize) Then itemSize = New Vector2(32, 32)
@@ -600,7 +600,7 @@ Partial Module modGraphics
 
             Select Case Item(itemId).Type
 
-                Case ItemCat.Projectile
+                Case TypeOfItem.Arrow
                     ' Scale factor for the pixel offsets below. For example, a 64 px width gives
                     ' 2.
                     Dim wpnMultiShot As Integer = CInt(itemSize.x / 32)

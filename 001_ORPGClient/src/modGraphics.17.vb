@@ -130,7 +130,7 @@ Partial Module modGraphics
     End Sub
 
     Public Function CanDrawPlayer(playerIndex As UShort)
-        If GraphicFiles(FileType.CHARACTER).Max = 0 Then Return False
+        If GraphicFiles(MyTexture.Player).Max = 0 Then Return False
         ' Or evaluates every condition, so the map comparison runs even when the name is empty or
         ' Pos is Nothing.
         If String.IsNullOrEmpty(Player(playerIndex).GetName) Or IsNothing(Player(playerIndex).Pos) Or Player(playerIndex).map <> Player(MyIndex).map Then Return False
@@ -138,7 +138,7 @@ Partial Module modGraphics
         If Not MyIndex = playerIndex Then
             ' Invisible players are still drawn for developers.
             If Player(playerIndex).Temp.Invisible And Not Player(MyIndex).IsDeveloper() Then Return False
-            If Map.Region = MapRegion.MentorHouse Then
+            If Map.Region = WayPointType.MentorHouse Then
                 ' In the mentor house, a mentor is drawn only while unmounted. This applies when
                 ' the viewer is not a developer, or is a developer who is also a mentor.
                 If Player(playerIndex).IsMentor() And (Not Player(MyIndex).IsDeveloper() OrElse Player(MyIndex).IsMentor()) Then
@@ -150,7 +150,7 @@ Partial Module modGraphics
     End Function
 
     Public Function IsPlayerHidden(playerIndex As UShort) As Boolean
-        If Moral(Map.Moral).Bool(MoralType.Hide) And Player(playerIndex).timer.hide > 0 Then
+        If Moral(Map.Moral).Bool(_MapMoralBool.canPlayerBlock) And Player(playerIndex).timer.hide > 0 Then
             ' The local player and viewers with any access level above 0 always see hidden
             ' players.
             If Not playerIndex = MyIndex And GetPlayerAccess(MyIndex) = 0 Then
@@ -172,7 +172,7 @@ Partial Module modGraphics
 
 #Region "WindowGraph"
 
-    Public Function ColorRGBA(ByVal R As Long, ByVal G As Long, ByVal B As Long, ByVal A As Long) As Color
+    Public Function ColorRGBA(ByVal R As Long, ByVal G As Long, ByVal B As Long, Optional ByVal A As Long = 255) As Color
         ' Only alpha is checked: out-of-range alpha becomes 0, fully transparent. R, G and B go
         ' straight to CByte, which raises OverflowException outside 0 to 255.
         If A < 0 Or A > 255 Then A = 0

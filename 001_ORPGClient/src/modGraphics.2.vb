@@ -194,13 +194,13 @@ Partial Module modGraphics
                 DrawNpcAttackAnim(mapNpcNum, Anim)
             Else
                 Select Case MapNpc(mapNpcNum).dir
-                    Case DirEnum.Up
+                    Case DirectionType.Up
                         If (MapNpc(mapNpcNum).YOffset > 8) Then Anim = MapNpc(mapNpcNum).Steps
-                    Case DirEnum.Down
+                    Case DirectionType.Down
                         If (MapNpc(mapNpcNum).YOffset < -8) Then Anim = MapNpc(mapNpcNum).Steps
-                    Case DirEnum.Left
+                    Case DirectionType.Left
                         If (MapNpc(mapNpcNum).XOffset > 8) Then Anim = MapNpc(mapNpcNum).Steps
-                    Case DirEnum.Right
+                    Case DirectionType.Right
                         If (MapNpc(mapNpcNum).XOffset < -8) Then Anim = MapNpc(mapNpcNum).Steps
                 End Select
             End If
@@ -213,13 +213,13 @@ Partial Module modGraphics
 
             ' Sheet rows are ordered down, left, right, up.
             Select Case MapNpc(mapNpcNum).dir
-                Case DirEnum.Up
+                Case DirectionType.Up
                     dir = 3
-                Case DirEnum.Right
+                Case DirectionType.Right
                     dir = 2
-                Case DirEnum.Down
+                Case DirectionType.Down
                     dir = 0
-                Case DirEnum.Left
+                Case DirectionType.Left
                     dir = 1
             End Select
 
@@ -337,13 +337,13 @@ Partial Module modGraphics
             ' argument differ per facing.
             If Npc(npcNum).bool(26) = False Then
                 Select Case MapNpc(mapNpcNum).dir
-                    Case DirEnum.Up
+                    Case DirectionType.Up
                         DrawShadow(2, npcImg, mapNpcNum, New Vector2(NPCWidth - 4, NPCHeight + 3), npcTL, 15)
-                    Case DirEnum.Right
+                    Case DirectionType.Right
                         DrawShadow(2, npcImg, mapNpcNum, New Vector2(NPCWidth - 43, NPCHeight + 15), npcTL, -10)
-                    Case DirEnum.Down
+                    Case DirectionType.Down
                         DrawShadow(2, npcImg, mapNpcNum, New Vector2(NPCWidth - 3, NPCHeight + 1), npcTL, 20)
-                    Case DirEnum.Left
+                    Case DirectionType.Left
                         DrawShadow(2, npcImg, mapNpcNum, New Vector2(NPCWidth - 8, NPCHeight + 5), npcTL, 10)
                 End Select
 
@@ -370,7 +370,7 @@ Partial Module modGraphics
 
             If MapNpc(mapNpcNum).Trapped.Duration > GetTickCount Then
                 'trap sprite offset
-                If MapNpc(mapNpcNum).Trapped.Sprite > 0 And MapNpc(mapNpcNum).Trapped.Sprite <= GraphicFiles(GraphicTypeEnum.Projectile).Max Then
+                If MapNpc(mapNpcNum).Trapped.Sprite > 0 And MapNpc(mapNpcNum).Trapped.Sprite <= GraphicFiles(MyTexture.Projectil).Max Then
                     ' Second 32 by 32 column of the projectile sheet, 16 right and 28 down from
                     ' the sprite's top-left.
                     RenderTexture(Tex_Projectil(MapNpc(mapNpcNum).Trapped.Sprite), ConvertMapX(NPCWidth) + 16, ConvertMapY(NPCHeight) + 28, 32, 0, 32, 32, 32, 32, dfColor, GameWindow)
@@ -388,7 +388,7 @@ Partial Module modGraphics
     Public Sub DrawResource(ByVal resType As Byte, ByVal ResourceIndex As Integer, ByVal Sprite As Integer, ByVal dX As Long, ByVal dY As Long, ByVal resSize As Vector2, ByVal Frame As Byte, Optional ByVal multiSprite As Boolean = False, Optional ByVal resState As Byte = 0)
         Dim newx As Integer, newy As Integer
         Try
-            If NotValid(Sprite, GraphicFiles(GraphicTypeEnum.Resources).Max) Then Exit Sub
+            If NotValid(Sprite, GraphicFiles(MyTexture.resource).Max) Then Exit Sub
             newx = ConvertMapX(dX)
             newy = ConvertMapY(dY)
 
@@ -406,7 +406,7 @@ Partial Module modGraphics
                     Frame = 0
                 End If
                 ' Checked again because the shifted index can pass the resource texture count.
-                If NotValid(Sprite, GraphicFiles(GraphicTypeEnum.Resources).Max) Then Exit Sub
+                If NotValid(Sprite, GraphicFiles(MyTexture.resource).Max) Then Exit Sub
                 If resType = ResourceTypeEnum.tree Then
                     ' A tree fades to alpha 115 only when it is in the player's column, 1 to 3
                     ' tiles below, and resState is 0.

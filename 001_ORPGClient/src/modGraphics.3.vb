@@ -81,12 +81,12 @@ Partial Module modGraphics
                                 ' the base image.
                                 If resRand Then resourceMaster = CInt(resourceMaster + (MapResource(resIndex).Frame - 1))
                                 Select Case MapResource(resIndex).FallDir
-                                    Case DirEnum.Left
+                                    Case DirectionType.Left
                                         ' The fallen tree is always drawn as a 128x128 cell of the
                                         ' intact image. Left uses the fall angle as is and Right
                                         ' negates it, so the two directions rotate opposite ways.
                                         RenderTexture(Tex_Resources(resourceMaster), ConvertMapX(X) + 64, ConvertMapY(Y) + 128 - 15, 0, -15, 128, 128, 128, 128, dfColor, GameWindow, MapResource(resIndex).FallAngle, True)
-                                    Case DirEnum.Right
+                                    Case DirectionType.Right
                                         RenderTexture(Tex_Resources(resourceMaster), ConvertMapX(X) + 64, ConvertMapY(Y) + 128 - 15, 0, -15, 128, 128, 128, 128, dfColor, GameWindow, MapResource(resIndex).FallAngle * -1, True)
                                 End Select
                             End If
@@ -155,8 +155,10 @@ Partial Module modGraphics
 #End Region
 
 
-    Public Sub RenderTexture(cTexture As Texture, X As Long, Y As Long, dX As Long, dY As Long, sWidth As Long, sHeight As Long, Width As Long, Height As Long, Colour As Color, Window As RenderWindow, Optional ByVal Rotation As Long = 0, Optional ByVal pointCenter As Boolean = False, Optional ByVal border As Boolean = False, Optional ByVal mode As Integer = 0, Optional ByVal Smoth As Boolean = False, Optional FlipTexture As Flip = Flip.Normal)
+    Public Sub RenderTexture(cTexture As Texture, X As Long, Y As Long, Optional dX As Long = 0, Optional dY As Long = 0, Optional sWidth As Long = 0, Optional sHeight As Long = 0, Optional Width As Long = 0, Optional Height As Long = 0, Optional Colour As Color? = Nothing, Optional Window As RenderWindow = Nothing, Optional ByVal Rotation As Long = 0, Optional ByVal pointCenter As Boolean = False, Optional ByVal border As Boolean = False, Optional ByVal mode As Integer = 0, Optional ByVal Smoth As Boolean = False, Optional FlipTexture As Flip = Flip.Normal)
         If IsNothing(cTexture) Then Exit Sub
+        ' Without a colour the texture is drawn untinted, and without a window on the game window.
+        If Window Is Nothing Then Window = GameWindow
         ' In clone mode nothing is drawn while in game.
         If ServerOption.Clone And InGame Then Exit Sub
 
@@ -200,7 +202,7 @@ Partial Module modGraphics
         End If
 
         sprite.Position = New Vector2f(X, Y)
-        sprite.Color = New Color(Colour)
+        sprite.Color = New Color(If(Colour, dfColor))
         sprite.TextureRect = New IntRect(CInt(dX), CInt(dY), CInt(Width), CInt(Height))
         ' Scale is destination size over source size. For example, sWidth 64 over Width 32 draws
         ' at twice the size.
@@ -246,7 +248,7 @@ Partial Module modGraphics
         Window.Draw(sprite)
     End Sub
 
-    Public Sub RenderAnimation(TextureRec As Texture, X As Long, Y As Long, dX As Long, dY As Long, sWidth As Long, sHeight As Long, Width As Long, Height As Long, Colour As Color, Optional ByVal Rotation As Long = 0, Optional ByVal Window As Byte = 0, Optional ByVal pointCenter As Boolean = False, Optional ByVal border As Boolean = False, Optional ByVal timing As Long = 0)
+    Public Sub RenderAnimation(TextureRec As Texture, X As Long, Y As Long, dX As Long, dY As Long, sWidth As Long, sHeight As Long, Width As Long, Height As Long, Colour As Color, Optional ByVal Rotation As Long = 0, Optional ByVal Window As Byte = 0, Optional ByVal pointCenter As Boolean = False, Optional ByVal border As Boolean = False, Optional ByVal update As Long = 0)
         If ServerOption.Clone And InGame Then Exit Sub
         If border Then
             Colour = ColorRGBA(0, 255, 150, 255)
@@ -271,9 +273,9 @@ Partial Module modGraphics
         sprite.Scale = New Vector2f(CSng(sWidth / Width), CSng(sHeight / Height))
 
 
-        tempTiming = timing
-        ' Picks frame i when timing falls in [50(i-1), 50i) and multiplies dX by i once. Example:
-        ' timing 120 gives dX * 3. Timing from 0 to 49 keeps dX, and timing of 350 or more also
+        tempTiming = update
+        ' Picks frame i when update falls in [50(i-1), 50i) and multiplies dX by i once. Example:
+        ' update 120 gives dX * 3. Update from 0 to 49 keeps dX, and update of 350 or more also
         ' leaves it unchanged.
         For i = 0 To 7
             If tempTiming < 50 * i And tempTiming >= (50 * i - 50) Then

@@ -9,7 +9,7 @@ Partial Module modGraphics
 
             ' Clone servers draw no tileset, background or puzzles at all.
             If ServerOption.Clone = True Then Return
-            If NotValid(tileSprite, GraphicFiles(FileType.Tileset).Max) Then Exit Sub
+            If NotValid(tileSprite, GraphicFiles(MyTexture.Tileset).Max) Then Exit Sub
             If IsNothing(Tex_Tileset(tileSprite).TileTexture(0)) Then Exit Sub
 
             Dim x2 As UShort
@@ -172,7 +172,7 @@ Partial Module modGraphics
     Public Sub DrawMapTilesetB(ByVal tileSprite As Integer)
         Try
 
-            If NotValid(tileSprite, GraphicFiles(FileType.Tileset).Max) Then Exit Sub
+            If NotValid(tileSprite, GraphicFiles(MyTexture.Tileset).Max) Then Exit Sub
             If IsNothing(Tex_Tileset) Then Exit Sub
             If IsNothing(UBound(Tex_Tileset) > 1) Then Exit Sub
 
@@ -432,7 +432,7 @@ NextLoop:
                     spriteNum = Tex_Npc(HasSprite)
                     size = New Vector2(64, 64)
                 Case Mode.Resource
-                    If HasSprite > GraphicFiles(FileType.Resource).Max Then Exit Sub
+                    If HasSprite > GraphicFiles(MyTexture.resource).Max Then Exit Sub
                     spriteNum = Tex_Resources(HasSprite)
                     size = New Vector2(64, 64)
                 Case Mode.Emotion
@@ -549,7 +549,7 @@ NextLoop:
         Try
 
 
-            If Sprite = 0 Or Sprite > GraphicFiles(FileType.Mapanim).Max Then Exit Sub
+            If Sprite = 0 Or Sprite > GraphicFiles(MyTexture.MapAnimation).Max Then Exit Sub
 
             ' The matching timer resets once it reaches 500 plus its own rnd, so tiles restart at
             ' staggered times. The value read before the reset is what gets drawn, and with no

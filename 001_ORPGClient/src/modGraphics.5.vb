@@ -19,38 +19,38 @@ Partial Module modGraphics
         ' The timer is only read here, in 20-unit steps; each step shifts the view 2 px along one
         ' axis, alternating X and Y. Between 140 and 160 no branch matches, so QuakeX = 2 from the
         ' previous step holds.
-        If Timer(EnumTimer.TimerEarthQuake) < 20 Then
+        If Timer(tmr.Critical) < 20 Then
             QuakeY = 0
             QuakeX = 2
 
-        ElseIf Timer(EnumTimer.TimerEarthQuake) < 40 And Timer(EnumTimer.TimerEarthQuake) >= 20 Then
+        ElseIf Timer(tmr.Critical) < 40 And Timer(tmr.Critical) >= 20 Then
             QuakeY = 2
             QuakeX = 0
 
-        ElseIf Timer(EnumTimer.TimerEarthQuake) < 60 And Timer(EnumTimer.TimerEarthQuake) >= 40 Then
+        ElseIf Timer(tmr.Critical) < 60 And Timer(tmr.Critical) >= 40 Then
             QuakeY = 0
             QuakeX = 2
 
-        ElseIf Timer(EnumTimer.TimerEarthQuake) < 80 And Timer(EnumTimer.TimerEarthQuake) >= 60 Then
+        ElseIf Timer(tmr.Critical) < 80 And Timer(tmr.Critical) >= 60 Then
             QuakeY = 2
             QuakeX = 0
 
-        ElseIf Timer(EnumTimer.TimerEarthQuake) < 100 And Timer(EnumTimer.TimerEarthQuake) >= 80 Then
+        ElseIf Timer(tmr.Critical) < 100 And Timer(tmr.Critical) >= 80 Then
             QuakeY = 0
             QuakeX = 2
 
-        ElseIf Timer(EnumTimer.TimerEarthQuake) < 120 And Timer(EnumTimer.TimerEarthQuake) >= 100 Then
+        ElseIf Timer(tmr.Critical) < 120 And Timer(tmr.Critical) >= 100 Then
             QuakeY = 2
             QuakeX = 0
 
-        ElseIf Timer(EnumTimer.TimerEarthQuake) < 140 And Timer(EnumTimer.TimerEarthQuake) >= 120 Then
+        ElseIf Timer(tmr.Critical) < 140 And Timer(tmr.Critical) >= 120 Then
             QuakeY = 0
             QuakeX = 2
 
-        ElseIf Timer(EnumTimer.TimerEarthQuake) >= 160 And showEarthQuake < 2 Then
+        ElseIf Timer(tmr.Critical) >= 160 And showEarthQuake < 2 Then
             QuakeY = 0
             QuakeX = 0
-            Timer(EnumTimer.TimerEarthQuake) = 0
+            Timer(tmr.Critical) = 0
             showEarthQuake = 0
 
         End If
@@ -58,38 +58,38 @@ Partial Module modGraphics
         ' Second cycle, reached only when showEarthQuake is at least 2, since a lower value was
         ' reset above. It repeats the 20-unit X/Y alternation from 160 to 300; from 300 to 320 no
         ' branch matches and the last offset stays.
-        If Timer(EnumTimer.TimerEarthQuake) < 180 And Timer(EnumTimer.TimerEarthQuake) >= 160 Then
+        If Timer(tmr.Critical) < 180 And Timer(tmr.Critical) >= 160 Then
             QuakeY = 2
             QuakeX = 0
 
-        ElseIf Timer(EnumTimer.TimerEarthQuake) < 200 And Timer(EnumTimer.TimerEarthQuake) >= 180 Then
+        ElseIf Timer(tmr.Critical) < 200 And Timer(tmr.Critical) >= 180 Then
             QuakeY = 0
             QuakeX = 2
 
-        ElseIf Timer(EnumTimer.TimerEarthQuake) < 220 And Timer(EnumTimer.TimerEarthQuake) >= 200 Then
+        ElseIf Timer(tmr.Critical) < 220 And Timer(tmr.Critical) >= 200 Then
             QuakeY = 2
             QuakeX = 0
 
-        ElseIf Timer(EnumTimer.TimerEarthQuake) < 240 And Timer(EnumTimer.TimerEarthQuake) >= 220 Then
+        ElseIf Timer(tmr.Critical) < 240 And Timer(tmr.Critical) >= 220 Then
             QuakeY = 0
             QuakeX = 2
 
-        ElseIf Timer(EnumTimer.TimerEarthQuake) < 260 And Timer(EnumTimer.TimerEarthQuake) >= 240 Then
+        ElseIf Timer(tmr.Critical) < 260 And Timer(tmr.Critical) >= 240 Then
             QuakeY = 2
             QuakeX = 0
 
-        ElseIf Timer(EnumTimer.TimerEarthQuake) < 280 And Timer(EnumTimer.TimerEarthQuake) >= 260 Then
+        ElseIf Timer(tmr.Critical) < 280 And Timer(tmr.Critical) >= 260 Then
             QuakeY = 0
             QuakeX = 2
 
-        ElseIf Timer(EnumTimer.TimerEarthQuake) < 300 And Timer(EnumTimer.TimerEarthQuake) >= 280 Then
+        ElseIf Timer(tmr.Critical) < 300 And Timer(tmr.Critical) >= 280 Then
             QuakeY = 2
             QuakeX = 0
 
-        ElseIf Timer(EnumTimer.TimerEarthQuake) >= 320 And showEarthQuake < 3 Then
+        ElseIf Timer(tmr.Critical) >= 320 And showEarthQuake < 3 Then
             QuakeY = 0
             QuakeX = 0
-            Timer(EnumTimer.TimerEarthQuake) = 0
+            Timer(tmr.Critical) = 0
             showEarthQuake = 0
 
         End If
@@ -139,16 +139,16 @@ Partial Module modGraphics
         ' The overlay reuses the earthquake timer for its own timing. showEarthQuake is read as a
         ' Boolean here, so any nonzero value allows the first frame. Between 120 and 130 nothing
         ' is drawn and the critical fields are kept.
-        If (Timer(EnumTimer.TimerEarthQuake) < 30) And showEarthQuake Then
+        If (Timer(tmr.Critical) < 30) And showEarthQuake Then
             RenderTexture(Tex_UI(121).graphic.texture, tempX, tempY, 0, 0, targetX, targetY, targetX, targetY, color, GameWindow)
-        ElseIf Timer(EnumTimer.TimerEarthQuake) < 50 And Timer(EnumTimer.TimerEarthQuake) >= 30 Then
+        ElseIf Timer(tmr.Critical) < 50 And Timer(tmr.Critical) >= 30 Then
             RenderTexture(Tex_UI(121).graphic.texture, tempX + targetX - 90, tempY - 90, 0, 0, targetX, targetY, targetX, targetY, color, GameWindow, 90)
-        ElseIf Timer(EnumTimer.TimerEarthQuake) < 90 And Timer(EnumTimer.TimerEarthQuake) >= 50 Then
+        ElseIf Timer(tmr.Critical) < 90 And Timer(tmr.Critical) >= 50 Then
             RenderTexture(Tex_UI(121).graphic.texture, tempX, tempY, 0, 0, targetX, targetY, targetX, targetY, color, GameWindow)
-        ElseIf Timer(EnumTimer.TimerEarthQuake) < 120 And Timer(EnumTimer.TimerEarthQuake) >= 90 Then
+        ElseIf Timer(tmr.Critical) < 120 And Timer(tmr.Critical) >= 90 Then
             RenderTexture(Tex_UI(121).graphic.texture, tempX + targetX - 90, tempY - 90, 0, 0, targetX, targetY, targetX, targetY, color, GameWindow, 90)
 
-        ElseIf (Timer(EnumTimer.TimerEarthQuake) >= 130) Or (showEarthQuake = 0) Then
+        ElseIf (Timer(tmr.Critical) >= 130) Or (showEarthQuake = 0) Then
             ' Clearing criticalType makes the Select above compute no position on later calls.
             criticalX = 0
             criticalY = 0
@@ -164,7 +164,7 @@ Partial Module modGraphics
         ' This exit also skips the earth sprite below.
         If CurrentParallax = False Then Exit Sub
 
-        If plxNum > GraphicFiles(EnumFiles.Parallax).Max Then Exit Sub
+        If plxNum > GraphicFiles(MyTexture.Parallax).Max Then Exit Sub
 
         Select Case plxType
 
@@ -200,7 +200,7 @@ Partial Module modGraphics
 
             Case 1
                 ' Sprite 0, or one beyond the loaded count, draws nothing.
-                If ParallaxEarthSprite > 0 And ParallaxEarthSprite <= GraphicFiles(EnumFiles.Parallax).Max Then RenderTexture(Tex_Parallax(ParallaxEarthSprite), ParallaxEarthX, ParallaxEarthY, 0, 0, 281, 296, 281, 296, dfColor, GameWindow)
+                If ParallaxEarthSprite > 0 And ParallaxEarthSprite <= GraphicFiles(MyTexture.Parallax).Max Then RenderTexture(Tex_Parallax(ParallaxEarthSprite), ParallaxEarthX, ParallaxEarthY, 0, 0, 281, 296, 281, 296, dfColor, GameWindow)
 
             Case 2
 
@@ -274,11 +274,11 @@ Partial Module modGraphics
                             If AtenuarType <> 0 Then
                                 RenderTexture(Tex_White, 0, 0, 0, 0, ScreenWidth, ScreenHeight, ScreenWidth, ScreenHeight, ColorRGBA(0, 0, 0, &HFF), GameWindow)
 
-                                If LoadingMob > 0 And LoadingMob <= GraphicFiles(EnumFiles.Character).Max Then DrawNpcWalk(LoadingMob, New Vector2(CInt(ScreenX / 2 - Tex_Npc(LoadingMob).Size.Y / 4 + 6), CInt(ScreenY / 2 - Tex_Npc(LoadingMob).Size.Y / 4 - 16)))
+                                If LoadingMob > 0 And LoadingMob <= GraphicFiles(MyTexture.npc).Max Then DrawNpcWalk(LoadingMob, New Vector2(CInt(ScreenX / 2 - Tex_Npc(LoadingMob).Size.Y / 4 + 6), CInt(ScreenY / 2 - Tex_Npc(LoadingMob).Size.Y / 4 - 16)))
 
                                 ' Wraps the wait timer back to 0 at 350.
-                                If Timer(EnumTimer.WaitForMap) >= 350 Then
-                                    Timer(EnumTimer.WaitForMap) = 0
+                                If Timer(tmr.WaitForMap) >= 350 Then
+                                    Timer(tmr.WaitForMap) = 0
                                 End If
 
 
@@ -491,7 +491,7 @@ Partial Module modGraphics
 
             ' get the sprite
             Sprite = Animation(AnimInstance(animationInstanceIndex).Animation).layer(layer).sprite
-            If NotValid(Sprite, GraphicFiles(EnumFiles.Animation).Max) Then Exit Sub
+            If NotValid(Sprite, GraphicFiles(MyTexture.animation).Max) Then Exit Sub
 
             ' total frame count
             MaxFrames = Animation(AnimInstance(animationInstanceIndex).Animation).layer(layer).frames

@@ -26,21 +26,21 @@ Partial Module modGraphics
         If GUIWindow(modEnumerations.UIEnum.Inventory).Visible = True Then modUI_Inventory.DrawInventoryItemDesc()
         'Cash Inventory
         If GUIWindow(modEnumerations.UIEnum.CASHINVENTORY).Visible = True Then DrawCashItemDesc(New Vector2(getScreenPositionX(39, , ) - 27, getScreenPositionY(39, , ) + 157))
-        If GUIWindow(modEnumerations.UIEnum.CARD).Visible = True Then modUI_Card.DrawInventoryCardDesc()
-        If GUIWindow(modEnumerations.UIEnum.CRAFTING).Visible = True Then modUI_Crafting.DrawCraftingItemDesc()
+        If GUIWindow(modEnumerations.UIEnum.BESTIARY).Visible = True Then modUI_Card.DrawInventoryCardDesc()
+        If GUIWindow(modEnumerations.UIEnum.CRAFT).Visible = True Then modUI_Crafting.DrawCraftingItemDesc()
         If GUIWindow(modEnumerations.UIEnum.Character).Visible = True Then modUI_Character.DrawCharacterItemDesc()
         If InBank = True Then modUI_Bank.DrawBankItemDesc()
         If InTrade = True Then modUI_Trade.DrawTradeItemDesc()
         If GUIWindow(modEnumerations.UIEnum.Spells).Visible = True Then modUI_Spell.DrawPlayerSpellDesc()
         If modTypes.GUIWindow(modEnumerations.UIEnum.PlayerInfo).Visible Then modUI_PlayerInfo.DrawPlayerInfoItemDesc()
         ' This always runs, passing whether the current click target is a checkbox.
-        DrawDailyCheckItemDesc(modTemp.ClickOnGUI = GUITypes.CheckBox)
+        DrawDailyCheckItemDesc(modTemp.ClickOnGUI = UIEnum.DAILYCHECK)
 
         If GUIWindow(modEnumerations.UIEnum.MEGAPHONE).Visible Then
             DrawMegaphoneItemDesc()
         End If
 
-        If modTypes.GUIWindow(modEnumerations.UIEnum.PinSlot).Visible Then
+        If modTypes.GUIWindow(modEnumerations.UIEnum.PINS).Visible Then
             Dim slot As Integer = modUI.UI_Pins.CheckSlot(modGlobals.GlobalX, modGlobals.GlobalY)
 
             ' CheckSlot returns a 1-based slot, and 0 means no slot is under the cursor, so Pins

@@ -29,7 +29,7 @@ Partial Module modGraphics
             ' A running server timer takes precedence over any party quest timer.
             If ServerTimer > 0 Then
                 Time = ServerTimer
-            ElseIf Moral(Map.Moral).bool(CanvasVariables.Canvas_Time) Then
+            ElseIf Moral(Map.Moral).bool(_MapMoralBool._isPartyQuest) Then
                 ' Party quest time is shown only on maps whose moral enables the time canvas, and
                 ' only while in a party.
                 If Party.Leader > 0 And Party.PartyQuest.time > 0 Then
@@ -211,9 +211,9 @@ CheckDone:
             Case False
                 ' The index is range-checked against the NPC animation files, then replaced by
                 ' that NPC's sprite number.
-                If tmpID <= 0 Or tmpID > GraphicFiles(ResourceType.AnimationsNpc).Max Then Exit Sub
+                If tmpID <= 0 Or tmpID > GraphicFiles(MyTexture.npc).Max Then Exit Sub
 
-                tmpID = Npc(tmpIndex).int(IntVariables.Sprite)
+                tmpID = Npc(tmpIndex).int(MyNpcInt.Sprite)
                 timepersprite = 125
                 MaxFrames = 4
 
@@ -243,7 +243,7 @@ CheckDone:
                 ' Reaching the last frame clears SoundPrevAnimation.
                 If StaffSoundFrame(index) = MaxFrames Then SoundPrevAnimation = False 'last frame (prev anim)
             Case True
-                If tmpID > 0 And tmpID <= GraphicFiles(ResourceType.AnimationsGFX).Max Then
+                If tmpID > 0 And tmpID <= GraphicFiles(MyTexture.animation).Max Then
                     timepersprite = 80
                     MaxFrames = 10
 
@@ -517,7 +517,7 @@ CheckDone:
         Try
 
             If NotValid(uiNum, UIEnum.max_UI) Then Return New Vector2(0, 0)
-            If NotValid(buttonNum, MAX_BUTTONS) Then Return New Vector2(0, 0)
+            If NotValid(buttonNum, MaxButtons) Then Return New Vector2(0, 0)
 
             Dim X, Y, addY As Integer
             Dim buttonX As Integer = Buttons(buttonNum).X
@@ -556,13 +556,13 @@ CheckDone:
                                         addY = getScreenPositionY(uiNum) + (.Height - 34 - addY)
                                     End If
 
-                                    X = IIf(Options.Resolution < 7, getScreenPositionX(UIEnum.MENU, 0, True) - Percentage(ScreenWidth, 8), GUIWindow(uiNum).Width)
+                                    X = IIf(Options.Resolution < 7, getScreenPositionX(UIEnum.GUI_GAMEMENU, 0, True) - Percentage(ScreenWidth, 8), GUIWindow(uiNum).Width)
                                     Return New Vector2(getScreenPositionX(uiNum) + X - Buttons(buttonNum).Width, addY)
                                 Case Else
                                     addY = (MAX_CHATLINES * (GetTextHeight("W", GetChatFontSize, 1) + 6)) + 4
                                     addY = getScreenPositionY(uiNum) + (.Height - 34 - addY)
 
-                                    X = IIf(Options.Resolution < 7, getScreenPositionX(UIEnum.MENU) - Percentage(ScreenWidth, 8), GUIWindow(uiNum).Width)
+                                    X = IIf(Options.Resolution < 7, getScreenPositionX(UIEnum.GUI_GAMEMENU) - Percentage(ScreenWidth, 8), GUIWindow(uiNum).Width)
                                     Return New Vector2(getScreenPositionX(uiNum) + Buttons(buttonNum).X, addY)
                             End Select
                         End If
@@ -580,33 +580,33 @@ CheckDone:
 
     Public Function GetMenuUIPos(ByVal rState As RenderState, ByVal buttonNum As Integer) As Vector2
         Select Case MenuGUIs
-            Case MenuEnum.SERVERSELECTION
+            Case RenderState.Server
                 Return New Vector2(getScreenPositionX(UIEnum.SERVER_SELECTION) + Buttons(buttonNum).X,
                                    getScreenPositionY(UIEnum.SERVER_SELECTION) + Buttons(buttonNum).Y)
-            Case MenuEnum.REGWINDOW
+            Case RenderState.Register
                 Return New Vector2(getScreenPositionX(UIEnum.REGISTER) + Buttons(buttonNum).X,
                                    getScreenPositionY(UIEnum.REGISTER) + Buttons(buttonNum).Y)
-            Case MenuEnum.LOGIN
-                Return New Vector2(getScreenPositionX(UIEnum.LOGIN) + Buttons(buttonNum).X,
-                                   getScreenPositionY(UIEnum.LOGIN) + Buttons(buttonNum).Y)
-            Case MenuEnum.CHARCREATION
+            Case RenderState.Lobby
+                Return New Vector2(getScreenPositionX(UIEnum.UI_MENU_LOGIN) + Buttons(buttonNum).X,
+                                   getScreenPositionY(UIEnum.UI_MENU_LOGIN) + Buttons(buttonNum).Y)
+            Case RenderState.NewChar
                 ' In character creation, buttons above 22 belong to the character window.
                 If buttonNum > 22 Then
-                    Return New Vector2(getScreenPositionX(UIEnum.CHAR_WIN) + Buttons(buttonNum).X,
-                                   getScreenPositionY(UIEnum.CHAR_WIN) + Buttons(buttonNum).Y)
+                    Return New Vector2(getScreenPositionX(UIEnum.UI_MENU_NEWCHAR) + Buttons(buttonNum).X,
+                                   getScreenPositionY(UIEnum.UI_MENU_NEWCHAR) + Buttons(buttonNum).Y)
                 Else
                     Return New Vector2(getScreenPositionX(UIEnum.CHARACTER) + Buttons(buttonNum).X,
                                   getScreenPositionY(UIEnum.CHARACTER) + Buttons(buttonNum).Y)
                 End If
 
-            Case MenuEnum.MODULES
+            Case RenderState.Modules
                 Return New Vector2(getScreenPositionX(UIEnum.MODULES) + Buttons(buttonNum).X,
                                    getScreenPositionY(UIEnum.MODULES) + Buttons(buttonNum).Y)
-            Case MenuEnum.MODULESPLUS : Return New Vector2(getScreenPositionX(UIEnum.MODULESPLUS) + Buttons(buttonNum).X,
+            Case RenderState.ModulesPlus : Return New Vector2(getScreenPositionX(UIEnum.MODULESPLUS) + Buttons(buttonNum).X,
                                    getScreenPositionY(UIEnum.MODULESPLUS) + Buttons(buttonNum).Y)
-            Case MenuEnum.CHARBOOK : Return New Vector2(getScreenPositionX(UIEnum.CHARPAGE) + Buttons(buttonNum).X,
-                                   getScreenPositionY(UIEnum.CHARPAGE) + Buttons(buttonNum).Y)
-            Case MenuEnum.SETTINGS : Return New Vector2(getScreenPositionX(UIEnum.SETTINGS) + Buttons(buttonNum).X,
+            Case RenderState.SelChar : Return New Vector2(getScreenPositionX(UIEnum.UI_MENU_CHAR) + Buttons(buttonNum).X,
+                                   getScreenPositionY(UIEnum.UI_MENU_CHAR) + Buttons(buttonNum).Y)
+            Case RenderState.Settings : Return New Vector2(getScreenPositionX(UIEnum.SETTINGS) + Buttons(buttonNum).X,
                                    getScreenPositionY(UIEnum.SETTINGS) + Buttons(buttonNum).Y)
             Case 19 : Return New Vector2(getScreenPositionX(71) + Buttons(buttonNum).X,
                                    getScreenPositionY(71) + Buttons(buttonNum).Y)

@@ -45,11 +45,11 @@ Partial Module modGraphics
                     ' window. InShop must index a valid shop, or the exception below returns a
                     ' zero size.
                     Select Case Shop(InShop).Type
-                        Case ShopTypeEnum.BUY, ShopTypeEnum.SELL
+                        Case ShopType.BUY, ShopType.SELL
                             If uiWindow.Zoom Then
-                                Return New Vector2(CInt(((Tex_UI(GUIEnum.GUI_INVENTORY_SHOP_SMALL).graphic.texture.Size.X * GetScreenView(uiNum)))), CInt(((Tex_UI(GUIEnum.GUI_INVENTORY_SHOP_SMALL).graphic.texture.Size.Y * GetScreenView(uiNum)))))
+                                Return New Vector2(CInt(((Tex_UI(UITexture.GUI_INVENTORY_SHOP_SMALL).graphic.texture.Size.X * GetScreenView(uiNum)))), CInt(((Tex_UI(UITexture.GUI_INVENTORY_SHOP_SMALL).graphic.texture.Size.Y * GetScreenView(uiNum)))))
                             Else
-                                Return New Vector2(Tex_UI(GUIEnum.GUI_INVENTORY_SHOP_SMALL).graphic.texture.Size.X, Tex_UI(GUIEnum.GUI_INVENTORY_SHOP_SMALL).graphic.texture.Size.Y)
+                                Return New Vector2(Tex_UI(UITexture.GUI_INVENTORY_SHOP_SMALL).graphic.texture.Size.X, Tex_UI(UITexture.GUI_INVENTORY_SHOP_SMALL).graphic.texture.Size.Y)
                             End If
 
                         Case Else
@@ -122,7 +122,7 @@ Partial Module modGraphics
                                 normal = False
 
                                 Select Case GUI_WINDOW
-                                    Case UIEnum.CASH_SHOP
+                                    Case UIEnum.CASHSHOP
                                         'Exceptions
                                         If Button <> 140 And Button < 171 Then ' Lo siento, pero el pug.
                                             ' Cash shop buttons above 129 + MaxSub are hidden.
@@ -166,7 +166,7 @@ Partial Module modGraphics
                                                 ' In game, hover only counts when this window is
                                                 ' ClickOnGUI, or when the window is MENU_BG or
                                                 ' INGAME_MENU.
-                                                onButton = IsTriggerBox(New Vector2(GlobalX, GlobalY), New Vector2(X, Y), New Vector2(W, H), GUIWindow(GUI_WINDOW).Zoom) AndAlso ((ClickOnGUI = GUI_WINDOW OrElse GUI_WINDOW = UIEnum.MENU_BG) OrElse GUI_WINDOW = UIEnum.INGAME_MENU)
+                                                onButton = IsTriggerBox(New Vector2(GlobalX, GlobalY), New Vector2(X, Y), New Vector2(W, H), GUIWindow(GUI_WINDOW).Zoom) AndAlso ((ClickOnGUI = GUI_WINDOW OrElse GUI_WINDOW = UIEnum.MENU_BG) OrElse GUI_WINDOW = UIEnum.GUI_GAMEMENU)
                                             Else
                                                 Dim eventGUi = New clsMenuUI(MenuGUIs)
                                                 ' Out of game, hover is tested against the position
@@ -206,7 +206,7 @@ Partial Module modGraphics
                                             ' order, so the first matching button id wins. The
                                             ' PLAYER_STORE range matches every id numerically
                                             ' between button(4) and button(8).
-                                            Case GUIWindow(UIEnum.CASH_SHOP_POPUP).button(1)
+                                            Case GUIWindow(UIEnum.CASHPOPUP).button(1)
                                                 If CashShopPopUpType = 1 Then
                                                     buttonText = getButtonName("Canjear") 'Canjear
                                                 ElseIf CashShopPopUpType = 3 Then
@@ -221,12 +221,12 @@ Partial Module modGraphics
                                                     buttonText = getButtonName(.Name)
                                                 End If
                                             Case GUIWindow(UIEnum.SHOP).button(2)
-                                                If Shop(InShop).Type = ShopTypeEnum.SMITH Then
+                                                If Shop(InShop).Type = ShopType.Forge Then
                                                     buttonText = getButtonName("Forjar") 'Forjar
                                                 Else
                                                     buttonText = getButtonName(.Name)
                                                 End If
-                                            Case GUIWindow(UIEnum.PLAYER_STORE).button(4) To GUIWindow(UIEnum.PLAYER_STORE).button(8)
+                                            Case GUIWindow(UIEnum.PLAYERSTORE).button(4) To GUIWindow(UIEnum.PLAYERSTORE).button(8)
                                                 If PlayerStore.Vendor = MyIndex Then
                                                     buttonText = getButtonName("Quitar") 'Borrar
                                                 Else
@@ -269,7 +269,7 @@ Partial Module modGraphics
                             End With
 
                             ' Hotbar
-                            If GUI_WINDOW = UIEnum.PLAYER_BARS Then
+                            If GUI_WINDOW = UIEnum.GUI_BARS Then
                                 Select Case x1
                                     Case 1
                                         sString = GetKeyName(HotbarKeys.UI13)
@@ -309,7 +309,7 @@ Partial Module modGraphics
 
 
                                 ' Class names
-                            ElseIf GUI_WINDOW = UIEnum.INITIAL_MENU Then
+                            ElseIf GUI_WINDOW = UIEnum.SELECTCLASS Then
                                 Select Case x1
                                     Case 1
                                         sString = GetClassName(ClassType.Warrior)
@@ -327,7 +327,7 @@ Partial Module modGraphics
                                     DrawFonte(sString, dfColor, X - 2, Y + 45, 0, GameWindow, False, 5, 0, 0, 1.0F)
                                 End If
 
-                            ElseIf GUI_WINDOW = UIEnum.TERMS_OF_SERVICE Then 'Hyperlink //Hipervinculo
+                            ElseIf GUI_WINDOW = UIEnum.REGISTER Then 'Hyperlink //Hipervinculo
                                 If Button = 247& Then
                                     ' The link hover uses the raw X, Y, W and H with no zoom,
                                     ' unlike IsTriggerBox above. The result only sets
@@ -338,7 +338,7 @@ Partial Module modGraphics
                                         TermsOfServiceColor = ColorRGBA(0, 0, 0, 255)
                                     End If
                                 End If
-                            ElseIf GUI_WINDOW = UIEnum.STATS Then
+                            ElseIf GUI_WINDOW = UIEnum.RANK Then
                                 Select Case x1
                                     Case 1 ' HP
                                         state = 21
@@ -406,7 +406,7 @@ Partial Module modGraphics
                                     ' 17 = 340. Flipped buttons move the icon 7 px left.
                                     RenderTexture(Tex_Misc(Icons.Skills), IIf(Buttons(Button).FlipHorizontal, X + 11 - 7, X + 11), Y + 4, (state - 1) * 17, 0, 17, 17, 17, 17, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                                 End If
-                            ElseIf GUI_WINDOW = UIEnum.KEYBINDS Then
+                            ElseIf GUI_WINDOW = UIEnum.JOYSTICK Then
                                 state = 0
                                 ' Slots map to PlayerHotkeys indices 1-4 to 48-51, 5-8 to 54-57,
                                 ' 9-12 to 58-61 and 13-14 to 52-53. The icon is red while that
@@ -447,7 +447,7 @@ Partial Module modGraphics
                                 End If
 
                                 ' Menu assets
-                            ElseIf GUI_WINDOW = UIEnum.INGAME_MENU Then
+                            ElseIf GUI_WINDOW = UIEnum.GUI_GAMEMENU Then
                                 Select Case x1
                                     Case 1
                                         sString = GetKeyName(HotbarKeys.UI1)
@@ -476,7 +476,7 @@ Partial Module modGraphics
                                 DrawFonte(sString, dfColor, X + 2, Y + 16 + IIf(normal, 1, 0), 0, GameWindow, False, 1, 0, 0, 1.0F)
 
                                 '<<< CashCategory
-                            ElseIf GUI_WINDOW = UIEnum.CASH_SHOP Then
+                            ElseIf GUI_WINDOW = UIEnum.CASHSHOP Then
                                 If CashCategory = 1 And Button = 130 Then ' Styles / Estilos
                                     RenderTexture(Tex_Misc(36), X - 1, Y - 2 + IIf(normal, 1, 0), 32, 0, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                                 End If

@@ -28,11 +28,11 @@ Module modGraphicsEditor
             EditorItem_Paperdoll.Clear(frmItem.picPaperdoll.BackColor.ToSFMLColor)
             Select Case frmItem.cmbType.SelectedIndex
                 Case ItemType.Mount
-                    If Not NotValid(tempIndex, GraphicFiles(GFXTYPE.MOUNT).Max) Then
+                    If Not NotValid(tempIndex, GraphicFiles(MyTexture.mount).Max) Then
                         RenderTexture(Tex_Mount(tempIndex).sprite, 0, 0, 0, 0, 64, 64, 64, 64, Color, EditorItem_Paperdoll)
                     End If
                 Case Else
-                    If Not NotValid(tempIndex, GraphicFiles(GFXTYPE.PDOLL).Max) Then
+                    If Not NotValid(tempIndex, GraphicFiles(MyTexture.Paperdoll).Max) Then
                         RenderTexture(PaperDollGFX(tempIndex), 0, 0, 0, 0, 64, 64, 64, 64, dfColor, EditorItem_Paperdoll)
                     End If
             End Select
@@ -59,7 +59,7 @@ Module modGraphicsEditor
             ' blit the surface
             Dim TmpI = Item(tempItem).Pic
             ' An out-of-range picture shows the drop box empty.
-            If TmpI < 1 Or TmpI > GraphicFiles(GFXTYPE.ITEM).Max Then
+            If TmpI < 1 Or TmpI > GraphicFiles(MyTexture.item).Max Then
                 EditorNPC_Item.Clear(frmNpc.picNPCDrop.BackColor.ToSFMLColor)
                 EditorNPC_Item.Display()
                 Exit Sub
@@ -87,7 +87,7 @@ Module modGraphicsEditor
         Dim tempRect As Rectangle
         Dim tempRec As Rectangle
         Dim npcNum As Long = frmNpc.scrlSprite.Value
-        If npcNum < 1 Or npcNum > GraphicFiles(GFXTYPE.NPC).Max Then
+        If npcNum < 1 Or npcNum > GraphicFiles(MyTexture.npc).Max Then
             EditorNPC_Sprite.Clear(frmNpc.picSprite.BackColor.ToSFMLColor)
             EditorNPC_Sprite.Display()
             Exit Sub
@@ -145,7 +145,7 @@ Module modGraphicsEditor
     Public Sub EditorItem_DrawIcon()
         Dim Color As Color
         Dim picNum As UShort = frmItem.scrlPic.Value
-        If NotValid(picNum, GraphicFiles(GFXTYPE.ITEM).Max) Then
+        If NotValid(picNum, GraphicFiles(MyTexture.item).Max) Then
             Editor_ItemSprite.Clear(frmItem.picItem.BackColor.ToSFMLColor)
             Editor_ItemSprite.Display()
             Exit Sub
@@ -172,7 +172,7 @@ Module modGraphicsEditor
 
         resourceNum = frmResource.scrlNormalPic.Value
 
-        If resourceNum < 1 Or resourceNum > GraphicFiles(GFXTYPE.RESOURCE).Max Then
+        If resourceNum < 1 Or resourceNum > GraphicFiles(MyTexture.resource).Max Then
             EditorResource_Resource.Clear(frmResource.picNormalpic.BackColor.ToSFMLColor)
             EditorResource_Resource.Display()
         Else
@@ -201,7 +201,7 @@ Module modGraphicsEditor
 
         resourceNum = frmResource.scrlExhaustedPic.Value
 
-        If resourceNum < 1 Or resourceNum > GraphicFiles(GFXTYPE.RESOURCE).Max Then
+        If resourceNum < 1 Or resourceNum > GraphicFiles(MyTexture.resource).Max Then
             EditorResource_ExResource.Clear(frmResource.picExhaustedPic.BackColor.ToSFMLColor)
             EditorResource_ExResource.Display()
             Exit Sub
@@ -246,20 +246,20 @@ Module modGraphicsEditor
                 Case 1
                     ' An out-of-range id exits before the faceset and Display, leaving the cleared
                     ' surface undisplayed.
-                    If id > GraphicFiles(GFXTYPE.RESOURCE).Max Or id < 0 Then Exit Sub
+                    If id > GraphicFiles(MyTexture.resource).Max Or id < 0 Then Exit Sub
                     tex = Tex_Resources(CInt(id))
                     tempPos = New Vector2(32, 32)
 
                     defaultWidth = 32
                     defaultHeight = 32
                 Case 2
-                    If id > GraphicFiles(GFXTYPE.MISC).Max Or id < 0 Then Exit Sub
+                    If id > GraphicFiles(MyTexture.Misc).Max Or id < 0 Then Exit Sub
                     tex = Tex_Misc(CInt(id))
                     tempPos = New Vector2(0, 0)
                     defaultWidth = 96
                     defaultHeight = 96
                 Case Else
-                    If id > GraphicFiles(GFXTYPE.NPC).Max Or id < 0 Then Exit Sub
+                    If id > GraphicFiles(MyTexture.npc).Max Or id < 0 Then Exit Sub
                     tex = Tex_Npc(CInt(id))
                     tempPos = New Vector2(16, 16)
                     defaultWidth = 64
@@ -291,7 +291,7 @@ Module modGraphicsEditor
             RenderTexture(tex, tempPos.x, tempPos.y, defaultWidth * tempSize.x, defaultHeight * tempSize.y, defaultWidth, defaultHeight, defaultWidth, defaultHeight, dfColor, Editor_ConditionIcon, Nothing, Nothing, Nothing, Nothing, 0, Flip.Normal)
         End If
 
-        If faceID > 0 And faceID <= GraphicFiles(GFXTYPE.FACE).Max Then
+        If faceID > 0 And faceID <= GraphicFiles(MyTexture.Faceset).Max Then
             ' The faceset is drawn at (0,60) with size 128x128.
             DrawFaceset(faceID, New Vector2(0, 60), Editor_ConditionIcon, New Vector2(128, 128))
         End If
@@ -355,7 +355,7 @@ Module modGraphicsEditor
 
         TmpII = frmSpell.scrlIcon.Value
 
-        If TmpII < 1 Or TmpII > GraphicFiles(GFXTYPE.SPELLICON).Max Then
+        If TmpII < 1 Or TmpII > GraphicFiles(MyTexture.spell).Max Then
             EditorSpell_Icon.Clear(frmSpell.picSprite.BackColor.ToSFMLColor)
             EditorSpell_Icon.Display()
             Exit Sub
@@ -481,7 +481,7 @@ Module modGraphicsEditor
 
         Dim type As UShort
 
-        If type < 1 Or type > GraphicFiles(GFXTYPE.ITEM).Max Then Exit Sub
+        If type < 1 Or type > GraphicFiles(MyTexture.item).Max Then Exit Sub
 
         tmprect.Y = 0
         tmprect.Height = 32
@@ -512,7 +512,7 @@ Module modGraphicsEditor
             tempIndex = frmProjectile.scrlProjectilPic.Value
 
             EditorProjectil_Projectil.Clear(frmProjectile.picProjectil.BackColor.ToSFMLColor)
-            If Not NotValid(tempIndex, GraphicFiles(GFXTYPE.PROJECTILEICON).Max) Then
+            If Not NotValid(tempIndex, GraphicFiles(MyTexture.Projectil).Max) Then
                 ' Textures wider than 32 px are treated as a two-frame strip. Narrower ones always
                 ' use frame 0.
                 RenderTexture(Tex_Projectil(tempIndex), 0, 0, IIf(Tex_Projectil(tempIndex).Size.X > 32, 32 * frame, 0), 0, 32, 32, 32, 32, dfColor, EditorProjectil_Projectil)
@@ -547,7 +547,7 @@ Module modGraphicsEditor
 
             ' An invalid first slot blanks the whole preview. Invalid later slots are only skipped
             ' one by one.
-            If sprite(1) < 1 Or sprite(1) > GraphicFiles(GFXTYPE.FACE).Max Then
+            If sprite(1) < 1 Or sprite(1) > GraphicFiles(MyTexture.Faceset).Max Then
                 EditorQuestTalk_Face.Clear(frmEditor_QuestTalk.picFace.BackColor.ToSFMLColor)
                 EditorQuestTalk_Face.Display()
                 Exit Sub
@@ -568,7 +568,7 @@ Module modGraphicsEditor
             For i = 1 To 25
                 If sprite(i) > 0 Then
                     If i > 1 Then devider = 50
-                    If Not sprite(i) > GraphicFiles(GFXTYPE.FACE).Max Then
+                    If Not sprite(i) > GraphicFiles(MyTexture.Faceset).Max Then
                         If i > 10 Then subdevider = 50 Else subdevider = 0
                         ph = 90 * ((i - 1) \ 9) - 15
                         ' Faces are laid out 9 per row, 46 px apart horizontally and 90 px apart
@@ -603,7 +603,7 @@ Module modGraphicsEditor
                 tile(0) = Map.tileA
                 tile(1) = Map.tileB
 
-                If Not NotValid(tile(i), GraphicFiles(GFXTYPE.TILESET).Max) Then
+                If Not NotValid(tile(i), GraphicFiles(MyTexture.Tileset).Max) Then
 
                     For j = 0 To UBound(Tex_Tileset(tile(i)).TileTexture)
                         If Not IsNothing(Tex_Tileset(tile(i)).TileTexture(j)) Then

@@ -167,7 +167,7 @@ Partial Module modHandleData
             ' opens the panel if hidden.
             If master > 0 Then
                 CreateRightLog(GetItemName(master, 0), GetText(241, Nothing), 5, master)
-                If GUIWindow(Windows.miniPlayerMaster).Visible = False Then GUIAction(UIEnum.MASTER, False, False)
+                If GUIWindow(UIEnum.MASTER).Visible = False Then GUIAction(UIEnum.MASTER, False, False)
             End If
         Catch ex As Exception
             GetExceptionInfo(ex, "", False)

@@ -236,34 +236,34 @@ Partial Module modHandleData
 
             ' Set the direction to move in
             Select Case dir
-                Case DirectionID.Up
-                    Player(playerNum).Graphics.Offset.y = PicY
+                Case DirectionType.Up
+                    Player(playerNum).Graphics.Offset.y = PIC_Y
 
-                Case DirectionID.Down
-                    Player(playerNum).Graphics.Offset.y = PicY * -1
+                Case DirectionType.Down
+                    Player(playerNum).Graphics.Offset.y = PIC_Y * -1
 
-                Case DirectionID.Left
-                    Player(playerNum).Graphics.Offset.x = PicX
+                Case DirectionType.Left
+                    Player(playerNum).Graphics.Offset.x = PIC_X
 
-                Case DirectionID.Right
-                    Player(playerNum).Graphics.Offset.x = PicX * -1
+                Case DirectionType.Right
+                    Player(playerNum).Graphics.Offset.x = PIC_X * -1
             End Select
 
             Player(playerNum).Graphics.BoxOffset = New Vector2(0, 0)
             ' Reset to zero first, so only the axis for the stored direction is shifted.
             movement = GetPlayer(playerNum).Dir
             Select Case movement
-                Case DirectionID.Up
-                    Player(playerNum).GetBoxOffset.y = PicY
+                Case DirectionType.Up
+                    Player(playerNum).GetBoxOffset.y = PIC_Y
 
-                Case DirectionID.Down
-                    Player(playerNum).GetBoxOffset.y = PicY * -1
+                Case DirectionType.Down
+                    Player(playerNum).GetBoxOffset.y = PIC_Y * -1
 
-                Case DirectionID.Left
-                    Player(playerNum).GetBoxOffset.x = PicX
+                Case DirectionType.Left
+                    Player(playerNum).GetBoxOffset.x = PIC_X
 
-                Case DirectionID.Right
-                    Player(playerNum).GetBoxOffset.x = PicX * -1
+                Case DirectionType.Right
+                    Player(playerNum).GetBoxOffset.x = PIC_X * -1
             End Select
 
             Player(playerNum).equipment.idle.Start()
@@ -326,17 +326,17 @@ Partial Module modHandleData
 
                 ' Set the direction to move in
                 Select Case .Dir
-                    Case DirectionID.Up
-                        .YOffset = PicY
+                    Case DirectionType.Up
+                        .YOffset = PIC_Y
 
-                    Case DirectionID.Down
-                        .YOffset = PicY * -1
+                    Case DirectionType.Down
+                        .YOffset = PIC_Y * -1
 
-                    Case DirectionID.Left
-                        .XOffset = PicX
+                    Case DirectionType.Left
+                        .XOffset = PIC_X
 
-                    Case DirectionID.Right
-                        .XOffset = PicX * -1
+                    Case DirectionType.Right
+                        .XOffset = PIC_X * -1
                 End Select
 
             End With
@@ -677,11 +677,11 @@ Partial Module modHandleData
             CurrentFogOpacity = 0
             CurrentNightAlpha = 0
 
-            If GUIWindow(GUIEnum.Windows.CharacterStats).Visible = True Then
+            If GUIWindow(UIEnum.RIGHTPLAYER).Visible = True Then
                 GUIAction(UIEnum.RIGHTPLAYER, True, False)
             End If
 
-            If GUIWindow(GUIEnum.Windows.WorldMap).Visible = True Then
+            If GUIWindow(UIEnum.WORLDMAP).Visible = True Then
                 GUIAction(UIEnum.WORLDMAP, True, False)
             End If
 
@@ -754,7 +754,7 @@ Partial Module modHandleData
                     ' slot n. A pickup by the local player or by index 0 only clears the item.
                     Player(playerNum).Temp.PickUp.Item.Num = MapItem(n).Item.num
                     Player(playerNum).Temp.PickUp.Item.Value = MapItem(n).Item.value
-                    Player(playerNum).Temp.PickUp.Pos = New Vector2(ConvertMapX(GetPlayerX(playerNum) * PicX), ConvertMapY(GetPlayerY(playerNum) * PicY))
+                    Player(playerNum).Temp.PickUp.Pos = New Vector2(ConvertMapX(GetPlayerX(playerNum) * PIC_X), ConvertMapY(GetPlayerY(playerNum) * PIC_Y))
                 End If
             End If
 

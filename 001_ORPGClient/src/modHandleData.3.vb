@@ -269,7 +269,7 @@ Partial Module modHandleData
                     .HPSetTo = Buffer.ReadLong()
 
                     ' Vitals are 1-based, and one Long is read per vital up to Vitals_Count.
-                    For i = 1 To Enum_Vitals.Vitals_Count
+                    For i = 1 To (Vitals.Vital_Count - 1)
                         .Vital(i) = Buffer.ReadLong()
                     Next i
 
@@ -355,7 +355,7 @@ Partial Module modHandleData
 
             ' This reads the NPC template by number, not the map slot, so clearing the slot above
             ' does not affect it.
-            If Npc(dead_num).behaviour = Enum_Behaviour.Quest Then
+            If Npc(dead_num).behaviour = NpcRec.NpcBehaviour.script Then
                 CreateNumber(GetText(679, Nothing), getColor.Green, 0, dead_pos)
             End If
 
@@ -639,7 +639,7 @@ Partial Module modHandleData
                     If checktype > 0 Then
                         MessageSkin = Player(checktype).DamageSkin
                     End If
-                    If DamageHPMP = Enum_Vitals.HP Then
+                    If DamageHPMP = Vitals.HP Then
                         MapNpc(checktarget).Offset.Type = DamageHPMP
                         MapNpc(checktarget).Offset.Toggle = True
                     End If

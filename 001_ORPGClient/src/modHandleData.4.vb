@@ -49,13 +49,13 @@ Partial Module modHandleData
                         ' as they were.
                         .buffs.all(i) = buffer.ReadByte(True)
                         Select Case .buffs.all(i)
-                            Case EffectType.Burn
+                            Case BuffType.Burn
                                 .buffs.status.burned.active = True
-                            Case EffectType.Freeze
+                            Case BuffType.Freeze
                                 .buffs.status.freezing.active = True
-                            Case EffectType.Poison
+                            Case BuffType.Poison
                                 .buffs.status.poisoned.active = True
-                            Case EffectType.Bleed
+                            Case BuffType.Bleed
                                 .buffs.status.bleeding.active = True
                         End Select
                     Next
@@ -86,9 +86,9 @@ Partial Module modHandleData
                     ' client's Npc data for .Num. If that disagrees with the server, the rest of
                     ' the packet is misaligned.
                     If Npc(.Num).Bool(NpcBool.IsPet) Then
-                        .Paperdoll = New UShort(EquipmentType.Count - 1) {}
+                        .Paperdoll = New UShort(Equipment.count - 1) {}
 
-                        For x = 1 To EquipmentType.Count - 1
+                        For x = 1 To Equipment.count - 1
                             .Paperdoll(x) = buffer.ReadUShort(True)
                         Next
                     End If
@@ -106,7 +106,7 @@ Partial Module modHandleData
         Try
             Dim skillSlot As Byte
             Dim cooldownTime As UShort, skill As UShort
-            Dim player As Boolean
+            Dim isPlayer As Boolean
             Using buffer As New ByteBuffer
                 buffer.WriteBytes(data)
 
@@ -114,7 +114,7 @@ Partial Module modHandleData
                 skillSlot = buffer.ReadByte(True)
                 skill = buffer.ReadUShort(True)
                 cooldownTime = buffer.ReadUShort(True)
-                player = buffer.ReadBoolean(True)
+                isPlayer = buffer.ReadBoolean(True)
             End Using
 
             ' Prevent subscript out of range
@@ -122,7 +122,7 @@ Partial Module modHandleData
 
             ' skipRest is always True, so a True player flag routes the cooldown to PlayerTwo, and
             ' False to the local SpellCD slots.
-            If player = skipRest Then 'Players
+            If isPlayer = skipRest Then 'Players
                 PlayerTwo(skillSlot).CDTime = cooldownTime
                 PlayerTwo(skillSlot).Icon = skill
                 ' The start time is moved back by Ping so the countdown allows for the network
@@ -396,8 +396,8 @@ Partial Module modHandleData
                 Select Case type
                     Case 0
                         ' ReDim discards the previous contents. Index 0 is sized but never filled.
-                        ReDim InspectPlayerInv(MaxInv - 1)
-                        For i = 1 To MaxInv - 1
+                        ReDim InspectPlayerInv(MAX_INV - 1)
+                        For i = 1 To MAX_INV - 1
                             PlayerInvData(buffer, InspectPlayerInv(i), False)
                         Next
 
@@ -640,7 +640,7 @@ Partial Module modHandleData
                         MasterSkill = 0
                         GUIAction(UIEnum.MasterSkill, False, False)
                     End If
-                Case UIEnum.SignUp, UIEnum.ResetPassword, UIEnum.GetUsername
+                Case UIEnum.REGISTER, UIEnum.ResetPassword, UIEnum.GetUsername
                     ' Only the input strings of the current form (15, 18 or 19) are cleared. The
                     ' captcha is rebuilt and the menu moves to 17 in every case.
                     If MenuGUIs = 15 Then

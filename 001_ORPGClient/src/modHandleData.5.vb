@@ -264,7 +264,7 @@ Partial Module modHandleData
         Dim tmp As Byte
 
         ' The menu shows Char while slots are parsed. It switches to CharSelect afterwards.
-        MenuGUIs = _MenuGUI.Char
+        MenuGUIs = RenderState.GetCharacters
         AtenuarType = 1
         MontoAtenuar = 0
 
@@ -316,7 +316,7 @@ Partial Module modHandleData
 
         ' Also runs after a caught exception, so the select screen opens with whatever slots were
         ' read.
-        MenuGUIs = _MenuGUI.CharSelect
+        MenuGUIs = RenderState.SelChar
         GameNotify.Text = ""
         SelectedChar = 1
 
@@ -498,9 +498,9 @@ Partial Module modHandleData
                                 End If
 
                                 Select Case Quest(PlayerQuest(q).QuestNum).Task(PlayerQuest(q).ActualTask).order
-                                    Case EnumQuestType.TravelTo
+                                    Case QuestTaskType.walk
                                         StepTiles = 0
-                                    Case EnumQuestType.GuildJoin 'procesado antes
+                                    Case QuestTaskType.GuildJoin 'procesado antes
                                 End Select
 
                                 ' The quest log holds at most 6 entries. A quest is added while

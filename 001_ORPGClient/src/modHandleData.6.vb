@@ -71,10 +71,10 @@ Partial Module modHandleData
                 Select Case .Direction
                     ' The received direction is stored reversed: Up becomes Down and Left becomes
                     ' Right. Values outside the four directions stay as sent.
-                    Case DirectionNum.Up : .Direction = DirectionNum.Down
-                    Case DirectionNum.Down : .Direction = DirectionNum.Up
-                    Case DirectionNum.Left : .Direction = DirectionNum.Right
-                    Case DirectionNum.Right : .Direction = DirectionNum.Left
+                    Case DirectionType.Up : .Direction = DirectionType.Down
+                    Case DirectionType.Down : .Direction = DirectionType.Up
+                    Case DirectionType.Left : .Direction = DirectionType.Right
+                    Case DirectionType.Right : .Direction = DirectionType.Left
                 End Select
 
                 ' The start point is the player's current position, so a position update has to
@@ -399,7 +399,7 @@ Partial Module modHandleData
 
             If index = MyIndex Then
                 If Not Player(index).IsAlive() = True Then
-                    GUIWindow(GUI.Death).Visible = True
+                    GUIWindow(UIEnum.GUI_DEATH).Visible = True
                     PlayerMagicShield.status = False
                     ' Demo servers respawn after 8, others after 15.
                     TimeToRespawn = IIf(ServerOption.Demo, 8, 15)
@@ -408,7 +408,7 @@ Partial Module modHandleData
                     ' Clears every spell cooldown, keeping slots 0 to 42.
                     ReDim SpellCD(0 To 42)
                 Else
-                    GUIWindow(GUI.Death).Visible = False
+                    GUIWindow(UIEnum.GUI_DEATH).Visible = False
                 End If
             Else
                 If ServerOption.Demo And Not Player(index).IsAlive() = True Then TimeToRespawn2 = 8
@@ -798,10 +798,10 @@ Partial Module modHandleData
                             .Direction = NpcProjectil(i).Direction
 
                             Select Case .Direction
-                                Case DirectionNum.Up : .Direction = DirectionNum.Down
-                                Case DirectionNum.Down : .Direction = DirectionNum.Up
-                                Case DirectionNum.Left : .Direction = DirectionNum.Right
-                                Case DirectionNum.Right : .Direction = DirectionNum.Left
+                                Case DirectionType.Up : .Direction = DirectionType.Down
+                                Case DirectionType.Down : .Direction = DirectionType.Up
+                                Case DirectionType.Left : .Direction = DirectionType.Right
+                                Case DirectionType.Right : .Direction = DirectionType.Left
                             End Select
 
                             .X = MapNpc(index).Pos.x

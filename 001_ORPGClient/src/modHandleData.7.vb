@@ -340,7 +340,7 @@ Partial Module modHandleData
                     If Not n = MyIndex Then
                         Else
                             drillDepth = 0
-                            Timer(GameTime.drilled) = 1
+                            Timer(tmr.Drill) = 1
                             BarWidth_GuiDrill = 0
 
                             SetPlayerMole(moleSprite)
@@ -360,7 +360,7 @@ Partial Module modHandleData
                     Else
                         drillDepth = 0
                         BarWidth_GuiDrill = 0
-                        Timer(GameTime.drilled) = 0
+                        Timer(tmr.Drill) = 0
                     End If
 
                     If Not Player(n).DrillMod.SoundIndex <= 0 Then

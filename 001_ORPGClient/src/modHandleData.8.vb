@@ -142,7 +142,7 @@ Partial Module modHandleData
 
             ' The window is opened only when hidden, so a choice that arrives while it is open
             ' just replaces its contents.
-            If Not GUIWindow(EnumWindow.Choice).Visible Then GUIAction(UIEnum.DIALOG, False, False)
+            If Not GUIWindow(UIEnum.DIALOG).Visible Then GUIAction(UIEnum.DIALOG, False, False)
             StopMovement()
 
             ' Packet_ClearChoice acts only once this is True again. A clear that arrives before
@@ -167,7 +167,7 @@ Partial Module modHandleData
             If ChoiceSelected Then
                 ChoiceKeySelect = 1
                 Choice = New ChoiceRec
-                If GUIWindow(EnumWindow.Choice).Visible Then
+                If GUIWindow(UIEnum.DIALOG).Visible Then
                     CanMoveNow = True
                     GUIAction(UIEnum.DIALOG, False, False)
                 End If
@@ -499,7 +499,7 @@ Partial Module modHandleData
             CreateTutorial(Index)
             ' Step 0 also opens key settings unless they are already shown.
             If Index = 0 Then
-                If Not GUIWindow(EnumWindow.keysettings).Visible Then
+                If Not GUIWindow(UIEnum.KEYSETTING).Visible Then
                     GUIAction(UIEnum.KEYSETTING, False, False)
                 End If
             End If

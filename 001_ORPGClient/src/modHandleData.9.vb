@@ -246,7 +246,7 @@ Partial Module modHandleData
                         GUIAction(UIEnum.BACKGROUND, False, False)
                     End If
                     BackgroundBox = index
-                Case UIEnum.CARD
+                Case UIEnum.BESTIARY
                     ' Outside Steam the card request is ignored. GetGameCard runs on its own
                     ' thread and gets CashShopPopUpCard, the index and the value as one tuple.
                     If Not IsSteam Then Exit Sub
@@ -264,7 +264,7 @@ Partial Module modHandleData
                     If Not GUIWindow(UIEnum.DUNGEON).Visible Then
                         GUIAction(UIEnum.DUNGEON, False, False)
                     End If
-                Case UIEnum.STRENGTH
+                Case UIEnum.STRENGTHGAME
                     interfaceStrengthGameInstance = New StrengthGame
                     interfaceStrengthGameInstance.Start()
                 Case UIEnum.SPINNERWHEEL
@@ -528,7 +528,7 @@ Partial Module modHandleData
                                 If .status Then
                                     CreateRightLog(GetText(162, {.name}), _
                                                    GetText(255, Nothing),
-                                                   EffectMsg.Player, .class)
+                                                   RightChatEnum.Player, .class)
                                 End If
                             End If
                         End With

@@ -339,14 +339,14 @@ Module modInput
             Case UIEnum.HELP : Input_Help(Button, 1)
             Case UIEnum.PLAYERINFO : Input_PlayerInfo(Button, 1)
             Case UIEnum.BUDDIES : UI_Buddies.MouseInput(Button, 1, False)
-            Case UIEnum.CARD : Input_Card(Button, 1)
-            Case UIEnum.DEATHMENU : DeathMenu_MouseDown()
+            Case UIEnum.BESTIARY : Input_Card(Button, 1)
+            Case UIEnum.GUI_DEATH : DeathMenu_MouseDown()
             Case UIEnum.SHOP : Input_Shop(Button, 1)
             Case UIEnum.RANK : Input_Rank(Button, 1)
             Case UIEnum.ACHIEVEMENTS : Input_Achievement(Button, 1)
-            ' EVENTRANKING has no press handler and also skips the generic button scan, so a press
+            ' EVENTS has no press handler and also skips the generic button scan, so a press
             ' on it changes nothing.
-            Case UIEnum.EVENTRANKING
+            Case UIEnum.EVENTS
             Case UIEnum.CASHINVENTORY : Input_ShopInventory(Button, 1)
             Case UIEnum.ESCAPEMENU : Input_EscapeMenu(Button, 1)
             Case UIEnum.RIGHTPLAYER : Input_RightPlayer(Button, 1)
@@ -369,7 +369,7 @@ Module modInput
             Case UIEnum.CONTENTGUIDE : Input_ContentGuide(Button, 1)
             Case UIEnum.PLAYERSTORE : InputUI_PlayerStore(Button, 1)
             Case UIEnum.DUNGEON : inputUI_Dungeon(Button, 1)
-            Case UIEnum.INTERFACESTRENGTH : interfaceStrengthGameInstance.MouseDown(Button)
+            Case UIEnum.STRENGTHGAME : interfaceStrengthGameInstance.MouseDown(Button)
             Case UIEnum.SPINNERWHEEL : interfaceSpinnerWheelInstance.MouseDown(Button)
             ' Windows with no handler of their own: each of up to 50 button slots is hit-tested. A
             ' slot value of -1 is empty, and a button whose PicNum is above the highest graphic in
@@ -451,7 +451,7 @@ Module modInput
                         Case Keys.Insert
                             '// ¿Staff?
                             If GetPlayerAccess(MyIndex) Then
-                                If GetPlayerAccess(MyIndex) = AdminType.Creator Then
+                                If GetPlayerAccess(MyIndex) = AccessLevel.Creator Then
                                     If Not frmEditor_Admin.Visible Then
                                         frmEditor_Admin.Show()
                                         AdminInfo.Update = True
@@ -510,32 +510,32 @@ Module modInput
                         Case Keys.Back : If GUIWindow(UIEnum.CASHPOPUP).Visible Then Exit Sub
                         ' Movement keys are ignored here while the joystick window is open and the
                         ' joystick is active.
-                        Case PlayerHotkeys(Controls.Down).KeyCode : If Not (GUIWindow(UIEnum.JOYSTICK).Visible And Options.MyJoystick.Active) Then modUI_Joystick.KeyAction(HotbarKeys.Down, False, True)
-                        Case PlayerHotkeys(Controls.Up).KeyCode : If Not (GUIWindow(UIEnum.JOYSTICK).Visible And Options.MyJoystick.Active) Then modUI_Joystick.KeyAction(HotbarKeys.Up, False, True)
-                        Case PlayerHotkeys(Controls.Left).KeyCode : If Not (GUIWindow(UIEnum.JOYSTICK).Visible And Options.MyJoystick.Active) Then modUI_Joystick.KeyAction(HotbarKeys.Left, False, True)
-                        Case PlayerHotkeys(Controls.Right).KeyCode : If Not (GUIWindow(UIEnum.JOYSTICK).Visible And Options.MyJoystick.Active) Then modUI_Joystick.KeyAction(HotbarKeys.Right, False, True)
+                        Case PlayerHotkeys(HotbarKeys.Down).KeyCode : If Not (GUIWindow(UIEnum.JOYSTICK).Visible And Options.MyJoystick.Active) Then modUI_Joystick.KeyAction(HotbarKeys.Down, False, True)
+                        Case PlayerHotkeys(HotbarKeys.Up).KeyCode : If Not (GUIWindow(UIEnum.JOYSTICK).Visible And Options.MyJoystick.Active) Then modUI_Joystick.KeyAction(HotbarKeys.Up, False, True)
+                        Case PlayerHotkeys(HotbarKeys.Left).KeyCode : If Not (GUIWindow(UIEnum.JOYSTICK).Visible And Options.MyJoystick.Active) Then modUI_Joystick.KeyAction(HotbarKeys.Left, False, True)
+                        Case PlayerHotkeys(HotbarKeys.Right).KeyCode : If Not (GUIWindow(UIEnum.JOYSTICK).Visible And Options.MyJoystick.Active) Then modUI_Joystick.KeyAction(HotbarKeys.Right, False, True)
                         ' These three act even while typing. The hotkeys after them check
                         ' inString() first.
-                        Case PlayerHotkeys(Controls.LeftControl_Hp).KeyCode : modUI_Joystick.KeyAction(HotbarKeys.ControlHP, False, True)
-                        Case PlayerHotkeys(Controls.LeftControl_Mp).KeyCode : modUI_Joystick.KeyAction(HotbarKeys.ControlMP, False, True)
-                        Case PlayerHotkeys(Controls.LctrlKey).KeyCode : modUI_Joystick.KeyAction(HotbarKeys.Action, False, True)
+                        Case PlayerHotkeys(HotbarKeys.LeftControl_Hp).KeyCode : modUI_Joystick.KeyAction(HotbarKeys.ControlHP, False, True)
+                        Case PlayerHotkeys(HotbarKeys.LeftControl_Mp).KeyCode : modUI_Joystick.KeyAction(HotbarKeys.ControlMP, False, True)
+                        Case PlayerHotkeys(HotbarKeys.LctrlKey).KeyCode : modUI_Joystick.KeyAction(HotbarKeys.Action, False, True)
                             'Menus / GUI
-                        Case PlayerHotkeys(Controls.Inventory).KeyCode : If Not inString() Then GUIAction(UIEnum.INVENTORY)
-                        Case PlayerHotkeys(Controls.Spells).KeyCode : If Not inString() Then GUIAction(UIEnum.SPELLS)
-                        Case PlayerHotkeys(Controls.Character).KeyCode : If Not inString() Then GUIAction(UIEnum.CHARACTER)
-                        Case PlayerHotkeys(Controls.Shop).KeyCode : If Not inString() Then Call SendCashShopUI(True)
-                        Case PlayerHotkeys(Controls.Party).KeyCode : If Not inString() Then GUIAction(UIEnum.PARTY)
-                        Case PlayerHotkeys(Controls.Quest).KeyCode : If Not inString() Then GUIAction(UIEnum.QUESTBOOK)
-                        Case PlayerHotkeys(Controls.Settings).KeyCode : If Not inString() Then GUIAction(UIEnum.OPTIONS)
-                        Case PlayerHotkeys(Controls.Bestiary).KeyCode : If Not inString() Then GUIAction(UIEnum.BESTIARY)
-                        Case PlayerHotkeys(Controls.Craft).KeyCode : If Not inString() Then GUIAction(UIEnum.CRAFT)
+                        Case PlayerHotkeys(HotbarKeys.Inventory).KeyCode : If Not inString() Then GUIAction(UIEnum.INVENTORY)
+                        Case PlayerHotkeys(HotbarKeys.Spells).KeyCode : If Not inString() Then GUIAction(UIEnum.SPELLS)
+                        Case PlayerHotkeys(HotbarKeys.Character).KeyCode : If Not inString() Then GUIAction(UIEnum.CHARACTER)
+                        Case PlayerHotkeys(HotbarKeys.Shop).KeyCode : If Not inString() Then Call SendCashShopUI(True)
+                        Case PlayerHotkeys(HotbarKeys.Party).KeyCode : If Not inString() Then GUIAction(UIEnum.PARTY)
+                        Case PlayerHotkeys(HotbarKeys.Quest).KeyCode : If Not inString() Then GUIAction(UIEnum.QUESTBOOK)
+                        Case PlayerHotkeys(HotbarKeys.Settings).KeyCode : If Not inString() Then GUIAction(UIEnum.OPTIONS)
+                        Case PlayerHotkeys(HotbarKeys.Bestiary).KeyCode : If Not inString() Then GUIAction(UIEnum.BESTIARY)
+                        Case PlayerHotkeys(HotbarKeys.Craft).KeyCode : If Not inString() Then GUIAction(UIEnum.CRAFT)
                         ' Pressed latches the key. Once it is set, further KeyDown events for this
                         ' key do nothing until Pressed is cleared, so holding the key toggles
                         ' emojis once.
-                        Case PlayerHotkeys(Controls.Emoji).KeyCode : If Not inString() And Not PlayerHotkeys(Controls.Emoji).Pressed Then ShowEmojis = Not ShowEmojis : PlayerHotkeys(Controls.Emoji).Pressed = True
-                        Case PlayerHotkeys(Controls.Achievements).KeyCode : If Not inString() Then GUIAction(UIEnum.ACHIEVEMENTS)
-                        Case PlayerHotkeys(Controls.ShopInventory).KeyCode : If Not inString() Then GUIAction(UIEnum.CASHINVENTORY)
-                        Case PlayerHotkeys(Controls.Newspaper).KeyCode
+                        Case PlayerHotkeys(HotbarKeys.Emoji).KeyCode : If Not inString() And Not PlayerHotkeys(HotbarKeys.Emoji).Pressed Then ShowEmojis = Not ShowEmojis : PlayerHotkeys(HotbarKeys.Emoji).Pressed = True
+                        Case PlayerHotkeys(HotbarKeys.Achievements).KeyCode : If Not inString() Then GUIAction(UIEnum.ACHIEVEMENTS)
+                        Case PlayerHotkeys(HotbarKeys.ShopInventory).KeyCode : If Not inString() Then GUIAction(UIEnum.CASHINVENTORY)
+                        Case PlayerHotkeys(HotbarKeys.Newspaper).KeyCode
                             If Not inString() Then
                                 If IsNothing(Newspaper.Cover.Texture) Then
                                     ' With no cover texture yet, the download starts on a separate
@@ -548,10 +548,10 @@ Module modInput
                             End If
                         ' Opens or toggles the world map when the window is already visible or the
                         ' current map belongs to a world above 0.
-                        Case PlayerHotkeys(Controls.Map).KeyCode : If Not inString() Then If GUIWindow(UIEnum.WORLDMAP).Visible Or MapAnimation(Player(MyIndex).GetMap()).World > 0 Then OpenWorldmap(World(MapAnimation(Player(MyIndex).GetMap()).World).Sprite)
-                        Case PlayerHotkeys(Controls.OnlinesPlayer).KeyCode : If Not inString() Then GUIAction(UIEnum.BUDDIES)
-                        Case PlayerHotkeys(Controls.Professions).KeyCode : If Not inString() Then GUIAction(UIEnum.PROFESSION)
-                        Case PlayerHotkeys(Controls.WikiHelp).KeyCode
+                        Case PlayerHotkeys(HotbarKeys.Map).KeyCode : If Not inString() Then If GUIWindow(UIEnum.WORLDMAP).Visible Or MapAnimation(Player(MyIndex).GetMap()).World > 0 Then OpenWorldmap(World(MapAnimation(Player(MyIndex).GetMap()).World).Sprite)
+                        Case PlayerHotkeys(HotbarKeys.OnlinesPlayer).KeyCode : If Not inString() Then GUIAction(UIEnum.BUDDIES)
+                        Case PlayerHotkeys(HotbarKeys.Professions).KeyCode : If Not inString() Then GUIAction(UIEnum.PROFESSION)
+                        Case PlayerHotkeys(HotbarKeys.WikiHelp).KeyCode
                             If Not inString() Then
                                 ' initUI runs on every press. IsInEsia then decides between the
                                 ' content guide and the help window.
@@ -564,7 +564,7 @@ Module modInput
                                 End If
                             End If
                             'Acciones
-                        Case PlayerHotkeys(Controls.ImmunitySkill).KeyCode
+                        Case PlayerHotkeys(HotbarKeys.ImmunitySkill).KeyCode
                             If Not inString() Then
                                 ' Each class has its own window for this key; classes not listed
                                 ' get nothing.
@@ -575,8 +575,8 @@ Module modInput
                                     Case ClassType.Ranger : GUIAction(UIEnum.ARROWS)
                                 End Select
                             End If
-                        Case PlayerHotkeys(Controls.Screenshot).KeyCode : TakeScreenshot()
-                        Case PlayerHotkeys(Controls.SwitchSolar).KeyCode
+                        Case PlayerHotkeys(HotbarKeys.Screenshot).KeyCode : TakeScreenshot()
+                        Case PlayerHotkeys(HotbarKeys.SwitchSolar).KeyCode
                             ' Only OnChat blocks this key; inString() is not checked.
                             If Not OnChat Then
                                 Select Case Player(MyIndex).GetClass()
@@ -591,8 +591,8 @@ Module modInput
                                     Case ClassType.Warrior
                                 End Select
                             End If
-                        Case PlayerHotkeys(Controls.LockTarget).KeyCode
-                            If Not inString() And Not PlayerHotkeys(Controls.LockTarget).Pressed And Player(MyIndex).IsAlive() Then
+                        Case PlayerHotkeys(HotbarKeys.LockTarget).KeyCode
+                            If Not inString() And Not PlayerHotkeys(HotbarKeys.LockTarget).Pressed And Player(MyIndex).IsAlive() Then
                                 ' A selection at or past the highest NPC index restarts the search
                                 ' from the beginning.
                                 If Not MyTargetSelected < MapNpc_HighIndex Then MyTargetSelected = 0
@@ -606,7 +606,7 @@ Module modInput
                                 For i = 1 To MapNpc_HighIndex
                                     With Npc(MapNpc(i).Num)
                                         If isInScreen(MapNpc(i).Pos, 0) Then
-                                            If IsInRange(5, Player(MyIndex).Pos.X, Player(MyIndex).Pos.Y, MapNpc(i).Pos.X, MapNpc(i).Pos.Y) And Not .behaviour = BehaviourType.Friendly Then
+                                            If IsInRange(5, Player(MyIndex).Pos.X, Player(MyIndex).Pos.Y, MapNpc(i).Pos.X, MapNpc(i).Pos.Y) And Not .behaviour = NpcRec.NpcBehaviour.friendly Then
                                                 If Not .bool(NpcBool.Hide) Or .bool(NpcBool.Guard) Then
                                                     If i > MyTargetSelected Then
                                                         x = i
@@ -629,13 +629,13 @@ Module modInput
 
                                 ' Latched like the emoji key, so a held key cycles through one
                                 ' target only.
-                                PlayerHotkeys(Controls.LockTarget).Pressed = True
+                                PlayerHotkeys(HotbarKeys.LockTarget).Pressed = True
                             End If
                         ' Latched so a held key turns the player once.
-                        Case PlayerHotkeys(Controls.MoveBack).KeyCode : If Not inString() And Not PlayerHotkeys(Controls.MoveBack).Pressed Then TurnAround() : PlayerHotkeys(Controls.MoveBack).Pressed = True
+                        Case PlayerHotkeys(HotbarKeys.MoveBack).KeyCode : If Not inString() And Not PlayerHotkeys(HotbarKeys.MoveBack).Pressed Then TurnAround() : PlayerHotkeys(HotbarKeys.MoveBack).Pressed = True
                         Case Keys.F5
                             ' Creator only, and never in demo mode.
-                            If Not ServerOption.Demo And GetPlayerAccess(MyIndex) = AdminType.Creator Then
+                            If Not ServerOption.Demo And GetPlayerAccess(MyIndex) = AccessLevel.Creator Then
                                 LoadMapRegion("")
                                 setPaperdollOrder()
                                 ClearSoundEngine()
@@ -661,7 +661,7 @@ Module modInput
                                 ' music player exists. In demo mode it also calls SendWarpMap(0)
                                 ' and resets the demo quest state.
                                 If Keys = Keys.Z Then
-                                    If GetPlayerAccess(MyIndex) = AdminType.Creator Then
+                                    If GetPlayerAccess(MyIndex) = AccessLevel.Creator Then
                                         If MapRegion(Map.Region).music.EndPoint > 0 Then
                                             If Not IsNothing(MusicPlayer) Then
                                                 LoadMapRegion("")
@@ -707,14 +707,14 @@ Module modInput
                     End Select
 
                     '// Acciones
-                    If KeyCode = PlayerHotkeys(Controls.Action).KeyCode Then ' Usamos o interactuamos con algo
+                    If KeyCode = PlayerHotkeys(HotbarKeys.Action).KeyCode Then ' Usamos o interactuamos con algo
                         ' The first KeyDown of the action key runs the get action once and latches
                         ' it. While the key stays down, repeated KeyDown events count
                         ' MultiLootTimer, and the 10th one tries CheckMapGetItem.
-                        If Not PlayerHotkeys(Controls.Action).Pressed Then
+                        If Not PlayerHotkeys(HotbarKeys.Action).Pressed Then
                             modUI_Joystick.KeyAction(HotbarKeys.ControlGet, False, True)
                             MultiLootTimer = 0
-                            PlayerHotkeys(Controls.Action).Pressed = True
+                            PlayerHotkeys(HotbarKeys.Action).Pressed = True
                         Else
                             MultiLootTimer += 1
 
@@ -928,7 +928,7 @@ Module modInput
                                 End If
                             End If
                         Case Keys.Insert
-                            showEditor(EditorType.Account)
+                            showEditor(EDITOR_ACCOUNT)
                         ' Tab moves to the next input box and wraps to 1, so box 0 is never
                         ' selected this way. Example: with four boxes the order is 1, 2, 3, 1.
                         Case Keys.Tab
@@ -1224,8 +1224,8 @@ Module modInput
                                         Case UIEnum.CUSTOMDIALOGUE : Input_CustomDialogue(button, 1) : Exit Sub
                                         Case 35 : If CompareClass(MyIndex, ClassType.Master) Then Input_ClassHab(button, 1) : Exit Sub
                                         Case 39 : Input_GameMenu(button, 1) : Exit Sub
-                                        Case UIEnum.DEATHMENU : DeathMenu_MouseDown() : Exit Sub
-                                        Case UIEnum.PVP : PVP_MouseDown() : Exit Sub
+                                        Case UIEnum.GUI_DEATH : DeathMenu_MouseDown() : Exit Sub
+                                        Case UIEnum.GUI_PVP : PVP_MouseDown() : Exit Sub
                                         Case 50 : If CompareClass(MyIndex, ClassType.Enchanter) Then Input_ClassHab(button, 1) : Exit Sub
                                         Case 52 : If CompareClass(MyIndex, ClassType.Ranger) Then Input_ClassHab(button, 1) : Exit Sub
                                         ' HOLYRAIN and ids 37, 44 and 49 are made current without
@@ -1318,7 +1318,7 @@ Module modInput
                                     ' ones only within range 4. Otherwise a message is shown and
                                     ' the click ends. Hidden NPCs that are not guards are passed
                                     ' over.
-                                    If Not .behaviour = BehaviourType.Friendly Or .bool(NpcBool.Guard) Or IsInRange(4, GetPlayerX(MyIndex), GetPlayerY(MyIndex), CurX, CurY) Then
+                                    If Not .behaviour = NpcRec.NpcBehaviour.friendly Or .bool(NpcBool.Guard) Or IsInRange(4, GetPlayerX(MyIndex), GetPlayerY(MyIndex), CurX, CurY) Then
                                         If Not .bool(NpcBool.Hide) Or .bool(NpcBool.Guard) Then
                                             PlayerSearch(New Vector2(CurX, CurY), i, 2, True)
                                             Exit Sub
@@ -1851,7 +1851,7 @@ Module modInput
                                     Case UIEnum.SPELLS : Input_Spell(button, 2) : mouseClicked = False
                                     Case UIEnum.OPTIONS : Input_Options(button, 2) : mouseClicked = False
                                     Case UIEnum.PARTY : Input_Party(button, 2) : mouseClicked = False
-                                    Case UIEnum.CARD : Input_Card(button, 2) : mouseClicked = False
+                                    Case UIEnum.BESTIARY : Input_Card(button, 2) : mouseClicked = False
                                     Case UIEnum.SHOP : Input_Shop(button, 2)
                                     Case UIEnum.CRAFT : Input_Crafting(button, 2) : mouseClicked = False
                                     Case UIEnum.QUESTBOOK : UI_QuestBook.MouseInput(button, 2, False) : mouseClicked = False
@@ -1868,8 +1868,8 @@ Module modInput
                                     Case UIEnum.CUSTOMDIALOGUE : Input_CustomDialogue(button, 2)
                                     Case UIEnum.CASHPOPUP : Input_CashShopPopUp(button, 2)
                                     Case UIEnum.RIGHTPLAYER : Input_RightPlayer(button, 2)
-                                    Case UIEnum.EVENTS : Input_MiniGames(button, 2)
-                                    Case UIEnum.EVENTRANKING : Input_Event(button, 2)
+                                    Case UIEnum.MINIGAMES : Input_MiniGames(button, 2)
+                                    Case UIEnum.EVENTS : Input_Event(button, 2)
                                     Case UIEnum.RANK : Input_Rank(button, 2)
                                     Case UIEnum.MASTER : Input_Master(button, 2) : mouseClicked = False
                                     Case UIEnum.ELEMENTS : Input_Elements(button, 2) : mouseClicked = False
@@ -1889,7 +1889,7 @@ Module modInput
                                     Case UIEnum.CONTENTGUIDE : mouseClicked = False : Input_ContentGuide(button, 2)
                                     Case UIEnum.PLAYERSTORE : mouseClicked = False : InputUI_PlayerStore(button, 2)
                                     Case UIEnum.DUNGEON : mouseClicked = False : inputUI_Dungeon(button, 2)
-                                    Case UIEnum.INTERFACESTRENGTH : mouseClicked = False : interfaceStrengthGameInstance.MouseUp(button)
+                                    Case UIEnum.STRENGTHGAME : mouseClicked = False : interfaceStrengthGameInstance.MouseUp(button)
                                     Case UIEnum.SPINNERWHEEL : mouseClicked = False : interfaceSpinnerWheelInstance.MouseUp(button)
                                 End Select
 
@@ -1913,9 +1913,9 @@ Module modInput
                                 Case 39 : Input_GameMenu(button, 2)
                                 Case UIEnum.HOTBAR : Input_Hotbar(button, 2) ' Hotbar
                                 Case UIEnum.CHAT : UI_Chat.MouseInput(button, 2, False)
-                                Case UIEnum.PVP : PVP_MouseUp()
+                                Case UIEnum.GUI_PVP : PVP_MouseUp()
                                 Case UIEnum.DIALOG : Input_Dialog(button, 2)
-                                Case UIEnum.DEATHMENU : DeathMenu_MouseUp()
+                                Case UIEnum.GUI_DEATH : DeathMenu_MouseUp()
                                 Case UIEnum.HOLYRAIN : Input_HolyRain(button, 2)
                             End Select
 
@@ -1936,7 +1936,7 @@ Module modInput
                         For i = 1 To MapNpc_HighIndex
                             With Npc(MapNpc(i).Num)
                                 If MapNpc(i).Pos.X = CurX And MapNpc(i).Pos.Y = CurY Then
-                                    If .behaviour = BehaviourType.Friendly And .bool(NpcBool.Trade) Then
+                                    If .behaviour = NpcRec.NpcBehaviour.friendly And .bool(NpcBool.Trade) Then
                                         If DragInvSlotNum > 0 Then
                                             gI = DragInvSlotNum
                                             itemNum = PlayerInv(gI).id
@@ -2289,7 +2289,7 @@ Module modInput
     End Sub
 
     Public Sub DeathMenu_MouseDown()
-        HandleMouseDownByWindow(UIEnum.DEATHMENU)
+        HandleMouseDownByWindow(UIEnum.GUI_DEATH)
     End Sub
     ''' <summary>
     ''' Scans the death menu buttons until one releases. The window's first button sends the
@@ -2298,9 +2298,9 @@ Module modInput
     Public Sub DeathMenu_MouseUp()
         Dim i As Long, pressed As Boolean
         For i = 1 To 50
-            Dim id As UShort = HandleMouseUpByWindow(UIEnum.DEATHMENU, i, pressed)
+            Dim id As UShort = HandleMouseUpByWindow(UIEnum.GUI_DEATH, i, pressed)
 
-            If id = GUIWindow(UIEnum.DEATHMENU).button(1) Then SendDeathType(DeathType.Hospital)
+            If id = GUIWindow(UIEnum.GUI_DEATH).button(1) Then SendDeathType(DeathType.Hospital)
 
 
             If pressed Then Exit For
@@ -2313,8 +2313,8 @@ Module modInput
     ''' </summary>
     Public Sub PVP_MouseDown()
         For i = 62 To 64
-            Dim pButtonLeft As Integer = GUIWindow(UIEnum.PVP).X + Buttons(i).X
-            Dim pButtonTop As Integer = GUIWindow(UIEnum.PVP).Y + Buttons(i).Y
+            Dim pButtonLeft As Integer = GUIWindow(UIEnum.GUI_PVP).X + Buttons(i).X
+            Dim pButtonTop As Integer = GUIWindow(UIEnum.GUI_PVP).Y + Buttons(i).Y
 
             If GlobalX >= pButtonLeft And GlobalX <= pButtonLeft + Buttons(i).Width And GlobalY >= pButtonTop And GlobalY <= pButtonTop + Buttons(i).Height Then
                 If Buttons(i).state = 0 Then Buttons(i).state = 2
@@ -2324,8 +2324,8 @@ Module modInput
     Public Sub PVP_MouseUp()
         For i = 62 To 64
 
-            Dim pButtonLeft As Integer = GUIWindow(UIEnum.PVP).X + Buttons(i).X
-            Dim pButtonTop As Integer = GUIWindow(UIEnum.PVP).Y + Buttons(i).Y
+            Dim pButtonLeft As Integer = GUIWindow(UIEnum.GUI_PVP).X + Buttons(i).X
+            Dim pButtonTop As Integer = GUIWindow(UIEnum.GUI_PVP).Y + Buttons(i).Y
 
             If GlobalX >= pButtonLeft And GlobalX <= pButtonLeft + Buttons(i).Width And GlobalY >= pButtonTop And GlobalY <= pButtonTop + Buttons(i).Height Then
                 ' The rival may use 62 and 63, and the other player only 64. The click sound plays

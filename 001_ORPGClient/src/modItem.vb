@@ -32,7 +32,7 @@ Module modItem
 
                 ' The stat array exists only for items with modificators. It always has six
                 ' entries, 0 to 5, and stays Nothing otherwise.
-                If Item(itemId).Int(Items.IntegerOptions.MaxModificators) > 0 Then
+                If Item(itemId).Int(MyItemInt.Enhancement) > 0 Then
                     ReDim .stat(5)
                     ' A passed itemStat with fewer than six entries throws, and the whole record
                     ' comes back as Nothing.

@@ -154,7 +154,7 @@ Module modJSON
             ' Only the last property of the root object is read. The Return inside the loop means
             ' only its first child becomes cards. Nothing is returned on a parse error or when
             ' there are no children.
-            For Each item In App.Last.Children
+            For Each item As JToken In App.Last.Children
 
                 For Each hijo As JToken In item.Children
                     Dim result As clsGameCard

@@ -10,6 +10,7 @@ Friend Module modLanguage
         PT = 2
 
         Count
+        lang_spanish = ES
     End Enum
 
     ''' <summary>
@@ -787,9 +788,23 @@ Friend Module modLanguage
         GUI_ITEMDESC_FOR
         LOG_KEY_HAVENO
         GUI_DIALOGUE_NOTFORYOURCLASS
+        Account_IllegalName
+        Account_MinLetter
+        Account_MaxLetter
+        error_NeedDownloadLauncher
+        Lvl
+        Developer
+        Mentor
+        LvlNum
+        Text_ChatLongerMsg
+        FriendChatUnkn
+        TextTradeFailText3
+        TextPartyTarget
+        ChatCmd
+        NotEquipped
 
         ''' <summary>
-        ''' Count is one past the last message ID (761 here) and is not itself a message.
+        ''' Count is one past the last message ID (775 here) and is not itself a message.
         ''' </summary>
         Count
     End Enum
@@ -917,7 +932,7 @@ Eng:
     ''' with {"Sword", "3"} gives "Got Sword x3". A Nothing Var leaves Text as it is, and any
     ''' exception returns Nothing.
     ''' </summary>
-    Public Function ReplaceText(ByVal Text As String, Optional ByVal Var() As String = Nothing) As String
+    Public Function ReplaceText(ByVal Text As String, ByVal ParamArray Var() As String) As String
         Try
 
             If Not IsNothing(Var) Then
@@ -936,9 +951,10 @@ Eng:
 
     ''' <summary>
     ''' Returns message ID from the chosen language with its placeholders filled. Returns Nothing
-    ''' for an ID outside 0 to 1000, an unloaded language or any exception.
+    ''' for an ID outside 0 to 1000, an unloaded language or any exception. The values may be of
+    ''' any type and are filled in as text.
     ''' </summary>
-    Public Function GetText(ID As Integer, Optional Var() As String = Nothing) As String
+    Public Function GetText(ID As Integer, ParamArray Var() As Object) As String
         Dim S As String
 
         Try
@@ -951,7 +967,7 @@ Eng:
 
             S = language(GetLanguage(ID)).Text(ID).Message
 
-            S = ReplaceText(S, Var)
+            S = ReplaceText(S, If(Var Is Nothing, Nothing, Array.ConvertAll(Var, Function(v) CStr(v))))
 
         Catch ex As Exception
             S = Nothing

@@ -4,6 +4,8 @@ Imports SFML.Graphics
 
 Public Module modPlayer
     Public PlayerBlocklist(50) As String                                            'lista de bloqueado
+    ' Highest friend slot: the buddy list packet carries entries 0 to 50.
+    Public Const MAX_FRIENDS As Integer = 50
     ''' <summary>
     ''' Declared with upper bound 49, so slots 0–49 exist.
     ''' </summary>
@@ -48,7 +50,7 @@ Public Module modPlayer
         ''' The same field order serves both directions, chosen by isSendingPacket, so it must match
         ''' the other side. Upgrade and weapon are not part of the packet.
         ''' </summary>
-        Sub Packet(ByRef buffer As ByteBuffer, ByVal isSendingPacket As Boolean)
+        Sub Packet(ByRef buffer As ByteBuffer, Optional ByVal isSendingPacket As Boolean = False)
             With buffer
                 .SPacket(Me.level, isSendingPacket)
                 .SPacket(Me.exp, isSendingPacket)
@@ -1806,7 +1808,7 @@ Public Module modPlayer
             PlayerInv(invSlot).value = itmValue
             ' Crafting requirements are refreshed when a stack size changes while the crafting
             ' window is open.
-            If GUIWindow(eGui.Crafting).Visible Then updateCraftingRequirements()
+            If GUIWindow(UIEnum.CRAFT).Visible Then updateCraftingRequirements()
         Catch ex As Exception
             GetExceptionInfo(ex, "")
             Exit Sub

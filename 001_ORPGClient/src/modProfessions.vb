@@ -80,8 +80,8 @@ Module modProfessions
 
             ' The frame is placed relative to the player's tile and draw offset, so it follows the
             ' player on screen.
-            x = ConvertMapX(GetPlayerX(MyIndex) * PicX) + Player(MyIndex).graphics.offset.x - 84
-            y = ConvertMapY(GetPlayerY(MyIndex) * PicY) + Player(MyIndex).graphics.offset.y - 96
+            x = ConvertMapX(GetPlayerX(MyIndex) * PIC_X) + Player(MyIndex).graphics.offset.x - 84
+            y = ConvertMapY(GetPlayerY(MyIndex) * PIC_Y) + Player(MyIndex).graphics.offset.y - 96
             RenderTexture(Tex_UI(99).graphic.texture, x, y, 0, 0, 206, 76, 206, 76, dfColor, GameWindow)
 
             Dim n As Integer = Player(MyIndex).GetEquipmentId(Equipment.Weapon)

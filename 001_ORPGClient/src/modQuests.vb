@@ -42,6 +42,10 @@ Module modQuests
         mannequin = 25      'Poner items en el Mannequin
         build = 26          'Construir una cosa
         fill = 27
+        IsItem = 28
+        ReadStory = 29
+        GuildJoin = 30
+        LevelgreaterX = level
     End Enum
 
     ''' <summary>

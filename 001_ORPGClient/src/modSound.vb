@@ -146,7 +146,7 @@ Module modSound
     ''' <summary>
     ''' Slots past the end of MapSounds are ignored without error.
     ''' </summary>
-    Public Sub CreateMapSound(SoundNum As Integer, SoundHandle As String, X As Integer, Y As Integer, Tick As Long, delayTime As Long, Optional Loopeable As Boolean = False, Optional Destroy As Boolean = False)
+    Public Sub CreateMapSound(SoundNum As Integer, SoundHandle As String, X As Integer, Y As Integer, Optional Tick As Long = 0, Optional delayTime As Long = 0, Optional Loopeable As Boolean = False, Optional Destroy As Boolean = False)
 
         If SoundNum > MapSounds.Length - 1 Then Exit Sub
 
@@ -261,7 +261,7 @@ Module modSound
 
             ' Slots 1 to 255 are scanned for an empty or stopped sound. When all are busy, nothing
             ' plays.
-            For Sonido = 1 To UByte.MaxValue
+            For Sonido = 1 To Byte.MaxValue
 
                 If Sound(Sonido) Is Nothing Then
                     SoundIndex = Sonido
@@ -274,7 +274,7 @@ Module modSound
                 End If
 
                 '// No more available
-                If Sonido = UByte.MaxValue Then Exit Function
+                If Sonido = Byte.MaxValue Then Exit Function
             Next
 
             '// Make it here

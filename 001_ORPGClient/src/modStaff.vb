@@ -317,7 +317,7 @@ Module modStaff
 
             .cmbArtType.SelectedIndex = 0
             ' The sprite picker is capped at the number of item graphics loaded.
-            .numArtSprite.Maximum = GraphicFiles(GraphicType.Item).Max
+            .numArtSprite.Maximum = GraphicFiles(MyTexture.item).Max
             .Text = $"Editor de Arte - #{.numArtSprite.Value}"
 
         End With

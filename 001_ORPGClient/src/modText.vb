@@ -64,15 +64,15 @@ Module modText
                     Return Nothing
                 End If
 
-                res.x = ConvertMapX(.Pos.x * PicX) + .GetOffset.x + 16 - GetFontWidth(text) / 2
+                res.x = ConvertMapX(.Pos.x * PIC_X) + .GetOffset.x + 16 - GetFontWidth(text) / 2
                 ' Sprite 0, or one past GraphicFiles(2).Max, uses a fixed 16 px above the tile.
                 ' Otherwise the text rises by a quarter of the body texture height minus 16.
                 If .GetSprite = 0 OrElse .GetSprite > GraphicFiles(2).Max Then
-                    res.y = ConvertMapY(.Pos.y * PicY) + Player(playerIndex).GetOffset.y - 16
+                    res.y = ConvertMapY(.Pos.y * PIC_Y) + Player(playerIndex).GetOffset.y - 16
                 Else
                     'There is sprite male and female
                     'Temporal patch for aligning the player name
-                    res.y = ConvertMapY(.Pos.y * PicY) + .GetOffset.y - (Tex_Player(.GetSprite).body.Size.Y / 4) + 16
+                    res.y = ConvertMapY(.Pos.y * PIC_Y) + .GetOffset.y - (Tex_Player(.GetSprite).body.Size.Y / 4) + 16
                 End If
             Catch ex As NullReferenceException
                 'Null ref exception drawing name (probably pos or offset is nothing)
@@ -153,8 +153,8 @@ Module modText
                     With Player(MyTarget)
                         ' The target marker uses graphics.offset and sits 80 px above the tile,
                         ' independent of the name position.
-                        align.x = ConvertMapX(.Pos.x * PicX) + .graphics.offset.x
-                        align.y = ConvertMapY(.Pos.y * PicY) + .graphics.offset.y - 80
+                        align.x = ConvertMapX(.Pos.x * PIC_X) + .graphics.offset.x
+                        align.y = ConvertMapY(.Pos.y * PIC_Y) + .graphics.offset.y - 80
                     End With
 
                     DrawTarget(align.x - 3, align.y - 1)
@@ -291,20 +291,20 @@ Module modText
                 'Pos missing?
                 If IsNothing(.Pos) Then Return align
 
-                align.x = AlignCenter(npcName, ConvertMapX(.Pos.x * PicX) + .XOffset + 16, 1)
+                align.x = AlignCenter(npcName, ConvertMapX(.Pos.x * PIC_X) + .XOffset + 16, 1)
 
                 ' Graphic 0 or one past GraphicFiles(4).Max sits 16 px above the tile. "Animated"
                 ' NPCs rise by the full texture height minus 24; others rise by a quarter of it
                 ' minus 16.
                 If graph = 0 Or graph > GraphicFiles(4).Max Then
-                    align.y = ConvertMapY(.Pos.y * PicY) + .YOffset - 16
+                    align.y = ConvertMapY(.Pos.y * PIC_Y) + .YOffset - 16
                 Else
 
                     Select Case Npc(npcId).AttackSay
                         Case "Animated"
-                            align.y = ConvertMapY(.Pos.y * PicY) + .YOffset - Tex_Npc(Npc(npcId).int(1)).Size.Y + 24
+                            align.y = ConvertMapY(.Pos.y * PIC_Y) + .YOffset - Tex_Npc(Npc(npcId).int(1)).Size.Y + 24
                         Case Else
-                            align.y = ConvertMapY(.Pos.y * PicY) + .YOffset - (Tex_Npc(Npc(npcId).int(1)).Size.Y / 4) + 16
+                            align.y = ConvertMapY(.Pos.y * PIC_Y) + .YOffset - (Tex_Npc(Npc(npcId).int(1)).Size.Y / 4) + 16
                     End Select
 
                 End If
@@ -351,7 +351,7 @@ Module modText
             Dim texteColor As SFML.Graphics.Color
             Dim npcName As String
             Select Case Npc(npcId).behaviour
-                Case BehaviourType.Dummy, BehaviourType.TeleportFollow
+                Case NpcRec.NpcBehaviour.totem, NpcRec.NpcBehaviour.follower
                     texteColor = getColor.Yellow
                 Case Else
                     texteColor = dfColor
@@ -370,7 +370,7 @@ Module modText
                 Dim levelString = GetText(Lang.LvlNum, {CStr(Npc(npcId).int(4))})
                 ' The level shows only for Friendly or AttackOnSight NPCs, or when bool(23) is
                 ' set, and only when int(4) is above 0.
-                If Not (Npc(npcId).behaviour <> BehaviourType.Friendly AndAlso Npc(npcId).behaviour <> BehaviourType.AttackOnSight) OrElse Npc(npcId).bool(23) Then
+                If Not (Npc(npcId).behaviour <> NpcRec.NpcBehaviour.friendly AndAlso Npc(npcId).behaviour <> NpcRec.NpcBehaviour.aggressive) OrElse Npc(npcId).bool(23) Then
                     'The lvl...
                     If Npc(npcId).int(4) > 0 Then
                         ' Centres the size-8 level over the name. With a 60 px name and a 30 px
@@ -386,7 +386,7 @@ Module modText
             Try
                 With MapNpc(npcIndex)
                     ' x stays 0 when Pos is missing, so icons then draw at screen x 0.
-                    If Not IsNothing(.Pos) Then x = ConvertMapX(.Pos.x * PicX) + .XOffset
+                    If Not IsNothing(.Pos) Then x = ConvertMapX(.Pos.x * PIC_X) + .XOffset
                 End With
             Catch ex As NullReferenceException
             End Try
@@ -424,7 +424,7 @@ Module modText
 
                         If hasTheLevel Then
 
-                            Dim questStatus As Integer = PlayerQuest(playerQuestSlot).Status
+                            Dim slotStatus As Integer = PlayerQuest(playerQuestSlot).Status
 
                             count += 1
 
@@ -433,14 +433,14 @@ Module modText
                             ' y3 ends on the last eligible slot that is available, unlocked, or
                             ' completed and repeatable. A slot whose current task is already met
                             ' wins at once and ends the scan.
-                            If questStatus = QuestState.Available Or questStatus = QuestState.Unlocked Then
+                            If slotStatus = QuestStatus.Available Or slotStatus = QuestStatus.Unlocked Then
                                 y3 = c
                             End If
 
                             With PlayerQuest(playerQuestSlot)
 
                                 'Is repeatable
-                                If questStatus = QuestState.Completed And Quest(.QuestNum).Repeat Then y3 = c
+                                If slotStatus = QuestStatus.Completed And Quest(.QuestNum).Repeat Then y3 = c
 
                                 Select Case Quest(.QuestNum).Task(.ActualTask).order
                                     Case QuestTaskType.LevelgreaterX 'Level
@@ -553,7 +553,7 @@ Module modText
                         Select Case newStatus
                             ' Available quests use the type's offer icon, or 7 for repeatable
                             ' non-legendary ones.
-                            Case QuestState.Available, QuestState.Unlocked
+                            Case QuestStatus.Available, QuestStatus.Unlocked
 
                                 questNum = Npc(npcId).QuestList(y3)
 
@@ -575,7 +575,7 @@ Module modText
 
                                 End If
 
-                            Case QuestState.Started
+                            Case QuestStatus.Started
 
                                 With PlayerQuest(playerQuestSlot)
 
@@ -610,7 +610,7 @@ Module modText
 
                                 End With
 
-                            Case QuestState.Completed
+                            Case QuestStatus.Completed
 
                                 If Quest(Npc(npcId).QuestList(y3)).Repeat Then
                                     icon = IIf(Quest(Npc(npcId).QuestList(y3)).Type = QuestType.Legendary, 11, 7)
@@ -680,7 +680,7 @@ Module modText
                     If Not IsNothing(.Pos) Then
                         ' The target marker draws only while the NPC's tile is on screen.
                         If isInScreen(New Vector2(.Pos.x, .Pos.y)) Then
-                            DrawTarget(ConvertMapX(.Pos.x * PicX) + .XOffset - 3, align.y - 16 - 4)
+                            DrawTarget(ConvertMapX(.Pos.x * PIC_X) + .XOffset - 3, align.y - 16 - 4)
                         End If
                     End If
                 End With
@@ -692,7 +692,7 @@ Module modText
                     ' Tracking shows only when this NPC is not the current target. Dummy NPCs use
                     ' animation 3 below level 3 and 4 from then on, raised 48 px instead of 16
                     ' when questIcon is above 0.
-                    If Npc(npcId).behaviour = BehaviourType.Dummy Then
+                    If Npc(npcId).behaviour = NpcRec.NpcBehaviour.totem Then
                         DrawMapAnimation(IIf(Player(MyIndex).GetLevel < 3, 3, 4), 0, New Vector2(x - 16, align.y - 32 - IIf(MapNpc(npcIndex).questIcon > 0, 48, 16)), 15)
                     Else
                         DrawMapAnimation(IIf(Player(MyIndex).GetLevel < 3 And TrackNpc <> 32, 2, 4), 0, New Vector2(x - 16, (align.y - 32) - 16), 15)
@@ -1113,7 +1113,7 @@ Module modText
             If ServerOption.Demo Then
                 .dY = ScreenHeight - 8
             Else
-                .dY = ScreenHeight - (GUIWindow(eGUI.Chat).Height + 5)
+                .dY = ScreenHeight - (GUIWindow(UIEnum.CHAT).Height + 5)
             End If
             .Transparent = 255
         End With
@@ -1128,7 +1128,7 @@ Module modText
 
             Dim Align As Vector2
 
-            Align = New Vector2(3, getScreenPositionY(eGUI.Chat, 0, False) + (GUIWindow(1).Height - 34 - (Max_ChatLines * (ChatTextHeight + 6) + 4)))
+            Align = New Vector2(3, getScreenPositionY(UIEnum.CHAT, 0, False) + (GUIWindow(1).Height - 34 - (Max_ChatLines * (ChatTextHeight + 6) + 4)))
             ' Slots stack upward above the chat area, one chat line height plus 1 px apiece.
             Align.y += -(Index * (GetChatFontSize() + 1) + 6)
 
@@ -1217,7 +1217,7 @@ Module modText
 
             ' When the RightLog window zooms, window 2's position is divided by ScreenZoom to fit
             ' the zoomed view.
-            If GUIWindow(eGUI.RightLog).Zoom Then
+            If GUIWindow(UIEnum.HOTBAR).Zoom Then
                 sx /= ScreenZoom
                 sy /= ScreenZoom
             End If
@@ -1240,7 +1240,7 @@ Module modText
                 ' window, or 26 px when in a party without it.
                 alignP.y += -Index * 44
 
-                If GUIWindow(eGUI.PartyActive).Visible Then
+                If GUIWindow(UIEnum.PARTY).Visible Then
                     alignP.y -= 128
 
                 ElseIf Party.Leader > 0 Then

@@ -408,7 +408,7 @@ Module modUI_Shop
     ''' </summary>
     Public Sub Close_Shop(Optional ShopBool As Boolean = True)
         If ShopBool Then Send_CloseShop(True, True)
-        UI.UI_Currency.Close()
+        modUI.UI_Currency.Close()
         If GUIWindow(64).Visible Then Close_Forge(False, True)
         If GUIWindow(12).Visible Then GUIAction(UIEnum.SHOP, True, False)
         InShop = 0
@@ -658,7 +658,7 @@ Module modUI_Shop
                     End If
 
                     '
-                    Call UI.UI_Currency.Open(10, invSlot, False)
+                    Call modUI.UI_Currency.Open(10, invSlot, False)
 
                 Case Else
                     '  
@@ -684,7 +684,7 @@ Module modUI_Shop
                     End If
 
                     ' Item Price OK!
-                    UI.UI_Currency.Open(2, invSlot, False)
+                    modUI.UI_Currency.Open(2, invSlot, False)
             End Select
         Catch ex As Exception
             GetExceptionInfo(ex, "", False)

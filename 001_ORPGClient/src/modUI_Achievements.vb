@@ -65,7 +65,7 @@ Module modUI_Achievements
                 Icon = Awards(i).Level(1).Icon
                 ' Awards without a valid icon get no drawing at all, but their slot position is
                 ' still reserved because position comes from i.
-                If Icon > 0 And Icon <= GraphicFiles(FileIndex.Achievement_Index).Max Then
+                If Icon > 0 And Icon <= GraphicFiles(MyTexture.Award).Max Then
                     ' k = i - EnumIndex gives the slot on this page (0 to 11). The row is k \ 2
                     ' and the column is k Mod 2. For example, i = 27 on page 3 gives k = 2, which
                     ' is row 1, column 0, an offset of 60 down and 0 across.
@@ -73,21 +73,21 @@ Module modUI_Achievements
                     TempX = tmpBox.X + AwardLeft + 275 * ((i - (EnumIndex - 1) - 1) Mod AwardColumns)
 
                     ' The index suffix appears only for admins with debug enabled.
-                    DrawFonte($"{GetAwardName(i)}{IIf(NotAdmin() = False And Options.Debug = True, $" #{i}", Nothing)}", ColorRGBA(90, 20, 77, 255), TempX + 54, TempY - 11, FontIDEnum.light_normal, GameWindow, False, 3, 0, 0, 1.0F)
-                    DrawFonte(GetAwardDesc(Awards(i).Desc), ColorRGBA(0, 0, 0, 255), TempX + 54, TempY + 6, FontIDEnum.light_normal, GameWindow, False, 3, 10, 120, 1.0F)
+                    DrawFonte($"{GetAwardName(i)}{IIf(NotAdmin() = False And Options.Debug = True, $" #{i}", Nothing)}", ColorRGBA(90, 20, 77, 255), TempX + 54, TempY - 11, FontType.light_normal, GameWindow, False, 3, 0, 0, 1.0F)
+                    DrawFonte(GetAwardDesc(Awards(i).Desc), ColorRGBA(0, 0, 0, 255), TempX + 54, TempY + 6, FontType.light_normal, GameWindow, False, 3, 10, 120, 1.0F)
                     ' The favourite mark is full colour for favourites and black otherwise.
-                    RenderTexture(Tex_Misc(Texture.Menu), TempX + 219, TempY - 9, 51, 0, 14, 14, 17, 17, CType(IIf(PlayerFavAwards(i), dfColor, ColorRGBA(0, 0, 0, 255)), SFML.Graphics.Color), GameWindow, 0, False, False, 0, False, Flip.Normal)
+                    RenderTexture(Tex_Misc(Icons.Menu), TempX + 219, TempY - 9, 51, 0, 14, 14, 17, 17, CType(IIf(PlayerFavAwards(i), dfColor, ColorRGBA(0, 0, 0, 255)), SFML.Graphics.Color), GameWindow, 0, False, False, 0, False, Flip.Normal)
                     ' Completion needs the last level and a count exactly equal to its
                     ' requirement, while favouriting below accepts a count at or above it.
                     If PlayerAwards(i).Level = Awards(i).LevelCount And PlayerAwards(i).Count = Awards(i).Level(Awards(i).LevelCount).Required Then
                         RenderTexture(Tex_Awards(Icon), TempX, TempY, 0, 0, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
-                        RenderTexture(Tex_Misc(Texture.Menu), TempX + 24, TempY - 6, 36, 0, 13, 17, 13, 17, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                        RenderTexture(Tex_Misc(Icons.Menu), TempX + 24, TempY - 6, 36, 0, 13, 17, 13, 17, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                         DateSplit = Split(PlayerAwards(i).GetDate, "/")
                         ' Dates are drawn only when they contain at least one "/". Each part goes
                         ' on its own line, 10 pixels apart.
                         If UBound(DateSplit) > 0 Then
                             For Index = 0 To UBound(DateSplit)
-                                DrawFonte(DateSplit(Index), ColorRGBA(0, 0, 0, 255), TempX + 207, TempY + 6 + (Index * 10), FontIDEnum.light_normal, GameWindow, False, 3, 0, 0, 1.0F)
+                                DrawFonte(DateSplit(Index), ColorRGBA(0, 0, 0, 255), TempX + 207, TempY + 6 + (Index * 10), FontType.light_normal, GameWindow, False, 3, 0, 0, 1.0F)
                             Next
                         End If
 
@@ -98,10 +98,10 @@ Module modUI_Achievements
                         If IsTriggerBox(New Vector2(GlobalX, GlobalY), posBox, New Vector2(32 * ScreenZoom, 32 * ScreenZoom), False) Then
                             If PlayerFavAwards(i) Then
                                 RenderTexture(Tex_Awards(Icon), TempX, TempY, 0, 0, 32, 32, 32, 32, ColorRGBA(255, 0, 0, 150), GameWindow, 0, False, False, 0, False, Flip.Normal)
-                                RenderTexture(Tex_UI(UIEnum.PROFILE).graphic.texture, TempX + 8, TempY + 8, 16, 0, 16, 16, 16, 16, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                                RenderTexture(Tex_UI(UITexture.PROFILE).graphic.texture, TempX + 8, TempY + 8, 16, 0, 16, 16, 16, 16, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                             Else
                                 RenderTexture(Tex_Awards(Icon), TempX, TempY, 0, 0, 32, 32, 32, 32, ColorRGBA(244, 239, 0, 150), GameWindow, 0, False, False, 0, False, Flip.Normal)
-                                RenderTexture(Tex_Misc(Texture.Menu), TempX + 8, TempY + 8, 187, 0, 16, 16, 16, 16, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                                RenderTexture(Tex_Misc(Icons.Menu), TempX + 8, TempY + 8, 187, 0, 16, 16, 16, 16, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                             End If
                         End If
 
@@ -109,7 +109,7 @@ Module modUI_Achievements
                         ' Blocked awards show a lock overlay and get no progress text.
                         If Awards(i).Blocked Then
                             RenderTexture(Tex_Awards(Icon), TempX, TempY, 0, 0, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
-                            RenderTexture(Tex_UI(UIEnum.ACHIEVEMENTS_BLOCKED).graphic.texture, TempX, TempY, 0, 0, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                            RenderTexture(Tex_UI(UITexture.ACHIEVEMENTS_BLOCKED).graphic.texture, TempX, TempY, 0, 0, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                         Else
                             RenderTexture(Tex_Awards(Icon), TempX, TempY, 0, 0, 32, 32, 32, 32, ColorRGBA(255, 0, 0, 255), GameWindow, 0, False, False, 0, False, Flip.Normal)
                             If PlayerAwards(i).Count > 0 Then
@@ -141,7 +141,7 @@ Module modUI_Achievements
                                     Case 3
                                         tempValue1 = 36
                                 End Select
-                                RenderTexture(Tex_Misc(Texture.Menu), TempX + 24, TempY - 6, tempValue1, 0, 13, 17, 13, 17, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                                RenderTexture(Tex_Misc(Icons.Menu), TempX + 24, TempY - 6, tempValue1, 0, 13, 17, 13, 17, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                             End If
                         End If
                     End If
@@ -158,18 +158,18 @@ Module modUI_Achievements
                             ' Level is 0 here, so the requirement comes from Level(0).
                             Text = $"0/{Awards(i).Level(PlayerAwards(i).Level).Required}"
                         End If
-                        DrawFonte(Text, dfColor, AlignCenter(Text, TempX + 19, 8), TempY + 20, FontIDEnum.light_normal, GameWindow, False, 8, 0, 0, 1.0F)
+                        DrawFonte(Text, dfColor, AlignCenter(Text, TempX + 19, 8), TempY + 20, FontType.light_normal, GameWindow, False, 8, 0, 0, 1.0F)
                     End If
                 End If
             Next
 
-            DrawFonte(AwardPage.ToString, dfColor, tmpBox.X + 282, tmpBox.Y + 408, FontIDEnum.light_normal, GameWindow, False, 1, 0, 0, 1.0F)
-            DrawFonte($"{PlayerMaxAwards}/255", ColorRGBA(90, 20, 77, 255), AlignCenter($"{PlayerMaxAwards}/255", tmpBox.X + 56, 3), tmpBox.Y + 408, FontIDEnum.light_normal, GameWindow, False, 3, 0, 0, 1.0F)
-            DrawFonte($"AP: {Player(MyIndex).GetAchievementPoints()}", ColorRGBA(90, 20, 77, 255), AlignCenter($"AP: {Player(MyIndex).GetAchievementPoints()}", tmpBox.X + 124, 3), tmpBox.Y + 408, FontIDEnum.light_normal, GameWindow, False, 3, 0, 0, 1.0F)
+            DrawFonte(AwardPage.ToString, dfColor, tmpBox.X + 282, tmpBox.Y + 408, FontType.light_normal, GameWindow, False, 1, 0, 0, 1.0F)
+            DrawFonte($"{PlayerMaxAwards}/255", ColorRGBA(90, 20, 77, 255), AlignCenter($"{PlayerMaxAwards}/255", tmpBox.X + 56, 3), tmpBox.Y + 408, FontType.light_normal, GameWindow, False, 3, 0, 0, 1.0F)
+            DrawFonte($"AP: {Player(MyIndex).GetAchievementPoints()}", ColorRGBA(90, 20, 77, 255), AlignCenter($"AP: {Player(MyIndex).GetAchievementPoints()}", tmpBox.X + 124, 3), tmpBox.Y + 408, FontType.light_normal, GameWindow, False, 3, 0, 0, 1.0F)
 
             If SelectedAwardSlot = 255 Then
                 Start = PlayerAwards(SelectedAwardSlot).Level
-                RenderTexture(Tex_UI(UIEnum.ACHIEVEMENTS_INFO).graphic.texture, tmpBox.X + Tex_UI(tmpPic).graphic.texture.Size.X + 2, tmpBox.Y + 10, 0, 0, Tex_UI(UIEnum.ACHIEVEMENTS_INFO).graphic.texture.Size.X, Tex_UI(UIEnum.ACHIEVEMENTS_INFO).graphic.texture.Size.Y, Tex_UI(UIEnum.ACHIEVEMENTS_INFO).graphic.texture.Size.X, Tex_UI(UIEnum.ACHIEVEMENTS_INFO).graphic.texture.Size.Y, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                RenderTexture(Tex_UI(UITexture.ACHIEVEMENTS_INFO).graphic.texture, tmpBox.X + Tex_UI(tmpPic).graphic.texture.Size.X + 2, tmpBox.Y + 10, 0, 0, Tex_UI(UITexture.ACHIEVEMENTS_INFO).graphic.texture.Size.X, Tex_UI(UITexture.ACHIEVEMENTS_INFO).graphic.texture.Size.Y, Tex_UI(UITexture.ACHIEVEMENTS_INFO).graphic.texture.Size.X, Tex_UI(UITexture.ACHIEVEMENTS_INFO).graphic.texture.Size.Y, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                 RenderTexture(Tex_Awards(Awards(SelectedAwardSlot).Level(Start).Icon), tmpBox.X + Tex_UI(tmpPic).graphic.texture.Size.X + 11, tmpBox.Y + 37, 0, 0, 64, 64, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                 DrawText(1, Awards(SelectedAwardSlot).Name, New Vector2(tmpBox.X + Tex_UI(tmpPic).graphic.texture.Size.X + 8, tmpBox.Y + 12), dfColor, GameWindow, 0, 0, 13)
                 If PlayerAwards(SelectedAwardSlot).Level > 0 Then
@@ -177,7 +177,7 @@ Module modUI_Achievements
                 Else
                     Text = "0/" & Awards(SelectedAwardSlot).Level(Start).Required
                 End If
-                DrawFonte(Text, dfColor, tmpBox.X + Tex_UI(tmpPic).graphic.texture.Size.X + AlignCenter(Text, 44, 1), tmpBox.Y + 90, FontIDEnum.light_normal, GameWindow, False, 1, 0, 0, 1.0F)
+                DrawFonte(Text, dfColor, tmpBox.X + Tex_UI(tmpPic).graphic.texture.Size.X + AlignCenter(Text, 44, 1), tmpBox.Y + 90, FontType.light_normal, GameWindow, False, 1, 0, 0, 1.0F)
 
                 If PlayerAwards(SelectedAwardSlot).Count > 0 Then
                     If PlayerAwards(SelectedAwardSlot).Count = Awards(SelectedAwardSlot).Level(Start).Required Then

@@ -24,14 +24,14 @@ Module modUI_Bank
 
         End If
 
-        Image = GUIWindow(GUIWindowType.Bank).Pic
-        dX = GUIWindow(GUIWindowType.Bank).Width
-        dY = GUIWindow(GUIWindowType.Bank).Height
+        Image = GUIWindow(UIEnum.BANK).Pic
+        dX = GUIWindow(UIEnum.BANK).Width
+        dY = GUIWindow(UIEnum.BANK).Height
         Dim sText As String
 
         ' draw window
-        Dim winX As Integer = getScreenPositionX(GUIWindowType.Bank)
-        Dim winY As Integer = getScreenPositionY(GUIWindowType.Bank)
+        Dim winX As Integer = getScreenPositionX(UIEnum.BANK)
+        Dim winY As Integer = getScreenPositionY(UIEnum.BANK)
         RenderTexture(Tex_UI(Image).graphic.texture, winX, winY, 0, 0, dX, dY, dX, dY)
 
         DrawUITitle(UIEnum.BANK, New Vector2(winX + 6, winY), Lang.Custom)
@@ -88,9 +88,9 @@ Module modUI_Bank
         Dim itemNum As UInt16
         Dim i As UInt16
 
-        If Not GUIWindow(GUIWindowType.Bank).Visible Then Exit Sub
+        If Not GUIWindow(UIEnum.BANK).Visible Then Exit Sub
         ' Tooltips appear only when the bank is the window that took the last click.
-        If ClickOnGUI <> GUIWindowType.Bank Then Exit Sub
+        If ClickOnGUI <> UIEnum.BANK Then Exit Sub
 
         i = IsBankItem(GlobalX, GlobalY, False)
 
@@ -126,16 +126,16 @@ Module modUI_Bank
                 If (emptySlot = False) Then
                     ' Unless emptySlot is True, slots with no valid item are skipped, so hovering
                     ' over them returns 0.
-                    If GetPlayerBankItem(i).id <= 0 Or GetPlayerBankItem(i).id > MAX_ITEM Then
+                    If GetPlayerBankItem(i).id <= 0 Or GetPlayerBankItem(i).id > MAX_ITEMS Then
                         hanno = True
                     End If
                 End If
 
                 If hanno = False Then
-                    .top = getScreenPositionY(GUIWindowType.Bank) + BankTop + ((i - (Begin_ - 1) - 1) \ BankColumns) * (32 + BankOffsetY)
+                    .top = getScreenPositionY(UIEnum.BANK) + BankTop + ((i - (Begin_ - 1) - 1) \ BankColumns) * (32 + BankOffsetY)
                     .bottom = .top + PIC_Y
 
-                    .left = getScreenPositionX(GUIWindowType.Bank) + BankLeft + (((i - (Begin_ - 1) - 1) Mod BankColumns) * (32 + BankOffsetX))
+                    .left = getScreenPositionX(UIEnum.BANK) + BankLeft + (((i - (Begin_ - 1) - 1) Mod BankColumns) * (32 + BankOffsetX))
                     .right = .left + PIC_X
 
                     ' Check inventory slot
@@ -168,7 +168,7 @@ Module modUI_Bank
             ' Make sure they aren't trying to do something
             If InShop > 0 Or InTrade Or InForge > 0 Or inString() Then Exit Sub
 
-            If NotValid(SelectedInvSlot, IIf(isCashItem, CASH_INVENTORY_SLOTS, MAX_INV)) Then
+            If NotValid(SelectedInvSlot, IIf(isCashItem, MAX_CASHINV, MAX_INV)) Then
                 Exit Sub
             End If
 
@@ -198,7 +198,7 @@ Module modUI_Bank
         Dim bankNum = GetPlayerBankItem(SelectedBankSlot).id
         Dim bankValue As Integer = GetBankItemValue(SelectedBankSlot)
 
-        If bankNum = 0 Or bankNum > MAX_ITEM Then
+        If bankNum = 0 Or bankNum > MAX_ITEMS Then
             Exit Sub
         End If
 
@@ -206,7 +206,7 @@ Module modUI_Bank
         If SelectedBankSlot = 0 And InShop > 0 And Not InTrade Then Exit Sub
 
         ' Withdrawing is blocked while the item properties window is open.
-        If GUIWindow(GUIWindowType.ItemProperties).Visible Then
+        If GUIWindow(UIEnum.GUI_DESCRIPTION).Visible Then
             Exit Sub
         End If
 
@@ -250,18 +250,18 @@ Module modUI_Bank
         End If
 
         Select Case Handle
-            Case MOUSE_DOWN
+            Case HANDLE_MOUSE_DOWN
                 ' A True result means the window consumed the press, for example by starting a
                 ' drag.
-                If HandleMouseDownByWindow(GUIWindowType.Bank, 50, 0) Then
+                If HandleMouseDownByWindow(UIEnum.BANK, 50, 0) Then
                     Exit Sub
                 End If
 
                 i = IsBankItem(GlobalX, GlobalY, False)
 
                 Select Case myButton
-                    Case MouseButton.Left
-                        If Handle = MOUSE_DOWN Then
+                    Case MOUSE.Left
+                        If Handle = HANDLE_MOUSE_DOWN Then
                             If i > 0 Then
                                 ' Exit out if needed
                                 If InTrade Then Exit Sub
@@ -275,29 +275,29 @@ Module modUI_Bank
                 End Select
 
 
-            Case MOUSE_UP
+            Case HANDLE_MOUSE_UP
 
                 If InTrade OrElse InShop > 0 Then Exit Sub
                 If Input_CloseButton(UIEnum.BANK, True) Then Exit Sub
 
                 Select Case myButton
-                    Case MouseButton.Left
+                    Case MOUSE.Left
                         For i = 1 To 50
 
-                            tempIndex = HandleMouseUpByWindow(GUIWindowType.Bank, i, resetButton)
+                            tempIndex = HandleMouseUpByWindow(UIEnum.BANK, i, resetButton)
                             Select Case tempIndex
 
-                                Case GUIWindow(GUIWindowType.Bank).button(1)
+                                Case GUIWindow(UIEnum.BANK).button(1)
 
                                     TryDepositItem(SelectedInvType)
 
 
-                                Case GUIWindow(GUIWindowType.Bank).button(2)
+                                Case GUIWindow(UIEnum.BANK).button(2)
 
                                     TryWithdrawItem()
 
                                     ' Pages buttons
-                                Case GUIWindow(GUIWindowType.Bank).button(3) To GUIWindow(GUIWindowType.Bank).button(7)
+                                Case GUIWindow(UIEnum.BANK).button(3) To GUIWindow(UIEnum.BANK).button(7)
                                     ' Only pages whose first slot plus 8 stays within 296 are
                                     ' accepted. For example, tempIndex 332 through 335 give 8, 88,
                                     ' 168 and 248 and switch to pages 1 to 4, while 336 gives 328
@@ -316,11 +316,11 @@ Module modUI_Bank
                 ' Reset drag icon incase of glitch
                 DragInvSlotNum = 0
 
-            Case MOUSE_MOVE
+            Case HANDLE_MOUSE_MOVE
 
-            Case MOUSE_DOUBLE
+            Case HANDLE_MOUSE_DOBLECLICK
                 Select Case myButton
-                    Case MouseButton.Left
+                    Case MOUSE.Left
                         i = IsBankItem(GlobalX, GlobalY, False)
 
                         If i > 0 Then

@@ -22,7 +22,7 @@ Module modUI_Buddies
         width = Size.x
         height = Size.y
 
-        RenderTexture(Tex_UI(GUIWindow(EnumGUIWindow.GUI_PRIVATEFRIENDS).pic).graphic.texture, X, Y, 0, 0, width, height, width, height, dfColor)
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.BUDDIES).pic).graphic.texture, X, Y, 0, 0, width, height, width, height, dfColor)
         online = 0
         offline = 0
 
@@ -40,7 +40,7 @@ Module modUI_Buddies
             End If
         Next
 
-        DrawUITitle(UIEnum.BUDDIES, New Vector2(X, Y), Lang.titleBuddies, String.Format("{0}/{1}", (online + offline).ToString(), BUDDIES_COUNT))
+        DrawUITitle(UIEnum.BUDDIES, New Vector2(X, Y), Lang.titleBuddies, String.Format("{0}/{1}", (online + offline).ToString(), MAX_FRIENDS))
         ' Fourteen rows fit, so the scroll range is total minus 14; with 10 friends this passes
         ' -4.
         DrawScrollBar(New Vector2(X + 151, Y + 57), ColorRGBA(90, 20, 77), UI_Buddies.Scroll, CShort(online + offline - 14), 225)
@@ -69,7 +69,7 @@ Module modUI_Buddies
         'Informacion buddie's
         X = X + 200
         Y = Y + 33
-        If iBuddiesSelected > 0 AndAlso iBuddiesSelected <= BUDDIES_COUNT Then
+        If iBuddiesSelected > 0 AndAlso iBuddiesSelected <= MAX_FRIENDS Then
             With CPlayer.friends.allFriends(iBuddiesSelected)
                 If .class > 0 Then
                     DrawCharacterPaperdoll(.sprite, .hair, .hairColor, .paperdoll, New Vector2(X - 25, Y + 30))
@@ -115,10 +115,10 @@ Module modUI_Buddies
             End If
 
             ' Stops at the first free slot (class 0); the list counts as full only when slot
-            ' BUDDIES_COUNT is taken as well.
-            For i = 1 To BUDDIES_COUNT
+            ' MAX_FRIENDS is taken as well.
+            For i = 1 To MAX_FRIENDS
                 If CPlayer.friends.allFriends(i).class = 0 Then Exit For
-                If i = BUDDIES_COUNT Then
+                If i = MAX_FRIENDS Then
                     CheckLogMsg(GetText(152), getColor.Red)
                     Exit Sub
                 End If
@@ -147,7 +147,7 @@ Module modUI_Buddies
         Dim buddieIndex As Byte
 
         Try
-            If BuddiesSelected <= 0 OrElse BuddiesSelected > BUDDIES_COUNT Then
+            If BuddiesSelected <= 0 OrElse BuddiesSelected > MAX_FRIENDS Then
                 CheckLogMsg(GetText(128), getColor.Red)
                 Exit Sub
             End If
@@ -191,12 +191,12 @@ Module modUI_Buddies
         Dim i As Integer
 
         Try
-            If BuddiesSelected <= 0 OrElse BuddiesSelected > BUDDIES_COUNT Then
+            If BuddiesSelected <= 0 OrElse BuddiesSelected > MAX_FRIENDS Then
                 CheckLogMsg(GetText(128), getColor.Red)
                 Exit Function
             End If
 
-            For i = 1 To BUDDIES_COUNT
+            For i = 1 To MAX_FRIENDS
                 If CPlayer.friends.allFriends(i).class > 0 Then
                     If CPlayer.friends.allFriends(i).status Then
                         online = online + 1
@@ -244,11 +244,11 @@ Module modUI_Buddies
         Dim i As Integer
         Dim buddieIndex As Byte
         Try
-            If BuddiesSelected <= 0 OrElse BuddiesSelected > BUDDIES_COUNT Then
+            If BuddiesSelected <= 0 OrElse BuddiesSelected > MAX_FRIENDS Then
                 CheckLogMsg(GetText(128), getColor.Red)
                 Exit Sub
             End If
-            For i = 1 To BUDDIES_COUNT
+            For i = 1 To MAX_FRIENDS
                 If CPlayer.friends.allFriends(i).class > 0 Then
                     If CPlayer.friends.allFriends(i).status Then
                         online = online + 1

@@ -78,7 +78,7 @@ Module modUI_Card
         If Not NotValid(sprite, GraphicFiles(4).Max) AndAlso Not IsNothing(pos) Then
             Dim frameCount As Byte, npcMove As Vector2, rect As Rectangle
 
-            Dim spriteLeft As Long = Timer(Timers.NpcWalk)
+            Dim spriteLeft As Long = Timer(tmr.NpcWalk)
 
             ' The sheet has 4 rows, so the column count is the width divided by one row's height.
             ' For example, a 256x256 texture gives 64-pixel frames and 4 columns.

@@ -46,9 +46,9 @@ Module modUI_CashInventory
             Dim amount As String
             Dim CashInvSlotNum As Integer
             Dim CashInvStartSlot As Integer
-            With GUIWindow(EnumGUIWindow.GUI_CASHINVENTORY)
+            With GUIWindow(UIEnum.CASHINVENTORY)
 
-                If GraphicFiles(embedGraphic.InventoryBackground).Max > 0 Then
+                If GraphicFiles(MyTexture.UI).Max > 0 Then
                     RenderTexture(Tex_UI(.pic).graphic.texture, X, Y, 0, 0, Size.x, Size.y, Size.x, Size.y, dfColor)
                 End If
 
@@ -74,7 +74,7 @@ Module modUI_CashInventory
                     If itemnum > 0 And itemnum <= 2000 Then
                         itemPic = Item(itemnum).Pic
                         'Now anything that uses x and y could be manipulated to adjust position.
-                        If itemPic > 0 And itemPic <= GraphicFiles(embedGraphic.Items).Max Then
+                        If itemPic > 0 And itemPic <= GraphicFiles(MyTexture.item).Max Then
                             ' r is the vertical and devy the horizontal position. Slot 170 on page
                             ' 3 is local index 10: row (10 - 1) \ 8 = 1 and column 9 Mod 8 = 1, so
                             ' it is drawn at X + 63, Y + 97.
@@ -103,7 +103,7 @@ Module modUI_CashInventory
                 DrawFonte(CashInvPage.ToString(), dfColor, AlignCenter(CashInvPage.ToString(), X + 182, 1), Y + 441)
 
 
-                DrawFonte(GetText(109), dfColor, X + (GUIWindow(EnumGUIWindow.GUI_CASHINVENTORY).Width - 114) + AlignCenter(GetText(109), 0, 4), Y + 13,,, 4)
+                DrawFonte(GetText(109), dfColor, X + (GUIWindow(UIEnum.CASHINVENTORY).Width - 114) + AlignCenter(GetText(109), 0, 4), Y + 13,,, 4)
                 With Player(MyIndex)
                     NewDrawPlayerCharacter(New Vector2(X + 380, Y + 53), .GetSprite, .GetClass, .hair, .HairTint, .equipment.normal.Clone(), .CashEquipment.Clone(), EquipmentType.premium, MyIndex)
                 End With
@@ -135,7 +135,7 @@ Module modUI_CashInventory
         Try
             Dim cashinvnum As UShort
 
-            If ClickOnGUI = EnumGUIWindow.GUI_CASHINVENTORY Then
+            If ClickOnGUI = UIEnum.CASHINVENTORY Then
                 If DragCashInv > 0 Or InCashShop Then Exit Sub
                 cashinvnum = GetPlayerCashInvItem(IsCashInvItem(GlobalX, GlobalY)).x
                 If (cashinvnum = 0) Or (cashinvnum > 2000) Then cashinvnum = GetPlayerCashEquipment(MyIndex, IsCashEquipItem(GlobalX, GlobalY))
@@ -166,7 +166,7 @@ Module modUI_CashInventory
             End If
 
             If (Not isEmpty) Then
-                With GUIWindow(EnumGUIWindow.GUI_CASHINVENTORY)
+                With GUIWindow(UIEnum.CASHINVENTORY)
                     ' With Zoom every offset is scaled; without it positions stay unscaled, but
                     ' the hit box is still 32 * ScreenZoom.
                     If .Zoom Then
@@ -212,7 +212,7 @@ Module modUI_CashInventory
 
             If Not isEmpty Then
 
-                With GUIWindow(EnumGUIWindow.GUI_CASHINVENTORY)
+                With GUIWindow(UIEnum.CASHINVENTORY)
                     If .Zoom Then
                         tempRec.x = .X + (CashInvLeft * ScreenZoom) + ((CashInvOffsetX * ScreenZoom) + (32 * ScreenZoom)) * ((CashInvSlotNum - (CashInvStartSlot - 1) - 1) Mod CashInvColumns)
                         tempRec.y = .Y + (CashInvTop * ScreenZoom) + ((CashInvOffsetY * ScreenZoom) + (32 * ScreenZoom)) * ((CashInvSlotNum - (CashInvStartSlot - 1) - 1) \ CashInvColumns)
@@ -267,7 +267,7 @@ Module modUI_CashInventory
                 End If
 
                 'prevent admins to use anything ;)
-                If GetPlayerAccess(MyIndex) <> Enumerations.AccessLevel.ADMIN Then
+                If GetPlayerAccess(MyIndex) <> AccessLevel.Admin Then
                     ' Is this a class specific item?
                     For i = 1 To 6
                         ' Only non-admins reach this check.
@@ -305,23 +305,23 @@ Module modUI_CashInventory
                         End If
 
                         ' If ARMOR ITEM FOR RAFTER
-                        If Item(CashItemNum).Type = Enumerations.ItemType.ITEM_TYPE_WALL Then
+                        If Item(CashItemNum).Type = ItemType.Wall Then
                             ' Walls cannot be used while the equipped weapon has tool 2 or 7.
-                            If Item(Player(MyIndex).GetEquipmentId(Enumerations.Equipment.Weapon)).Tool = 7 Then
+                            If Item(Player(MyIndex).GetEquipmentId(Equipment.Weapon)).Tool = 7 Then
                                 CreateLogMsg(GetText(423), getColor.Red)
                                 Exit Sub
-                            ElseIf Item(Player(MyIndex).GetEquipmentId(Enumerations.Equipment.Weapon)).Tool = 2 Then
+                            ElseIf Item(Player(MyIndex).GetEquipmentId(Equipment.Weapon)).Tool = 2 Then
                                 CreateLogMsg(GetText(423), getColor.Red)
                                 Exit Sub
                             End If
                         End If
 
                         ' Vehicle items
-                        If Item(CashItemNum).Type = Enumerations.ItemType.ITEM_TYPE_MOUNT Then
+                        If Item(CashItemNum).Type = ItemType.Mount Then
                             ' A mount item needs a mount equipped. A nonzero amount on the item
                             ' must match the equipped mount's amount.
-                            If GetPlayerEquip(MyIndex, Enumerations.Equipment.Mount).num = Nothing Then Exit Sub
-                            If Item(CashItemNum).amount <> Nothing And Item(GetPlayerEquip(MyIndex, Enumerations.Equipment.Mount).num).amount <> Item(CashItemNum).amount Then Exit Sub
+                            If GetPlayerEquip(MyIndex, Equipment.Mount).num = Nothing Then Exit Sub
+                            If Item(CashItemNum).amount <> Nothing And Item(GetPlayerEquip(MyIndex, Equipment.Mount).num).amount <> Item(CashItemNum).amount Then Exit Sub
                         End If
 
                         SendUseCashItem(CashInvNum)
@@ -376,7 +376,7 @@ Module modUI_CashInventory
             Case 1
 
                 ' A press that a window control handles does no slot work.
-                If HandleMouseDownByWindow(EnumGUIWindow.GUI_CASHINVENTORY, 50, 0) Then Exit Sub
+                If HandleMouseDownByWindow(UIEnum.CASHINVENTORY, 50, 0) Then Exit Sub
 
                 tmpInvSlot = IsCashInvItem(GlobalX, GlobalY)
 
@@ -417,10 +417,10 @@ Module modUI_CashInventory
                     ' Button 1 goes back a page and button 2 forward, kept within 1 to
                     ' MaxCashInvPage. The loop stops at the first button that reports a hit.
                     For i = 1 To 50
-                        CashInvNum = HandleMouseUpByWindow(EnumGUIWindow.GUI_CASHINVENTORY, i, tmpMouseButton)
-                        If CashInvNum = CUShort(GUIWindow(EnumGUIWindow.GUI_CASHINVENTORY).button(1)) Then
+                        CashInvNum = HandleMouseUpByWindow(UIEnum.CASHINVENTORY, i, tmpMouseButton)
+                        If CashInvNum = CUShort(GUIWindow(UIEnum.CASHINVENTORY).button(1)) Then
                             If CashInvPage > 1 Then CashInvPage = CashInvPage - 1
-                        ElseIf CashInvNum = CUShort(GUIWindow(EnumGUIWindow.GUI_CASHINVENTORY).button(2)) Then
+                        ElseIf CashInvNum = CUShort(GUIWindow(UIEnum.CASHINVENTORY).button(2)) Then
                             If CashInvPage < MaxCashInvPage Then CashInvPage = CashInvPage + 1
                         End If
                         If tmpMouseButton Then Exit For
@@ -429,7 +429,7 @@ Module modUI_CashInventory
                         ' Passing True lets empty slots be drop targets; a drop outside the grid
                         ' gives 0.
                         tmpInvSlot = CUShort(IsCashInvItem(GlobalX, GlobalY, True))
-                        SendSwapSlots(Convert.ToByte(EnumGUIWindow.GUI_CASHINVENTORY), DragCashInv, tmpInvSlot)
+                        SendSwapSlots(Convert.ToByte(UIEnum.CASHINVENTORY), DragCashInv, tmpInvSlot)
                     End If
                     ' Any left release ends the drag, wherever it lands.
                     DragCashInv = 0

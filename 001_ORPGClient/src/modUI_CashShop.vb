@@ -72,6 +72,10 @@ Module modUI_CashShop
     Public CashShopPopUpCard As Byte
     Public WorldBless As WorldBlessRec
     Public CashShopPlayerDir As Byte
+    ''' <summary>
+    ''' The entry (GetCashShopEntry slot) under the cursor at the last draw, 0 for none.
+    ''' </summary>
+    Public CashShopHoverSlot As Integer
 
     Public Enum CouponAlert As Integer
         Completed = 1
@@ -98,7 +102,7 @@ Module modUI_CashShop
     Public Function Get_AlreadyBought(ByVal itemId As UShort) As Boolean
         ' Returning Nothing from a Boolean function yields False, so invalid or stackable items
         ' are never reported as already owned.
-        If NotValid(itemId, Limit.Item) Then Return Nothing
+        If NotValid(itemId, MAX_ITEMS) Then Return Nothing
         If Item(itemId).Stackable Then Return Nothing
         ' Looks through the 12 cash equipment slots first, then the 400 cash inventory slots.
         For i = 1 To 12
@@ -142,6 +146,70 @@ Module modUI_CashShop
     End Sub
 
     ''' <summary>
+    ''' Draws the shop window: the CashShopPerPage entries of CashShopPage in two columns, each with
+    ''' its amount, name and price, the page number, and the player facing CashShopPlayerDir in the
+    ''' clothes picked with WearCashShopPaperdoll. The entry under the cursor becomes
+    ''' SelectedCashItem, whose description DrawDescription shows. The offsets are this client's
+    ''' own layout.
+    ''' </summary>
+    Public Sub DrawUI_CashShop(ByVal X As Integer, ByVal Y As Integer, ByVal Size As Vector2)
+        Try
+            RenderTexture(Tex_UI(GUIWindow(UIEnum.CASHSHOP).pic).graphic.texture, X, Y, 0, 0, Size.x, Size.y, Size.x, Size.y)
+            DrawUITitle(UIEnum.CASHSHOP, New Vector2(X, Y))
+
+            SelectedCashItem = 0
+            CashShopHoverSlot = 0
+            For i As Integer = 1 To CashShopPerPage
+                Dim entry As TradeCashItemRec = GetCashShopEntry((CashShopPage - 1) * CashShopPerPage + i)
+                If NotValid(entry.Item, 2000) Then Continue For
+
+                ' Entry 3 of a page sits in column 0, row 1: (X + 20, Y + 108).
+                Dim pos As New Vector2(X + 20 + 160 * ((i - 1) Mod 2), Y + 60 + 48 * ((i - 1) \ 2))
+                RenderTexture(Tex_UI(18).graphic.texture, pos.x, pos.y, 0, 0, 32, 32, 32, 32)
+                DrawItemIcon(entry.Item, pos)
+                If entry.Value > 1 Then DrawFonte(ConvertCurrency(entry.Value), dfColor, pos.x + 1, pos.y + 21)
+                DrawFonte(GetItemName(entry.Item), IIf(entry.Hot, getColor.Yellow, dfColor), pos.x + 38, pos.y + 2)
+                DrawFonte(ConvertCurrency(entry.Price), dfColor, pos.x + 38, pos.y + 18)
+                If IsTriggerBox(New Vector2(GlobalX, GlobalY), pos, New Vector2(32, 32), False) Then SelectedCashItem = entry.Item : CashShopHoverSlot = (CashShopPage - 1) * CashShopPerPage + i
+            Next
+
+            DrawFonte(CashShopPage.ToString(), dfColor, AlignCenter(CashShopPage.ToString(), X + Size.x / 2, 1), Y + Size.y - 30)
+
+            ' PlayerWear holds an item per equipment slot, as a paperdoll array does.
+            If Not IsNothing(PlayerWear) Then
+                Dim wear(16) As Paperdoll
+                For i As Integer = 1 To Math.Min(16, UBound(PlayerWear))
+                    wear(i).sprite = PlayerWear(i)
+                Next
+                With Player(MyIndex)
+                    DrawCharacterPaperdoll(.GetSprite, .GetHair, .GetHairColor, wear, New Vector2(X + Size.x - 100, Y + 80), Tool.none, False, CashShopPlayerDir, .GetClass)
+                End With
+            End If
+        Catch ex As Exception
+            GetExceptionInfo(ex, "", False)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The entry at position slot (from 1) of the chosen list, read the way Input_CashShopPopUp
+    ''' buys it: category 1, sub-category 1 lists the HotItem entries, any other choice the slots
+    ''' of its CashShop. Past the end of the list the entry is empty.
+    ''' </summary>
+    Public Function GetCashShopEntry(ByVal slot As Integer) As TradeCashItemRec
+        Dim shopIndex As Integer
+        If CashCategory = 1 And CashSubCategory = 1 Then
+            If slot > MAX_CASHSHOP_NEWITEM + 1 Then Return Nothing
+            shopIndex = HotItem(slot - 1).Category
+            slot = HotItem(slot - 1).SubCategory
+        Else
+            shopIndex = Category(CashCategory).SubCategory(CashSubCategory)
+        End If
+        If shopIndex < 0 Or shopIndex > UBound(CashShop) OrElse IsNothing(CashShop(shopIndex).Slot) Then Return Nothing
+        If slot > UBound(CashShop(shopIndex).Slot) Then Return Nothing
+        Return CashShop(shopIndex).Slot(slot)
+    End Function
+
+    ''' <summary>
     ''' Turns a facing direction into a sprite frame offset in 64-pixel steps: 0 gives 192, 1 gives
     ''' 0, 2 gives 64, anything else 128. The largest, 192, still fits in a Byte.
     ''' </summary>
@@ -158,13 +226,78 @@ Module modUI_CashShop
         End Select
     End Function
 
+    ''' <summary>
+    ''' Mouse input of the shop window. Buttons 124 to 127 choose categories 1 to 4 and 130 to 139
+    ''' the category's shown sub-categories, as the button drawing and ResetClickedButtons read
+    ''' them; 140 opens the coupon pop-up, 171 and 172 turn the page back and on, 173 opens the
+    ''' game-card pop-up (these four ids are this client's own choice). Releasing the left button
+    ''' on an entry opens the buy pop-up for it, the right button tries it on the preview.
+    ''' </summary>
+    Public Sub Input_CashShop(ByVal myButton As Byte, ByVal Handle As Byte)
+        Select Case Handle
+            Case HANDLE_MOUSE_DOWN
+                HandleMouseDownByWindow(UIEnum.CASHSHOP, 50, 0)
+            Case HANDLE_MOUSE_UP
+                If WaitingCoupon Or GUIWindow(UIEnum.CASHPOPUP).Visible Then Exit Sub
+                For i As Integer = 1 To 50
+                    Dim Result As Boolean = Nothing
+                    Dim id As Integer = HandleMouseUpByWindow(UIEnum.CASHSHOP, i, Result)
+                    Select Case id
+                        Case 124 To 127
+                            CashCategory = id - 123
+                            CashSubCategory = 1
+                            CashShopPage = 1
+                            ' Kept pressed by ResetClickedButtons while it is the current category.
+                            Buttons(id).state = 2
+                        Case 130 To 139
+                            If id - 129 <= Category(CashCategory).MaxSub Then
+                                CashSubCategory = id - 129
+                                CashShopPage = 1
+                            End If
+                        Case 140
+                            CashShopPopUpCode = ""
+                            OpenCashShopPopUp(1)
+                        Case 171
+                            If CashShopPage > 1 Then CashShopPage -= 1
+                        Case 172
+                            If CashShopPage < MAX_CASHSHOP_PAGE AndAlso GetCashShopEntry(CashShopPage * CashShopPerPage + 1).Item > 0 Then CashShopPage += 1
+                        Case 173
+                            CashShopPopUpCard = 0
+                            OpenCashShopPopUp(3)
+                    End Select
+                    If id > 0 Then Exit Sub
+                    If Result Then Exit For
+                Next
+
+                If CashShopHoverSlot = 0 Then Exit Sub
+                Dim entry As TradeCashItemRec = GetCashShopEntry(CashShopHoverSlot)
+                Select Case myButton
+                    Case MOUSE.Left
+                        If Get_AlreadyBought(entry.Item) Then
+                            WaitingCoupon = True
+                            UI_Coupon = CouponAlert.Already
+                            Exit Sub
+                        End If
+                        CashShopPopUpSlot = CashShopHoverSlot
+                        OpenCashShopPopUp(2)
+                    Case MOUSE.Right
+                        WearCashShopPaperdoll(entry.Item)
+                End Select
+        End Select
+    End Sub
+
+    Private Sub OpenCashShopPopUp(ByVal popUpType As Byte)
+        CashShopPopUpType = popUpType
+        GUIAction(UIEnum.CASHPOPUP, False, False)
+    End Sub
+
     Public Sub Input_CashShopPopUp(ByVal myButton As Byte, ByVal Handle As Byte)
         Dim MouseState As Boolean = True
         Select Case Handle
-            Case MOUSE_DOWN
+            Case HANDLE_MOUSE_DOWN
                 ' The 50 here matches the 1 To 50 control loop on mouse up.
                 HandleMouseDownByWindow(UIEnum.CASHPOPUP, 50, 0)
-            Case MOUSE_UP
+            Case HANDLE_MOUSE_UP
                 For i As Integer = 1 To 50
                     Dim Result As Boolean = Nothing
                     Select Case HandleMouseUpByWindow(UIEnum.CASHPOPUP, i, Result)

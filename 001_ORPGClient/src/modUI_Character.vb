@@ -383,18 +383,18 @@ Module modUI_Character
         Dim currentSlot As Byte
         Dim pos As Vector2
 
-        With GUIWindow(GUIWindowsType.Character)
+        With GUIWindow(UIEnum.CHARACTER)
             If Not .Visible Then Exit Sub
-            If Not ClickOnGUI = Windows.Character Then Exit Sub
+            If Not ClickOnGUI = UIEnum.CHARACTER Then Exit Sub
             ' A result of 0 means no worn item is under the cursor, and then nothing is drawn.
             currentSlot = IsEqItem(GlobalX, GlobalY)
             ' The description is placed left of the character window, one stats-window width away.
             ' Under zoom, the result is divided back into unzoomed coordinates.
             If .Zoom Then
-                pos = New Vector2(CInt(.X - (GUIWindow(GUIWindowsType.CharacterStats).Width * ScreenZoom)), CInt(.Y + (11 * ScreenZoom)))
+                pos = New Vector2(CInt(.X - (GUIWindow(UIEnum.GUI_DESCRIPTION).Width * ScreenZoom)), CInt(.Y + (11 * ScreenZoom)))
                 pos = New Vector2(CInt(pos.x / ScreenZoom), CInt(pos.y / ScreenZoom))
             Else
-                pos = New Vector2(CInt(.X - GUIWindow(GUIWindowsType.CharacterStats).Width - 1), CInt(.Y + 11))
+                pos = New Vector2(CInt(.X - GUIWindow(UIEnum.GUI_DESCRIPTION).Width - 1), CInt(.Y + 11))
             End If
             If Player(MyIndex).GetEquipmentId(currentSlot) > 0 Then DrawItemDescription(Player(MyIndex).GetEquipmentId(currentSlot), pos.x, pos.y, Nothing,
                                                                                         Player(MyIndex).equipment.normal(currentSlot).enhancement.count,
@@ -458,10 +458,10 @@ Module modUI_Character
     End Sub
     Public Sub drawStatsTips()
         Dim X As Integer, Y As Integer, z As Integer
-        X = GUIWindow(GUIWindowsType.Character).X + (13 * ScreenZoom)
-        Y = GUIWindow(GUIWindowsType.Character).Y + ((115 + 1) * ScreenZoom) + (characterStatsTip * (17 * ScreenZoom))
+        X = GUIWindow(UIEnum.CHARACTER).X + (13 * ScreenZoom)
+        Y = GUIWindow(UIEnum.CHARACTER).Y + ((115 + 1) * ScreenZoom) + (characterStatsTip * (17 * ScreenZoom))
 
-        With GUIWindow(GUIWindowsType.Character)
+        With GUIWindow(UIEnum.CHARACTER)
             If .Zoom Then
                 X = ((.X + (13 * ScreenZoom)) / ScreenZoom)
 
@@ -637,7 +637,7 @@ Module modUI_Character
     Function IsEqItem(ByVal X As Single, ByVal Y As Single) As Byte
         Dim slotX As Integer, slotY As Integer, Equip As Long
         IsEqItem = 0
-        With GUIWindow(GUIWindowsType.Character)
+        With GUIWindow(UIEnum.CHARACTER)
             For Equip = 1 To 16
                 ' Only item ids from 1 to 2000 are hit-tested, so an empty slot is never returned.
                 ' The grid here has to match the horizontal layout in DrawEquipmentSlots: origin
@@ -713,7 +713,7 @@ Module modUI_Character
     ''' </summary>
     Sub Move_Character(ByVal movedUI As Integer)
         '       INICIA FUNCTION
-        With GUIWindow(GUIWindowsType.Character)
+        With GUIWindow(UIEnum.CHARACTER)
             Dim offSetX As Integer, offSetY As Integer
 
             offSetX = .X : offSetY = .Y
@@ -749,10 +749,10 @@ Module modUI_Character
     Sub Input_Character(ByVal myButton As Byte, ByVal Handle As Byte)
         Dim x As Boolean = False
         Select Case Handle
-            Case Input_Mode.Input_MouseDoubleClick
+            Case InputTypes.DoubleClick
                 Character_DoubleClick()
 
-            Case Input_Mode.Input_MouseDown
+            Case InputTypes.MouseDown
                 If Not HandleMouseDownByWindow(7, 50, 0) Then
                     Select Case myButton
                         Case Mouse.Left
@@ -762,7 +762,7 @@ Module modUI_Character
                     End Select
                 End If
 
-            Case Input_Mode.Input_MouseUp
+            Case InputTypes.MouseUp
 
                 If Input_CloseButton(UIEnum.CHARACTER, True) = True Then Exit Sub
 

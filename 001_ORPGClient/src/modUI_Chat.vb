@@ -72,7 +72,7 @@ Module modUI_Chat
                     .Tsp = 0
                 Case Else
                     ' Yellow global lines get a longer timer, 300 instead of 200.
-                    If (chatType = MessageType.Global And
+                    If (chatType = ChatMod.Game And
                       Not IsNothing(Megaphone) And
                       CompareColor(.Color, getColor.Yellow)) Then
                         .OffTmr = 300
@@ -120,7 +120,7 @@ Module modUI_Chat
                 ' width scale together.
                 Return getScreenPositionX(2, 0, True) - Percentage(ScreenWidth, 8)
         End Select
-        Return GUIWindow(GUIWindowType.Win_Chat).Width
+        Return GUIWindow(UIEnum.CHAT).Width
     End Function
 
     Sub ChatLogic()
@@ -143,7 +143,7 @@ Module modUI_Chat
                         Select Case MoveChat
                             ' The tab whose value is 0 shows type 0 and type 1 lines. The other
                             ' tab in this case shows only type 1.
-                            Case MessageType.Map, MessageType.Global
+                            Case ChatMod.Map, ChatMod.Game
                                 If .Type = 0 Then
                                     If MoveChat = 0 Then
                                         canShow = True
@@ -224,12 +224,12 @@ Module modUI_Chat
 
             If BubbleTarget > 0 Then
                 ' Guild and trade messages still go to the log but never create a bubble.
-                If (chatType = MessageType.Guild) Or (chatType = MessageType.Trade) Then Exit Sub
+                If (chatType = ChatMod.Buddies) Or (chatType = ChatMod.Trade) Then Exit Sub
                 AddChatBubble(BubbleTarget, TargetType.Player, playerText, getColor.Black, New Vector2(0, 0), 5)
             End If
 
             ' The combat tab is only flagged as unread while another tab is selected.
-            If chatType = MessageType.Combat And Not MoveChat = MessageType.Combat Then signalChatCombat = True
+            If chatType = ChatMod.Combat And Not MoveChat = ChatMod.Combat Then signalChatCombat = True
         Catch ex As Exception
             GetExceptionInfo(ex, "", False)
         End Try
@@ -242,8 +242,8 @@ Module modUI_Chat
         Dim second_win_goal As Integer
         Dim newLine As Boolean = True
 
-        second_win_goal = GUIWindow(GUIWindowType.Win_Chat).Width
-        fourth_win_left = GUIWindow(GUIWindowType.Win_Chat).Height
+        second_win_goal = GUIWindow(UIEnum.CHAT).Width
+        fourth_win_left = GUIWindow(UIEnum.CHAT).Height
         left_win = getScreenPositionX(2, 0, False)
         fourth_win_lines = GetChatWidth()
 
@@ -257,37 +257,37 @@ Module modUI_Chat
                 top_win = (MAX_CHATLINES * (GetTextHeight("W", fontSize, 1) + 6)) + 4
 
                 ' top left
-                RenderTexture(Tex_UI(GUIWindow(GUIWindowType.Win_Chat).pic).graphic.texture, X, Y + fourth_win_left - 34 - top_win, 0, 0, 2, 17, 2, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                RenderTexture(Tex_UI(GUIWindow(UIEnum.CHAT).pic).graphic.texture, X, Y + fourth_win_left - 34 - top_win, 0, 0, 2, 17, 2, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
 
                 ' top center
-                RenderTexture(Tex_UI(GUIWindow(GUIWindowType.Win_Chat).pic).graphic.texture, X + 2, Y + fourth_win_left - 34 - top_win, 281, 0, fourth_win_lines - 4, 17, 1, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                RenderTexture(Tex_UI(GUIWindow(UIEnum.CHAT).pic).graphic.texture, X + 2, Y + fourth_win_left - 34 - top_win, 281, 0, fourth_win_lines - 4, 17, 1, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
 
                 ' top right
-                RenderTexture(Tex_UI(GUIWindow(GUIWindowType.Win_Chat).pic).graphic.texture, X + fourth_win_lines - 2, Y + fourth_win_left - 34 - top_win, second_win_goal - 2, 0, 2, 17, 2, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                RenderTexture(Tex_UI(GUIWindow(UIEnum.CHAT).pic).graphic.texture, X + fourth_win_lines - 2, Y + fourth_win_left - 34 - top_win, second_win_goal - 2, 0, 2, 17, 2, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
 
                 ' center
-                RenderTexture(Tex_UI(GUIWindow(GUIWindowType.Win_Chat).pic).graphic.texture, X, Y + 17 + fourth_win_left - 34 - top_win, 0, 17, fourth_win_lines, top_win, fourth_win_lines, fourth_win_left - 34, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                RenderTexture(Tex_UI(GUIWindow(UIEnum.CHAT).pic).graphic.texture, X, Y + 17 + fourth_win_left - 34 - top_win, 0, 17, fourth_win_lines, top_win, fourth_win_lines, fourth_win_left - 34, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
 
                 ' bottom left
-                RenderTexture(Tex_UI(GUIWindow(GUIWindowType.Win_Chat).pic).graphic.texture, X, Y + fourth_win_left - 17, 0, fourth_win_left - 17, 2, 17, 2, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                RenderTexture(Tex_UI(GUIWindow(UIEnum.CHAT).pic).graphic.texture, X, Y + fourth_win_left - 17, 0, fourth_win_left - 17, 2, 17, 2, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
 
                 ' bottom center
-                RenderTexture(Tex_UI(GUIWindow(GUIWindowType.Win_Chat).pic).graphic.texture, X + 2, Y + fourth_win_left - 17, 2, fourth_win_left - 17, fourth_win_lines - 4, 17, 2, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                RenderTexture(Tex_UI(GUIWindow(UIEnum.CHAT).pic).graphic.texture, X + 2, Y + fourth_win_left - 17, 2, fourth_win_left - 17, fourth_win_lines - 4, 17, 2, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
 
                 ' bottom right
-                RenderTexture(Tex_UI(GUIWindow(GUIWindowType.Win_Chat).pic).graphic.texture, X + fourth_win_lines - 2, Y + fourth_win_left - 17, second_win_goal - 18, fourth_win_left - 17, 2, 17, 2, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                RenderTexture(Tex_UI(GUIWindow(UIEnum.CHAT).pic).graphic.texture, X + fourth_win_lines - 2, Y + fourth_win_left - 17, second_win_goal - 18, fourth_win_left - 17, 2, 17, 2, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
             Case Else
                 ' While chat is closed, only the tab strip at the bottom is drawn, 136 pixels
                 ' lower.
                 Y += 136
                 ' top left
-                RenderTexture(Tex_UI(GUIWindow(GUIWindowType.Win_Chat).pic).graphic.texture, X, Y + 18, 0, 0, 2, 17, 2, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                RenderTexture(Tex_UI(GUIWindow(UIEnum.CHAT).pic).graphic.texture, X, Y + 18, 0, 0, 2, 17, 2, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
                 ' top center
-                RenderTexture(Tex_UI(GUIWindow(GUIWindowType.Win_Chat).pic).graphic.texture, X + 2, Y + 18, 281, 0, fourth_win_lines - 4 + 1, 17, 1, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                RenderTexture(Tex_UI(GUIWindow(UIEnum.CHAT).pic).graphic.texture, X + 2, Y + 18, 281, 0, fourth_win_lines - 4 + 1, 17, 1, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
                 ' top left
-                RenderTexture(Tex_UI(GUIWindow(GUIWindowType.Win_Chat).pic).graphic.texture, X, Y + 18, 0, 0, 281, 17, 281, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                RenderTexture(Tex_UI(GUIWindow(UIEnum.CHAT).pic).graphic.texture, X, Y + 18, 0, 0, 281, 17, 281, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
                 ' top right
-                RenderTexture(Tex_UI(GUIWindow(GUIWindowType.Win_Chat).pic).graphic.texture, X + fourth_win_lines - 1, Y + 18, second_win_goal - 1, 0, 1, 17, 1, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                RenderTexture(Tex_UI(GUIWindow(UIEnum.CHAT).pic).graphic.texture, X + fourth_win_lines - 1, Y + 18, second_win_goal - 1, 0, 1, 17, 1, 17, Colour, GameWindow, 0, False, False, 0, False, Flip.Normal)
         End Select
     End Sub
 
@@ -302,10 +302,10 @@ Module modUI_Chat
 
         ReDim tmpChat(MAX_CHATLINES)
         Try
-            x = getScreenPositionX(GUIWindowType.Win_Chat, 0, False)
-            y = getScreenPositionY(GUIWindowType.Win_Chat, 0, False)
-            w = GUIWindow(GUIWindowType.Win_Chat).Width
-            h = GUIWindow(GUIWindowType.Win_Chat).Height
+            x = getScreenPositionX(UIEnum.CHAT, 0, False)
+            y = getScreenPositionY(UIEnum.CHAT, 0, False)
+            w = GUIWindow(UIEnum.CHAT).Width
+            h = GUIWindow(UIEnum.CHAT).Height
 
             If OnChat Then
                 tmpColor = dfColor
@@ -395,7 +395,7 @@ Module modUI_Chat
 
                 DrawText(1, String.Format("{0}{1}", dialogueText, chatShowLine), New Vector2(x + 3, y + 15), SFML.Graphics.Color.White, GameWindow, 0, 0, 16)
             End If
-            If OnChat Then DrawButtonByWindow(GUIWindowType.Win_Chat, 50, 255)
+            If OnChat Then DrawButtonByWindow(UIEnum.CHAT, 50, 255)
 
             ' This moves y to the tab strip, below the text rows drawn above.
             y += (h - 34 - ((MAX_CHATLINES * (ChatTextHeight + 6)) + 4))
@@ -406,25 +406,25 @@ Module modUI_Chat
                     tmpColor = ColorRGBA(255, 255, 255, tmpAlpha)
                 End If
                 Select Case i
-                    Case MessageType.Map
+                    Case ChatMod.Map
                         DrawFonte("GENERAL", tmpColor, x + 5, IIf(OnChat, y - 141, ScreenHeight - 25), 0, GameWindow, False, 8, 0, 0, 1)
-                    Case MessageType.Global
+                    Case ChatMod.Game
                         DrawFonte("GLOBAL", tmpColor, x + 48, IIf(OnChat, y - 141, ScreenHeight - 25), 0, GameWindow, False, 8, 0, 0, 1)
-                    Case MessageType.Combat
+                    Case ChatMod.Combat
                         ' When a tab has unread lines, it alternates between dfColor and red in
                         ' step with chatShowLine showing "|".
                         If Not MoveChat = i And signalChatCombat Then tmpColor = IIf(chatShowLine = "|", dfColor, ColorRGBA(255, 0, 0, 255))
                         DrawFonte("COMBAT", tmpColor, x + 87, IIf(OnChat, y - 141, ScreenHeight - 25), 0, GameWindow, False, 8, 0, 0, 1)
-                    Case MessageType.Guild
+                    Case ChatMod.Buddies
                         If Not MoveChat = i And signalChatParty Then tmpColor = IIf(chatShowLine = "|", dfColor, ColorRGBA(255, 0, 0, 255))
                         DrawFonte("BUDDIES", tmpColor, x + 128, IIf(OnChat, y - 141, ScreenHeight - 25), 0, GameWindow, False, 8, 0, 0, 1)
-                    Case MessageType.Party
+                    Case ChatMod.Party
                         If Not MoveChat = i And signalChatParty Then tmpColor = IIf(chatShowLine = "|", dfColor, ColorRGBA(255, 0, 0, 255))
                         DrawFonte("PARTY", tmpColor, x + 170, IIf(OnChat, y - 141, ScreenHeight - 25), 0, GameWindow, False, 8, 0, 0, 1)
-                    Case MessageType.Trade
+                    Case ChatMod.Trade
                         If Not MoveChat = i And signalChatTrade Then tmpColor = IIf(chatShowLine = "|", dfColor, ColorRGBA(255, 0, 0, 255))
                         DrawFonte("TRADE", tmpColor, x + 209, IIf(OnChat, y - 141, ScreenHeight - 25), 0, GameWindow, False, 8, 0, 0, 1)
-                    Case MessageType.Private
+                    Case ChatMod.Private
                         If Not MoveChat = i And signalChatWhisper Then tmpColor = IIf(chatShowLine = "|", dfColor, ColorRGBA(255, 0, 0, 255))
                         DrawFonte("WHISPER", tmpColor, x + 245, IIf(OnChat, y - 141, ScreenHeight - 25), 0, GameWindow, False, 8, 0, 0, 1)
                 End Select
@@ -455,14 +455,14 @@ Module modUI_Chat
         ' Store-title mode forces the map tab and pre-fills the input with the current title, or
         ' "My Store" when there is none.
         If SetPlayerStoreTitle Then
-            MoveChat = MessageType.Map
+            MoveChat = ChatMod.Map
             If String.IsNullOrEmpty(Player(MyIndex).Temp.store.Title) Then
                 SetChat("My Store")
             Else
                 SetChat(Player(MyIndex).Temp.store.Title)
             End If
         Else
-            If MoveChat = MessageType.Private Then
+            If MoveChat = ChatMod.Private Then
                 ' The whisper tab pre-fills the input with "!" followed by the last whisper
                 ' target.
                 UnicodeText = String.Format("!{0}", PlayerWhisper)

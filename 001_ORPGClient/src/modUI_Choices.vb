@@ -43,7 +43,7 @@ Module modUI_Choices
             faceset.Sprite = QuestTalk(Choice.choiceSelText).Lang(1).Sprite(1)
         End If
 
-        If faceset.Sprite > 0 And faceset.Sprite <= GraphicFiles(GraphicsType.Sprite_Face).Max Then
+        If faceset.Sprite > 0 And faceset.Sprite <= GraphicFiles(MyTexture.Faceset).Max Then
             DrawFaceset(faceset.Sprite, New Vector2(X + 405, Y - 40), GameWindow, Nothing)
         End If
 

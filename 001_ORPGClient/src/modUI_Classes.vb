@@ -66,14 +66,14 @@ Module modUI_Classes
 
                     'render bandit cloack
                     If Timer(5) >= 500 Then
-                        RenderTexture(Tex_UI(GUIWindow(GUIWindowType.Stalker).pic).graphic.texture, 0, 0, 0 * 87, 0, 87, 80, 87, 80, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                        RenderTexture(Tex_UI(GUIWindow(UIEnum.STALKER).pic).graphic.texture, 0, 0, 0 * 87, 0, 87, 80, 87, 80, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                         cadenaBoolean = False
                         Timer(5) = 0
                     Else
-                        RenderTexture(Tex_UI(GUIWindow(GUIWindowType.Stalker).pic).graphic.texture, 0, 0, npcNum * 87, 0, 87, 80, 87, 80, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                        RenderTexture(Tex_UI(GUIWindow(UIEnum.STALKER).pic).graphic.texture, 0, 0, npcNum * 87, 0, 87, 80, 87, 80, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                     End If
                 Case ClassType.KnightFree
-                    With GUIWindow(GUIWindowType.Knight)
+                    With GUIWindow(UIEnum.KNIGHT)
 
 
                         If .Zoom Then
@@ -86,7 +86,7 @@ Module modUI_Classes
                     End With
 
                     Try
-                        RenderTexture(Tex_UI(36).graphic.texture, x, y, 0, 0, GUIWindow(GUIWindowType.Knight).Width, GUIWindow(GUIWindowType.Knight).Height, GUIWindow(GUIWindowType.Knight).Width, GUIWindow(GUIWindowType.Knight).Height, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                        RenderTexture(Tex_UI(36).graphic.texture, x, y, 0, 0, GUIWindow(UIEnum.KNIGHT).Width, GUIWindow(UIEnum.KNIGHT).Height, GUIWindow(UIEnum.KNIGHT).Width, GUIWindow(UIEnum.KNIGHT).Height, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                         ' Draw the bars
                         Dim barMax As Long = 138
                         Dim prjLifeTotal As Integer = (Player(MyIndex).GetLevel * 10 + GetPlayerStat(MyIndex, Stats.strength, 0, False)) * 4
@@ -135,7 +135,7 @@ Module modUI_Classes
                 Case ClassType.Mage
                     x = GetUIPos(UIEnum.MAGE, False).X
                     y = GetUIPos(UIEnum.MAGE, False).Y
-                    RenderTexture(Tex_UI(GUIWindow(GUIWindowType.MageElements).pic).graphic.texture, x, y, 0, 0, GUIWindow(GUIWindowType.MageElements).Width, GUIWindow(GUIWindowType.MageElements).Height, GUIWindow(GUIWindowType.MageElements).Width, GUIWindow(GUIWindowType.MageElements).Height, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                    RenderTexture(Tex_UI(GUIWindow(UIEnum.MAGE).pic).graphic.texture, x, y, 0, 0, GUIWindow(UIEnum.MAGE).Width, GUIWindow(UIEnum.MAGE).Height, GUIWindow(UIEnum.MAGE).Width, GUIWindow(UIEnum.MAGE).Height, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                     For i1 As Integer = 1 To 4
                         If PlayerElement(i1).Icon > 0 Then
 
@@ -171,9 +171,9 @@ Module modUI_Classes
                 Case ClassType.Archer
                     x = GetUIPos(UIEnum.HUNTER, False).X
                     y = GetUIPos(UIEnum.HUNTER, False).Y
-                    Dim w As Integer = GUIWindow(GUIWindowType.Hunter).Width
-                    Dim h As Integer = GUIWindow(GUIWindowType.Hunter).Height
-                    RenderTexture(Tex_UI(GUIWindow(GUIWindowType.Hunter).pic).graphic.texture, x, y, 0, 0, w, h, w, h, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                    Dim w As Integer = GUIWindow(UIEnum.HUNTER).Width
+                    Dim h As Integer = GUIWindow(UIEnum.HUNTER).Height
+                    RenderTexture(Tex_UI(GUIWindow(UIEnum.HUNTER).pic).graphic.texture, x, y, 0, 0, w, h, w, h, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
 
                     Dim qtd As Long
                     Dim draw As Boolean
@@ -182,7 +182,7 @@ Module modUI_Classes
                             draw = False
                             If .Num > 0 Then
                                 qtd = .Value
-                                If Item(.Num).Pic > 0 And Item(.Num).Pic <= GraphicFiles(GraphicType.Icon).Max Then
+                                If Item(.Num).Pic > 0 And Item(.Num).Pic <= GraphicFiles(MyTexture.item).Max Then
                                     DrawItemIcon(CUShort(.Num), New Vector2(x + 11 + (i1 * 34), y + 2), dfColor, 0, Nothing, 0, Flip.Normal, False)
                                     draw = True
                                 End If
@@ -217,22 +217,22 @@ Module modUI_Classes
         ' text at 0,0.
         Select Case characterHabTip
             Case 1
-                x = GUIWindow(GUIWindowType.Knight).X + 120
-                y = GUIWindow(GUIWindowType.Knight).Y - 30
+                x = GUIWindow(UIEnum.KNIGHT).X + 120
+                y = GUIWindow(UIEnum.KNIGHT).Y - 30
                 text = GetText(360, Nothing)
             Case 4
-                x = GUIWindow(GUIWindowType.Hunter).X + 95
-                y = GUIWindow(GUIWindowType.Hunter).Y - 20
+                x = GUIWindow(UIEnum.HUNTER).X + 95
+                y = GUIWindow(UIEnum.HUNTER).Y - 20
                 text = GetText(362, Nothing)
                 w = 105
             Case 3
-                x = GUIWindow(GUIWindowType.MageElements).X + 72
-                y = GUIWindow(GUIWindowType.MageElements).Y - 50
+                x = GUIWindow(UIEnum.MAGE).X + 72
+                y = GUIWindow(UIEnum.MAGE).Y - 50
                 text = GetText(361, Nothing)
                 w = 127
             Case 2
-                x = GUIWindow(GUIWindowType.Stalker).X + 64
-                y = GUIWindow(GUIWindowType.Stalker).Y - 25
+                x = GUIWindow(UIEnum.STALKER).X + 64
+                y = GUIWindow(UIEnum.STALKER).Y - 25
                 text = GetText(364, Nothing)
             Case Else
                 text = "Nada"
@@ -321,7 +321,7 @@ Module modUI_Classes
                             For i As Integer = 0 To 2
                                 ' Right click uses unscaled 32-pixel boxes from
                                 ' getScreenPositionX/Y.
-                                If IsTriggerBox(New Vector2(GlobalX, GlobalY), New Vector2(getScreenPositionX(GUIWindowType.Hunter, 0, False) + 11 + (i * 34), getScreenPositionY(GUIWindowType.Hunter, 0, False) + 2), New Vector2(32, 32), False) Then
+                                If IsTriggerBox(New Vector2(GlobalX, GlobalY), New Vector2(getScreenPositionX(UIEnum.HUNTER, 0, False) + 11 + (i * 34), getScreenPositionY(UIEnum.HUNTER, 0, False) + 2), New Vector2(32, 32), False) Then
                                     'does the player have an open inventory slot?
                                     If FindOpenInvSlot(CUShort(PlayerClasses.Hunter.Arrow(i).Num), 0) = 0 Then
                                         CreateLogMsg(GetText(23, Nothing), getColor.Red)

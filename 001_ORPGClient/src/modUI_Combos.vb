@@ -19,7 +19,7 @@ Module modUI_Combos
             If Not CompareClass(MyIndex, ClassType.KnightFree) Then Exit Sub
 
             Dim Position As Vector2 = New Vector2(X, Y)
-            Dim pic As Integer = GUIWindow(GUIWindowType.Combos).pic
+            Dim pic As Integer = GUIWindow(UIEnum.COMBO).pic
             ' Move actual object to gameWindow
             RenderTexture(Tex_UI(pic).graphic.texture, Position.X, Position.Y, 0, 0, Size.X, Size.Y, Size.X, Size.Y, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
             ' Draw title
@@ -122,7 +122,7 @@ Module modUI_Combos
         Dim pos As Vector2 = New Vector2(0, 0)
 
         For i As Integer = 1 To 18
-            With GUIWindow(GUIWindowType.Combos)
+            With GUIWindow(UIEnum.COMBO)
                 Select Case ToUse
                     Case valid
                         pos.X = CInt(.X + (59 * ScreenZoom) + (i * (36 * ScreenZoom)))
@@ -149,7 +149,7 @@ Module modUI_Combos
         Dim handled As Boolean
         Select Case Handle
             Case 1, 3
-                If Not HandleMouseDownByWindow(GUIWindowType.Combos, 50, 0) Then
+                If Not HandleMouseDownByWindow(UIEnum.COMBO, 50, 0) Then
                     If myButton = 1 Then
                         ' No drag starts while a trade, shop, bank or currency menu is open.
                         If InTrade Then Exit Sub
@@ -175,12 +175,12 @@ Module modUI_Combos
                         DragComboSlot = 0
                     Else
                         For i As Integer = 1 To 50
-                            Select Case HandleMouseUpByWindow(GUIWindowType.Combos, i, handled)
-                                Case GUIWindow(GUIWindowType.Combos).button(1)
+                            Select Case HandleMouseUpByWindow(UIEnum.COMBO, i, handled)
+                                Case GUIWindow(UIEnum.COMBO).button(1)
                                     ' Attempt to set the spell combo
                                     Send_SaveCombo()
                                     CreateLogMsg(GetText(244, Nothing), getColor.Green)
-                                Case GUIWindow(GUIWindowType.Combos).button(2)
+                                Case GUIWindow(UIEnum.COMBO).button(2)
                                     ' Cancel refills the cache from the first three grid slots.
                                     For p As Integer = 1 To 3
                                         SetCombo(CByte(p), CByte(PlayerCombo(p).Num))

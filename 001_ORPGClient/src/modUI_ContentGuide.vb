@@ -20,7 +20,7 @@ Module modUI_ContentGuide
         Dim i As Integer
 
         'interface
-        RenderTexture(Tex_UI(GUIWindow(GUIWindows.GUI_CONTENTGUIDE).pic).graphic.texture, X, Y, 0, 0, Size.x, Size.y, Size.x, Size.y, dfColor, GameWindow)
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.CONTENTGUIDE).pic).graphic.texture, X, Y, 0, 0, Size.x, Size.y, Size.x, Size.y, dfColor, GameWindow)
 
         DrawUITitle(UIEnum.CONTENTGUIDE, New Vector2(X, Y), Lang.Custom)
 
@@ -96,7 +96,7 @@ Module modUI_ContentGuide
             For i = 0 To 8
                 Dim Category = i
                 If Category + 1 > ContentGuideCategoryScroll And Category + 1 < ContentGuideCategoryScroll + MAX_CONTENTGUIDECATEGORY_LIST + 1 Then
-                    draw_ContentBanner(.Category(Category).image, GetTranslatedText(.Category(Category).Name), New Vector2(X + Buttons(GUIWindow(GUIWindows.GUI_CONTENTGUIDE).button(GuideButtons.GuideCategory0)).x, Y + 63 + ((Category - ContentGuideCategoryScroll) * 93)))
+                    draw_ContentBanner(.Category(Category).image, GetTranslatedText(.Category(Category).Name), New Vector2(X + Buttons(GUIWindow(UIEnum.CONTENTGUIDE).button(GuideButtons.GuideCategory0)).x, Y + 63 + ((Category - ContentGuideCategoryScroll) * 93)))
                 End If
             Next
 
@@ -122,7 +122,7 @@ Module modUI_ContentGuide
                 'target
                 If .npc > 0 Then
                     ' The -32 offsets center the 64x64 NPC sprite on MapPosition.
-                    RenderTexture(Tex_Npc(Npc(.npc).Int(NpcData.pic)), Xm - 32 + (.MapPosition.x), Ym - 32 + (.MapPosition.y), 0, 0, 64, 64, 64, 64, dfColor, GameWindow)
+                    RenderTexture(Tex_Npc(Npc(.npc).Int(MyNpcInt.Sprite)), Xm - 32 + (.MapPosition.x), Ym - 32 + (.MapPosition.y), 0, 0, 64, 64, 64, 64, dfColor, GameWindow)
                 End If
 
                 'local target
@@ -168,7 +168,7 @@ Module modUI_ContentGuide
         Select Case Handle
             Case CInt(ModEnumerations.WindowsEventType.STATUS_ON_MOUSEDOWN)
 
-                UIType = GUIWindows.GUI_CONTENTGUIDE
+                UIType = UIEnum.CONTENTGUIDE
 
                 If Not HandleMouseDownByWindow(UIType, 50, index) Then
                     Select Case myButton
@@ -189,16 +189,16 @@ Module modUI_ContentGuide
 
                     ' Polls up to 50 buttons and stops once loopi is set.
                     For i = 1 To 50
-                        index = HandleMouseUpByWindow(GUIWindows.GUI_CONTENTGUIDE, i, loopi)
+                        index = HandleMouseUpByWindow(UIEnum.CONTENTGUIDE, i, loopi)
 
                         Select Case index
-                            Case GUIWindow(GUIWindows.GUI_CONTENTGUIDE).button(GuideButtons.UpContentGuide)
+                            Case GUIWindow(UIEnum.CONTENTGUIDE).button(GuideButtons.UpContentGuide)
 
                                 If ContentGuideScroll > 0 Then
                                     ContentGuideScroll -= 1
                                 End If
 
-                            Case GUIWindow(GUIWindows.GUI_CONTENTGUIDE).button(GuideButtons.DownContentGuide)
+                            Case GUIWindow(UIEnum.CONTENTGUIDE).button(GuideButtons.DownContentGuide)
                                 ' Scroll can only step up while Scroll + 5 <= 6, so it tops out at
                                 ' 2. It also needs a named entry at Scroll + 5.
                                 If ContentGuideScroll + MAX_CONTENTGUIDE_LIST <= 6 Then
@@ -209,28 +209,28 @@ Module modUI_ContentGuide
 
                             ' Header ids 0 to 4 must be consecutive. The entry index is the button
                             ' offset plus Scroll.
-                            Case GUIWindow(GUIWindows.GUI_CONTENTGUIDE).button(GuideButtons.GuideHeader0) To GUIWindow(GUIWindows.GUI_CONTENTGUIDE).button(GuideButtons.GuideHeader4)
+                            Case GUIWindow(UIEnum.CONTENTGUIDE).button(GuideButtons.GuideHeader0) To GUIWindow(UIEnum.CONTENTGUIDE).button(GuideButtons.GuideHeader4)
 
-                                If String.IsNullOrEmpty(ContentGuide(index - GUIWindow(GUIWindows.GUI_CONTENTGUIDE).button(GuideButtons.GuideHeader0) + ContentGuideScroll).Category(0).Name) Then Exit Sub
+                                If String.IsNullOrEmpty(ContentGuide(index - GUIWindow(UIEnum.CONTENTGUIDE).button(GuideButtons.GuideHeader0) + ContentGuideScroll).Category(0).Name) Then Exit Sub
                                 ' Entry e is selectable from level 10 * e. Selecting it resets the
                                 ' category selection and category scroll to 0.
-                                If Not Player(MyIndex).GetLevel() < (index - GUIWindow(GUIWindows.GUI_CONTENTGUIDE).button(GuideButtons.GuideHeader0) + ContentGuideScroll) * 10 Then
+                                If Not Player(MyIndex).GetLevel() < (index - GUIWindow(UIEnum.CONTENTGUIDE).button(GuideButtons.GuideHeader0) + ContentGuideScroll) * 10 Then
 
-                                    ContentGuideSelectedIndex = index - GUIWindow(GUIWindows.GUI_CONTENTGUIDE).button(GuideButtons.GuideHeader0) + ContentGuideScroll
+                                    ContentGuideSelectedIndex = index - GUIWindow(UIEnum.CONTENTGUIDE).button(GuideButtons.GuideHeader0) + ContentGuideScroll
                                     ContentGuideCategorySelectedIndex = 0
                                     ContentGuideCategoryScroll = 0
                                 End If
-                            Case GUIWindow(GUIWindows.GUI_CONTENTGUIDE).button(GuideButtons.GuideCategory0) To GUIWindow(GUIWindows.GUI_CONTENTGUIDE).button(GuideButtons.GuideCategory2)
+                            Case GUIWindow(UIEnum.CONTENTGUIDE).button(GuideButtons.GuideCategory0) To GUIWindow(UIEnum.CONTENTGUIDE).button(GuideButtons.GuideCategory2)
 
                                 ' Clicking an unnamed category leaves the whole handler, skipping
                                 ' any remaining buttons.
-                                If String.IsNullOrEmpty(ContentGuide(ContentGuideSelectedIndex).Category(index - GUIWindow(GUIWindows.GUI_CONTENTGUIDE).button(GuideButtons.GuideCategory0) + ContentGuideCategoryScroll).Name) Then Exit Sub
-                                ContentGuideCategorySelectedIndex = index - GUIWindow(GUIWindows.GUI_CONTENTGUIDE).button(GuideButtons.GuideCategory0) + ContentGuideCategoryScroll
-                            Case GUIWindow(GUIWindows.GUI_CONTENTGUIDE).button(GuideButtons.UpContentGuideCategory)
+                                If String.IsNullOrEmpty(ContentGuide(ContentGuideSelectedIndex).Category(index - GUIWindow(UIEnum.CONTENTGUIDE).button(GuideButtons.GuideCategory0) + ContentGuideCategoryScroll).Name) Then Exit Sub
+                                ContentGuideCategorySelectedIndex = index - GUIWindow(UIEnum.CONTENTGUIDE).button(GuideButtons.GuideCategory0) + ContentGuideCategoryScroll
+                            Case GUIWindow(UIEnum.CONTENTGUIDE).button(GuideButtons.UpContentGuideCategory)
                                 If ContentGuideCategoryScroll > 0 Then
                                     ContentGuideCategoryScroll -= 1
                                 End If
-                            Case GUIWindow(GUIWindows.GUI_CONTENTGUIDE).button(GuideButtons.DownContentGuideCategory)
+                            Case GUIWindow(UIEnum.CONTENTGUIDE).button(GuideButtons.DownContentGuideCategory)
 
                                 ' Same rule as the header: Scroll + 3 <= 8, so the scroll tops out
                                 ' at 6, and the next category must be named.
@@ -240,7 +240,7 @@ Module modUI_ContentGuide
                                     End If
                                 End If
 
-                            Case GUIWindow(GUIWindows.GUI_CONTENTGUIDE).button(GuideButtons.ContentGuideHelp)
+                            Case GUIWindow(UIEnum.CONTENTGUIDE).button(GuideButtons.ContentGuideHelp)
 
                                 GUIAction(ModEnumerations.UIEnum.HELP)
 

@@ -110,7 +110,7 @@ Module modUI_Crafting
 
         ' The panel texture is drawn after the grid icons. The markers collected in craftData are
         ' drawn after the panel so it does not cover them.
-        RenderTexture(Tex_UI(GUIWindow(GUIPRIORITY.CRAFT).pic).Graphic.Texture, X, Y, 0, 0, Size.x, Size.y, Size.x, Size.y, dfColor,
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.CRAFT).pic).Graphic.Texture, X, Y, 0, 0, Size.x, Size.y, Size.x, Size.y, dfColor,
                       GameWindow) 'Crafting Panel
 
         DrawUITitle(UIEnum.CRAFT, New Vector2(X, Y), Lang.Custom)
@@ -190,7 +190,7 @@ Module modUI_Crafting
                                             ' shown as 14.
                                             descText(textNum) = "DAMAGE: " & (Math.Round(Item(.Reward).Data2 + (Item(.Reward).Add_Stat(StatType.Strength) * 1.5)))
                                         End If
-                                    ElseIf Item(.Reward).Type = ItemType.SKILL Then
+                                    ElseIf Item(.Reward).Type = ItemType.Spells Then
                                         If Item(.Reward).ProjecTil > 0 Then
                                             textNum = textNum + 1
                                             descText(textNum) = "DAMAGE: " & Projectil(Item(.Reward).ProjecTil).Damage
@@ -208,7 +208,7 @@ Module modUI_Crafting
                                             ' Speed is in milliseconds, so 1500 shows as "1.5s".
                                             descText(textNum) = "SPEED: " & Item(.Reward).Speed / 1000 & "s"
                                         End If
-                                    ElseIf Item(.Reward).Type = ItemType.SKILL Then
+                                    ElseIf Item(.Reward).Type = ItemType.Spells Then
                                         If Item(.Reward).ProjecTil > 0 Then
                                             textNum = textNum + 1
                                             ' Range 5 with Speed 500 shows as 4.5.
@@ -290,12 +290,12 @@ Module modUI_Crafting
         Dim x As UShort, y As UShort
         Dim iX As UShort, iY As UShort
         Dim tempItem As UShort
-        If Not GUIWindow(GUIPRIORITY.CRAFT).Visible Or ClickOnGUI <> GUIPRIORITY.CRAFT Then Exit Sub
+        If Not GUIWindow(UIEnum.CRAFT).Visible Or ClickOnGUI <> UIEnum.CRAFT Then Exit Sub
 
         ' These offsets match the ingredient and reward positions in DrawUI_Crafting. They are
         ' scaled by ScreenZoom to match the mouse position in GlobalX and GlobalY.
-        x = GUIWindow(GUIPRIORITY.CRAFT).X + 298 * ScreenZoom
-        y = GUIWindow(GUIPRIORITY.CRAFT).Y + 75 * ScreenZoom
+        x = GUIWindow(UIEnum.CRAFT).X + 298 * ScreenZoom
+        y = GUIWindow(UIEnum.CRAFT).Y + 75 * ScreenZoom
 
         With Crafting(CraftingSelectedIndex)
             If Not Player(MyIndex).GetLevel < Item(Crafting(CraftingSelectedIndex).Reward).LevelReq Then
@@ -411,8 +411,8 @@ Module modUI_Crafting
 
         IsCraftSlot = 0
 
-        tempX = GUIWindow(GUIPRIORITY.CRAFT).X
-        tempY = GUIWindow(GUIPRIORITY.CRAFT).Y
+        tempX = GUIWindow(UIEnum.CRAFT).X
+        tempY = GUIWindow(UIEnum.CRAFT).Y
 
         If CraftPage > 1 Then
             start = ((CraftPage - 1) * CraftPerPage) + 1
@@ -424,7 +424,7 @@ Module modUI_Crafting
         ' 0 means none.
         For i = start To (CraftPerPage * CraftPage)
             If Not String.IsNullOrEmpty(Crafting(i).Name) Then
-                With GUIWindow(GUIPRIORITY.CRAFT)
+                With GUIWindow(UIEnum.CRAFT)
                     ' inventory
                     If .Zoom Then
                         ' With Zoom on, the grid offsets are scaled too. The hit box is always 32
@@ -450,7 +450,7 @@ Module modUI_Crafting
 
         Select Case handle
             Case 1, 3
-                If Not HandleMouseDownByWindow(GUIPRIORITY.CRAFT, 50) Then
+                If Not HandleMouseDownByWindow(UIEnum.CRAFT, 50) Then
                     Select Case _button
                         Case 1
                             curCraft = IsCraftSlot(GlobalX, GlobalY)
@@ -468,23 +468,23 @@ Module modUI_Crafting
 
                     ' The scan ends as soon as clickMouse is True after a call.
                     For i As Integer = 1 To 50
-                        Select Case HandleMouseUpByWindow(GUIPRIORITY.CRAFT, i, clickMouse)
-                            Case GUIWindow(GUIPRIORITY.CRAFT).button(1)
+                        Select Case HandleMouseUpByWindow(UIEnum.CRAFT, i, clickMouse)
+                            Case GUIWindow(UIEnum.CRAFT).button(1)
                                 If CraftingSelectedIndex > 0 And canCraft(CraftingSelectedIndex, 1) Then
                                     ' A stackable reward opens UI_Currency in CRAFT mode instead
                                     ' of sending a single craft.
                                     If Item(Crafting(CraftingSelectedIndex).Reward).Stackable = True Then
-                                        UI_Currency.Open(currencyMode.CRAFT, CraftingSelectedIndex)
+                                        UI_Currency.Open(_CurrencyType.craft, CraftingSelectedIndex)
                                     Else
                                         Send_Crafting(CraftingSelectedIndex, 1)
                                     End If
                                 Else
                                     CheckLogMsg(GetText(64), getColor.Red)
                                 End If
-                            Case GUIWindow(GUIPRIORITY.CRAFT).button(2)
+                            Case GUIWindow(UIEnum.CRAFT).button(2)
                                 ' CraftPage stays between 1 and MaxCraftPage.
                                 If CraftPage > 1 Then CraftPage = CraftPage - 1
-                            Case GUIWindow(GUIPRIORITY.CRAFT).button(3)
+                            Case GUIWindow(UIEnum.CRAFT).button(3)
                                 If CraftPage < MaxCraftPage Then CraftPage = CraftPage + 1
                         End Select
                         If clickMouse Then Exit Sub

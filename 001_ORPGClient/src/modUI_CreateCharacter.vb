@@ -156,7 +156,7 @@ Module modUI_CreateCharacter
         Select Case mouseHandle
 
             Case =ButtonInputState.Down   'MOUSE_DOWN
-                If mouseButton = ButtonMouseState.LeftClick Then 'Mouse Left
+                If mouseButton = MOUSE.Left Then 'Mouse Left
                     Buttons(buttonNum).state = ButtonInputState.Pressed
                 Else
 
@@ -164,7 +164,7 @@ Module modUI_CreateCharacter
 
             Case =ButtonInputState.Up
                 If Buttons(buttonNum).state = ButtonInputState.Pressed Then
-                    If mouseButton = ButtonMouseState.LeftClick Then 'Mouse Left
+                    If mouseButton = MOUSE.Left Then 'Mouse Left
 
                         Select Case buttonNum
                             Case BUTTON_NEWCHARCLASSSELECT To BUTTON_NEWCHARCLASSSELECT + (MAX_CLASSES) - 1
@@ -234,8 +234,8 @@ Module modUI_CreateCharacter
                                 If Not WaitChar Then
                                     ' From character select, back returns to login; otherwise it
                                     ' only closes the connection if one is open.
-                                    If MenuGUIs = InterfaceWindow.UI_Charselect Then
-                                        MenuGUIs = InterfaceWindow.UI_Login
+                                    If MenuGUIs = RenderState.Characters Then
+                                        MenuGUIs = RenderState.Menu
                                     Else
                                         If IsConnected() Then
                                             PlayerSocket.Close()

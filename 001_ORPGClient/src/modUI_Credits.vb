@@ -323,7 +323,7 @@ Module modUI_Credits
 
     Public Sub CreditsLogic()
         'Move Credits Logic
-        If MenuGUIs = GUIWindowType.Credits Then
+        If MenuGUIs = UIEnum.CREDITS Then
             If Not CreditsPause Then
                 For i As Integer = 0 To MaxCreditLines
                     If Not CreditLines(i).Y < -(CreditLines(i).Height + 25) Then
@@ -361,7 +361,7 @@ Module modUI_Credits
 
                             Case 162 'Close
                                 ' Closing returns to the options menu.
-                                MenuGUIs = GUIWindowType.Options
+                                MenuGUIs = UIEnum.OPTIONS
                                 Exit Sub
                         End Select
 

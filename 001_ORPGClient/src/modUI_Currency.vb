@@ -5,11 +5,11 @@ Imports ORPGClient.modEnumerations
 Module modUI_Currency
 
     Public Sub DrawUI_Currency(ByVal X As Integer, ByVal Y As Integer, ByVal Size As Vector2)
-        If Not modTypes.GUIWindow(UIEnum.CURRENCY_UI).Visible Then Return
+        If Not modTypes.GUIWindow(UIEnum.CURRENCY).Visible Then Return
 
         Dim tmpNumber As Integer
         Dim isDropping As Boolean = False
-        modGraphics.RenderTexture(Tex_UI(GUIWindow(UIEnum.CURRENCY_UI).pic).graphic.texture, X, Y, 0, 0, Size.x, Size.y, Size.x, Size.y, dfColor, GameWindow)
+        modGraphics.RenderTexture(Tex_UI(GUIWindow(UIEnum.CURRENCY).pic).graphic.texture, X, Y, 0, 0, Size.x, Size.y, Size.x, Size.y, dfColor, GameWindow)
 
         Dim showText As String
         Dim Name As String
@@ -149,16 +149,16 @@ Module modUI_Currency
 
         Select Case Handle
 
-            Case MouseInput.Up
-                If (MouseBtn = MouseButton.Left) Then
+            Case InputTypes.MouseUp
+                If (MouseBtn = MOUSE.Left) Then
                     ' Buttons 1 to 50 are tried until HandleMouseUpByWindow reports the click as
                     ' handled.
                     For i = 1 To 50
-                        Select Case HandleMouseUpByWindow(UIEnum.CURRENCY_UI, i, Result)
-                            Case GUIWindow(UIEnum.CURRENCY_UI).button(1) ' acept
+                        Select Case HandleMouseUpByWindow(UIEnum.CURRENCY, i, Result)
+                            Case GUIWindow(UIEnum.CURRENCY).button(1) ' acept
                                 AcceptCurrency()
 
-                            Case GUIWindow(UIEnum.CURRENCY_UI).button(2) 'cancel
+                            Case GUIWindow(UIEnum.CURRENCY).button(2) 'cancel
                                 UI_Currency.Close()
 
                                 ' Cancel clears a listing staged by menu 10, found by a nonzero
@@ -169,7 +169,7 @@ Module modUI_Currency
                                     PlayerStore.List(PlayerStoreCount).item = New clsItem.InventorySlot()
                                 End If
 
-                            Case GUIWindow(UIEnum.CURRENCY_UI).button(3) 'incrementar
+                            Case GUIWindow(UIEnum.CURRENCY).button(3) 'incrementar
                                 If Not IsNumeric(textCurrency) Then
                                     textCurrency = "0"
                                 End If
@@ -233,7 +233,7 @@ Module modUI_Currency
 
                                 textCurrency = tmpNumber.ToString()
 
-                            Case GUIWindow(UIEnum.CURRENCY_UI).button(4) 'decrementar
+                            Case GUIWindow(UIEnum.CURRENCY).button(4) 'decrementar
                                 If Not IsNumeric(textCurrency) Then
                                     textCurrency = "0"
                                 End If
@@ -305,7 +305,7 @@ Module modUI_Currency
                             UI_Currency.Close()
                             ' The dialog reopens for the price entry. Exit Sub skips the shared
                             ' close below, which would shut the reopened window.
-                            UI_Currency.Open(UIEnum.INPUTVALUE_UI, , False)
+                            UI_Currency.Open(_CurrencyType.sellPrice, , False)
                             Exit Sub
                         End If
                     Case 11

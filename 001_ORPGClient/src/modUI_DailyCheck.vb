@@ -32,7 +32,7 @@ Module modUI_DailyCheck
     Public Sub DrawUI_DailyCheck(X As Integer, Y As Integer, Size As Vector2)
         Dim desc As String
 
-        RenderTexture(Tex_UI(GUIWindow(getScreen.DailyCheck).pic).graphic.texture, X, Y, 0, 0, Size.X, Size.Y, Size.X, Size.Y, dfColor, GameWindow)
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.DAILYCHECK).pic).graphic.texture, X, Y, 0, 0, Size.X, Size.Y, Size.X, Size.Y, dfColor, GameWindow)
 
         DrawUITitle(UIEnum.DailyCheck, New Vector2(X, Y), Lang.Custom)
 
@@ -41,7 +41,7 @@ Module modUI_DailyCheck
         desc = dailyCheckDate.Day & "/" & dailyCheckDate.Month & "/" & dailyCheckDate.Year & " al " &
                DailyCheckDate.AddDays(27).Day & "/" & DailyCheckDate.AddDays(27).Month & "/" & DailyCheckDate.AddDays(27).Year
 
-        DrawFonte(desc, dfColor, AlignCenter(desc, X + 156, 5), Y + 41, BitmapFont.medium, GameWindow, False, 5)
+        DrawFonte(desc, dfColor, AlignCenter(desc, X + 156, 5), Y + 41, FontType.medium, GameWindow, False, 5)
 
         Dim nY As Integer
         Dim nX As Integer
@@ -59,7 +59,7 @@ Module modUI_DailyCheck
 
                 tempNum = DailyCheck(i).value
                 If tempNum > 0 Then
-                    DrawFonte(tempNum.ToString, dfColor, nX, nY + 20, BitmapFont.medium, GameWindow, False)
+                    DrawFonte(tempNum.ToString, dfColor, nX, nY + 20, FontType.medium, GameWindow, False)
                 End If
             End If
         Next
@@ -67,11 +67,11 @@ Module modUI_DailyCheck
     End Sub
     Public Sub DrawDailyCheckItemDesc(IsNewspaper As Boolean)
         If IsNewspaper = True Then
-            If Not GUIWindow(getScreen.Newspaper).Visible = True Then Exit Sub
-            If Not ClickOnGUI = getScreen.Newspaper Then Exit Sub
+            If Not GUIWindow(UIEnum.NEWSPAPER).Visible = True Then Exit Sub
+            If Not ClickOnGUI = UIEnum.NEWSPAPER Then Exit Sub
         Else
-            If Not GUIWindow(getScreen.DailyCheck).Visible = True Then Exit Sub
-            If Not ClickOnGUI = getScreen.DailyCheck Then Exit Sub
+            If Not GUIWindow(UIEnum.DAILYCHECK).Visible = True Then Exit Sub
+            If Not ClickOnGUI = UIEnum.DAILYCHECK Then Exit Sub
         End If
 
         ' IsDailyCheck returns 0 on a miss or an exception, and hits are at most 28, so the value
@@ -96,8 +96,8 @@ Module modUI_DailyCheck
             Dim PosX As Integer
             Dim PosY As Integer
             If IsNewspaper Then
-                uiPosX = GetUIPos(getScreen.Newspaper).X
-                uiPosY = GetUIPos(getScreen.Newspaper).Y
+                uiPosX = GetUIPos(UIEnum.NEWSPAPER).X
+                uiPosY = GetUIPos(UIEnum.NEWSPAPER).Y
 
                 ' The newspaper shows a single row of three slots starting at the last claimed
                 ' slot, or at slot 1 if none is claimed. For example, count 10 shows 10 to 12, and
@@ -132,10 +132,10 @@ Module modUI_DailyCheck
                 For i As Integer = 1 To MaxDailyCheck
                     If DailyCheck(i).num > 0 Then
 
-                        uiPosY = GetUIPos(getScreen.DailyCheck).Y
+                        uiPosY = GetUIPos(UIEnum.DAILYCHECK).Y
                         PosY = (uiPosY + ((DailyCheckTop * ScreenZoom) + ((DailyCheckOffset * ScreenZoom) * ((i - 1) \ DailyCheckColumns))))
 
-                        uiPosX = GetUIPos(getScreen.DailyCheck).X
+                        uiPosX = GetUIPos(UIEnum.DAILYCHECK).X
                         PosX = (uiPosX + ((DailyCheckLeft * ScreenZoom) + ((DailyCheckOffset * ScreenZoom) * ((i - 1) Mod DailyCheckColumns))))
                         If IsTriggerBox(Pos, New Vector2(PosX, PosY), New Vector2(32 * ScreenZoom, 32 * ScreenZoom)) Then
                             IsDailyCheck = i
@@ -177,14 +177,14 @@ Module modUI_DailyCheck
         Dim Swap As Boolean
 
         Select Case Handle
-            Case MouseButton.Click
+            Case InputTypes.MouseUp
                 ' Close button
                 If Not Input_CloseButton(UIEnum.DailyCheck) Then
-                    If myButton = MouseButton.Left Then
+                    If myButton = MOUSE.Left Then
                         ' Scans button slots 1 to 50 and stops once Swap is set.
                         For X As Integer = 1 To 50
-                            Select Case HandleMouseUpByWindow(getScreen.DailyCheck, X, Swap)
-                                Case GUIWindow(getScreen.DailyCheck).button(1)
+                            Select Case HandleMouseUpByWindow(UIEnum.DAILYCHECK, X, Swap)
+                                Case GUIWindow(UIEnum.DAILYCHECK).button(1)
                                     TryDailyCheck()
                             End Select
 

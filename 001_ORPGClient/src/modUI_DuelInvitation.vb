@@ -10,10 +10,10 @@ Module modUI_DuelInvitation
         Dim MaxAt As Long
         Dim MinAt As Long
         Dim [Class] As Long
-        Dim x = ORPGClient.modTypes.GUIWindow(modEnumerations.UIEnum.PVP_INVITATION).X
-        Dim y = ORPGClient.modTypes.GUIWindow(modEnumerations.UIEnum.PVP_INVITATION).Y
-        Dim w = ORPGClient.modTypes.GUIWindow(modEnumerations.UIEnum.PVP_INVITATION).Width
-        Dim h = ORPGClient.modTypes.GUIWindow(modEnumerations.UIEnum.PVP_INVITATION).Height
+        Dim x = ORPGClient.modTypes.GUIWindow(modEnumerations.UIEnum.GUI_PVP).X
+        Dim y = ORPGClient.modTypes.GUIWindow(modEnumerations.UIEnum.GUI_PVP).Y
+        Dim w = ORPGClient.modTypes.GUIWindow(modEnumerations.UIEnum.GUI_PVP).Width
+        Dim h = ORPGClient.modTypes.GUIWindow(modEnumerations.UIEnum.GUI_PVP).Height
         Dim x11 As Long
 
         ' Nothing is drawn without a rival, or when the rival is on a different map from this
@@ -124,8 +124,8 @@ Module modUI_DuelInvitation
             For i = 62 To 63
                 ' x and y are reassigned to each button's screen position here, so the shifted
                 ' text anchor is not used after this point.
-                x = modTypes.GUIWindow(modEnumerations.UIEnum.PVP_INVITATION).X + modTypes.Buttons(i).X
-                y = modTypes.GUIWindow(modEnumerations.UIEnum.PVP_INVITATION).Y + modTypes.Buttons(i).Y
+                x = modTypes.GUIWindow(modEnumerations.UIEnum.GUI_PVP).X + modTypes.Buttons(i).X
+                y = modTypes.GUIWindow(modEnumerations.UIEnum.GUI_PVP).Y + modTypes.Buttons(i).Y
                 w = modTypes.Buttons(i).Width
                 h = modTypes.Buttons(i).Height
                 If modTypes.Buttons(i).state = 2 Then
@@ -143,8 +143,8 @@ Module modUI_DuelInvitation
             ' Button 64's X is set to 80 on every frame, overwriting any stored value, and its Y
             ' is the window top with no button offset.
             modTypes.Buttons(64).X = 80
-            x = modTypes.GUIWindow(modEnumerations.UIEnum.PVP_INVITATION).X + modTypes.Buttons(i).X
-            y = modTypes.GUIWindow(modEnumerations.UIEnum.PVP_INVITATION).Y
+            x = modTypes.GUIWindow(modEnumerations.UIEnum.GUI_PVP).X + modTypes.Buttons(i).X
+            y = modTypes.GUIWindow(modEnumerations.UIEnum.GUI_PVP).Y
             w = modTypes.Buttons(i).Width
             h = modTypes.Buttons(i).Height
             If modTypes.Buttons(i).state = 2 Then

@@ -3,11 +3,14 @@ Module modUI_Elements
     ''' Values 1 to 4 match the 1 To 4 loops below. Count is one past the last element.
     ''' </summary>
     Public Enum Elements 'Work Together
+        None = 0
         Fire = 1
         Ice
         Nature
         Electricity
         Count
+        freeze = Ice
+        burn = Fire
     End Enum
 
     Sub DrawUI_Elements(X As Integer, Y As Integer, Size As Vector2)

@@ -16,7 +16,7 @@ Module modUI_Escape
             Dim tempSizeX As Integer
             Dim tempSizeY As Integer
 
-            With GUIWindow(getScreen.escapeMenu)
+            With GUIWindow(UIEnum.ESCAPEMENU)
                 ' Zoomed windows are positioned in unzoomed coordinates here, so the UI position
                 ' is divided by ScreenZoom.
                 If .Zoom Then
@@ -26,17 +26,17 @@ Module modUI_Escape
                     tempX = GetUIPos(UIEnum.EscapeMenu).X
                     tempY = GetUIPos(UIEnum.EscapeMenu).Y
                 End If
-                tempSizeX = GUIWindow(getScreen.escapeMenu).Width
-                tempSizeY = GUIWindow(getScreen.escapeMenu).Height
+                tempSizeX = GUIWindow(UIEnum.ESCAPEMENU).Width
+                tempSizeY = GUIWindow(UIEnum.ESCAPEMENU).Height
 
-                RenderTexture(Tex_UI(GUIWindow(getScreen.escapeMenu).pic).graphic.texture, tempX, tempY, 0, 0, tempSizeX, tempSizeY, tempSizeX, tempSizeY, dfColor, GameWindow)
+                RenderTexture(Tex_UI(GUIWindow(UIEnum.ESCAPEMENU).pic).graphic.texture, tempX, tempY, 0, 0, tempSizeX, tempSizeY, tempSizeX, tempSizeY, dfColor, GameWindow)
 
 
 
                 DrawUITitle(UIEnum.EscapeMenu, New Vector2(tempX, tempY), Lang.Custom)
 
                 If (CanDrawButton(UIEnum.EscapeMenu, 0)) Then
-                    DrawButtonByWindow(getScreen.escapeMenu, Button.Exit)
+                    DrawButtonByWindow(UIEnum.ESCAPEMENU, EscapeMenuButton.Exit)
                 End If
             End With
 
@@ -50,14 +50,14 @@ Module modUI_Escape
         Dim Swap As Boolean
 
         Select Case Handle
-            Case MouseButton.Down, MouseButton.DoubleClick
+            Case InputTypes.MouseDown, InputTypes.DoubleClick
                 ' Press and double-click only update the Exit button's pressed state. Actions run
                 ' on click.
-                HandleMouseDownByWindow(getScreen.escapeMenu, Button.Exit)
-            Case MouseButton.Click
-                If myButton = MouseButton.Left Then
+                HandleMouseDownByWindow(UIEnum.ESCAPEMENU, EscapeMenuButton.Exit)
+            Case InputTypes.MouseUp
+                If myButton = MOUSE.Left Then
                     For i As Integer = 1 To 50
-                        Select Case HandleMouseUpByWindow(getScreen.escapeMenu, i, Swap)
+                        Select Case HandleMouseUpByWindow(UIEnum.ESCAPEMENU, i, Swap)
                             Case GUIWindow(UIEnum.EscapeMenu).button(1)
                                 ' Every choice except quit first calls GUIAction on the escape
                                 ' menu, then opens or does its target.
@@ -87,7 +87,7 @@ Module modUI_Escape
                         End If
                     Next
 
-                ElseIf myButton = MouseButton.Right Then
+                ElseIf myButton = MOUSE.Right Then
 
                 End If
         End Select

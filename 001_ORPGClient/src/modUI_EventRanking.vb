@@ -14,7 +14,7 @@ Module modUI_EventRanking
             Case True
                 x2 = X
                 Y2 = Y
-                RenderTexture(Tex_UI(GUIWindow(EnumGuiWindow.win_Events).pic).graphic.texture, x2, Y2, 0, 0, Size.x, Size.y, Size.x, Size.y, dfColor, GameWindow)
+                RenderTexture(Tex_UI(GUIWindow(UIEnum.EVENTS).pic).graphic.texture, x2, Y2, 0, 0, Size.x, Size.y, Size.x, Size.y, dfColor, GameWindow)
 
                 DrawFonte(Events.Name(GetClientLanguage), ColorRGBA(228, 168, 108, 255), AlignCenter(Events.Name(GetClientLanguage), x2 + (Size.x / 2)) + 11, Y2 + 33, 0, GameWindow, False)
 
@@ -81,8 +81,8 @@ Module modUI_EventRanking
                 Y2 = Y
                 ' With only 5 rows, the panel is drawn shorter: the texture minus its last 150 px,
                 ' then its final 100 px at offset 164.
-                RenderTexture(Tex_UI(GUIWindow(EnumGuiWindow.win_Events).pic).graphic.texture, x2, Y2, 0, 0, Size.x, Size.y - 150, Size.x, Size.y - 150, dfColor, GameWindow)
-                RenderTexture(Tex_UI(GUIWindow(EnumGuiWindow.win_Events).pic).graphic.texture, x2, Y2 + 164, 0, Size.y - 100, Size.x, 100, Size.x, 100, dfColor, GameWindow)
+                RenderTexture(Tex_UI(GUIWindow(UIEnum.EVENTS).pic).graphic.texture, x2, Y2, 0, 0, Size.x, Size.y - 150, Size.x, Size.y - 150, dfColor, GameWindow)
+                RenderTexture(Tex_UI(GUIWindow(UIEnum.EVENTS).pic).graphic.texture, x2, Y2 + 164, 0, Size.y - 100, Size.x, 100, Size.x, 100, dfColor, GameWindow)
 
                 DrawFonte("Dragonia Olympics", ColorRGBA(228, 168, 108, 255), AlignCenter("Dragonia Olympics", x2 + (Size.x / 2)) + 11, Y2 + 33, 0, GameWindow, False)
 
@@ -143,7 +143,7 @@ Module modUI_EventRanking
         Dim inWindow As Boolean = False
         Select Case Handle
             Case 1
-                HandleMouseDownByWindow(EnumGuiWindow.win_Events, EnumGuiWindowControl.Form, 0)
+                HandleMouseDownByWindow(UIEnum.EVENTS, EnumGuiWindowControl.Form, 0)
             Case 2
                 ' The close button is checked first, and a click it consumed goes no further.
                 If Input_CloseButton(UIEnum.EVENTS) = True Then Exit Sub
@@ -151,7 +151,7 @@ Module modUI_EventRanking
                     For i = 1 To 50
                         Dim index As Integer = HandleMouseUpByWindow(11, i, inWindow)
 
-                        If index = GUIWindow(EnumGuiWindow.win_Events).button(EnumGuiWindowButton.RankingBtn) Then
+                        If index = GUIWindow(UIEnum.EVENTS).button(EnumGuiWindowButton.RankingBtn) Then
 
                         End If
 

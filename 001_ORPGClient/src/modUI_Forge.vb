@@ -37,9 +37,9 @@ Module modUI_Forge
         ' Nothing is drawn without a valid recipe index.
         If InForge = 0 Or InForge > MaxForge Then Exit Sub
 
-        RenderTexture(Tex_UI(GUIWindow(WindowType.Forge).pic).graphic.texture, X, Y, 0, 0, Size.X, Size.Y, Size.X, Size.Y, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.FORGE).pic).graphic.texture, X, Y, 0, 0, Size.X, Size.Y, Size.X, Size.Y, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
 
-        DrawUITitle(UIEnum.FORGE, New Vector2(X, Y), GUIWindow(WindowType.Forge).UIName, GetItemName(Forge(InForge).reward.num, False), 9)
+        DrawUITitle(UIEnum.FORGE, New Vector2(X, Y), GUIWindow(UIEnum.FORGE).UIName, GetItemName(Forge(InForge).reward.num, False), 9)
 
         If Options.Debug And Not NotAdmin() Then DrawFonte(InForge.ToString(), dfColor, X - 30, Y - 25, 0, GameWindow, False, 1, 0, 0, 1)
 
@@ -53,13 +53,13 @@ Module modUI_Forge
             ' Only item IDs from 1 to 2000 are drawn. Other values leave the slot empty.
             If iItemRequest > 0 And iItemRequest <= 2000 Then
                 iPic = Item(iItemRequest).Pic
-                If iPic > 0 And iPic <= GraphicFiles(ENums.GraphicType.Item).Max Then
+                If iPic > 0 And iPic <= GraphicFiles(MyTexture.item).Max Then
                     ' For example, i = 7 gives row 1 and column 1, so the slot is drawn at X + 60,
                     ' Y + 80.
                     Dim yOffset As Integer = Y + ForgeTop + (39 * ((i - 1) \ ForgeColumns))
                     Dim xOffset As Integer = X + ForgeLeft + (39 * ((i - 1) Mod ForgeColumns))
 
-                    RenderTexture(Tex_UI(textureID.slot_item).graphic.texture, xOffset, yOffset, 1 * 32, 0 * 32, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+                    RenderTexture(Tex_UI(UITexture.slot_item).graphic.texture, xOffset, yOffset, 1 * 32, 0 * 32, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                     DrawItemIcon(iItemRequest, New Vector2(xOffset, yOffset), dfColor, 0, Nothing, 0, Flip.Normal, False)
 
                     ' A stack count is shown only for quantities above one.
@@ -139,7 +139,7 @@ Module modUI_Forge
     ''' </summary>
     Public Sub Close_Forge(Optional ForgeBool As Boolean = True, Optional ForceClose As Boolean = False)
         If NotValid(InForge, MaxForge) Then Exit Sub
-        If Not GUIWindow(WindowType.Forge).Visible Then Exit Sub
+        If Not GUIWindow(UIEnum.FORGE).Visible Then Exit Sub
 
         If Not ForceClose Then
             CheckLogMsg("Cannot close while forging!", getColor.Red)
@@ -180,14 +180,14 @@ Module modUI_Forge
         Dim b As Integer
         Select Case Handle
             Case 1
-                HandleMouseDownByWindow(WindowType.Forge, 50, 0)
+                HandleMouseDownByWindow(UIEnum.FORGE, 50, 0)
             Case 2
-                If _button = E_MouseClick.Left Then
+                If _button = MOUSE.Left Then
                     If Input_CloseButton(UIEnum.FORGE, True) Then Exit Sub
                     For i = 1 To 50
-                        b = HandleMouseUpByWindow(WindowType.Forge, i, bClick)
+                        b = HandleMouseUpByWindow(UIEnum.FORGE, i, bClick)
 
-                        If b = GUIWindow(WindowType.Forge).button(1) Then
+                        If b = GUIWindow(UIEnum.FORGE).button(1) Then
 
                             With Forge(InForge)
                                 ' A running timer means a forge is already in progress, so
@@ -225,14 +225,14 @@ Module modUI_Forge
                                 ForgeTimer = 0
                             End With
 
-                        ElseIf b = GUIWindow(WindowType.Forge).button(2) Then
+                        ElseIf b = GUIWindow(UIEnum.FORGE).button(2) Then
                             ' The second button force-closes the forge and notifies the server.
                             Close_Forge(True, True)
                         End If
 
                         If bClick Then Exit For
                     Next
-                ElseIf _button = E_MouseClick.Right Then
+                ElseIf _button = MOUSE.Right Then
                 End If
         End Select
     End Sub

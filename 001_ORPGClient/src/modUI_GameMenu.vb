@@ -68,7 +68,7 @@ Module modUI_GameMenu
                 tX = GetPlayerX(MyIndex) * (32 * GameZoom) - TileView.Left * (32 * GameZoom) - CType(Camera.Left, Integer)
                 tY = GetPlayerY(MyIndex) * (32 * GameZoom) - TileView.Top * (32 * GameZoom) - CType(Camera.Top, Integer)
                 Dim a As Integer = 255
-                If IsTriggerBox(New Core.Math.Vector2(tX, tY), New Core.Math.Vector2(GetUIPos(UIEnum.GUI_GAMEMENU).x, GetUIPos(UIEnum.GUI_GAMEMENU).y), New Core.Math.Vector2(new_W, new_H)) Then
+                If IsTriggerBox(New Vector2(tX, tY), New Vector2(GetUIPos(UIEnum.GUI_GAMEMENU).x, GetUIPos(UIEnum.GUI_GAMEMENU).y), New Vector2(new_W, new_H)) Then
                     a = 50
                 End If
 

@@ -57,7 +57,7 @@ Module modUI_GetUsername
         Select Case mouseHandle
 
             Case =ButtonInputState.Down
-                If mouseButton = ButtonMouseState.LeftClick Then 'Mouse Left
+                If mouseButton = MOUSE.Left Then 'Mouse Left
                     Buttons(buttonNum).state = ButtonInputState.Pressed
                 Else
 
@@ -65,11 +65,11 @@ Module modUI_GetUsername
 
             Case =ButtonInputState.Up
                 If Buttons(buttonNum).state = ButtonInputState.Pressed Then
-                    If mouseButton = ButtonMouseState.LeftClick Then 'Mouse Left
+                    If mouseButton = MOUSE.Left Then 'Mouse Left
 
                         Select Case buttonNum
                             Case BUTTON_GETUSERVOLTAR
-                                MenuGUIs = InterfaceWindow.UI_MainMenu
+                                MenuGUIs = RenderState.Menu
 
                             Case BUTTON_GETUSERWRITING1 To BUTTON_GETUSERWRITING2
                                 ' The two writing buttons select field 1 or 2, matching

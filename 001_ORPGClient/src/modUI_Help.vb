@@ -91,7 +91,7 @@ Module modUI_Help
         W = Size.x
         H = Size.y
 
-        RenderTexture(Tex_UI(GUIWindow(GUIWindows.GUI_HELP).pic).graphic.texture, X, Y, 0, 0, W, H, W, H, dfColor, GameWindow)
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.HELP).pic).graphic.texture, X, Y, 0, 0, W, H, W, H, dfColor, GameWindow)
 
         DrawUITitle(UIEnum.HELP, New Vector2(X, Y), Lang.Custom)
 
@@ -153,7 +153,7 @@ Module modUI_Help
             Case CInt(ModEnumerations.WindowsEventType.STATUS_ON_MOUSEDOWN), CInt(ModEnumerations.WindowsEventType.STATUS_ON_RIGHT_MOUSEDOWN)
 
 
-                UIType = ModEnumerations.GUIWindows.GUI_HELP
+                UIType = UIEnum.HELP
 
                 If Not HandleMouseDownByWindow(UIType, 50, index) Then
                     Dim X As Integer
@@ -194,14 +194,14 @@ Module modUI_Help
                     If Input_CloseButton(ModEnumerations.UIEnum.HELP, True) Then Exit Sub
 
                     For i = 1 To 50
-                        index = HandleMouseUpByWindow(GUIWindows.GUI_HELP, i, loopi)
+                        index = HandleMouseUpByWindow(UIEnum.HELP, i, loopi)
 
                         Select Case index
-                            Case GUIWindow(GUIWindows.GUI_HELP).button(1)
+                            Case GUIWindow(UIEnum.HELP).button(1)
                                 If UI_Help.Scroll > 0 Then
                                     UI_Help.Scroll -= 1
                                 End If
-                            Case GUIWindow(GUIWindows.GUI_HELP).button(2)
+                            Case GUIWindow(UIEnum.HELP).button(2)
                                 ' Scroll + 14 < 29 stops the scroll at 15, where the last row is I
                                 ' = 29.
                                 If UI_Help.Scroll < MaxHelpItems - 4 Then

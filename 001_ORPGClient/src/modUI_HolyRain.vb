@@ -13,15 +13,15 @@ Module modUI_HolyRain
         Try
             SetGameView(True, ScreenZoom)
 
-            Dim iX As Integer = getScreenPositionX(WindowType.HolyRain, 0, False)
+            Dim iX As Integer = getScreenPositionX(UIEnum.HOLYRAIN, 0, False)
             ' The banner is placed below the window chosen by getClassHabUI(0), offset by that
             ' window's height.
-            Dim iY As Integer = GUIWindow(getClassHabUI(0)).Height + getScreenPositionY(WindowType.HolyRain, 0, False)
-            Dim Size As Vector2 = New Vector2(GUIWindow(WindowType.HolyRain).Width, GUIWindow(WindowType.HolyRain).Height)
+            Dim iY As Integer = GUIWindow(getClassHabUI(0)).Height + getScreenPositionY(UIEnum.HOLYRAIN, 0, False)
+            Dim Size As Vector2 = New Vector2(GUIWindow(UIEnum.HOLYRAIN).Width, GUIWindow(UIEnum.HOLYRAIN).Height)
 
             ' Only a 380-pixel-wide strip starting at x = 180 of the texture is drawn, shifted 90
             ' left and 5 up from the computed position.
-            RenderTexture(Tex_UI(GUIWindow(WindowType.HolyRain).pic).graphic.texture, iX - 90, iY - 5, 180, 0, 380, Size.Y, 380, Size.Y, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+            RenderTexture(Tex_UI(GUIWindow(UIEnum.HOLYRAIN).pic).graphic.texture, iX - 90, iY - 5, 180, 0, 380, Size.Y, 380, Size.Y, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
 
             Dim bTitle As String
 
@@ -60,7 +60,7 @@ Module modUI_HolyRain
     End Sub
 
     Public Sub DrawUI_HolyRainOwner(ByVal X As Integer, ByVal Y As Integer, ByVal Size As Vector2)
-        RenderTexture(Tex_UI(GUIWindow(WindowType.HolyRainOwner).pic).graphic.texture, X, Y, 0, 0, Size.X, Size.Y, Size.X, Size.Y, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.HOLYRAINOWNER).pic).graphic.texture, X, Y, 0, 0, Size.X, Size.Y, Size.X, Size.Y, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
         DrawUITitle(UIEnum.HOLYRAINOWNER, New Vector2(X, Y), Lang.Custom, Nothing, 4)
 
         DrawCharacterPaperdoll(WorldBless.sprite, WorldBless.hair, WorldBless.hairtint, WorldBless.paperdoll, New Vector2(X + 10, Y + 30), Tool.none, False, 1, WorldBless.classes)
@@ -73,14 +73,14 @@ Module modUI_HolyRain
         Try
             Select Case Handle
                 Case 1
-                    HandleMouseDownByWindow(WindowType.HolyRain, 50, 0)
+                    HandleMouseDownByWindow(UIEnum.HOLYRAIN, 50, 0)
                 Case 2
-                    If myButton = E_MouseClick.Left Then
+                    If myButton = MOUSE.Left Then
                         If WorldBless.active Then
                             ' A left click marks the bar texture as default and reloads it before
                             ' passing the owner window to GUIAction.
-                            Tex_UI(textureID.holy_rain_bar).[default] = True
-                            loadUITexture(textureID.holy_rain_bar)
+                            Tex_UI(UITexture.holy_rain_bar).[default] = True
+                            loadUITexture(UITexture.holy_rain_bar)
                             GUIAction(UIEnum.HOLYRAINOWNER, False, False)
                         End If
                     End If
@@ -98,15 +98,15 @@ Module modUI_HolyRain
         Try
             Select Case Handle
                 Case 1
-                    HandleMouseDownByWindow(WindowType.HolyRainOwner, 50, 0)
+                    HandleMouseDownByWindow(UIEnum.HOLYRAINOWNER, 50, 0)
                 Case 2
-                    If myButton = E_MouseClick.Left Then
+                    If myButton = MOUSE.Left Then
                         If Input_CloseButton(UIEnum.HOLYRAINOWNER, True) Then Exit Sub
                         For i = 1 To 50
-                            button = HandleMouseUpByWindow(WindowType.HolyRainOwner, i, bclick)
+                            button = HandleMouseUpByWindow(UIEnum.HOLYRAINOWNER, i, bclick)
 
                             ' Button 1 sends an honor update for the blessing owner by name.
-                            If button = GUIWindow(WindowType.HolyRainOwner).button(1) Then
+                            If button = GUIWindow(UIEnum.HOLYRAINOWNER).button(1) Then
                                 Send_UpdatePlayerHonor(0, True, WorldBless.owner)
                             End If
 

@@ -10,7 +10,7 @@ Module modUI_Hunter
         Dim Text As String
         Dim sNum As String
 
-        RenderTexture(Tex_UI(GUIWindow(WindowType.Arrows).pic).graphic.texture, X, Y, 0, 0, Size.X, Size.Y, Size.X, Size.Y, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.ARROWS).pic).graphic.texture, X, Y, 0, 0, Size.X, Size.Y, Size.X, Size.Y, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
 
         Call DrawUITitle(UIEnum.ARROWS, New Vector2(X, Y), Lang.Custom, Nothing, 4)
         DrawQuiver(X + 30, Y + 41)
@@ -68,7 +68,7 @@ Module modUI_Hunter
                     Value = .Value
 
                     ' draw icon
-                    If Item(.Num).Pic > 0 And Item(.Num).Pic <= GraphicFiles(ENums.GraphicType.Item).Max Then
+                    If Item(.Num).Pic > 0 And Item(.Num).Pic <= GraphicFiles(MyTexture.item).Max Then
                         DrawItemIcon(.Num, New Vector2(X + 11 + (p * 34), Y + 2), dfColor, 0, Nothing, 0, Flip.Normal, False)
                     End If
 
@@ -93,7 +93,7 @@ Module modUI_Hunter
         Dim bClick As Boolean
         Select Case Handle
             Case 1
-                If Not HandleMouseDownByWindow(WindowType.Arrows, 50, 0) Then
+                If Not HandleMouseDownByWindow(UIEnum.ARROWS, 50, 0) Then
                     Select Case myButton
                         Case 1
                             Exit Sub
@@ -104,12 +104,12 @@ Module modUI_Hunter
             Case 2
                 If Input_CloseButton(UIEnum.ARROWS, True) Then Exit Sub
                 For i = 1 To 50
-                    Dim b = HandleMouseUpByWindow(WindowType.Arrows, i, bClick)
+                    Dim b = HandleMouseUpByWindow(UIEnum.ARROWS, i, bClick)
                     Select Case b
-                        Case GUIWindow(WindowType.Arrows).button(1) To GUIWindow(WindowType.Arrows).button(3)
+                        Case GUIWindow(UIEnum.ARROWS).button(1) To GUIWindow(UIEnum.ARROWS).button(3)
                             ' Buttons are consecutive IDs, so the offset from button(1) gives the
                             ' quiver slot. For example, button(1) gives slot 0.
-                            Selected = CByte(b - GUIWindow(WindowType.Arrows).button(1))
+                            Selected = CByte(b - GUIWindow(UIEnum.ARROWS).button(1))
                             ' A right click asks the server about the selected arrow, but only
                             ' when FindOpenInvSlot reports a free inventory slot.
                             If myButton = 2 Then

@@ -24,15 +24,15 @@ Module modUI_Inventory
         Dim Left As Integer
         Dim Message As String
 
-        With GUIWindow(GUI.INVENTORY)
-            If GraphicFiles(FileInterface.GUI).Max > 0 Then
+        With GUIWindow(UIEnum.INVENTORY)
+            If GraphicFiles(MyTexture.UI).Max > 0 Then
                 RenderTexture(Tex_UI(.pic).graphic.texture, x, y, 0, 0, size.x, size.y, size.x, size.y, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
             End If
             DrawUITitle(UIEnum.INVENTORY, New Vector2(x, y), lang.Custom, Nothing, 4)
             ' The two currency totals are right-aligned to 154 and 262 px and placed on the rows
             ' of buttons 5 and 6, which open the currency prompts in Input_Inventory.
-            DrawFonte(PlayerCalaveras(0).ToString("N0"), dfColor, x + rightAlign(PlayerCalaveras(0).ToString("N0"), 154, 1), y + Buttons(GUIWindow(GUI.INVENTORY).button(5)).Y - 1, 0, GameWindow, False, 1, 0, 0, 1.0F)
-            DrawFonte(PlayerCalaveras(1).ToString("N0"), dfColor, x + rightAlign(PlayerCalaveras(1).ToString("N0"), 262, 1), y + Buttons(GUIWindow(GUI.INVENTORY).button(6)).Y - 1, 0, GameWindow, False, 1, 0, 0, 1.0F)
+            DrawFonte(PlayerCalaveras(0).ToString("N0"), dfColor, x + rightAlign(PlayerCalaveras(0).ToString("N0"), 154, 1), y + Buttons(GUIWindow(UIEnum.INVENTORY).button(5)).Y - 1, 0, GameWindow, False, 1, 0, 0, 1.0F)
+            DrawFonte(PlayerCalaveras(1).ToString("N0"), dfColor, x + rightAlign(PlayerCalaveras(1).ToString("N0"), 262, 1), y + Buttons(GUIWindow(UIEnum.INVENTORY).button(6)).Y - 1, 0, GameWindow, False, 1, 0, 0, 1.0F)
 
             ' The 49 slots form a 7 x 7 grid with origin (13, 39) and a 36 px pitch (32 px icon
             ' plus a 4 px gap). IsInvItem uses the same numbers, so change both together or clicks
@@ -49,7 +49,7 @@ Module modUI_Inventory
                     ' The slot being dragged is left out of the grid for as long as the drag
                     ' lasts.
                     If DragInvSlotNum = i Then GoTo Continue_Next
-                    If pic > 0 And pic <= GraphicFiles(FileInterface.Items).Max Then
+                    If pic > 0 And pic <= GraphicFiles(MyTexture.item).Max Then
 
                         ' Example: slot 9 is row 8 \ 7 = 1 and column 8 Mod 7 = 1, so it is drawn
                         ' at (x + 49, y + 75).
@@ -157,7 +157,7 @@ Continue_Next:
     ''' one 12 px row per line (source y 118) and a 6 px bottom cap (source y 149). Nothing is drawn
     ''' for an empty description or "Vacio.".
     ''' </summary>
-    Public Sub DrawDesc(ByVal Desc As String, ByVal Pos As Vector2, Height As Integer)
+    Public Sub DrawDesc(ByVal Desc As String, ByVal Pos As Vector2, Optional Height As Integer = 0)
         Dim lines As Byte
         Try
             If Not String.IsNullOrEmpty(Desc) And Desc <> "Vacio." Then
@@ -185,9 +185,12 @@ Continue_Next:
 
     ''' <summary>
     ''' shopSlot and Slot default to 0. Slot is the enhancement level shown as "(+N)". stat holds
-    ''' the per-item upgrade bonuses that feed the name colour and the primary stats.
+    ''' the per-item upgrade bonuses that feed the name colour and the primary stats. amounts and
+    ''' Plus are the same two values under the names some callers pass them by.
     ''' </summary>
-    Public Sub DrawItemDescription(ByVal itemId As UShort, ByVal X As Integer, Y As Integer, Optional shopSlot As Byte = Nothing, Optional Slot As Byte = Nothing, Optional stat As UShort() = Nothing)
+    Public Sub DrawItemDescription(ByVal itemId As UShort, ByVal X As Integer, Y As Integer, Optional shopSlot As Byte = Nothing, Optional Slot As Byte = Nothing, Optional stat As UShort() = Nothing, Optional amounts As Byte = 0, Optional Plus As UShort() = Nothing)
+        If amounts > 0 Then Slot = amounts
+        If Plus IsNot Nothing Then stat = Plus
         Dim LineColor As Color
         Dim Width As Integer
         Dim Height As Integer
@@ -200,7 +203,7 @@ Continue_Next:
             If NotValid(itemId, 2000) Then Exit Sub
 
             ' Verificamos si la descripción es el tutorial inicial
-            If Player(MyIndex).GetLevel < 2 And shopSlot = 0 And InShop = 0 And Not GUIWindow(GUI.Window_Forge).Visible Then
+            If Player(MyIndex).GetLevel < 2 And shopSlot = 0 And InShop = 0 And Not GUIWindow(UIEnum.FORGE).Visible Then
                 ' Below level 2, and outside shops and the forge, a three-line tutorial box
                 ' replaces the tooltip. It is moved 120 px to the left.
                 X -= 120
@@ -212,13 +215,13 @@ Continue_Next:
                 DrawFonte(GetText(142, Nothing), dfColor, X + 8, Y + 30, 0, GameWindow, False, 1, 0, 0, 1.0F)
             Else
                 With Item(itemId)
-                    Width = GUIWindow(GUIs.WindowTooltips).Width * ScreenZoom
-                    Height = GUIWindow(GUIs.WindowTooltips).Height * ScreenZoom
+                    Width = GUIWindow(UIEnum.GUI_DESCRIPTION).Width * ScreenZoom
+                    Height = GUIWindow(UIEnum.GUI_DESCRIPTION).Height * ScreenZoom
 
                     ItemName = GetItemName(itemId, 0)
                     priceStr = GetItemRarityName(Item(itemId).Rarity)
 
-                    If GetPlayerAccess(MyIndex) = AccessType.Developer Then
+                    If GetPlayerAccess(MyIndex) = AccessLevel.Admin Then
                         If Options.Debug Then DrawFonte($"{itemId} (PIC:{Item(itemId).Pic} PDL:{Item(itemId).Paperdoll.sprite} SALE:{Item(itemId).GetSalePrice()} - {Item(itemId).specialPrice})", dfColor, X, Y - 48, 0, GameWindow, False, 1, 0, 0, 1.0F)
                     End If
 
@@ -237,7 +240,7 @@ Continue_Next:
                             ' above ScreenHeight. Example: ScreenHeight 720, Height 145, Y 600:
                             ' 600 + 145 + 55 = 800 > 720, so Y becomes 520.
                             If InCashShop Then
-                                If .Int(ItemInt.Type) = CashShopType.TitlesFrames Then
+                                If .Int(ItemInt.Type) = CosmeticType.TitlesFrames Then
                                     If Y + Height + 100 > ScreenHeight Then Y = ScreenHeight - (Height + 100)
                                 Else
                                     If .Desc <> "Vacio." And .Desc <> "" Then
@@ -339,7 +342,7 @@ Continue_Next:
                             Height = Tex_UI(tIndex).graphic.texture.Size.Y - 291
 
                             If InCashShop Then
-                                If .Int(ItemInt.Type) = CashShopType.TitlesFrames Then
+                                If .Int(ItemInt.Type) = CosmeticType.TitlesFrames Then
                                     If Y + Height + 82 > ScreenHeight Then Y = ScreenHeight - (Height + 82)
                                 Else
                                     If .Desc <> "Vacio." And .Desc <> "" Then
@@ -474,7 +477,7 @@ Continue_Next:
         extraY = 41
     End Sub
 
-    Public Sub DrawRandomRewardsDesc(randomnum As UShort, position As Vector2, ByRef extraY As Integer)
+    Public Sub DrawRandomRewardsDesc(randomnum As UShort, position As Vector2, Optional ByRef extraY As Integer = 0)
         Dim items_row As Byte
         Dim sLine As String
         Dim class_icon As Vector2 = New Vector2(0, 0)
@@ -548,20 +551,20 @@ Continue_Next:
         Dim i As Integer
         Dim Position As Vector2
 
-        With GUIWindow(GUI.INVENTORY)
+        With GUIWindow(UIEnum.INVENTORY)
             ' The tooltip shows only while the inventory window is visible and was the last one
             ' clicked. It is not shown during a drag or in the cash shop.
-            If .Visible = False Or Not (ClickOnGUI = GUI.INVENTORY) Then Exit Sub
+            If .Visible = False Or Not (ClickOnGUI = UIEnum.INVENTORY) Then Exit Sub
             If DragInvSlotNum > 0 Or InCashShop Then Exit Sub
 
             i = IsInvItem(GlobalX, GlobalY)
             ' The tooltip sits to the left of the window. With zoom, the position is worked out in
             ' screen pixels and then divided by ScreenZoom.
             If .Zoom Then
-                Position = New Vector2(.X - GUIWindow(GUIs.WindowTooltips).Width * ScreenZoom, .Y + 11 * ScreenZoom)
+                Position = New Vector2(.X - GUIWindow(UIEnum.GUI_DESCRIPTION).Width * ScreenZoom, .Y + 11 * ScreenZoom)
                 Position = New Vector2(Position.x / ScreenZoom, Position.y / ScreenZoom)
             Else
-                Position = New Vector2(.X - GUIWindow(GUIs.WindowTooltips).Width - 1, .Y + 11)
+                Position = New Vector2(.X - GUIWindow(UIEnum.GUI_DESCRIPTION).Width - 1, .Y + 11)
             End If
 
             If i > 0 Then
@@ -618,7 +621,7 @@ Continue_Next:
             End If
 
             If Not skipSlot Then
-                With GUIWindow(GUI.INVENTORY)
+                With GUIWindow(UIEnum.INVENTORY)
                     If .Zoom Then
                         ' The zoomed layout scales every term by ScreenZoom. Example with
                         ' ScreenZoom 2: slot 9 sits at (.X + 98, .Y + 150) and its hit box is 64 x
@@ -1111,7 +1114,7 @@ Continue_Next:
             End With
         Else
             Pic = Projectil(tmpProjectil).Pic
-            If modGameLogic.NotValid(Pic, modFiles.GraphicFiles(modFiles.FileInterface.Projectiles).Max) Then Return False
+            If modGameLogic.NotValid(Pic, modFiles.GraphicFiles(modFiles.MyTexture.Projectil).Max) Then Return False
             ' Sprites wider than 32 px switch frames with the chat cursor blink ("|" gives frame
             ' 0, otherwise 1), and narrower ones always use frame 0. The sprite moves 12 px per
             ' projectilMoveAnimation step.
@@ -1547,7 +1550,7 @@ Continue_Next:
                             questInvestigation = True
                             Return False
                         Case 5
-                            If Not GUIWindow(GUI.WINDOW_SELECT_MULTIPLAYER_FRIEND).Visible Then
+                            If Not GUIWindow(UIEnum.FRIENDSELECTIONPROMPT).Visible Then
                                 interfaceFriendSelectionPromptInstance = New FriendSelectionPrompt(inventoryIndex)
                                 interfaceFriendSelectionPromptInstance.OpenPrompt(AddressOf Send_FriendSelectionFromPrompt)
                             End If
@@ -1703,9 +1706,9 @@ CantUse:
 
         If InCashShop Then Exit Sub
 
-        With GUIWindow(GUI.INVENTORY)
+        With GUIWindow(UIEnum.INVENTORY)
             Select Case Handle
-                Case E_Input.MouseDown
+                Case InputTypes.MouseDown
                     If HandleMouseDownByWindow(UIEnum.INVENTORY, 50, 0) Then
                         Exit Sub
                     End If
@@ -1713,17 +1716,17 @@ CantUse:
                     ' Has clicked on an inventory item?
                     InvNum = IsInvItem(GlobalX, GlobalY)
                     Select Case myButton
-                        Case E_MouseInput.Third
+                        Case MOUSE.Middle
                             ' A middle click on item 1405 opens the link window.
                             If GetPlayerInvItem(InvNum).num = 1405 Then
                                 PromotionURL = "https://studio.example/games/promo"
                                 GUIAction(UIEnum.URL, False, False)
                                 Exit Sub
                             End If
-                        Case E_MouseInput.One
+                        Case MOUSE.Left
                             ' A single click selects a slot in a shop, bank or store setup, and
                             ' otherwise starts a drag. Anything else is handled as a double-click.
-                            If Handle = E_MouseClickMode.Click Then
+                            If Handle = InputTypes.MouseDown Then
                                 If InvNum > 0 Then
                                     If InTrade Then Exit Sub
                                     ' Is this a shop?
@@ -1762,7 +1765,7 @@ CantUse:
                                 Inventory_DoubleClick()
                             End If
 
-                        Case E_MouseInput.Two
+                        Case MOUSE.Right
                             ' Dropping needs a level above 1. It also clears any pending
                             ' enchantment slot.
                             If Player(MyIndex).GetLevel > 1 Then
@@ -1772,19 +1775,19 @@ CantUse:
 
                     End Select
 
-                Case E_Input.MouseUp
+                Case InputTypes.MouseUp
 
                     If Input_CloseButton(UIEnum.INVENTORY, True) Then Exit Sub
 
-                    If myButton = E_MouseInput.One Then
+                    If myButton = MOUSE.Left Then
 
                         ' Buttons 1 to 50 are polled, and the loop stops at the first one that
                         ' reports canClick.
                         For i = 1 To 50
-                            Select Case HandleMouseUpByWindow(GUI.INVENTORY, i, canClick)
+                            Select Case HandleMouseUpByWindow(UIEnum.INVENTORY, i, canClick)
 
                                 Case 46
-                                    If GUIWindow(GUI.WorldMap).Visible Or MapAnimation(Player(MyIndex).GetMap()).World > 0 Then
+                                    If GUIWindow(UIEnum.WORLDMAP).Visible Or MapAnimation(Player(MyIndex).GetMap()).World > 0 Then
                                         OpenWorldmap(World(MapAnimation(Player(MyIndex).GetMap()).World).Sprite)
                                     End If
                                 Case 47

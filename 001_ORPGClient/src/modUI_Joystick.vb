@@ -429,7 +429,7 @@ Module modUI_Joystick
 
                                     If Player(MyIndex).DrillMod.Active Then
                                         If drillDepth > 0 Then
-                                            Timer(EnumTimer.TmrDrill) = 1
+                                            Timer(tmr.Drill) = 1
                                         End If
                                     Else
                                         FishingRod = True

@@ -1,8 +1,8 @@
 Module modUI_KeySetting
 
     Public Sub DrawUI_KeySetting(ByVal X As Integer, Y As Integer, ByVal Size As Vector2)
-        RenderTexture(Tex_UI(GUIWindow(entGUI.KEYSETTING).pic).graphic.texture, X, Y, 0, 0, Size.x, Size.y, Size.x, Size.y, dfColor, GameWindow)
-        DrawUITitle(entGUI.KEYSETTING, New Vector2(X, Y), Lang.Custom, , 4)
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.KEYSETTING).pic).graphic.texture, X, Y, 0, 0, Size.x, Size.y, Size.x, Size.y, dfColor, GameWindow)
+        DrawUITitle(UIEnum.KEYSETTING, New Vector2(X, Y), Lang.Custom, , 4)
 
         DrawFonte(GetText(572), ColorRGBA(90, 20, 77, 255), AlignCenter(GetText(572), X + 172, 3), Y + 46, , GameWindow, False, 3)
         DrawFonte(GetText(575), dfColor, X + 120, Y + 88, , GameWindow, False, 9, 17, 170)
@@ -121,40 +121,40 @@ Module modUI_KeySetting
         Select Case Handle
                 '//////////////////////////////////////
             Case InputType.MouseDown
-                If HandleMouseDownByWindow(entGUI.KEYSETTING) = 0 Then
+                If HandleMouseDownByWindow(UIEnum.KEYSETTING) = 0 Then
                     Select Case myButton
-                        Case E.MouseType.Left
+                        Case MOUSE.Left
                             If Handle = InputType.MouseDown Then
                             End If
-                        Case E.MouseType.RightOrMove
+                        Case MOUSE.Right
                     End Select
                     Exit Sub
                 End If
                 '//////////////////////////////////////
             Case InputType.MouseUp
-                If myButton = E.MouseType.Left Then
+                If myButton = MOUSE.Left Then
                     Dim tempButton As Boolean
                     Dim ActionID As UShort
 
                     For i = 1 To 50
-                        ActionID = HandleMouseUpByWindow(entGUI.KEYSETTING, i, tempButton)
+                        ActionID = HandleMouseUpByWindow(UIEnum.KEYSETTING, i, tempButton)
 
-                        If ActionID = GUIWindow(entGUI.KEYSETTING).button(1) Then
+                        If ActionID = GUIWindow(UIEnum.KEYSETTING).button(1) Then
                             ' isJoystick is left False, so neither button touches gamepad slots.
                             SetHotbarKeys(False)
                             Send_Hotkeys()
-                            GUIAction(entGUI.KEYSETTING)
-                        ElseIf ActionID = GUIWindow(entGUI.KEYSETTING).button(2) Then
+                            GUIAction(UIEnum.KEYSETTING)
+                        ElseIf ActionID = GUIWindow(UIEnum.KEYSETTING).button(2) Then
                             SetHotbarKeys(True)
                             Send_Hotkeys()
-                            GUIAction(entGUI.KEYSETTING)
+                            GUIAction(UIEnum.KEYSETTING)
                         End If
 
                         ' Scans button indices 1..50 and stops early only when tempButton comes
                         ' back True.
                         If tempButton Then Exit For
                     Next
-                ElseIf myButton = E.MouseType.RightOrMove Then
+                ElseIf myButton = MOUSE.Right Then
 
                 End If
         End Select

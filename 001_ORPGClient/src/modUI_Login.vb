@@ -63,7 +63,7 @@ Module modUI_Login
         Select Case mouseHandle
 
             Case =ButtonInputState.Down
-                If mouseButton = ButtonMouseState.LeftClick Then 'Mouse Left
+                If mouseButton = MOUSE.Left Then 'Mouse Left
                     Buttons(buttonNum).state = ButtonInputState.Pressed
                 Else
 
@@ -71,7 +71,7 @@ Module modUI_Login
 
             Case =ButtonInputState.Up
                 If Buttons(buttonNum).state = ButtonInputState.Pressed Then
-                    If mouseButton = ButtonMouseState.LeftClick Then 'Mouse Left
+                    If mouseButton = MOUSE.Left Then 'Mouse Left
 
                         Select Case buttonNum
                             Case BUTTON_LOGIN_LOGIN
@@ -89,7 +89,7 @@ Module modUI_Login
                                     ' field selected, five fields emptied and a new captcha. The
                                     ' recovery screen uses the same Captcha variable.
                                     InitUI(UIEnum.REGISTER)
-                                    MenuGUIs = InterfaceWindow.UI_CreateAccount
+                                    MenuGUIs = RenderState.Register
                                     TermsOfServiceBool = False
                                     registerSelBox = 1
                                     For i = 1 To 5

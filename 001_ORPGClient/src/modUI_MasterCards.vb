@@ -15,7 +15,7 @@ Module modUI_MasterCards
         Dim Pos As Vector2
         Pos = New Vector2(x, y)
         
-        RenderTexture(Tex_UI(GUIWindow(GUIWindowType.MASTER).pic).graphic.Texture, Pos.X, Pos.Y, 0, 0, size.X, size.Y, size.X, size.Y, dfColor, GameWindow)
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.MASTER).pic).graphic.Texture, Pos.X, Pos.Y, 0, 0, size.X, size.Y, size.X, size.Y, dfColor, GameWindow)
         
         DrawUITitle(UIEnum.MASTER, Pos)
         
@@ -41,7 +41,7 @@ Module modUI_MasterCards
         
         MasterSprite = IsPlayerMaster(GlobalX, GlobalY)
         ' The tooltip shows only over an occupied slot while the master window is the clicked GUI.
-        If MasterSprite > 0 AndAlso PlayerMaster(MasterSprite) > 0 Then If ClickOnGui = GUIWindowType.MASTER Then DrawItemDescription(PlayerMaster(MasterSprite), Pos.X - (size.X - 58), Pos.Y + 11)
+        If MasterSprite > 0 AndAlso PlayerMaster(MasterSprite) > 0 Then If ClickOnGui = UIEnum.MASTER Then DrawItemDescription(PlayerMaster(MasterSprite), Pos.X - (size.X - 58), Pos.Y + 11)
     End Sub
     Public Sub DrawMasterCardIcon(Sprite As Integer, Pos As Vector2, Rarity As Byte)
         Dim Frame As Byte
@@ -70,13 +70,13 @@ Module modUI_MasterCards
         If DragComboSlot > 0 Then 'render combo hotkey
             itemnum = PlayerCombo(DragComboSlot).Num
             Sprite = Spell(itemnum).Icon
-            If Sprite > 0 AndAlso Sprite <= GraphicFiles(EntryType.Spell).Max Then DrawSpellIcon(Sprite, GUIPos)
+            If Sprite > 0 AndAlso Sprite <= GraphicFiles(MyTexture.spell).Max Then DrawSpellIcon(Sprite, GUIPos)
         End If
         
         If DragInvSlotNum > 0 Then 'render Inventory hotkey
             itemnum = GetInvItemNum(DragInvSlotNum)
             Sprite = Item(itemnum).Pic
-            If Sprite > 0 AndAlso Sprite <= GraphicFiles(EntryType.Item).Max Then
+            If Sprite > 0 AndAlso Sprite <= GraphicFiles(MyTexture.item).Max Then
                 DrawItemIcon(GetInvItemNum(DragInvSlotNum), GUIPos, Item(itemnum).Temp.Color)
             End If
         End If
@@ -84,7 +84,7 @@ Module modUI_MasterCards
         If DragCashInv > 0 Then ' render cashinventory icon
             itemnum = PlayerCashInv(DragCashInv).Num
             Sprite = Item(itemnum).Pic
-            If Sprite > 0 AndAlso Sprite <= GraphicFiles(EntryType.Item).Max Then
+            If Sprite > 0 AndAlso Sprite <= GraphicFiles(MyTexture.item).Max Then
                 DrawItemIcon(itemnum, GUIPos, Item(itemnum).Temp.Color)
             End If
         End If
@@ -92,13 +92,13 @@ Module modUI_MasterCards
         If DragSpell > 0 Then
             itemnum = PlayerSpells(DragSpell).Spell
             Sprite = Spell(itemnum).Icon
-            If Sprite > 0 AndAlso Sprite <= GraphicFiles(EntryType.Spell).Max Then DrawSpellIcon(Sprite, GUIPos, IIf(SpellCD(DragSpell).CDTimer > 0, getColor.Red, dfColor))
+            If Sprite > 0 AndAlso Sprite <= GraphicFiles(MyTexture.spell).Max Then DrawSpellIcon(Sprite, GUIPos, IIf(SpellCD(DragSpell).CDTimer > 0, getColor.Red, dfColor))
             ' render cooldown
         End If
         If DragMaster > 0 Then
             MasterSprite = Item(PlayerMaster(DragMaster)).Int(cItem.Data2)
             Sprite = Npc(MasterSprite).Int(1)
-            If Sprite > 0 AndAlso Sprite <= GraphicFiles(EntryType.Npc).Max Then DrawMasterCardIcon(Sprite, GUIPos, Item(PlayerMaster(DragMaster)).Rarity)
+            If Sprite > 0 AndAlso Sprite <= GraphicFiles(MyTexture.npc).Max Then DrawMasterCardIcon(Sprite, GUIPos, Item(PlayerMaster(DragMaster)).Rarity)
         End If
 
         If ScreenZoom > 1.0F Then
@@ -110,8 +110,8 @@ Module modUI_MasterCards
         Dim Pos As Vector2
 
         For i = 1 To 30
-            r.Top = GUIWindow(GUIWindowType.MASTER).Y + MasTop + IIf(i > MasColumns, 51, 0) + (52 * ((i - 1) \ MasColumns))
-            r.Left = GUIWindow(GUIWindowType.MASTER).X + MasLeft + (41 * ((i - 1) Mod MasColumns))
+            r.Top = GUIWindow(UIEnum.MASTER).Y + MasTop + IIf(i > MasColumns, 51, 0) + (52 * ((i - 1) \ MasColumns))
+            r.Left = GUIWindow(UIEnum.MASTER).X + MasLeft + (41 * ((i - 1) Mod MasColumns))
             r.Bottom = r.Top + 32
             r.Right = r.Left + 32
             
@@ -132,7 +132,7 @@ Module modUI_MasterCards
         Select Case handle
             Case 1
                 i = IsPlayerMaster(GlobalX, GlobalY)
-                If HandleMouseDownByWindow(GUIWindowType.MASTER) Then Exit Sub
+                If HandleMouseDownByWindow(UIEnum.MASTER) Then Exit Sub
                 Select Case myButton
                     Case 1
                         ' A left press on an empty slot starts no drag.
@@ -145,7 +145,7 @@ Module modUI_MasterCards
                     If i = DragMaster Or i = 0 Then Exit Sub
                     mouseClicked = False
                     ' Only the request is sent; PlayerMaster is not changed here.
-                    SendSwapSlots(GUIWindowType.MASTER, DragMaster, i)
+                    SendSwapSlots(UIEnum.MASTER, DragMaster, i)
                     
                 End If
                 DragMaster = 0

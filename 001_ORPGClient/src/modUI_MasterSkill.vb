@@ -19,8 +19,8 @@ Module modUI_MasterSkill
         nX = X
         nY = Y
 
-        RenderTexture(Tex_UI(GUIWindow(entGUI.MASTERSKILL).pic).graphic.texture, nX, nY, 0, 0, nWidth, nHeight, nWidth, nHeight, dfColor, GameWindow)
-        DrawUITitle(entGUI.MASTERSKILL, New Vector2(nX, nY), Lang.Custom, , 4)
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.MASTERSKILL).pic).graphic.texture, nX, nY, 0, 0, nWidth, nHeight, nWidth, nHeight, dfColor, GameWindow)
+        DrawUITitle(UIEnum.MASTERSKILL, New Vector2(nX, nY), Lang.Custom, , 4)
 
         With Spell(MasterSkill)
             ' The three required items have consecutive ids starting at SMSpellItem3, drawn at
@@ -38,12 +38,12 @@ Module modUI_MasterSkill
                         X = nX + 158
                         Y = nY + 96
                 End Select
-                DrawItemIcon(.Int([ENum].SMSpellItem3) + ii - 1, New Vector2(X, Y))
+                DrawItemIcon(.Int(MySpellInt.MasterStar) + ii - 1, New Vector2(X, Y))
             Next
-            DrawMonsterCardIcon(.Int([ENum].SMSpellCard2), New Vector2(nX + 111, nY + 139))
-            DrawSpellIcon(Spell(.Int([ENum].SMSpell2)).Icon, New Vector2(nX + 113, nY + 202), , True)
+            DrawMonsterCardIcon(.Int(MySpellInt.MasterCard), New Vector2(nX + 111, nY + 139))
+            DrawSpellIcon(Spell(.Int(MySpellInt.Master)).Icon, New Vector2(nX + 113, nY + 202), , True)
 
-            TextDesc = String.Format("AP: {0}", .Int([ENum].SMSpellAP))
+            TextDesc = String.Format("AP: {0}", .Int(MySpellInt.MasterAP))
             DrawFonte(TextDesc, ColorRGBA(90, 20, 77, 255), AlignCenter(TextDesc, nX + 130, 3), nY + 240, , GameWindow, False, 3)
         End With
     End Sub
@@ -53,13 +53,13 @@ Module modUI_MasterSkill
         If cardNum <= 0 Or cardNum > 255 Then Exit Sub
         ' The card sheet holds 36-px-wide frames, so Icon 1 starts at x 0 and Icon 3 at x 72. The
         ' NPC sprite is a 30x42 cut at Offset, inset 3 px inside the 36x48 frame.
-        RenderTexture(Tex_Misc(MiscGR.Cards), Pos.x, Pos.y, 36 * (Card(cardNum).Icon - 1), 0, 36, 48, 36, 48, dfColor, GameWindow)
-        RenderTexture(Tex_Npc(Npc(Card(cardNum).Num).Int([ENum].Ntex)), Pos.x + 3, Pos.y + 3, Card(cardNum).Offset.x, Card(cardNum).Offset.y, 30, 42, 30, 42, dfColor, GameWindow)
+        RenderTexture(Tex_Misc(MiscCache.Cards), Pos.x, Pos.y, 36 * (Card(cardNum).Icon - 1), 0, 36, 48, 36, 48, dfColor, GameWindow)
+        RenderTexture(Tex_Npc(Npc(Card(cardNum).Num).Int(MyNpcInt.Sprite)), Pos.x + 3, Pos.y + 3, Card(cardNum).Offset.x, Card(cardNum).Offset.y, 30, 42, 30, 42, dfColor, GameWindow)
     End Sub
 
     Public Sub DrawMasterSkillItem()
-        If Not GUIWindow(entGUI.MONSTERCARD).Visible Then Exit Sub
-        If ClickOnGUI <> entGUI.MONSTERCARD Then Exit Sub
+        If Not GUIWindow(UIEnum.SHOP).Visible Then Exit Sub
+        If ClickOnGUI <> UIEnum.SHOP Then Exit Sub
 
         If Not Shop(InShop).Type = ShopType.MasterSkill Then Exit Sub
         If NotValid(SelectedShopSlot, 36) Then Exit Sub
@@ -72,16 +72,16 @@ Module modUI_MasterSkill
             Case 1
                 tmpX = GlobalX + 16
                 tmpY = GlobalY + 16
-                DrawItemDescription(Spell(ShopSkillNum).Int([ENum].SMSpellItem3),
+                DrawItemDescription(Spell(ShopSkillNum).Int(MySpellInt.MasterStar),
                                     tmpX / ScreenZoom, tmpY / ScreenZoom)
             Case 2
-                tmpX = GlobalX + 16 - GUIWindow(entGUI.SkillDesc).Width
+                tmpX = GlobalX + 16 - GUIWindow(UIEnum.GUI_DESCRIPTION).Width
                 ' Hit boxes are in zoomed screen pixels, so positions are divided by ScreenZoom
                 ' before drawing.
                 tmpX /= ScreenZoom : tmpY = (GlobalY + 16) / ScreenZoom
 
                 DrawSpellDesc(ShopSkillNum, tmpX, tmpY)
-                DrawSpellDesc(Spell(ShopSkillNum).Int([ENum].SMSpell2), tmpX + GUIWindow(entGUI.SkillDesc).Width + 3, tmpY)
+                DrawSpellDesc(Spell(ShopSkillNum).Int(MySpellInt.Master), tmpX + GUIWindow(UIEnum.GUI_DESCRIPTION).Width + 3, tmpY)
         End Select
     End Sub
 
@@ -91,8 +91,8 @@ Module modUI_MasterSkill
     ''' </summary>
     Public Function IsMasterSkillItem() As Byte
         Dim X As Integer, Y As Integer
-        Dim nX As Integer = GetUIPos(entGUI.SHOP, False).x - 3 * ScreenZoom
-        Dim nY As Integer = GetUIPos(entGUI.SHOP, False).y + 4 * ScreenZoom
+        Dim nX As Integer = GetUIPos(UIEnum.SHOP, False).x - 3 * ScreenZoom
+        Dim nY As Integer = GetUIPos(UIEnum.SHOP, False).y + 4 * ScreenZoom
 
         For i As Byte = 1 To 3
             Select Case i
@@ -115,44 +115,44 @@ Module modUI_MasterSkill
         Select Case Handle
                 '//////////////////////////////////////
             Case InputType.MouseDown
-                If HandleMouseDownByWindow(entGUI.MASTERSKILL) = 0 Then
+                If HandleMouseDownByWindow(UIEnum.MASTERSKILL) = 0 Then
                     Select Case myButton
-                        Case E.MouseType.Left
-                        Case E.MouseType.RightOrMove
+                        Case MOUSE.Left
+                        Case MOUSE.Right
                     End Select
                     Exit Sub
                 End If
                 '//////////////////////////////////////
             Case InputType.MouseUp
                 ' A handled close button ends the event before any other button is checked.
-                If Input_CloseButton(entGUI.MASTERSKILL, True) Then Exit Sub
+                If Input_CloseButton(UIEnum.MASTERSKILL, True) Then Exit Sub
 
-                If myButton = E.MouseType.Left Then
+                If myButton = MOUSE.Left Then
                     Dim tempButton As Boolean
                     Dim ActionID As UShort
                     ' Indices 0..2 track the three consecutive item ids.
                     Dim Status(2) As Boolean
 
                     For i = 1 To 50
-                        ActionID = HandleMouseUpByWindow(entGUI.MASTERSKILL, i, tempButton)
+                        ActionID = HandleMouseUpByWindow(UIEnum.MASTERSKILL, i, tempButton)
 
                         ' Checks run in order: spell not already among the 42 spell slots, card
                         ' level above 0, enough achievement points, then all three items. The
                         ' first failure logs a message and leaves the whole sub, so Send_Button is
                         ' reached only when every check passes.
-                        If ActionID = GUIWindow(entGUI.MASTERSKILL).button(1) Then
+                        If ActionID = GUIWindow(UIEnum.MASTERSKILL).button(1) Then
                             For o = 1 To 42
-                                If PlayerSpells(o).Spell = Spell(MasterSkill).Int([ENum].SMSpell2) Then
+                                If PlayerSpells(o).Spell = Spell(MasterSkill).Int(MySpellInt.Master) Then
                                     CheckLogMsg(GetText(406), getColor.Red)
                                     Exit Sub
                                 End If
                             Next
-                            If Not PlayerCards(Spell(MasterSkill).Int([ENum].SMSpellCard2)).Level > 0 Then
-                                CheckLogMsg(GetText(408, {GetNpcName(Card(Spell(MasterSkill).Int([ENum].SMSpellCard2)).Num)}), getColor.Red)
+                            If Not PlayerCards(Spell(MasterSkill).Int(MySpellInt.MasterCard)).Level > 0 Then
+                                CheckLogMsg(GetText(408, {GetNpcName(Card(Spell(MasterSkill).Int(MySpellInt.MasterCard)).Num)}), getColor.Red)
                                 Exit Sub
                             End If
 
-                            If Player(MyIndex).GetAchievementPoints() < Spell(MasterSkill).Int([ENum].SMSpellAP) Then
+                            If Player(MyIndex).GetAchievementPoints() < Spell(MasterSkill).Int(MySpellInt.MasterAP) Then
                                 CheckLogMsg(GetText(409), getColor.Red)
                                 Exit Sub
                             End If
@@ -160,11 +160,11 @@ Module modUI_MasterSkill
                             ' here.
                             For o = 1 To 49
                                 Select Case PlayerInv(o).id
-                                    Case Spell(MasterSkill).Int([ENum].SMSpellItem3)
+                                    Case Spell(MasterSkill).Int(MySpellInt.MasterStar)
                                         Status(0) = True
-                                    Case Spell(MasterSkill).Int([ENum].SMSpellItem3) + 1
+                                    Case Spell(MasterSkill).Int(MySpellInt.MasterStar) + 1
                                         Status(1) = True
-                                    Case Spell(MasterSkill).Int([ENum].SMSpellItem3) + 2
+                                    Case Spell(MasterSkill).Int(MySpellInt.MasterStar) + 2
                                         Status(2) = True
                                 End Select
                             Next
@@ -174,11 +174,11 @@ Module modUI_MasterSkill
                                     Exit Sub
                                 End If
                             Next
-                            Send_Button(entGUI.MASTERSKILL, 1)
+                            Send_Button(UIEnum.MASTERSKILL, 1)
                         End If
                         If tempButton Then Exit For
                     Next
-                ElseIf myButton = E.MouseType.RightOrMove Then
+                ElseIf myButton = MOUSE.Right Then
 
                 End If
                 '//////////////////////////////////////

@@ -179,14 +179,14 @@ Module modUI_Minimap
                                 ' healers show only when isInMiniMap passes, and guards show
                                 ' without that check.
                                 Select Case Npc(.Num).behaviour
-                                    Case NpcBehaviour.Friendly, NpcBehaviour.Shopkeeper
+                                    Case NpcRec.NpcBehaviour.Friendly, NpcRec.NpcBehaviour.Shopkeeper
 
-                                    Case NpcBehaviour.QuestFriendly, NpcBehaviour.Healer
+                                    Case NpcRec.NpcBehaviour.QuestFriendly, NpcRec.NpcBehaviour.Healer
                                         If isInMiniMap(.Pos) Then
                                             RenderTexture(Tex_White, TileX, TileY, 0, 0, 5, 5, 5, 5, ColorRGBA(0, 0, 0, 255), GameWindow, EAlignment.TopLeft, False, False)
                                             RenderTexture(Tex_White, TileX + 1, TileY + 1, 0, 0, 3, 3, 3, 3, ColorRGBA(255, 0, 0, 255), GameWindow, EAlignment.TopLeft, False, False)
                                         End If
-                                    Case NpcBehaviour.Guard
+                                    Case NpcRec.NpcBehaviour.Guard
                                         If .Num > 0 Then
                                             RenderTexture(Tex_White, TileX - 3, TileY - 3, 0, 0, 5, 7, 5, 7, ColorRGBA(0, 0, 0, 255), GameWindow, EAlignment.TopLeft, False, False)
                                             RenderTexture(Tex_White, TileX - 2, TileY - 2, 0, 0, 3, 5, 3, 5, ColorRGBA(0, 255, 0, 255), GameWindow, EAlignment.TopLeft, False, False)
@@ -260,7 +260,7 @@ Module modUI_Minimap
                             If ShowHideFeature And Player(i).timer.hide Then
                                 ' Hidden players are concealed only when the map's moral enables
                                 ' it, and only from viewers with plain player access.
-                                If Not i = MyIndex And GetPlayerAccess(MyIndex) = ORPGCore.Enumerations.EAccess.Player Then isMinimapHide = True
+                                If Not i = MyIndex And GetPlayerAccess(MyIndex) = AccessLevel.Player Then isMinimapHide = True
                             End If
 
                             If Map.MaxX > MAX_MINIMAPX Then

@@ -5,7 +5,7 @@ Module modUI_Options
     ''' in the layout data moves its label with it.
     ''' </summary>
     Public Sub DrawUI_Options(X As Integer, Y As Integer, Size As Vector2)
-        With GUIWindow(GUIWindowEnum.UI_Option)
+        With GUIWindow(UIEnum.OPTIONS)
             RenderTexture(Tex_UI(23).graphic.texture, X, Y, 0, 0, Size.X, Size.Y, Size.X, Size.Y, dfColor, GameWindow)
             DrawUITitle(UIEnum.OPTIONS, New Vector2(X, Y), Lang.Custom)
 
@@ -136,19 +136,19 @@ Module modUI_Options
             Case "BigEmoticon"
                 ' From here on the on-button index comes from the window's button table instead of
                 ' a fixed number.
-                btnIndex = GUIWindow(GUIWindowEnum.UI_Option).button(19)
+                btnIndex = GUIWindow(UIEnum.OPTIONS).button(19)
 
                 Options.UI.BigEmoticon = Active
             Case "PlayerName"
-                btnIndex = GUIWindow(GUIWindowEnum.UI_Option).button(23)
+                btnIndex = GUIWindow(UIEnum.OPTIONS).button(23)
 
                 Options.Game.PlayerName = Active
             Case "Cooldown"
-                btnIndex = GUIWindow(GUIWindowEnum.UI_Option).button(25)
+                btnIndex = GUIWindow(UIEnum.OPTIONS).button(25)
 
                 Options.UI.Cooldown = Active
             Case "WindowsCursor"
-                btnIndex = GUIWindow(GUIWindowEnum.UI_Option).button(27)
+                btnIndex = GUIWindow(UIEnum.OPTIONS).button(27)
 
                 Options.WindowsCursor = Active
                 If Active Then
@@ -159,11 +159,11 @@ Module modUI_Options
                     LoadGameCursor(New Cursor(String.Format("{0}\data files\graphics\blank.ico", GetAppPath())))
                 End If
             Case "ExpBarPercent"
-                btnIndex = GUIWindow(GUIWindowEnum.UI_Option).button(29)
+                btnIndex = GUIWindow(UIEnum.OPTIONS).button(29)
 
                 Options.UI.ExpBarPercent = Active
             Case "BadWords"
-                btnIndex = GUIWindow(GUIWindowEnum.UI_Option).button(31)
+                btnIndex = GUIWindow(UIEnum.OPTIONS).button(31)
 
                 Options.Game.BadWords = Active
         End Select
@@ -214,10 +214,10 @@ Module modUI_Options
     ''' Handle 1 is mouse down and Handle 2 is mouse up; only myButton 1 acts on release.
     ''' </summary>
     Public Sub Input_Options(myButton As Byte, Handle As Byte)
-        With GUIWindow(GUIWindowEnum.UI_Option)
+        With GUIWindow(UIEnum.OPTIONS)
             Select Case Handle
                 Case 1
-                    HandleMouseDownByWindow(GUIWindowEnum.UI_Option)
+                    HandleMouseDownByWindow(UIEnum.OPTIONS)
                 Case 2
                     If myButton = 1 Then
                         If Input_CloseButton(UIEnum.OPTIONS, True) Then Exit Sub
@@ -229,7 +229,7 @@ Module modUI_Options
                         For slot = 1 To 50
                             ' saveChanges is filled in by the call. The loop saves and stops at
                             ' the first slot that asks for a save.
-                            Select Case HandleMouseUpByWindow(GUIWindowEnum.UI_Option, slot, saveChanges)
+                            Select Case HandleMouseUpByWindow(UIEnum.OPTIONS, slot, saveChanges)
                                 Case 9
                                     TurnSettings("Music", True)
                                 Case 10
@@ -250,17 +250,17 @@ Module modUI_Options
                                     TurnSettings("VSync", True)
                                 Case 70
                                     TurnSettings("VSync", False)
-                                Case GUIWindow(GUIWindowEnum.UI_Option).button(27)
+                                Case GUIWindow(UIEnum.OPTIONS).button(27)
                                     TurnSettings("WindowsCursor", True)
-                                Case GUIWindow(GUIWindowEnum.UI_Option).button(28)
+                                Case GUIWindow(UIEnum.OPTIONS).button(28)
                                     TurnSettings("WindowsCursor", False)
-                                Case GUIWindow(GUIWindowEnum.UI_Option).button(29)
+                                Case GUIWindow(UIEnum.OPTIONS).button(29)
                                     TurnSettings("ExpBarPercent", True)
-                                Case GUIWindow(GUIWindowEnum.UI_Option).button(30)
+                                Case GUIWindow(UIEnum.OPTIONS).button(30)
                                     TurnSettings("ExpBarPercent", False)
-                                Case GUIWindow(GUIWindowEnum.UI_Option).button(31)
+                                Case GUIWindow(UIEnum.OPTIONS).button(31)
                                     TurnSettings("BadWords", True)
-                                Case GUIWindow(GUIWindowEnum.UI_Option).button(32)
+                                Case GUIWindow(UIEnum.OPTIONS).button(32)
                                     TurnSettings("BadWords", False)
                                 Case 83 'KEYBOARD
                                     CloseUI(UIEnum.OPTIONS)
@@ -301,36 +301,36 @@ Module modUI_Options
                                 Case 252 'JOYSTICK
                                     CloseUI(UIEnum.OPTIONS)
                                     GUIAction(UIEnum.JOYSTICK)
-                                Case GUIWindow(GUIWindowEnum.UI_Option).button(19)
+                                Case GUIWindow(UIEnum.OPTIONS).button(19)
                                     TurnSettings("BigEmoticon", True)
-                                Case GUIWindow(GUIWindowEnum.UI_Option).button(20)
+                                Case GUIWindow(UIEnum.OPTIONS).button(20)
                                     TurnSettings("BigEmoticon", False)
-                                Case GUIWindow(GUIWindowEnum.UI_Option).button(21)
+                                Case GUIWindow(UIEnum.OPTIONS).button(21)
                                     If Options.Resolution + 1 <= 8 Then
                                         Options.Resolution += 1
                                         SetScreenZoom(Options.Zoom)
                                     End If
-                                Case GUIWindow(GUIWindowEnum.UI_Option).button(22)
+                                Case GUIWindow(UIEnum.OPTIONS).button(22)
                                     ' Resolution does not go below 0.
                                     If Options.Resolution > 0 Then
                                         Options.Resolution -= 1
                                         SetScreenZoom(Options.Zoom)
                                     End If
-                                Case GUIWindow(GUIWindowEnum.UI_Option).button(23)
+                                Case GUIWindow(UIEnum.OPTIONS).button(23)
                                     TurnSettings("PlayerName", True)
-                                Case GUIWindow(GUIWindowEnum.UI_Option).button(24)
+                                Case GUIWindow(UIEnum.OPTIONS).button(24)
                                     TurnSettings("PlayerName", False)
-                                Case GUIWindow(GUIWindowEnum.UI_Option).button(25)
+                                Case GUIWindow(UIEnum.OPTIONS).button(25)
                                     TurnSettings("Cooldown", True)
-                                Case GUIWindow(GUIWindowEnum.UI_Option).button(26)
+                                Case GUIWindow(UIEnum.OPTIONS).button(26)
                                     TurnSettings("Cooldown", False)
-                                Case GUIWindow(GUIWindowEnum.UI_Option).button(33)
+                                Case GUIWindow(UIEnum.OPTIONS).button(33)
                                     ' fpsLimit stores a choice code, not a rate: code 0 is applied
                                     ' here as 30 frames per second and code 1 as 60.
                                     Options.window.fpsLimit = 0
                                     GameWindow.SetFramerateLimit(30)
 
-                                Case GUIWindow(GUIWindowEnum.UI_Option).button(34)
+                                Case GUIWindow(UIEnum.OPTIONS).button(34)
                                     Options.window.fpsLimit = 1
                                     GameWindow.SetFramerateLimit(60)
 
@@ -355,15 +355,15 @@ Module modUI_Options
         If Input_CloseButton(UIEnum.OPTIONS, True) Then Exit Sub
 
         Dim i As Long
-        With GUIWindow(GUIWindowEnum.UI_Option)
+        With GUIWindow(UIEnum.OPTIONS)
             For i = 1 To 50
                 ' Slot values of -1 are skipped, and so are buttons whose picture number is past
                 ' the loaded GUI graphics.
-                If .button(i) > -1 And Buttons(.button(i)).PicNum <= GraphicFiles(FileType.GUI).Max Then
+                If .button(i) > -1 And Buttons(.button(i)).PicNum <= GraphicFiles(MyTexture.Button).Max Then
                     Dim tempIndex = .button(i)
 
-                    Dim X = getScreenPositionX(GUIWindowEnum.UI_Option) + Buttons(tempIndex).X
-                    Dim Y = getScreenPositionY(GUIWindowEnum.UI_Option) + Buttons(tempIndex).Y
+                    Dim X = getScreenPositionX(UIEnum.OPTIONS) + Buttons(tempIndex).X
+                    Dim Y = getScreenPositionY(UIEnum.OPTIONS) + Buttons(tempIndex).Y
 
                     ' Both edges count as inside, so a point on a shared edge hits both buttons.
                     If GlobalX >= X And GlobalX <= X + Buttons(tempIndex).Width Then

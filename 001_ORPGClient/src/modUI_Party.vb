@@ -198,7 +198,7 @@ Module modUI_Party
                     it = IIf(ServerOption.Demo, GetClassName(Party.Member(index).Classes), Party.Member(index).Name) 'Name
                     l = Party.Member(index).Level
 
-                    Dim nameColor As Color = IIf(Party.Leader() = Party.Member(index).index, getColor.Yellow, dfColor)
+                    Dim nameColor As Color = IIf(Party.Leader = Party.Member(index).index, getColor.Yellow, dfColor)
 
                     If Player(PartyIndex).map = Player(MyIndex).GetMap() Then
                         If Not (Player(PartyIndex).IsAlive()) Then nameColor = getColor.Gray

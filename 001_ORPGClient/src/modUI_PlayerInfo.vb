@@ -509,10 +509,10 @@ Module modUI_PlayerInfo
 
         If award > 0 Then
             RenderTexture(Tex_UI(54).graphic.texture, tOffSetX, tOffSetY, 0, 0, 195, 98, 195, 98, dfColor)
-            DrawFonte(GetAwardName(award), dfColor, tOffSetX + 8, tOffSetY + 3, , GameWindow, , dfDrawFonte.Bold)
+            DrawFonte(GetAwardName(award), dfColor, tOffSetX + 8, tOffSetY + 3, , GameWindow, , FontType.Bold)
             RenderTexture(Tex_Awards(Awards(award).Level(1).Icon), tOffSetX + 9, tOffSetY + 27, 0, 0, 64, 64, 32, 32, dfColor)
             DrawDesc(GetAwardDesc(Awards(award).Desc), New Vector2(tOffSetX, tOffSetY + 97))
-            DrawFonte(data, dfColor, tOffSetX + 80, tOffSetY + 25, , GameWindow, , dfDrawFonte.Bold)
+            DrawFonte(data, dfColor, tOffSetX + 80, tOffSetY + 25, , GameWindow, , FontType.Bold)
         End If
     End Sub
 

@@ -20,7 +20,7 @@ Public Module modUI_PlayerStore
         Dim itemAmount As String
 
         'draw background
-        RenderTexture(Tex_UI(GUIWindow(EnumWindow.PLAYERSTORE).pic).graphic.Texture, X, Y, 0, 0, Size.x, Size.y, Size.x, Size.y, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.PLAYERSTORE).pic).graphic.Texture, X, Y, 0, 0, Size.x, Size.y, Size.x, Size.y, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
         ' An empty or missing title falls back to text 690.
         DrawUITitle(UIEnum.PLAYERSTORE, New Vector2(X, Y), Lang.Custom, IIf(String.IsNullOrEmpty(Player(PlayerStore.Vendor).Temp.store.Title), GetText(690), Player(playerIndex).Temp.store.Title), 4)
 
@@ -74,7 +74,7 @@ Public Module modUI_PlayerStore
         hoverIndex = UI_PlayerStore.Hover(GlobalX, GlobalY)
         ' Hover returns a 1-based slot and 0 for none, so the list index is hoverIndex - 1.
         If hoverIndex > 0 Then
-            DrawItemDescription(PlayerStore.List(hoverIndex - 1).item.id, CInt(GlobalX - (GUIWindow(EnumWindow.SHOP).Width * ScreenZoom)), GlobalY, 0, PlayerStore.List(hoverIndex - 1).item.enhancement.count, PlayerStore.List(hoverIndex - 1).item.enhancement.upgrade)
+            DrawItemDescription(PlayerStore.List(hoverIndex - 1).item.id, CInt(GlobalX - (GUIWindow(UIEnum.SHOP).Width * ScreenZoom)), GlobalY, 0, PlayerStore.List(hoverIndex - 1).item.enhancement.count, PlayerStore.List(hoverIndex - 1).item.enhancement.upgrade)
         End If
 
 
@@ -159,13 +159,13 @@ Public Module modUI_PlayerStore
 
         Select Case Handle
             Case 1 'Down
-                HandleMouseDownByWindow(EnumWindow.PLAYERSTORE, 50)
+                HandleMouseDownByWindow(UIEnum.PLAYERSTORE, 50)
             Case 3 'Event - UI affects the Game not UI
                 If myButton = 1 Then
                     For n As Integer = 1 To 50
                         HandleMouseDownByWindow(UIEnum.PLAYERSTORE, n, i)
                         Select Case i
-                            Case GUIWindow(EnumWindow.PLAYERSTORE).button(9) 'Title (change)
+                            Case GUIWindow(UIEnum.PLAYERSTORE).button(9) 'Title (change)
                                 ' Only the owner may retitle, and only while Status is False.
                                 If PlayerStore.Vendor <> MyIndex Or PlayerStore.Status = True Then Exit Sub
                                 If inString() Then Exit Sub
@@ -180,9 +180,9 @@ Public Module modUI_PlayerStore
                     If Input_CloseButton(UIEnum.PLAYERSTORE, True) Then Exit Sub
                     'Process Pressed button
                     For n As Integer = 1 To 50
-                        i = HandleMouseUpByWindow(EnumWindow.PLAYERSTORE, n, close)
+                        i = HandleMouseUpByWindow(UIEnum.PLAYERSTORE, n, close)
                         Select Case i
-                            Case GUIWindow(EnumWindow.PLAYERSTORE).button(3) 'Save (change)
+                            Case GUIWindow(UIEnum.PLAYERSTORE).button(3) 'Save (change)
                                 If CanOpenPlayerStore() Then
                                     ' Save is sent once, and only if at least one of the five
                                     ' slots holds an item.
@@ -196,8 +196,8 @@ Public Module modUI_PlayerStore
                                 End If
                             ' Buttons 4 to 8 must carry consecutive ids. The offset from button 4
                             ' is the slot, e.g. button(4) + 2 gives slot 2.
-                            Case GUIWindow(EnumWindow.PLAYERSTORE).button(4) To GUIWindow(EnumWindow.PLAYERSTORE).button(8) '5 list item
-                                Value = i - GUIWindow(EnumWindow.PLAYERSTORE).button(4)
+                            Case GUIWindow(UIEnum.PLAYERSTORE).button(4) To GUIWindow(UIEnum.PLAYERSTORE).button(8) '5 list item
+                                Value = i - GUIWindow(UIEnum.PLAYERSTORE).button(4)
                                 With PlayerStore.List(Value)
                                     If .item.id > 0 Then
                                         If Not (PlayerStore.Vendor = MyIndex) Then 'Buy

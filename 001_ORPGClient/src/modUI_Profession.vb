@@ -71,7 +71,7 @@ Module modUI_Profession
 
             ' This hit box must match the 32 by 32 icon drawn in the loop above. The tooltip opens
             ' left of the cursor, 195 by 97 pixels, taken from the second row of texture 146.
-            If IsTriggerBox(New Core.Math.Vector2(GlobalX, GlobalY), New Core.Math.Vector2(X + 25, Y + 188 + (i * 44)), New Core.Math.Vector2(32, 32)) Then
+            If IsTriggerBox(New Vector2(GlobalX, GlobalY), New Vector2(X + 25, Y + 188 + (i * 44)), New Vector2(32, 32)) Then
 
                 RenderTexture(Tex_UI(146).Graphic.texture, GlobalX - 195, GlobalY, 0, 1 * 97, 195, 97, 195, 97, dfcolor, GameWindow)
 

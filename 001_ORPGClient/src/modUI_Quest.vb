@@ -55,7 +55,7 @@ Module modUI_Quest
             Else
                 ' A finish-quest task without an image falls back to image 1, so its frame is
                 ' still drawn.
-                If Quest(QuestData.x).Task(QuestData.y).order = TaskOrderEnum.FINISH_QUEST And Quest(QuestData.x).Task(QuestData.y).Image = 0 Then
+                If Quest(QuestData.x).Task(QuestData.y).order = QuestTaskType.investigate And Quest(QuestData.x).Task(QuestData.y).Image = 0 Then
                     ImageLocation = 1
                 Else
                     ' Other tasks without an image draw no preview at all.
@@ -79,7 +79,7 @@ Module modUI_Quest
                 ' On tab 0 the caller passes task 0, so this switch reads task 0 there.
                 Select Case Quest(QuestData.x).Task(QuestData.y).order
 
-                    Case TaskOrderEnum.FINISH_QUEST
+                    Case QuestTaskType.investigate
                         'REPRESENTAR UNA NPC
                         If Quest(QuestData.x).Task(QuestData.y).npc > 0 Then
                             ' NPCs whose AttackSay is "Animated" draw the first 64x64 cell of
@@ -97,7 +97,7 @@ Module modUI_Quest
                             ix = (ImageLocation - 1) Mod 5
                             RenderTexture(Tex_UI(31).graphic.texture, questX + 37, questY + 6, 96 * ix, 96 * xInt, 96, 96, 96, 96, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                         End If
-                    Case TaskOrderEnum.BuyPremiumItem
+                    Case QuestTaskType.gett
                         xInt = (ImageLocation - 1) \ 5
                         ix = (ImageLocation - 1) Mod 5
                         RenderTexture(Tex_UI(31).graphic.texture, questX + 37, questY + 6, 96 * ix, 96 * xInt, 96, 96, 96, 96, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
@@ -114,7 +114,7 @@ Module modUI_Quest
                             Else
 
                                 Select Case Quest(QuestData.x).Task(QuestData.y).order
-                                    Case TaskOrderEnum.Slay_NPC
+                                    Case QuestTaskType.talk
                                         For i As Integer = 1 To MapNpc_HighIndex
                                             If MapNpc(i).Num = Quest(QuestData.x).Task(QuestData.y).npc Then
                                                 ' Map tile positions are scaled by 3 horizontally
@@ -255,75 +255,75 @@ Module modUI_Quest
             With Quest(questData.x).Task(questData.y)
                 Select Case Quest(questData.x).Task(questData.y).order
 
-                    Case TaskOrderEnum.Deliver_Item_To_Player
+                    Case QuestTaskType.resource
                         Concept = GetResourceName(.Resource)
                         sizeToUse = 10
-                    Case TaskOrderEnum.Deliver_Item_To_Npc
+                    Case QuestTaskType.mobHunt
                         Image = Npc(.npc).Int(NpcDataInt.Sheet)
                         Concept = GetNpcName(.npc)
                         Msg = GetText(50, Nothing)
                         sizeToUse = 4
-                    Case TaskOrderEnum.ObtainItem
+                    Case QuestTaskType.gather
                         itemNum = .Item
                         Concept = GetItemName(itemNum, 0)
                         Msg = GetText(49, Nothing)
                         sizeToUse = 8
-                    Case TaskOrderEnum.Imbue_Item
+                    Case QuestTaskType.buy
                         itemNum = .Item
                         Concept = GetItemName(.Item, 0)
                         Msg = GetText(77, Nothing)
                         sizeToUse = 8
-                    Case TaskOrderEnum.Remove_Imbue
+                    Case QuestTaskType.sell
                         itemNum = .Item
                         Concept = GetItemName(itemNum, 0)
                         Msg = GetText(78, New String() {GetItemName(itemNum, 0)})
                         sizeToUse = 8
-                    Case TaskOrderEnum.Slay_NPC
+                    Case QuestTaskType.talk
                         Concept = GetNpcName(.npc)
                         Image = Npc(.npc).Int(NpcDataInt.Sheet)
                         Msg = GetText(346, Nothing)
                         sizeToUse = 4
-                    Case TaskOrderEnum.Orderd_Target
+                    Case QuestTaskType.gatherTo
                         itemNum = .Item
                         Concept = GetItemName(itemNum, 0)
                         Msg = GetText(343, Nothing)
                         sizeToUse = 8
-                    Case TaskOrderEnum.ReachMap
+                    Case QuestTaskType.reach
                         ' IIf evaluates both branches, so MapList(.Map) is read even when Map is
                         ' 0.
                         Concept = IIf(.Map > 0, GetMapName(MapList(.Map).Name(GetClientLanguage())), GetTranslatedText(.TaskLog))
                         Image = 199
                         Msg = GetText(344, Nothing)
                         sizeToUse = 8
-                    Case TaskOrderEnum.Frenesy
+                    Case QuestTaskType.kill
                         ' This case draws its own kill counter and leaves sizeToUse at 0, so no
                         ' icon is drawn below.
                         DrawFonte("Kills: " & PlayerQuest(selectedQuest).CurrentCount & "/" & .Amount, dfColor, Pos.x + 248, Pos.y + 284, 0, GameWindow, False, 1, 0, 0, 1.0F)
-                    Case TaskOrderEnum.MovementStep
+                    Case QuestTaskType.walk
                         Image = 200
                         Concept = IIf(GetClientLanguage() = MyLanguage.ES, "Pasos", "Steps")
                         sizeToUse = 8
                         Msg = GetText(345, Nothing)
-                    Case TaskOrderEnum.LevelUP
+                    Case QuestTaskType.level
                         Image = 313
                         Concept = GetText(174, Nothing)
                         Msg = GetText(347, Nothing)
                         sizeToUse = 8
-                    Case TaskOrderEnum.CraftItem
+                    Case QuestTaskType.craft
                         itemNum = Crafting(.Recipe).Reward
                         Concept = GetItemName(Crafting(.Recipe).Reward, 0)
                         Msg = GetText(348, Nothing)
                         sizeToUse = 8
-                    Case TaskOrderEnum.UseSpell
+                    Case QuestTaskType.spell
                         Image = Spell(.SpellUse).Icon
                         Concept = GetSpellName(.SpellUse)
                         Msg = GetText(349, Nothing)
                         sizeToUse = 12
-                    Case TaskOrderEnum.TASK_FINISH
+                    Case QuestTaskType.ptyQuest
                         Image = 215
                         Concept = GetTranslatedText(.TaskLog)
                         sizeToUse = 8
-                    Case TaskOrderEnum.CollectItem
+                    Case QuestTaskType.digging
                         Concept = GetItemName(.Item, 0)
                         Msg = GetText(350, Nothing)
                         If .Item > 0 Then
@@ -333,12 +333,12 @@ Module modUI_Quest
                             Image = 23
                             sizeToUse = 12
                         End If
-                    Case TaskOrderEnum.PartyLv
+                    Case QuestTaskType.ptyLevel
                         Image = 189
                         Concept = $"Reach Party Lv. {.Amount}"
                         Msg = GetText(351, Nothing)
                         sizeToUse = 8
-                    Case TaskOrderEnum.Collect_Npc_Card
+                    Case QuestTaskType.mobCard
                         Image = Npc(.npc).Int(NpcDataInt.Sheet)
                         Msg = GetText(352, Nothing)
                         Concept = $"{GetNpcName(.npc)} card"
@@ -346,11 +346,11 @@ Module modUI_Quest
                         ' is read from x = 74.
                         RenderTexture(Tex_Misc(22), Pos.x - 1, Pos.y, 36 * (Card(Npc(.npc).CardId).Icon - 1) + 2, 2, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                         RenderTexture(Tex_Npc(Image), Pos.x, Pos.y + 1, Card(Npc(.npc).CardId).Offset.x, Card(Npc(.npc).CardId).Offset.y, 30, 31, 30, 31, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
-                    Case TaskOrderEnum.Discard_Item
+                    Case QuestTaskType.use
                         itemNum = .Item
                         Msg = GetText(353, Nothing)
                         sizeToUse = 8
-                    Case TaskOrderEnum.CustomLog
+                    Case QuestTaskType.condition
                         ' Count is passed by value, so this override only changes the text drawn
                         ' here.
                         Count = $"{PlayerQuest(selectedQuest).CurrentCount}/1"
@@ -361,31 +361,31 @@ Module modUI_Quest
                         RenderTexture(Tex_Misc(25), Pos.x - 1, Pos.y, 32 * Image, 0, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                         Concept = GetTranslatedText(.TaskLog)
 
-                    Case TaskOrderEnum.CollectKey
+                    Case QuestTaskType.fishing
                         itemNum = .Item
                         Concept = GetItemName(.Item, 0)
                         Msg = GetText(355, Nothing)
                         sizeToUse = 8
-                    Case TaskOrderEnum.KillNPC
+                    Case QuestTaskType.mobCatch
                         Image = Npc(.npc).Int(NpcDataInt.Sheet)
                         Concept = GetNpcName(.npc)
                         Msg = GetText(356, Nothing)
                         sizeToUse = 4
-                    Case TaskOrderEnum.FINISH_QUEST
+                    Case QuestTaskType.investigate
                         Image = 459
                         Msg = GetText(357, Nothing)
                         Concept = IIf(.npc > 0, GetNpcName(.npc), GetText(535, Nothing))
                         Count = $"{PlayerQuest(selectedQuest).CurrentCount}/1"
                         sizeToUse = 8
-                    Case TaskOrderEnum.Recover_Item
+                    Case QuestTaskType.forge
                         itemNum = .Item
                         Concept = GetItemName(.Item, 0)
                         sizeToUse = 8
-                    Case TaskOrderEnum.UseCustomItem
+                    Case QuestTaskType.mannequin
                         itemNum = .Item
                         Concept = GetItemName(.Item, 0)
                         sizeToUse = 8
-                    Case TaskOrderEnum.BuyPremiumItem
+                    Case QuestTaskType.gett
                         itemNum = .Item
                         Concept = GetItemName(.Item, 0)
                         sizeToUse = 8
@@ -645,56 +645,56 @@ Module modUI_Quest
                             DrawFonte("Tip", ColorRGBA(90, 20, 77, 255), TWidth, Y + 207, 0, GameWindow, False, 3, 0, 0, 1.0F)
 
                             Select Case .order
-                                Case TaskOrderEnum.Orderd_Target
+                                Case QuestTaskType.gatherTo
                                     RenderTexture(Tex_Npc(Npc(.npc).Int(NpcDataInt.Sheet)), X + 455 + 45, Y + 232, 16, 16, 31, 32, 31, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                                     DrawFonte(GetText(173, New String() {GetItemName(.Item, 0)}) & GetNpcName(.npc), TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.Deliver_Item_To_Npc
+                                Case QuestTaskType.mobHunt
                                     If Npc(.npc).cardId > 0 Then
                                         DrawNpcPortrait(Npc(.npc).Int(NpcDataInt.Sheet), New Vector2(X + 498, Y + 232), New Vector2(Card(Npc(.npc).cardId).Offset.x, Card(Npc(.npc).cardId).Offset.y), New Vector2(32, 32))
                                     Else
                                         RenderTexture(Tex_Npc(Npc(.npc).Int(NpcDataInt.Sheet)), X + 453 + 45, Y + 232, 16, 16, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                                     End If
                                     DrawFonte(GetText(268, StrArray(1, GetNpcName(.npc), "", "", "")), TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.ObtainItem
+                                Case QuestTaskType.gather
                                     DrawItemIcon(.Item, New Vector2(X + 498, Y + 232), dfColor, 0, Nothing, 0, Flip.Normal, False)
                                     DrawFonte(GetText(173, StrArray(1, GetItemName(.Item, 0), "", "", "")) & GetNpcName(Quest(Quest_taskNum).Owner), TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.ReachMap
+                                Case QuestTaskType.reach
                                     DrawItemIcon(0, New Vector2(X + 498, Y + 232), dfColor, 199, Nothing, 0, Flip.Normal, False)
                                     DrawFonte(GetText(15, New String() {IIf(.Map > 0, GetMapName(MapList(.Map).Name(GetClientLanguage())), GetTranslatedText(.TaskLog))}), TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.CraftItem
+                                Case QuestTaskType.craft
                                     DrawItemIcon(Crafting(.Recipe).Reward, New Vector2(X + 498, Y + 232), dfColor, 0, Nothing, 0, Flip.Normal, False)
                                     DrawFonte(GetText(175, New String() {GetItemName(Crafting(.Recipe).Reward, 0)}) & GetNpcName(.npc), TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.Collect_Npc_Card
+                                Case QuestTaskType.mobCard
                                     RenderTexture(Tex_Npc(Npc(.npc).Int(NpcDataInt.Sheet)), X + 455 + 45, Y + 232, 16, 16, 31, 32, 31, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                                     DrawFonte(GetText(176, StrArray(1, GetNpcName(.npc), "", "", "")), TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 160, 1.0F)
-                                Case TaskOrderEnum.CustomLog
+                                Case QuestTaskType.condition
                                     RenderTexture(Tex_Misc(25), X + 453 + 45, Y + 232, 32 * Quest(Quest_taskNum).Task(questTaskPos).Amount, 0, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                                     DrawFonte(GetText(179, New String() {GetTranslatedText(.TaskLog)}), TempColor, X + 498 + 45, Y + 227, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.UseSpell
+                                Case QuestTaskType.spell
                                     RenderTexture(Tex_SpellIcon(Spell(.SpellUse).Icon), X + 453 + 45, Y + 232, 0, 0, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                                     DrawFonte(GetText(512, New String() {GetSpellName(.SpellUse)}), TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.Remove_Imbue
+                                Case QuestTaskType.sell
                                     DrawItemIcon(.Item, New Vector2(X + 498, Y + 232), dfColor, 0, Nothing, 0, Flip.Normal, False)
                                     DrawFonte(GetText(221, StrArray(1, GetItemName(.Item, 0), "", "", "")), TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.LevelUP
+                                Case QuestTaskType.level
                                     RenderTexture(Tex_Item(313), X + 453 + 45, Y + 232, 0, 0, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                                     DrawFonte(GetText(224, StrArray(1, .Amount.ToString, "", "", "")), TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.CollectKey
+                                Case QuestTaskType.fishing
                                     DrawItemIcon(.Item, New Vector2(X + 498, Y + 232), dfColor, 0, Nothing, 0, Flip.Normal, False)
                                     DrawFonte(GetText(229, StrArray(1, GetItemName(.Item, 0), "", "", "")), TempColor, X + 494 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.Deliver_Item_To_Player
+                                Case QuestTaskType.resource
                                     DrawResourceIcon(.Resource, New Vector2(X + 453 + 45, Y + 232))
                                     DrawFonte(GetResourceAction(Resource(.Resource).ResourceType, GetResourceName(.Resource)), TempColor, X + 494 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.KillNPC
+                                Case QuestTaskType.mobCatch
                                     RenderTexture(Tex_Npc(Npc(.npc).Int(NpcDataInt.Sheet)), X + 453 + 45, Y + 232, 16, 16, 31, 32, 31, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                                     DrawFonte(GetText(240, New String() {GetNpcName(.npc)}), TempColor, X + 494 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.Slay_NPC
+                                Case QuestTaskType.talk
                                     RenderTexture(Tex_Npc(Npc(.npc).Int(NpcDataInt.Sheet)), X + 453 + 45, Y + 232, 16, 16, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                                     DrawFonte(GetText(342, New String() {GetNpcName(.npc)}), TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.MovementStep
+                                Case QuestTaskType.walk
                                     RenderTexture(Tex_Item(200), X + 453 + 45, Y + 235, 0, 0, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                                     DrawFonte(GetText(341, New String() {CStr(.Amount)}), TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.CollectItem
+                                Case QuestTaskType.digging
                                     If (.Item > 0) Then
                                         DrawItemIcon(.Item, New Vector2(X + 498, Y + 232), dfColor, 0, Nothing, 0, Flip.Normal, False)
                                         DrawFonte(GetText(710, New String() {GetItemName(.Item, 0)}), TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
@@ -702,27 +702,27 @@ Module modUI_Quest
                                         RenderTexture(Tex_SpellIcon(23), X + 455 + 43, Y + 232, 0, 0, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                                         DrawFonte(GetText(340, New String() {CStr(.Amount)}), TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
                                     End If
-                                Case TaskOrderEnum.FINISH_QUEST
+                                Case QuestTaskType.investigate
                                     RenderTexture(Tex_Item(459), X + 453 + 45, Y + 235, 0, 0, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                                     Dim mensaje As String = IIf(.npc > 0, GetText(66, New String() {GetNpcName(.npc)}), GetText(539, Nothing))
                                     DrawFonte(mensaje, TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
 
-                                Case TaskOrderEnum.TASK_FINISH
+                                Case QuestTaskType.ptyQuest
                                     ' Draws a 16x16 cell of the sheet enlarged to 32x32.
                                     RenderTexture(Tex_UI(12).graphic.texture, X + 454 + 45, Y + 231, 0, 0, 32, 32, 16, 16, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                                     DrawFonte($"Complete {GetTranslatedText(Quest(Quest_taskNum).Task(questTaskPos).TaskLog)}.", TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.Imbue_Item
+                                Case QuestTaskType.buy
                                     DrawItemIcon(.Item, New Vector2(X + 498, Y + 232), dfColor, 0, Nothing, 0, Flip.Normal, False)
                                     ' Rarity 2 names the premium shop. Any language other than
                                     ' English gets the Spanish text.
                                     DrawFonte(GetText(540, New String() {GetItemName(.Item, 0), IIf(Item(.Item).Rarity = 2, IIf(GetClientLanguage() = MyLanguage.EN, "Premium Shop", "la Tienda Premium"), IIf(GetClientLanguage() = MyLanguage.EN, "a seller", "una tienda"))}), TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.Recover_Item
+                                Case QuestTaskType.forge
                                     DrawItemIcon(.Item, New Vector2(X + 498, Y + 232), dfColor, 0, Nothing, 0, Flip.Normal, False)
                                     DrawFonte(GetText(538, New String() {GetItemName(.Item, 0)}), TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.UseCustomItem
+                                Case QuestTaskType.mannequin
                                     DrawItemIcon(.Item, New Vector2(X + 498, Y + 232), dfColor, 0, Nothing, 0, Flip.Normal, False)
                                     DrawFonte(GetText(538, New String() {GetItemName(.Item, 0)}), TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
-                                Case TaskOrderEnum.BuyPremiumItem
+                                Case QuestTaskType.gett
                                     RenderTexture(Tex_Item(459), X + 453 + 45, Y + 235, 0, 0, 32, 32, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                                     Dim mensaje As String = GetText(539, Nothing)
                                     DrawFonte(mensaje, TempColor, X + 498 + 45, Y + 233, 0, GameWindow, False, 3, 14, 170, 1.0F)
@@ -735,7 +735,7 @@ Module modUI_Quest
                 ' The preview is drawn on every tab. On tab 0 it receives task 0.
                 DrawQuestMapMiniature(New Vector2(X, Y), New Vector2(Quest_taskNum, questTaskPos))
 
-                If GetPlayerAccess(MyIndex) = AccessType.Developer And Options.Debug Then DrawFonte($"#{realQuest} ID: {Quest_taskNum}", dfColor, X + 350, Y + 15, 0, GameWindow, False, 1, 0, 0, 1.0F)
+                If GetPlayerAccess(MyIndex) = AccessLevel.Admin And Options.Debug Then DrawFonte($"#{realQuest} ID: {Quest_taskNum}", dfColor, X + 350, Y + 15, 0, GameWindow, False, 1, 0, 0, 1.0F)
 
                 currentUiMsq = Quest(Quest_taskNum).Name
 
@@ -756,7 +756,7 @@ Module modUI_Quest
                 If questTaskPos > 0 Then
                     If (Quest(Quest_taskNum).Task(questTaskPos).Amount > 0) Then
                         currentUiCount = $"{PlayerQuest(realQuest).CurrentCount}/{Quest(Quest_taskNum).Task(questTaskPos).Amount}"
-                        If Quest(Quest_taskNum).Task(questTaskPos).order = TaskOrderEnum.Orderd_Target Then
+                        If Quest(Quest_taskNum).Task(questTaskPos).order = QuestTaskType.gatherTo Then
 
 
                             ' This progress comes from items currently held rather than from the
@@ -1014,19 +1014,19 @@ Si:
 
         With Quest(QuestNum).Task(TaskNum)
             Select Case .order
-                Case TaskOrderEnum.Deliver_Item_To_Player
+                Case QuestTaskType.resource
                     Return $"{Count}/{.Amount} {GetResourceName(.Resource)}"
-                Case TaskOrderEnum.Deliver_Item_To_Npc
+                Case QuestTaskType.mobHunt
                     Return $"{Count}/{.Amount} {GetNpcName(.npc)}"
-                Case TaskOrderEnum.ObtainItem
+                Case QuestTaskType.gather
                     Return $"{Count}/{.Amount} {GetItemName(.Item, 0)}"
-                Case TaskOrderEnum.Imbue_Item
+                Case QuestTaskType.buy
                     Return $"{Count}/{.Amount} {GetItemName(.Item, 0)}"
-                Case TaskOrderEnum.Remove_Imbue
+                Case QuestTaskType.sell
                     Return $"{Count}/{.Amount} {GetItemName(.Item, 0)}"
-                Case TaskOrderEnum.Slay_NPC
+                Case QuestTaskType.talk
                     Return GetText(47, New String() {GetNpcName(.npc)})
-                Case TaskOrderEnum.Orderd_Target
+                Case QuestTaskType.gatherTo
                     Count = HasItem(.Item, False)
 
                     ' Once enough items are held, the count is capped at Amount and the text
@@ -1037,57 +1037,57 @@ Si:
                     Else
                         Return $"{Count}/{.Amount} {GetItemName(.Item, 0)}"
                     End If
-                Case TaskOrderEnum.ReachMap
+                Case QuestTaskType.reach
 
                     ' IIf evaluates both branches, so the map name is looked up even when Map is
                     ' 0.
                     Dim concept As String = GetMapName(MapList(.Map).Name(GetClientLanguage()))
                     Return GetText(57, New String() {IIf(.Map > 0, concept, GetTranslatedText(.TaskLog))})
-                Case TaskOrderEnum.Frenesy
+                Case QuestTaskType.kill
                     Return GetText(250, New String() {$"{Count}/{.Amount}"})
-                Case TaskOrderEnum.MovementStep
+                Case QuestTaskType.walk
                     ' Partial steps are shown as a fraction, StepTiles / 100. For example, Count 3
                     ' with StepTiles 45 shows "3.45/10". Once Amount is reached, it shows
                     ' Amount/Amount.
                     Return GetText(56, New String() {IIf(Count >= .Amount, $"{.Amount}/{.Amount}", $"{Count + (StepTiles / 100)}/{.Amount}")})
-                Case TaskOrderEnum.LevelUP
+                Case QuestTaskType.level
                     ' This uses the player's current level, not Count.
                     Return $"{GetText(174, Nothing)}{Player(MyIndex).GetLevel()}/{.Amount}"
-                Case TaskOrderEnum.CraftItem
+                Case QuestTaskType.craft
                     Return $"{GetText(220, Nothing)}{Count}/{.Amount} {GetItemName(Crafting(.Recipe).Reward, 0)}"
-                Case TaskOrderEnum.UseSpell
+                Case QuestTaskType.spell
                     Return $"{Count}/{.Amount} {GetSpellName(.SpellUse)}"
-                Case TaskOrderEnum.TASK_FINISH
+                Case QuestTaskType.ptyQuest
                     Return $"{Count}/{.Amount} {GetTranslatedText(.TaskLog)}"
-                Case TaskOrderEnum.CollectItem
+                Case QuestTaskType.digging
                     If .Item > 0 Then
                         Return GetText(53, New String() {$"{Count}/{.Amount} {GetItemName(.Item, 0)}"})
                     Else
                         Return GetText(53, New String() {$"{Count}/{.Amount}"})
                     End If
 
-                Case TaskOrderEnum.PartyLv
+                Case QuestTaskType.ptyLevel
                     Count = Party.Level
                     Return $"Reach Party level {Count}/{.Amount}"
 
-                Case TaskOrderEnum.Collect_Npc_Card
+                Case QuestTaskType.mobCard
                     Return GetText(249, New String() {Card(Npc(.npc).cardId).Name})
-                Case TaskOrderEnum.Discard_Item
+                Case QuestTaskType.use
                     Return GetText(248, New String() {$"{Count}/{.Amount} {GetItemName(.Item, 0)}"})
-                Case TaskOrderEnum.CustomLog
+                Case QuestTaskType.condition
                     Return GetTranslatedText(.TaskLog)
-                Case TaskOrderEnum.CollectKey
+                Case QuestTaskType.fishing
                     Return $"{Count}/{.Amount} {GetItemName(.Item, 0)}"
-                Case TaskOrderEnum.KillNPC
+                Case QuestTaskType.mobCatch
                     Return $"{Count}/{.Amount} {GetNpcName(.npc)}"
-                Case TaskOrderEnum.FINISH_QUEST
+                Case QuestTaskType.investigate
                     Dim WrittenTask As String = GetTranslatedText(.TaskLog)
                     ' An empty task log falls back to the NPC name.
                     If String.IsNullOrEmpty(WrittenTask) Then WrittenTask = GetNpcName(.npc)
                     Return $"{GetText(357, Nothing)} {WrittenTask}"
-                Case TaskOrderEnum.Recover_Item
+                Case QuestTaskType.forge
                     Return $"Forge {Count}/{.Amount} {GetItemName(.Item, 0)}"
-                Case TaskOrderEnum.UseCustomItem
+                Case QuestTaskType.mannequin
                     Return $"{Count}/{.Amount} {GetItemName(.Item, 0)}"
                 Case Else
                     Return GetText(74, Nothing)

@@ -21,11 +21,11 @@ Module modUI_QuestLog
 
         Try
             ' Everything below draws in the quest-log view until the reset at the end of the Sub.
-            SetGameView(True, GetScreenView(EnumWindow.QUESTLOG))
-            Dim window As GUIWindowRec = GUIWindow(EnumWindow.QUESTLOG)
-            x2 = GetUIPos(EnumWindow.QUESTLOG, False).x
+            SetGameView(True, GetScreenView(UIEnum.QUESTLOG))
+            Dim window As GUIWindowRec = GUIWindow(UIEnum.QUESTLOG)
+            x2 = GetUIPos(UIEnum.QUESTLOG, False).x
             ' xL holds the vertical position and x2 the horizontal one.
-            xL = GetUIPos(EnumWindow.QUESTLOG, False).y
+            xL = GetUIPos(UIEnum.QUESTLOG, False).y
             ' A zoomed window reports scaled screen coordinates. Dividing brings them back to view
             ' units, e.g. 400 at zoom 2 becomes 200.
             If window.Zoom Then
@@ -37,8 +37,8 @@ Module modUI_QuestLog
             ' same shift, scaled by ScreenZoom.
             xL -= IIf(CanShowMinimap(), 0, 133)
 
-            slotLength = Tex_UI(EnumTexture.miscUI3).graphic.Texture.Size.X
-            fadeLength = Tex_UI(EnumTexture.miscUI3).graphic.Texture.Size.Y
+            slotLength = Tex_UI(UITexture.miscUI3).graphic.Texture.Size.X
+            fadeLength = Tex_UI(UITexture.miscUI3).graphic.Texture.Size.Y
 
             ' With no tracked list, or on a demo server, no quest panel is drawn. The map panels
             ' further down still draw.
@@ -57,7 +57,7 @@ Module modUI_QuestLog
 
 
                     'Bg Quest Log
-                    RenderTexture(Tex_UI(EnumTexture.miscUI3).graphic.Texture, x2, xL, 0, 0, slotLength, 23 - minimize, slotLength, 23 - minimize, ColorRGBA(255, 255, 255, 190), GameWindow, 0, False, False, 0, False, Flip.Normal)
+                    RenderTexture(Tex_UI(UITexture.miscUI3).graphic.Texture, x2, xL, 0, 0, slotLength, 23 - minimize, slotLength, 23 - minimize, ColorRGBA(255, 255, 255, 190), GameWindow, 0, False, False, 0, False, Flip.Normal)
 
                     DrawText(EnumText.NORMALTEXT1, GetText(11), New Vector2(x2 + 5, xL + 1), dfColor, GameWindow, 0, 0, 13)
 
@@ -130,13 +130,13 @@ Module modUI_QuestLog
                                     xN = GetFontWidth(textQuest, 1)
                                     xN2 = GetFontWidth(qObjetive, 1)
 
-                                    RenderTexture(Tex_UI(EnumTexture.miscUI3).graphic.Texture, x2, xL + 4 + i * 31 _
+                                    RenderTexture(Tex_UI(UITexture.miscUI3).graphic.Texture, x2, xL + 4 + i * 31 _
                                          , 0, 23, slotLength, 31, slotLength, 31, ColorRGBA(255, 255, 255, 190), GameWindow, 0, False, False, 0, False, Flip.Normal)
 
                                     ' Icon 12 of the 16-pixel strip, drawn at x2 + 1, is the
                                     ' remove button. Its 16 by 16 hit box in Input_QuestLogMenu
                                     ' sits at the same place.
-                                    RenderTexture(Tex_UI(EnumTexture.Icons).graphic.Texture, x2 + 1, xL + 2 + i * 32 _
+                                    RenderTexture(Tex_UI(UITexture.Icons).graphic.Texture, x2 + 1, xL + 2 + i * 32 _
                                           , 16 * 12, 0, 16, 16, 16, 16, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
 
                                     'Print Name Quest
@@ -150,7 +150,7 @@ Module modUI_QuestLog
                                     ' The check mark sits 30 pixels left of the panel, using a 32
                                     ' by 32 source drawn at 16 by 16.
                                     If bgColor = getColor.Green Then
-                                        RenderTexture(Tex_UI(EnumTexture.Icons).graphic.Texture, x2 - 30, minY + 1 + i * 31 _
+                                        RenderTexture(Tex_UI(UITexture.Icons).graphic.Texture, x2 - 30, minY + 1 + i * 31 _
                                               , 0, 0, 32, 32, 16, 16, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                                     End If
                                     ' minY ends just under the last drawn row, where the fade
@@ -164,13 +164,13 @@ Module modUI_QuestLog
                             End If
                         Next
                         'Fade bottom
-                        RenderTexture(Tex_UI(EnumTexture.miscUI3).graphic.Texture, x2, minY _
+                        RenderTexture(Tex_UI(UITexture.miscUI3).graphic.Texture, x2, minY _
                              , 0, 182, slotLength, 3, slotLength, 3, ColorRGBA(255, 255, 255, 180), GameWindow, 0, False, False, 0, False, Flip.Normal)
                     End If
 
                 End If
                 'Background Button Behind of Quest Title
-                DrawButtonByWindow(EnumWindow.QUESTLOG, 50, 255)
+                DrawButtonByWindow(UIEnum.QUESTLOG, 50, 255)
 
                 'Draw Soccer Portal
             End If
@@ -199,9 +199,9 @@ Module modUI_QuestLog
                     End If
                     xL -= IIf(CanShowMinimap(), 0, 133)
 
-                    RenderTexture(Tex_UI(EnumTexture.miscUI4).graphic.Texture, x2, xL _
-                          , 0, 0, Tex_UI(EnumTexture.miscUI4).graphic.Texture.Size.X, Tex_UI(EnumTexture.miscUI4).graphic.Texture.Size.Y,
-                          Tex_UI(EnumTexture.miscUI4).graphic.Texture.Size.X, Tex_UI(EnumTexture.miscUI4).graphic.Texture.Size.Y,
+                    RenderTexture(Tex_UI(UITexture.miscUI4).graphic.Texture, x2, xL _
+                          , 0, 0, Tex_UI(UITexture.miscUI4).graphic.Texture.Size.X, Tex_UI(UITexture.miscUI4).graphic.Texture.Size.Y,
+                          Tex_UI(UITexture.miscUI4).graphic.Texture.Size.X, Tex_UI(UITexture.miscUI4).graphic.Texture.Size.Y,
                           ColorRGBA(255, 255, 255, 190), GameWindow, 0, False, False, 0, False, Flip.Normal)
 
                     DrawFonte(GetText(279), dfColor, x2 + 10, xL + 6, 0, GameWindow, False, 2, 0, 0, 1)
@@ -210,15 +210,15 @@ Module modUI_QuestLog
                     ' frame 0, 47 frame 2) and its own caption.
                     Select Case Player(MyIndex).GetMap
                         Case 45
-                            RenderTexture(Tex_UI(EnumTexture.miscUI11).graphic.Texture, x2 + 3, xL + 32 _
+                            RenderTexture(Tex_UI(UITexture.miscUI11).graphic.Texture, x2 + 3, xL + 32 _
                              , 159 * 1, 0, 159, 130, 159, 130, ColorRGBA(255, 255, 255, 190), GameWindow, 0, False, False, 0, False, Flip.Normal)
                             DrawFonte(GetText(280), dfColor, x2 + 9, xL + 140, 0, GameWindow, False, 2, 0, 0, 1)
                         Case 46
-                            RenderTexture(Tex_UI(EnumTexture.miscUI11).graphic.Texture, x2 + 3, xL + 32 _
+                            RenderTexture(Tex_UI(UITexture.miscUI11).graphic.Texture, x2 + 3, xL + 32 _
                              , 159 * 0, 0, 159, 130, 159, 130, ColorRGBA(255, 255, 255, 190), GameWindow, 0, False, False, 0, False, Flip.Normal)
                             DrawFonte(GetText(281), dfColor, x2 + 9, xL + 140, 0, GameWindow, False, 2, 0, 0, 1)
                         Case 47
-                            RenderTexture(Tex_UI(EnumTexture.miscUI11).graphic.Texture, x2 + 3, xL + 32 _
+                            RenderTexture(Tex_UI(UITexture.miscUI11).graphic.Texture, x2 + 3, xL + 32 _
                              , 159 * 2, 0, 159, 130, 159, 130, ColorRGBA(255, 255, 255, 190), GameWindow, 0, False, False, 0, False, Flip.Normal)
                             DrawFonte(GetText(282), dfColor, x2 + 9, xL + 140, 0, GameWindow, False, 2, 0, 0, 1)
                     End Select
@@ -240,7 +240,7 @@ Module modUI_QuestLog
         End Try
         ' This reset must run on every path, which is why the Catch swallows errors instead of
         ' leaving the Sub.
-        SetGameView(False, GetScreenView(EnumWindow.QUESTLOG))
+        SetGameView(False, GetScreenView(UIEnum.QUESTLOG))
     End Sub
 
 
@@ -259,13 +259,13 @@ Module modUI_QuestLog
                 If Not IsNothing(QuestLog) Then
                     ' A press on button 50, the title strip, toggles minimize. Any other press is
                     ' tested against the rows.
-                    Dim mouseDown As Boolean = HandleMouseDownByWindow(EnumWindow.QUESTLOG, 50)
+                    Dim mouseDown As Boolean = HandleMouseDownByWindow(UIEnum.QUESTLOG, 50)
                     If Not mouseDown Then
                         If Not MinimizeQuestLog Then
                             ' Hit tests work in screen pixels, so every offset here is multiplied
                             ' by ScreenZoom, whereas drawing divides by it.
-                            x2 = GetUIPos(EnumWindow.QUESTLOG, False).x
-                            xL = GetUIPos(EnumWindow.QUESTLOG, False).y - (IIf(CanShowMinimap(), 0, 133) * ScreenZoom)
+                            x2 = GetUIPos(UIEnum.QUESTLOG, False).x
+                            xL = GetUIPos(UIEnum.QUESTLOG, False).y - (IIf(CanShowMinimap(), 0, 133) * ScreenZoom)
 
                             'Check what Quest we choice
                             For i = 1 To 6
@@ -286,7 +286,7 @@ Module modUI_QuestLog
                                         If IsTriggerBox(New Vector2(GlobalX, GlobalY), New Vector2(x1, iL), New Vector2(165 * ScreenZoom, 28 * ScreenZoom), False) Then
                                             ' Clicking a name opens the quest book if it is hidden
                                             ' and selects the matching quest.
-                                            If Not GUIWindow(EnumWindow.QUESTBOOK).Visible Then
+                                            If Not GUIWindow(UIEnum.QUESTBOOK).Visible Then
                                                 GUIAction(UIEnum.QUESTBOOK, False, False)
                                             End If
                                             If Player(MyIndex).AmountOfQuests > 0 Then

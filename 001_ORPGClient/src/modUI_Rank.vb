@@ -86,7 +86,7 @@ Module modUI_Rank
 
             For i = 1 To 16
                 ' Empty slots draw nothing.
-                If Item(tmpPaperdoll(i - 1).sprite).Type = ItemType.NONE Then
+                If Item(tmpPaperdoll(i - 1).sprite).Type = ItemType.NoneType Then
                     Continue For
                 End If
                 Dim itemNum As Integer = 0
@@ -127,7 +127,7 @@ Module modUI_Rank
                         ' Items with no paperdoll graphic only draw something in the weapon slot,
                         ' and only when a tool is given.
                         Dim defaultPaperDollNum As Short = 0
-                        If (i - 1 = Enumerations.paperdoll.Weapon) Then
+                        If (i - 1 = Equipment.Weapon) Then
                             If weaponTool = Tool.pickaxe Then
                                 itemNum = 566
                             ElseIf weaponTool = Tool.hatchet Then
@@ -146,13 +146,13 @@ Module modUI_Rank
                 ' Sprite sheet rows are 64 px tall in the order Down, Right, Left, Up. Facing Up
                 ' therefore reads source y 192.
                 Select Case direction
-                    Case Enumerations.Direction.Up
+                    Case DirectionType.Up
                         playerSpDir = 3
-                    Case Enumerations.Direction.Left
+                    Case DirectionType.Left
                         playerSpDir = 2
-                    Case Enumerations.Direction.Down
+                    Case DirectionType.Down
                         playerSpDir = 0
-                    Case Enumerations.Direction.Right
+                    Case DirectionType.Right
                         playerSpDir = 1
                 End Select
 
@@ -354,17 +354,17 @@ Module modUI_Rank
         Dim isFound As Boolean = False
 
         Select Case Handle
-            Case Enumerations.MouseInputs.down
+            Case InputTypes.MouseDown
                 If Not HandleMouseDownByWindow(UIEnum.RANK, 50) Then
                     Select Case myButton
-                        Case Enumerations.MouseInputs.left
+                        Case MOUSE.Left
 
-                        Case Enumerations.MouseInputs.right
+                        Case MOUSE.Right
 
                     End Select
                 End If
-            Case Enumerations.MouseInputs.up
-                If myButton = Enumerations.MouseInputs.left Then
+            Case InputTypes.MouseUp
+                If myButton = MOUSE.Left Then
                     ' A click on the close button ends handling before any tab button is checked.
                     If Input_CloseButton(UIEnum.RANK, True) Then Exit Sub
                     For i = 1 To 50
@@ -424,7 +424,7 @@ Module modUI_Rank
                         End If
                     Next i
 
-                ElseIf myButton = Enumerations.MouseInputs.right Then
+                ElseIf myButton = MOUSE.Right Then
 
                 End If
         End Select
@@ -448,6 +448,12 @@ Module modUI_Rank
         Mastery
         exploring
         trade
+        gold
+        lastOnline
+        guildsLastOnline
+        guildsLevel
+        challenger
+        kills
 
         Count
     End Enum

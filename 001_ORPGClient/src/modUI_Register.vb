@@ -54,16 +54,16 @@ Module modUI_Register
 
     Public Sub Input_MenuRegister(buttonNum As Integer, mouseButton As Byte, mouseHandle As Byte)
         Select Case mouseHandle
-            Case EnumMouseHandle.HANDLE_MOUSEDOWN
-                If mouseButton = EnumMouse.BUTTON_LEFT Then
+            Case InputTypes.MouseDown
+                If mouseButton = MOUSE.Left Then
                     ' A press only marks the button; the release below acts only if it is still in
                     ' state 2.
                     Buttons(buttonNum).state = 2
                 Else
                 End If
-            Case EnumMouseHandle.HANDLE_MOUSEUP
+            Case InputTypes.MouseUp
                 If Buttons(buttonNum).state = 2 Then
-                    If mouseButton = EnumMouse.BUTTON_LEFT Then
+                    If mouseButton = MOUSE.Left Then
                         Select Case buttonNum
                             Case 86 : BackToMenu()
                             Case 89

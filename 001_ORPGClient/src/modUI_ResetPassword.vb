@@ -42,14 +42,14 @@ Module modUI_ResetPassword
 
     Public Sub Input_MenuResetPassword(buttonNum As Integer, mouseButton As Byte, mouseHandle As Byte)
         Select Case mouseHandle
-            Case EnumMouseHandle.HANDLE_MOUSEDOWN
-                If mouseButton = EnumMouse.BUTTON_LEFT Then
+            Case InputTypes.MouseDown
+                If mouseButton = MOUSE.Left Then
                     Buttons(buttonNum).state = 2
                 Else
                 End If
-            Case EnumMouseHandle.HANDLE_MOUSEUP
+            Case InputTypes.MouseUp
                 If Buttons(buttonNum).state = 2 Then
-                    If mouseButton = EnumMouse.BUTTON_LEFT Then
+                    If mouseButton = MOUSE.Left Then
                         Select Case buttonNum
                             Case 358 : MenuGUIs = 17
                             ' Buttons 362 and 363 select fields 1 and 2.

@@ -59,14 +59,14 @@ Module modUI_Settings
 
     Public Sub Input_MenuSettings(buttonNum As Integer, mouseButton As Byte, mouseHandle As Byte)
         Select Case mouseHandle
-            Case EnumMouseHandle.HANDLE_MOUSEDOWN
-                If mouseButton = EnumMouse.BUTTON_LEFT Then
+            Case InputTypes.MouseDown
+                If mouseButton = MOUSE.Left Then
                     Buttons(buttonNum).state = 2
                 Else
                 End If
-            Case EnumMouseHandle.HANDLE_MOUSEUP
+            Case InputTypes.MouseUp
                 If Buttons(buttonNum).state = 2 Then
-                    If mouseButton = EnumMouse.BUTTON_LEFT Then
+                    If mouseButton = MOUSE.Left Then
                         Select Case buttonNum
                             ' Changes go to TempOptions only; button 160 keeps them through
                             ' SaveTempOptions and 161 drops them through ResetTempOptions.

@@ -7,7 +7,7 @@ Module modUI_Spell
 
     Public Sub DrawUI_Spells(ByVal X As Integer, ByVal Y As Integer, ByVal Size As Vector2)
         RenderTexture(
-        Tex_UI(GUIWindow(GUIEnum.GUISpell).pic).graphic.texture,
+        Tex_UI(GUIWindow(UIEnum.SPELLS).pic).graphic.texture,
         X, Y, 0, 0, Size.x, Size.y, Size.x, Size.y, dfColor, GameWindow)
 
         'Content
@@ -226,37 +226,37 @@ SkipDrawing:
         ' Desc serves as a one-element text buffer for each field below.
         ReDim Preserve Desc(0)
         Select Case Spell(spellId).Type
-            Case SpellEnum.Heal, SpellEnum.Attack, SpellEnum.CastOnGround
+            Case SpellType.DamageHP, SpellType.Attack, SpellType.Earthquake
                 Desc(0) = GetText(318)
-            Case SpellEnum.Defense
+            Case SpellType.Shield
                 Desc(0) = GetText(319)
-            Case SpellEnum.HealMP
+            Case SpellType.DamageMP
                 Desc(0) = GetText(320)
-            Case SpellEnum.DrainHP
+            Case SpellType.HealHP
                 Desc(0) = GetText(321)
-            Case SpellEnum.DrainMP
+            Case SpellType.HealMP
                 Desc(0) = GetText(322)
-            Case SpellEnum.Special 'Tiro
+            Case SpellType.Projectil 'Tiro
                 Desc(0) = GetText(323)
-            Case SpellEnum.Dig
+            Case SpellType.Topo
                 Desc(0) = GetText(324)
-            Case SpellEnum.Buff
+            Case SpellType.Buff
                 Desc(0) = GetText(325)
-            Case SpellEnum.Passive
+            Case SpellType.Passive
                 Desc(0) = "Passive"
-            Case SpellEnum.HealingTonic
+            Case SpellType.Warp
                 Desc(0) = GetText(327)
-            Case SpellEnum.Activation
+            Case SpellType.Activation
                 Desc(0) = "Activation"
-            Case SpellEnum.AreaEffect
+            Case SpellType.Trap
                 Desc(0) = GetText(670)
-            Case SpellEnum.Mount
+            Case SpellType.Mount
                 Desc(0) = GetText(668)
-            Case SpellEnum.SpecialAreaEffect
+            Case SpellType.Magnet
                 Desc(0) = GetText(669)
-            Case SpellEnum.FishCombo
+            Case SpellType.Combo
                 Desc(0) = "Combo"
-            Case SpellEnum.LinearSpell
+            Case SpellType.Linear
                 Desc(0) = IIf(Options.Lang = "ES", "Lineal", "Linear")
         End Select
 
@@ -267,16 +267,16 @@ SkipDrawing:
         ' line. rangeValue, set in this block, feeds the RANGE row in step 9.
         ReDim Desc(0)
         Select Case Spell(spellId).Type
-            Case SpellEnum.HealingTonic, SpellEnum.Passive, SpellEnum.Mount
+            Case SpellType.Warp, SpellType.Passive, SpellType.Mount
                 Desc(0) = GetText(674)
-            Case SpellEnum.Dig 'IsExcavation
+            Case SpellType.Topo 'IsExcavation
                 Desc(0) = GetText(672)
-            Case SpellEnum.Special 'Tiro
+            Case SpellType.Projectil 'Tiro
                 Desc(0) = GetText(673)
                 ' The range for Special spells comes from the projectile indexed by Int(0), not
                 ' from the spell's own Range.
                 rangeValue = Projectil(Spell(spellId).Int(0)).Range
-            Case SpellEnum.Buff
+            Case SpellType.Buff
                 'Party
                 If Spell(spellId).AoE > 0 Then
                     Desc(0) = "Party"
@@ -333,14 +333,14 @@ SkipDrawing:
                     Select Case i
                         Case 1
                             Select Case Spell(spellId).Type
-                                Case SpellEnum.DrainMP
+                                Case SpellType.HealMP
                                     endTradeBase += 1
                                     Desc2Text(endTradeBase) = "MP HEAL: "
                                     ' Example: magic 40, level 10, LevelReq 5, Vital 2 gives 40 +
                                     ' 15 * 2 * 0.5 = 55.
                                     Desc2Value(endTradeBase) = Math.Round(GetPlayerMagic(MyIndex, 0) + ((Player(MyIndex).GetLevel + sReq) * dmg) * 0.5)
 
-                                Case SpellEnum.Attack
+                                Case SpellType.Attack
                                     endTradeBase += 1
                                     Desc2Text(endTradeBase) = "DAMAGE: "
 
@@ -360,14 +360,14 @@ SkipDrawing:
                                         Desc2Value(endTradeBase) = Math.Round(CDec(GetPlayerDamage(MyIndex, 0))).ToString()
                                     End If
 
-                                Case SpellEnum.Special 'Tiro
+                                Case SpellType.Projectil 'Tiro
                                     endTradeBase += 1
                                     Desc2Text(endTradeBase) = "DAMAGE: "
                                     Dim rangeDmg As Integer = CInt(GetPlayerDamage(MyIndex, 0, Projectil(Spell(spellId).Int(0)).Damage))
                                     Dim plvl As Integer = CInt(Spell(spellId).LevelReq * Spell(spellId).Vital)
                                     Desc2Value(endTradeBase) = (rangeDmg + plvl).ToString()
 
-                                Case SpellEnum.Passive
+                                Case SpellType.Passive
                                     endTradeBase += 1
                                     Select Case spellId
                                         Case 15
@@ -375,11 +375,11 @@ SkipDrawing:
                                             Desc2Text(endTradeBase) = "VITAL: "
                                             Desc2Value(endTradeBase) = Math.Round((Spell(6).Vital + Math.Sqrt(GetPlayerStat(MyIndex, Spell(6).Stat) * 2.5)))
                                     End Select
-                                Case SpellEnum.Dig
+                                Case SpellType.Topo
                                     endTradeBase += 1
                                     Desc2Text(endTradeBase) = "DRILL: "
                                     Desc2Value(endTradeBase) = "10"
-                                Case SpellEnum.Buff
+                                Case SpellType.Buff
                                     endTradeBase += 1
                                     Select Case .BuffType
                                         Case BuffTypeEnum.Defense
@@ -400,13 +400,13 @@ SkipDrawing:
                                             ' rows contiguous.
                                             endTradeBase -= 1
                                     End Select
-                                Case SpellEnum.HealingTonic, SpellEnum.Activation, SpellEnum.SpecialAreaEffect, SpellEnum.AreaEffect
-                                Case SpellEnum.Summon
+                                Case SpellType.Warp, SpellType.Activation, SpellType.Magnet, SpellType.Trap
+                                Case SpellType.Summon
                                     endTradeBase += 1
                                     Desc2Text(endTradeBase) = "SUMMON: "
                                     ' For Summon spells, Vital holds the NPC index.
                                     Desc2Value(endTradeBase) = Npc(dmg).name
-                                Case SpellEnum.Defense
+                                Case SpellType.Shield
                                     endTradeBase += 1
                                     Desc2Text(endTradeBase) = "BASE HP: "
                                     Desc2Value(endTradeBase) = dmg.ToString()
@@ -457,7 +457,7 @@ SkipDrawing:
                                 Desc2Value(endTradeBase) = GetSpellMPCost(MyIndex, spellId)
                             End If
                         Case 4
-                            If Spell(spellId).Type <> SpellEnum.Heal And .Duration > 0 Then
+                            If Spell(spellId).Type <> SpellType.DamageHP And .Duration > 0 Then
                                 endTradeBase += 1
                                 Desc2Text(endTradeBase) = "DURATION: "
                                 Desc2Value(endTradeBase) = $"{Spell(spellId).Duration} sec"
@@ -577,7 +577,7 @@ SkipDrawing:
 
         Dim spellDesc As String = GetTranslatedText(Spell(spellId).Desc)
 
-        If Spell(spellId).Type = SpellEnum.FishCombo Then
+        If Spell(spellId).Type = SpellType.Combo Then
             ' This fills the description placeholders with 15% of the player's max HP and max MP.
             spellDesc = ReplaceText(spellDesc, New String() {CInt(Percentage(CInt(GetPlayerMaxVital(MyIndex, Vitals.HP)), 15)), CInt(Percentage(CInt(GetPlayerMaxVital(MyIndex, Vitals.MP)), 15))})
         End If
@@ -588,7 +588,7 @@ SkipDrawing:
     End Sub
 
     Public Sub DrawPlayerSpellDesc() 'CTRL spells
-        If Not GUIWindow(GUIEnum.GUISpell).Visible Then Exit Sub
+        If Not GUIWindow(UIEnum.SPELLS).Visible Then Exit Sub
         If Not ClickOnGUI = UIEnum.SPELLS Then Exit Sub
 
         If DragSpell > 0 Then Exit Sub
@@ -601,16 +601,16 @@ SkipDrawing:
 
                 Dim DestPos As Vector2
 
-                With GUIWindow(GUIEnum.GUISpell)
+                With GUIWindow(UIEnum.SPELLS)
                     If .Zoom Then
                         ' When zoomed, the position is first worked out in screen pixels and then
                         ' divided by ScreenZoom, because DrawSpellDesc works in unscaled
                         ' coordinates. The tooltip sits to the left of the spells window, one
                         ' dialogue-window width away.
-                        DestPos = New Vector2((.X) - ((GUIWindow(GUIEnum.GUIDialogue).Width - 1) * ScreenZoom), (.Y + 12 * ScreenZoom))
+                        DestPos = New Vector2((.X) - ((GUIWindow(UIEnum.GUI_DESCRIPTION).Width - 1) * ScreenZoom), (.Y + 12 * ScreenZoom))
                         DestPos = New Vector2(DestPos.x / ScreenZoom, DestPos.y / ScreenZoom)
                     Else
-                        DestPos = New Vector2((.X) - GUIWindow(GUIEnum.GUIDialogue).Width - 1, (.Y + 12))
+                        DestPos = New Vector2((.X) - GUIWindow(UIEnum.GUI_DESCRIPTION).Width - 1, (.Y + 12))
                     End If
                 End With
 
@@ -621,7 +621,7 @@ SkipDrawing:
 
     End Sub
 
-    Public Sub DrawSpellIcon(ByVal spellIcon As Integer, ByVal Pos As Vector2, ByVal Color As Color, Optional ByVal spellMaster As Boolean = False, Optional ByVal sizeMultiplier As Byte = 1, Optional Size As QuadVector = Nothing)
+    Public Sub DrawSpellIcon(ByVal spellIcon As Integer, ByVal Pos As Vector2, Optional ByVal Color As Color? = Nothing, Optional ByVal spellMaster As Boolean = False, Optional ByVal sizeMultiplier As Byte = 1, Optional Size As QuadVector = Nothing)
         If NotValid(spellIcon, GraphicFiles(12).Max) Then Exit Sub
         ' The default draw and source size is 32 by 32.
         If Size Is Nothing Then Size = New QuadVector(32, 32, 32, 32)
@@ -674,7 +674,7 @@ SkipDrawing:
             If emptySlot = False Then
                 If PlayerSpells(i).Spell <= 0 And PlayerSpells(i).Spell > 42 Then GoTo SkipSlot
             End If
-            With GUIWindow(GUIEnum.GUISpell)
+            With GUIWindow(UIEnum.SPELLS)
                 If .Zoom Then
                     ' This layout must match DrawUI_Spells (offsets 39 and 40, pitch 36), scaled
                     ' by ScreenZoom, or clicks land on the wrong slot.
@@ -711,9 +711,9 @@ SkipSlot:
             If WaitForMap Then Exit Sub
 
             Select Case Spell(spellNum).Type
-                Case SpellEnum.Passive
+                Case SpellType.Passive
                     Exit Sub
-                Case SpellEnum.Attack
+                Case SpellType.Attack
                     ' In demo mode an Archer's attack always goes to CheckAttack with spell 2 and
                     ' slot 5, whatever was clicked.
                     If ServerOption.Demo And CompareClass(MyIndex, ClassEnum.Archer) Then
@@ -721,11 +721,11 @@ SkipSlot:
                     Else
                         CheckAttack(spellNum, slotNum)
                     End If
-                Case SpellEnum.Defense
+                Case SpellType.Shield
                     CheckDefensa(slotNum)
-                Case SpellEnum.Dig
+                Case SpellType.Topo
                     ' Digging is only allowed where the map's moral has the Log flag set.
-                    If Not Moral(Map.Moral).bool(MoralType.Log) Then
+                    If Not Moral(Map.Moral).bool(_MapMoralBool.canDrill) Then
                         CheckLogMsg(GetText(108), getColor.Red)
                     Else
                         If Not Player(MyIndex).IsAlive Then Exit Sub
@@ -751,7 +751,7 @@ SkipSlot:
                         End If
 
                     End If
-                Case SpellEnum.Mount
+                Case SpellType.Mount
                     ' Using the mount skill while already mounted sends a cancel instead of
                     ' casting.
                     If Player(MyIndex).Temp.Mount > 0 Then
@@ -787,9 +787,9 @@ SkipSlot:
     Public Sub Input_Spell(ByVal myButton As Byte, Handle As Byte)
         Dim sNum As Integer
         Select Case Handle
-            Case Button_Handle.DOUBLECLICK
+            Case InputTypes.DoubleClick
                 Spells_DoubleClick()
-            Case Button_Handle.MOUSEDOWN
+            Case InputTypes.MouseDown
 
                 sNum = IsPlayerSpell(GlobalX, GlobalY)
                 If HandleMouseDownByWindow(UIEnum.SPELLS, 50) Then Exit Sub 'impede de arrastar, so fecha o chatText
@@ -797,11 +797,11 @@ SkipSlot:
                     Case 1
                         If Not PlayerSpells(sNum).Spell = 0 Then
                             ' Passive spells cannot be dragged.
-                            If Not Spell(PlayerSpells(sNum).Spell).Type = SpellEnum.Passive Then DragSpell = sNum
+                            If Not Spell(PlayerSpells(sNum).Spell).Type = SpellType.Passive Then DragSpell = sNum
                         End If
                     Case 2
                 End Select
-            Case Button_Handle.MOUSEUP
+            Case InputTypes.MouseUp
 
                 If Input_CloseButton(UIEnum.SPELLS) Then Exit Sub
 

@@ -27,7 +27,7 @@ Module modUI_Trade
         Dim SkullFee As Integer
         Dim percentFee As Byte
         
-        RenderTexture(Tex_UI(GUIWindow(GUIWindowType.TRADE).pic).graphic.Texture, X, Y, 0, 0, Size.X, Size.Y, Size.X, Size.Y, dfColor, GameWindow)
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.TRADE).pic).graphic.Texture, X, Y, 0, 0, Size.X, Size.Y, Size.X, Size.Y, dfColor, GameWindow)
         
         DrawUITitle(UIEnum.TRADE, New Vector2(X, Y))
         Dim i As Integer = MyIndex
@@ -92,7 +92,7 @@ Module modUI_Trade
             itemnum = GetInvItemNum(TradeYourOffer(i).num)
             If itemnum > 0 And itemnum <= 2000 Then
                 Pic = Item(itemnum).Pic
-                If Pic > 0 And Pic <= GraphicFiles(EntryType.Item).Max Then
+                If Pic > 0 And Pic <= GraphicFiles(MyTexture.item).Max Then
                     RenderTexture(Tex_UI(18).graphic.Texture, tradeX, tradeY, 0, 0, 32, 32, 32, 32, dfColor, GameWindow)
                     DrawItemIcon(CUShort(itemnum), New Vector2(tradeX, tradeY))
                     
@@ -115,7 +115,7 @@ Module modUI_Trade
             ' Only draw pic if exists
             If itemnum > 0 And itemnum <= 2000 Then
                 Pic = Item(itemnum).Pic
-                If Pic > 0 And Pic <= GraphicFiles(EntryType.Item).Max Then
+                If Pic > 0 And Pic <= GraphicFiles(MyTexture.item).Max Then
                     RenderTexture(Tex_UI(18).graphic.Texture, tradeX, tradeY, 0, 0, 32, 32, 32, 32, dfColor, GameWindow)
                     DrawItemIcon(CUShort(itemnum), New Vector2(tradeX, tradeY))
                     
@@ -135,7 +135,7 @@ Module modUI_Trade
         Dim tradeX As Integer, tradeY As Integer
         Dim tradeNUM As Byte
         
-        If Not GUIWindow(GUIWindowType.TRADE).Visible Or ClickOnGui <> GUIWindowType.TRADE Or Not InTrade Then Exit Sub
+        If Not GUIWindow(UIEnum.TRADE).Visible Or ClickOnGui <> UIEnum.TRADE Or Not InTrade Then Exit Sub
         
         ' The tooltip sits 16 px right and below the cursor, in unzoomed coordinates.
         tradeX = (GlobalX + 16) / ScreenZoom
@@ -207,7 +207,7 @@ Module modUI_Trade
             End If
 
             If tradeNUM > 0 And tradeNUM <= 2000 Then
-                With GUIWindow(GUIWindowType.TRADE)
+                With GUIWindow(UIEnum.TRADE)
                     TradeX = IIf(Yours, TradeLeft, TradeTargetLeft)
                     TradeY = IIf(Yours, TradeTop, TradeTop)
                     ' At zoom 1, own slot 6 starts at UI.X + 26 + 36 and UI.Y + 140 + 38.
@@ -231,7 +231,7 @@ Module modUI_Trade
         
         Select Case handle
             Case 1
-                If HandleMouseDownByWindow(GUIWindowType.TRADE) Then Exit Sub
+                If HandleMouseDownByWindow(UIEnum.TRADE) Then Exit Sub
                 Select Case myButton
                     Case 1
                         
@@ -242,11 +242,11 @@ Module modUI_Trade
                 If myButton = 1 Then
                     ' Make sure we actually clicked on something
                     For i As Integer = 1 To 50
-                        Tradeclick = HandleMouseUpByWindow(GUIWindowType.TRADE, i, click)
+                        Tradeclick = HandleMouseUpByWindow(UIEnum.TRADE, i, click)
                         Select Case Tradeclick
-                            Case GUIWindow(GUIWindowType.TRADE).button(1)
+                            Case GUIWindow(UIEnum.TRADE).button(1)
                                 AcceptTrade()
-                            Case GUIWindow(GUIWindowType.TRADE).button(2)
+                            Case GUIWindow(UIEnum.TRADE).button(2)
                                 DeclineTrade()
                         End Select
                         If click Then Exit For

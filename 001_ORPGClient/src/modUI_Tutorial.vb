@@ -91,7 +91,7 @@ Module modUI_Tutorial
                     End If
                 End If
 
-                If Not NotValid(sprite, GraphicFiles(GraphicsType.Gui).Max) Then
+                If Not NotValid(sprite, GraphicFiles(MyTexture.UI).Max) Then
                     RenderTexture(Tex_UI(sprite).graphic.texture, X + 88, Y + 70 + 17 * i, 0, 0, 270, 66, 270, 66, getColor.Original, GameWindow, 0, False, False, 0, False, Flip.Normal)
                 End If
 

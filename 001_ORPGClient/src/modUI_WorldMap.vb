@@ -55,7 +55,7 @@ Module modUI_WorldMap
         End Select
 
 
-        RenderTexture(Tex_UI(GUIWindow(WindowID.UI_Worldmap).Pic).graphic.texture, wPos.X, wPos.Y, 0, 0, windowWidth, windowHeight, windowWidth, windowHeight, dfColor, GameWindow)
+        RenderTexture(Tex_UI(GUIWindow(UIEnum.WORLDMAP).Pic).graphic.texture, wPos.X, wPos.Y, 0, 0, windowWidth, windowHeight, windowWidth, windowHeight, dfColor, GameWindow)
         DrawUITitle(UIEnum.WORLDMAP, wPos)
         ' The frame and title are always drawn. Anything past this needs a world number from 1 to
         ' 30 with a sprite set.
@@ -173,7 +173,7 @@ Module modUI_WorldMap
             y1 = sizef.Y + (sizeb.Y * ((hoverIndex - 1) \ World(loop1).Files) + sizeb.Y / 2 - 8)
             x1 = sizef.X + (sizeb.X * ((hoverIndex - 1) Mod World(loop1).Files) + sizeb.X / 2 - 8)
             ' MapList is indexed by map number, not by tile position.
-            Mapname = GetMapName(MapList(World(loop1).Map.Item(hoverIndex).Num).Name(GetClientLanguage()))
+            Mapname = GetMapName(MapList(World(loop1).Map(hoverIndex).Num).Name(GetClientLanguage()))
 
             If partyCount > 0 Then
                 ' Tooltips stack upward from the map-name plate, 34 pixels apart for a 33-pixel

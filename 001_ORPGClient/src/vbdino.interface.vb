@@ -9,6 +9,7 @@ Public Module modEnumerations
 ''' slots.
 ''' </summary>
 Public Enum CashEquipment
+    None = 0
     Cape = 1
     Hat
     Neck
@@ -22,6 +23,8 @@ Public Enum CashEquipment
     Shoes
     Face
     Equipment_Count
+    Helmet = Hat
+    Glove = Gloves
 End Enum
 
 ''' <summary>
@@ -36,6 +39,7 @@ Public Enum ChatMod
     Trade
     Whisper
     Count
+    [Private] = Whisper
 End Enum
 
 ''' <summary>
@@ -174,6 +178,7 @@ End Enum
 Public Enum DamageType
     Phisic = 0
     Magic = 1
+    Magical = Magic
 End Enum
 
 Public Enum Defense
@@ -204,6 +209,7 @@ Public Enum Equipment
     Shoes
     Mount
     count
+    Pickaxe = Weapon
 End Enum
 
 Public Enum Flip
@@ -221,7 +227,7 @@ End Enum
 ''' <summary>
 ''' Each block of keys is contiguous: Bar1 to Bar16 are 8 to 23, UI1 to UI20 are 28 to 47, and JoyUp
 ''' to JoyR2 are 48 to 61. Bar1 + n - 1 therefore gives Bar n, so keep new keys out of the middle of
-''' a block. MAX_CONTROLS is 64.
+''' a block. MAX_CONTROLS is 64. The names after it are the UI keys' actions (the game menu order).
 ''' </summary>
 Public Enum HotbarKeys
     Up = 0
@@ -289,6 +295,31 @@ Public Enum HotbarKeys
     Tab
     Screenshot
     MAX_CONTROLS
+    Hotbar1 = Bar1
+    Hotbar16 = Bar16
+    LeftControl_Hp = ControlHP
+    LeftControl_Mp = ControlMP
+    LctrlKey = Action
+    MoveBack = Rotate
+    Inventory = UI1
+    Spells = UI2
+    Character = UI3
+    Shop = UI4
+    Party = UI5
+    Quest = UI6
+    Settings = UI7
+    Bestiary = UI8
+    Craft = UI9
+    Achievements = UI10
+    ShopInventory = UI11
+    Newspaper = UI12
+    Map = UI13
+    OnlinesPlayer = UI14
+    Professions = UI15
+    WikiHelp = UI16
+    ImmunitySkill = UI17
+    SwitchSolar = UI18
+    LockTarget = UI19
 End Enum
 
 Public Enum ItemMaterial
@@ -314,12 +345,24 @@ Public Enum ItemRarity
     mastery
     legendary
     mythic
+    Common
+    Extremely_Rare
+    Very_Rare
+    Masterful
     count
+    Coleccionable = collectible
+    PVP = arena
+    Maestria = mastery
+    Raro = rare
+    Epico = epic
+    Unico = unique
+    Legendario = legendary
 End Enum
 
 Public Enum ItemString
     color = 0
     paperdollColor
+    Index = color
 End Enum
 
 Public Enum LogEnum
@@ -504,6 +547,8 @@ Public Enum MySkulls
     Normal
     Bronze
     Count
+    Total = Count
+    Hardcore = Bronze
 End Enum
 
 Public Enum MySpellBool
@@ -566,12 +611,14 @@ Public Enum PlayerClass
     Hunter
     Necromancer
     Druid
+    Archer = Hunter
 End Enum
 
 Public Enum PlayerRace
     Human = 1
     Wolf
     Fox
+    Noxus = Wolf
 End Enum
 
 Public Enum ProjectilType
@@ -584,10 +631,17 @@ Public Enum QuestType
     story
     special
     dungeon
+    Main = story
+    MainQuest = story
+    Repetitive = special
+    ADailyQuest = special
+    Unique = normal
+    SidequestAvailable = normal
+    Legendary = dungeon
 End Enum
 
 ''' <summary>
-''' This enum starts at 0, so Count is 20.
+''' This enum starts at 0, so Count is 26.
 ''' </summary>
 Public Enum RenderState
     Register = 0
@@ -610,7 +664,17 @@ Public Enum RenderState
     Account
     ResetPassword
     GetUsername
+    Server
+    Uploading
+    GameLocked
+    CloseApp
+    Modules
+    ModulesPlus
     Count
+    Lobby = Menu
+    NewChar = CreateChar
+    SelChar = Characters
+    Account_Panel = Account
 End Enum
 
 Public Enum ResourceType
@@ -618,6 +682,8 @@ Public Enum ResourceType
     Mine
     Fishing
     Grass
+    Gather = Grass
+    Shoal = Fishing
 End Enum
 
 Public Enum ScreenPosition
@@ -808,6 +874,16 @@ Public Enum ShopType
     SkillMastery
     Haircut
     Polymorphism
+    Characters
+    Exchanger
+    Cica
+    Sell
+    Buy = Shop
+    Clinic = Hairstyle
+    Barber = Haircut
+    Circus = Polymorphism
+    Spell = SkillMastery
+    MasterSkill = SkillMastery
 End Enum
 
 ''' <summary>
@@ -840,6 +916,10 @@ Public Enum SpellType
     Detonation
     knockback
     Count
+    AddProjectil = Projectil
+    AddBuff = Buff
+    Teleport = Warp
+    Polymorph = Polymorphism
 End Enum
 
 ''' <summary>
@@ -853,6 +933,8 @@ Public Enum Stats
     intelligence
     agility
     count
+    Stat_Count = count
+    will = vitality
 End Enum
 
 Public Enum TargetType
@@ -861,6 +943,7 @@ Public Enum TargetType
     Npc
     Envinroment
     Resource
+    Clear = None
 End Enum
 
 Public Enum Tool
@@ -877,7 +960,8 @@ Public Enum Tool
 End Enum
 
 ''' <summary>
-''' CHAT is 1 and GUI_Count is 84, one past SPINNERWHEEL.
+''' CHAT is 1 and GUI_Count is 84, one past SPINNERWHEEL; clsMenuUI falls back to window 84.
+''' The windows after GUI_Count start at 85, and max_UI is the highest window id.
 ''' </summary>
 Public Enum UIEnum
     CHAT = 1
@@ -964,6 +1048,12 @@ Public Enum UIEnum
     STRENGTHGAME
     SPINNERWHEEL
     GUI_Count
+    SERVER_SELECTION
+    MODULES
+    MODULESPLUS
+    MENU_BG
+    STECH
+    max_UI = STECH
 End Enum
 
 ''' <summary>
@@ -999,6 +1089,7 @@ Public Enum _CurrencyType
     enhance
     buyStore
     craft
+    Enchantment = enhance
 End Enum
 
 Public Enum _ItemExtraStat
@@ -1072,6 +1163,7 @@ Public Enum _NpcBool
     worldBoss
     lootShared
     count
+    IsBoss = boss
 End Enum
 
 ''' <summary>
@@ -1111,7 +1203,7 @@ Public Enum enumProfession
 End Enum
 
 ''' <summary>
-''' Empty is 1 and TimerCount is 24, one past npcFlyAnim.
+''' Empty is 1 and TimerCount is 28, one past NpcWalk.
 ''' </summary>
 Public Enum tmr
     Empty = 1
@@ -1137,6 +1229,10 @@ Public Enum tmr
     Resource
     spaceButton
     npcFlyAnim
+    pTimer
+    WaitForMap
+    Stun
+    NpcWalk
     TimerCount
 End Enum
 
