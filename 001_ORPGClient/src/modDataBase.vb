@@ -2039,8 +2039,8 @@ Module modDataBase
     Public Sub loadItemTexture(ByVal textureNum As UShort)
         ' Loads lazily, once per texture number. Numbers above the Items graphic count are ignored
         ' and leave the slot Nothing.
+        If textureNum > GraphicFiles(MyTexture.item).Max Then Exit Sub
         If IsNothing(Tex_Item(textureNum)) Then
-            If textureNum > GraphicFiles(MyTexture.item).Max Then Exit Sub
             Dim data As String
             Dim fileName As String
 

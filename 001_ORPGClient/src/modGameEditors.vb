@@ -14,7 +14,10 @@ Partial Module modGameEditors
 
     Public EyeDroper As Boolean
 
-    Public Declare Function GetActiveWindow Lib "user32" () As IntPtr
+    ' The active top-level window, as user32's GetActiveWindow gives it; user32 is Windows-only.
+    Public Function GetActiveWindow() As IntPtr
+        Return If(Form.ActiveForm Is Nothing, IntPtr.Zero, Form.ActiveForm.Handle)
+    End Function
 
     ''' <summary>
     ''' One entry per EditorEnum value, from 0 to the highest value.

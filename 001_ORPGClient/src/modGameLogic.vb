@@ -9,7 +9,9 @@ Partial Module modGameLogic
         End Function
 
         Public Function GetTickCount() As Long
-            GetTickCount = timeGetTime()
+            ' timeGetTime's milliseconds since the system started, as an unsigned 32-bit count;
+            ' winmm.dll is Windows-only.
+            GetTickCount = Environment.TickCount And &HFFFFFFFFL
         End Function
 
         Public Sub DefineTimer()

@@ -306,15 +306,9 @@ Partial Module modGraphics
     ''' </summary>
     ''' <returns></returns>
     Public Function GetScreenResolution() As Vector2
-        Using e As Graphics = frmMainGame.CreateGraphics
-            Dim m As IntPtr = e.GetHdc
-            ' GDI indices 118 and 117 are DESKTOPHORZRES and DESKTOPVERTRES, the physical desktop
-            ' size rather than the DPI-scaled one.
-            GetScreenResolution = New Vector2(GetDeviceCaps(m, 118), GetDeviceCaps(m, 117))
-            e.Dispose()
-        End Using
-
-        Return GetScreenResolution
+        ' The physical desktop size (GDI's DESKTOPHORZRES/DESKTOPVERTRES); gdi32.dll is
+        ' Windows-only, and Mono does not scale the screen bounds by DPI.
+        Return New Vector2(Screen.PrimaryScreen.Bounds.Width, Screen.PrimaryScreen.Bounds.Height)
     End Function
 
     ''' <summary>
