@@ -1,0 +1,816 @@
+' A stand-in for the game server the client connects to. That server is not part of this project.
+' It keeps accounts and characters in its store folder and takes a character into the game on a
+' small map. It frames and encodes messages exactly as the client does, because the client's
+' ByteBuffer.vb and message enums are linked in. It prints every message it receives with its
+' decoded fields, and the messages it sends. It answers the login, account, character, join, ping,
+' movement, chat and logout messages from what the client sent and what the store holds. Every
+' other message is only printed. It listens on 127.0.0.1 only.
+
+Imports System.IO
+Imports System.IO.Compression
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Threading
+
+Public Class Session
+    Public ReadOnly Client As TcpClient
+    Public ReadOnly Stream As NetworkStream
+    Public Account As Account
+    ' The slot a new character goes into (CRequestNewChar).
+    Public NewCharSlot As Integer
+    ' The character in play: its slot and player index (0 = none).
+    Public Slot As Integer
+    Public Index As Integer
+    Public InGame As Boolean
+
+    Public Sub New(client As TcpClient)
+        Me.Client = client
+        Stream = client.GetStream()
+    End Sub
+
+    Public ReadOnly Property Character As Character
+        Get
+            If Account Is Nothing OrElse Slot = 0 Then Return Nothing
+            Return Account.Characters(Slot - 1)
+        End Get
+    End Property
+End Class
+
+Public Class GameServer
+
+    ' The client's MAX_PLAYERS.
+    Private Const MaxPlayers As Integer = 250
+    ' Tile types that carry Data1-4 in the map data (TileType Walkable, Blocked, MapItem, Door) and
+    ' topo types that carry DataTopo1 (TopoType Portal, Stairs, Ladder).
+    Private Shared ReadOnly DataTiles As Integer() = {0, 1, 3, 8}
+    Private Shared ReadOnly DataTopos As Integer() = {4, 5, 6}
+    Private Const TileBlocked As Integer = 1
+    Private Const White As String = "255;255;255;255;"
+
+    Public ReadOnly Store As Store
+    Private ReadOnly Sessions As New List(Of Session)
+    Private ReadOnly Gate As New Object
+    Private Listener As TcpListener
+
+    Public Sub New(folder As String)
+        Store = New Store(folder)
+    End Sub
+
+    ''' <summary>Listens on 127.0.0.1:port (0 picks a free one) and returns the port.</summary>
+    Public Function Start(port As Integer) As Integer
+        Listener = New TcpListener(IPAddress.Loopback, port)
+        Listener.Start()
+        Dim accept As New Thread(AddressOf AcceptLoop) With {.IsBackground = True}
+        accept.Start()
+        Return CType(Listener.LocalEndpoint, IPEndPoint).Port
+    End Function
+
+    Private Sub AcceptLoop()
+        Do
+            Dim client As TcpClient
+            Try
+                client = Listener.AcceptTcpClient()
+            Catch ex As Exception
+                Return ' stopped
+            End Try
+            Dim reader As New Thread(Sub() Serve(New Session(client))) With {.IsBackground = True}
+            reader.Start()
+        Loop
+    End Sub
+
+    ''' <summary>Each frame is an I64 body length and the body; the body starts with the I64 message number.</summary>
+    Private Sub Serve(s As Session)
+        Console.WriteLine("connected: {0}", s.Client.Client.RemoteEndPoint)
+        SyncLock Gate
+            Sessions.Add(s)
+        End SyncLock
+        Try
+            Using s.Client
+                Do
+                    Dim head = ReadExact(s.Stream, 8)
+                    If head Is Nothing Then Exit Do
+                    Dim length = BitConverter.ToInt64(head, 0)
+                    If length < 8 OrElse length > 16 * 1024 * 1024 Then
+                        Console.WriteLine("bad frame length {0}, closing", length)
+                        Exit Do
+                    End If
+                    Dim body = ReadExact(s.Stream, CInt(length))
+                    If body Is Nothing Then Exit Do
+                    Handle(s, body)
+                Loop
+            End Using
+        Catch ex As IOException
+        Catch ex As ObjectDisposedException
+        End Try
+        SyncLock Gate
+            Leave(s)
+            Sessions.Remove(s)
+        End SyncLock
+        Console.WriteLine("disconnected")
+    End Sub
+
+    Private Shared Function ReadExact(stream As Stream, count As Integer) As Byte()
+        Dim data(count - 1) As Byte
+        Dim got = 0
+        While got < count
+            Dim n = stream.Read(data, got, count - got)
+            If n <= 0 Then Return Nothing
+            got += n
+        End While
+        Return data
+    End Function
+
+    Private Sub Handle(s As Session, body As Byte())
+        Dim m As Message
+        Using buffer As New ByteBuffer
+            buffer.WriteBytes(body)
+            m = Decode(CInt(buffer.ReadLong()), buffer)
+        End Using
+        Console.WriteLine(m.Line.ToString())
+        If Not m.Complete Then Return
+        SyncLock Gate
+            Try
+                Select Case m.Number
+                    Case 1 : OnRegister(s, m)           ' CRegister
+                    Case 2 : OnLogin(s, m)              ' CLogin
+                    Case 3 : OnAddChar(s, m)            ' CAddChar
+                    Case 4, 66 : OnUseChar(s, m)        ' CUseChar (empty sender), CRequestUseChar
+                    Case 5 : OnSay(s, m)                ' CSayMsg
+                    Case 9 : OnMove(s, m)               ' CPlayerMove
+                    Case 10 : OnDir(s, m)               ' CPlayerDir
+                    Case 18 : OnChangePassword(s, m)    ' ChangePassword
+                    Case 20 : OnRevision(s, m)          ' CClientRevision
+                    Case 22 : OnNeedMap(s, m)           ' CNeedMap
+                    Case 46 : Send(s, 38)               ' CCheckPing -> SSendPing
+                    Case 67 : OnNewChar(s, m)           ' CRequestNewChar
+                    Case 68 : OnDelChar(s, m)           ' CRequestDelChar
+                    Case 75 : OnWhisper(s, m)           ' CWhisper
+                    Case 103 : OnLoginBack(s)           ' LoginBack
+                    Case 105 : OnLogOut(s)              ' LogOut
+                    Case 118 : OnResetPassword(s, m)    ' CResetPassword
+                    Case 119 : OnGetUsername(s, m)      ' CGetUsername
+                End Select
+            Catch ex As Exception
+                Console.WriteLine("  not answered: {0}", ex.Message)
+            End Try
+        End SyncLock
+    End Sub
+
+#Region "Sending"
+
+    Private Sub Send(s As Session, number As Integer, Optional fields As Action(Of ByteBuffer) = Nothing)
+        Dim body As Byte()
+        Using b As New ByteBuffer
+            b.WriteLong(number)
+            If fields IsNot Nothing Then fields(b)
+            body = b.ToArray()
+        End Using
+        Using frame As New ByteBuffer
+            frame.WriteLong(body.Length)
+            frame.WriteBytes(body)
+            Dim data = frame.ToArray()
+            s.Stream.Write(data, 0, data.Length)
+        End Using
+        Console.WriteLine("  -> #{0} {1} ({2} bytes)", number, [Enum].GetName(GetType(ServerPackets), number), body.Length)
+    End Sub
+
+    ''' <summary>SAlertMsg: an error is a message box, otherwise a notice on the menu.</summary>
+    Private Sub Alert(s As Session, text As String, Optional isError As Boolean = False, Optional closeGame As Boolean = False)
+        Send(s, 1, Sub(b)
+                       b.WriteString(text)
+                       b.WriteBoolean(isError)
+                       b.WriteShort(-1)       ' no language text: show this one
+                       b.WriteBoolean(closeGame)
+                       b.WriteSByte(-1)       ' no text arguments
+                   End Sub)
+    End Sub
+
+    ''' <summary>SClose for the account forms: the client shows the text and goes to the account panel.</summary>
+    Private Sub AccountAnswer(s As Session, form As UIEnum, text As String)
+        Send(s, 55, Sub(b)
+                        b.WriteUShort(form)
+                        b.WriteInteger(0)     ' no language text: show this one
+                        b.WriteString(text)
+                    End Sub)
+    End Sub
+
+    Private Shared Sub WriteDouble(b As ByteBuffer, value As Double)
+        b.WriteBytes(BitConverter.GetBytes(value))
+    End Sub
+
+    Private Shared Function At(Of T)(values As T(), i As Integer) As T
+        If values Is Nothing OrElse i >= values.Length Then Return Nothing
+        Return values(i)
+    End Function
+
+#End Region
+
+#Region "Accounts"
+
+    Private Sub OnRevision(s As Session, m As Message)
+        Dim wanted = Store.LoadGameData().ClientRevision
+        If CInt(m("revision")) <> wanted Then
+            Alert(s, $"This server takes client revision {wanted}, not {m("revision")}.", True, True)
+        End If
+    End Sub
+
+    Private Sub OnRegister(s As Session, m As Message)
+        Dim name = CStr(m("name"))
+        If Store.Accounts.Any(Function(a) String.Equals(a.Name, name, StringComparison.OrdinalIgnoreCase)) Then
+            Alert(s, $"The account name {name} is taken.")
+            Return
+        End If
+        Store.Accounts.Add(New Account With {.Name = name, .Password = CStr(m("password")), .Email = CStr(m("email")),
+                                             .Language = CInt(m("language")), .Region = CStr(m("region"))})
+        Store.SaveAccounts()
+        Alert(s, $"Account {name} created.")
+    End Sub
+
+    Private Sub OnLogin(s As Session, m As Message)
+        Dim id = CStr(m("username"))
+        Dim account = Store.FindAccount(id)
+        If account Is Nothing Then
+            Alert(s, $"There is no account {id}.")
+        ElseIf account.Password <> CStr(m("password")) Then
+            Alert(s, "Wrong password.")
+        Else
+            account.Language = CInt(m("language"))
+            account.Region = CStr(m("region"))
+            Store.SaveAccounts()
+            s.Account = account
+            SendCharList(s)
+        End If
+    End Sub
+
+    Private Sub OnLoginBack(s As Session)
+        s.Account = Nothing
+        Send(s, 120)                                  ' SLoginBackOK
+    End Sub
+
+    Private Sub OnChangePassword(s As Session, m As Message)
+        Dim account = Store.FindAccount(CStr(m("username")))
+        If account Is Nothing OrElse account.Password <> CStr(m("password")) Then
+            AccountAnswer(s, UIEnum.REGISTER, "Wrong account or password; the password is unchanged.")
+            Return
+        End If
+        account.Password = CStr(m("newPassword"))
+        Store.SaveAccounts()
+        AccountAnswer(s, UIEnum.REGISTER, $"The password of {account.Name} is changed.")
+    End Sub
+
+    ''' <summary>Sets a new password. Nothing is mailed: the console shows what the mail would carry.</summary>
+    Private Sub OnResetPassword(s As Session, m As Message)
+        Dim email = CStr(m("email"))
+        Dim account = Store.FindByEmail(email)
+        If account Is Nothing Then
+            AccountAnswer(s, UIEnum.RESETPASSWORD, $"No account uses {email}.")
+            Return
+        End If
+        account.Password = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Store.SaveAccounts()
+        Console.WriteLine("  mail to {0}: the new password of {1} is {2}", email, account.Name, account.Password)
+        AccountAnswer(s, UIEnum.RESETPASSWORD, $"A new password for {account.Name} was sent to {email}.")
+    End Sub
+
+    Private Sub OnGetUsername(s As Session, m As Message)
+        Dim email = CStr(m("email"))
+        Dim account = Store.FindByEmail(email)
+        AccountAnswer(s, UIEnum.GETUSERNAME, If(account Is Nothing, $"No account uses {email}.", $"The account of {email} is {account.Name}."))
+    End Sub
+
+#End Region
+
+#Region "Characters"
+
+    ''' <summary>SCharData: the three slots of the account.</summary>
+    Private Sub SendCharList(s As Session)
+        Send(s, 61, Sub(b)
+                        For Each c In s.Account.Characters
+                            If c Is Nothing Then
+                                b.WriteByte(0)
+                                Continue For
+                            End If
+                            b.WriteByte(1)
+                            b.WriteString(c.Name)
+                            b.WriteUShort(c.Level)
+                            b.WriteByte(c.ClassNum)
+                            b.WriteByte(c.Sex)
+                            b.WriteUShort(c.Sprite)
+                            b.WriteUShort(c.Hair)
+                            b.WriteString(c.HairTint)
+                            For i = 0 To 15
+                                b.WriteUShort(At(c.Equipment, i))
+                            Next
+                            For i = 0 To 11
+                                b.WriteUShort(At(c.CashEquipment, i))
+                                b.WriteBoolean(False)  ' not hidden
+                            Next
+                            b.WriteBoolean(False)      ' hair shown
+                        Next
+                    End Sub)
+    End Sub
+
+    ''' <summary>Remembers the slot and sends the class list (SClassesData) the creation screen reads.</summary>
+    Private Sub OnNewChar(s As Session, m As Message)
+        If s.Account Is Nothing Then Return
+        s.NewCharSlot = CInt(m("slot"))
+        Dim classes = Store.LoadClasses()
+        Send(s, 3, Sub(b)
+                       b.WriteByte(classes.Count)
+                       For Each c In classes
+                           b.WriteString(c.Name)
+                           For i = 0 To 5
+                               b.WriteByte(At(c.Stat, i))
+                           Next
+                           For i = 0 To 2
+                               b.WriteLong(At(c.Vital, i))
+                           Next
+                           For Each list In {c.Sprite, c.Hair}
+                               b.WriteByte(list.Count)
+                               For Each p In list
+                                   b.WriteString(p.Name)
+                                   b.WriteInteger(p.Male)
+                                   b.WriteInteger(p.Female)
+                                   b.WriteInteger(p.MFace)
+                                   b.WriteInteger(p.FFace)
+                                   b.WriteBoolean(p.Premium)
+                               Next
+                           Next
+                           b.WriteByte(c.HairTint.Count)
+                           For Each t In c.HairTint
+                               b.WriteString(t.Name)
+                               b.WriteString(t.Color)
+                               b.WriteBoolean(t.Premium)
+                           Next
+                       Next
+                   End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The sprite and tint numbers count the class's non-premium entries from 1, as the creation
+    ''' screen lists them (LoadCharClass). The hair number is the entry in the class's whole hair list;
+    ''' the client sends 0 when it did not find one, and then the first listed hair is taken.
+    ''' </summary>
+    Private Sub OnAddChar(s As Session, m As Message)
+        If s.Account Is Nothing Then Return
+        Dim slots = s.Account.Characters
+        Dim slot = s.NewCharSlot
+        If slot < 1 OrElse slot > 3 OrElse slots(slot - 1) IsNot Nothing Then slot = Array.IndexOf(slots, Nothing) + 1
+        Dim name = CStr(m("name")).Trim()
+        Dim classes = Store.LoadClasses()
+        Dim classNum = CInt(m("class"))
+        If slot = 0 Then
+            Alert(s, "All three character slots are in use.")
+        ElseIf name = "" OrElse Store.FindCharacter(name) IsNot Nothing Then
+            Alert(s, $"The name {name} is taken.")
+        ElseIf classNum < 1 OrElse classNum > classes.Count Then
+            Alert(s, $"There is no class {classNum}.")
+        Else
+            Dim cls = classes(classNum - 1)
+            Dim sex = CInt(m("sex"))
+            Dim listed = Function(p As ClassSprite) Not p.Premium AndAlso p.Name <> ""
+            Dim sprite = Pick(cls.Sprite.Where(listed).ToList(), CInt(m("sprite")))
+            Dim hairNum = CInt(m("hair"))
+            Dim hair = If(hairNum >= 1 AndAlso hairNum <= cls.Hair.Count, cls.Hair(hairNum - 1), cls.Hair.FirstOrDefault(listed))
+            Dim tint = Pick(cls.HairTint.Where(Function(t) Not t.Premium AndAlso t.Name <> "").ToList(), CInt(m("hairTint")))
+            Dim start = Store.LoadGameData().Start
+            slots(slot - 1) = New Character With {
+                .Name = name, .ClassNum = classNum, .Sex = sex,
+                .Sprite = If(sprite Is Nothing, 0, If(sex = 0, sprite.Male, sprite.Female)),
+                .Hair = If(hair Is Nothing, 0, If(sex = 0, hair.Male, hair.Female)),
+                .HairTint = If(tint Is Nothing, "", tint.Color),
+                .Stats = Enumerable.Range(0, 6).Select(Function(i) At(cls.Stat, i)).ToArray(),
+                .MaxVitals = Enumerable.Range(0, 3).Select(Function(i) At(cls.Vital, i)).ToArray(),
+                .Vitals = Enumerable.Range(0, 3).Select(Function(i) At(cls.Vital, i)).ToArray(),
+                .Map = start.Map, .X = start.X, .Y = start.Y, .Dir = start.Dir}
+            Store.SaveAccounts()
+            SendCharList(s)
+            Send(s, 123)                              ' SCharacterConfirm
+            Alert(s, $"{name} is created.")          ' also ends the creation screen's wait
+        End If
+    End Sub
+
+    ''' <summary>The n-th entry (from 1) of the list, or the first when n is out of range.</summary>
+    Private Shared Function Pick(Of T As Class)(list As List(Of T), n As Integer) As T
+        If n >= 1 AndAlso n <= list.Count Then Return list(n - 1)
+        Return list.FirstOrDefault()
+    End Function
+
+    Private Sub OnDelChar(s As Session, m As Message)
+        If s.Account Is Nothing Then Return
+        Dim slot = CInt(m("slot"))
+        If slot < 1 OrElse slot > 3 OrElse s.Account.Characters(slot - 1) Is Nothing Then
+            Alert(s, $"Slot {slot} has no character.")
+            Return
+        End If
+        s.Account.Characters(slot - 1) = Nothing
+        Store.SaveAccounts()
+        SendCharList(s)
+    End Sub
+
+#End Region
+
+#Region "Joining the game"
+
+    ''' <summary>
+    ''' Login OK, game data, high index, the player's data, vitals, stats and experience, then the
+    ''' map check; the client answers that with CNeedMap.
+    ''' </summary>
+    Private Sub OnUseChar(s As Session, m As Message)
+        If s.Account Is Nothing OrElse m("slot") Is Nothing OrElse s.Index > 0 Then Return
+        Dim slot = CInt(m("slot"))
+        If slot < 1 OrElse slot > 3 OrElse s.Account.Characters(slot - 1) Is Nothing Then
+            Alert(s, $"Slot {slot} has no character.")
+            Return
+        End If
+        Dim c = s.Account.Characters(slot - 1)
+        If Sessions.Any(Function(o) o.Character Is c) Then
+            Alert(s, $"{c.Name} is already in the game.")
+            Return
+        End If
+        Dim map = Store.LoadMap(c.Map)
+        If map Is Nothing Then
+            Alert(s, $"The store has no map {c.Map}.")
+            Return
+        End If
+        Dim index = Enumerable.Range(1, MaxPlayers).FirstOrDefault(Function(i) Not Sessions.Any(Function(o) o.Index = i))
+        If index = 0 Then
+            Alert(s, "The server is full.")
+            Return
+        End If
+        s.Slot = slot
+        s.Index = index
+        Dim data = Store.LoadGameData()
+
+        Send(s, 2, Sub(b)                             ' SLoginOk
+                       b.WriteUShort(index)
+                       b.WriteByte(c.ClassNum)
+                   End Sub)
+        SendGameData(s, data)
+        Send(s, 59, Sub(b) b.WriteUShort(Sessions.Max(Function(o) o.Index)))   ' SHighIndex
+        SendPlayerData(s, c)
+        Send(s, 7, Sub(b)                             ' PlayerVitals
+                       b.WriteUShort(index)
+                       For i = 0 To 1                 ' HP, MP
+                           b.WriteLong(At(c.MaxVitals, i))
+                           b.WriteLong(At(c.Vitals, i))
+                       Next
+                       b.WriteUShort(0)               ' magic shield HP
+                       b.WriteUShort(0)               ' hub (mole) sprite
+                       If c.ClassNum = 3 Then         ' the mage's element: none
+                           b.WriteByte(0)
+                           b.WriteByte(0)
+                       End If
+                   End Sub)
+        Send(s, 10, Sub(b)                            ' SPlayerStats
+                        b.WriteUShort(index)
+                        For i = 0 To 5
+                            b.WriteUShort(At(c.Stats, i))
+                        Next
+                        b.WriteUShort(c.StatPoints)
+                    End Sub)
+        Send(s, 40, Sub(b)                            ' SPlayerEXP (no star fields below the client's MAX_LEVELS)
+                        b.WriteUShort(c.Level)
+                        b.WriteULong(c.Exp)
+                        b.WriteULong(c.Level * data.ExpPerLevel)
+                    End Sub)
+        Send(s, 19, Sub(b)                            ' SCheckForMap
+                        b.WriteUShort(c.Map)
+                        b.WriteUShort(map.Revision)
+                        b.WriteUShort(map.TileA)
+                        b.WriteUShort(map.TileB)
+                    End Sub)
+    End Sub
+
+    ''' <summary>SPlayerData for the player's own first load (readNewInfo False, so the position applies).</summary>
+    Private Sub SendPlayerData(s As Session, c As Character)
+        Send(s, 11, Sub(b)
+                        b.WriteUShort(s.Index)
+                        b.WriteBoolean(False)
+                        b.WriteString(c.Name)
+                        b.WriteUShort(c.Level)
+                        b.WriteUShort(0)              ' mastery level
+                        b.WriteByte(c.Sex)
+                        b.WriteByte(0)                ' type
+                        b.WriteUShort(c.StatPoints)
+                        b.WriteUShort(c.Sprite)
+                        b.WriteUShort(0)              ' polymorph
+                        b.WriteUShort(c.Map)
+                        b.WriteUShort(c.X)
+                        b.WriteUShort(c.Y)
+                        b.WriteByte(c.Dir)
+                        b.WriteByte(c.Access)
+                        b.WriteUShort(0)              ' achievement points
+                        b.WriteUShort(c.Hair)
+                        b.WriteString(c.HairTint)
+                        For i = 0 To 15               ' equipment: id, value, enhancement count
+                            b.WriteUShort(At(c.Equipment, i))
+                            b.WriteUShort(0)
+                            b.WriteByte(0)
+                        Next
+                        For i = 0 To 11
+                            b.WriteUShort(At(c.CashEquipment, i))
+                        Next
+                        For i = 0 To 2                ' HP, MP, SP
+                            b.WriteLong(At(c.MaxVitals, i))
+                            b.WriteLong(At(c.Vitals, i))
+                        Next
+                        For i = 0 To 5
+                            b.WriteUShort(At(c.Stats, i))
+                        Next
+                        b.WriteByte(c.ClassNum)
+                        b.WriteByte(s.Account.Language)
+                        b.WriteBoolean(False)         ' dead
+                        b.WriteUShort(0)              ' card
+                        b.WriteUShort(0)              ' crafting recipes
+                        b.WriteUShort(0)              ' quests
+                        b.WriteByte(0)                ' combo
+                        b.WriteBoolean(False)         ' magic shield on
+                        b.WriteUShort(0)              ' magic shield HP
+                        b.WriteUShort(0)              ' honor
+                        b.WriteString(c.HonorDate)
+                        b.WriteUShort(0)              ' mount
+                        b.WriteByte(0)                ' damage skin
+                        b.WriteUShort(0)              ' projectile skin
+                        b.WriteUShort(0)              ' mole sprite
+                        b.WriteUShort(0)              ' pin
+                        b.WriteString("")             ' store title
+                        b.WriteInteger(0)             ' hidden seconds
+                        b.WriteBoolean(False)         ' invisible
+                    End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' SGameData: after the number, a GZip block. The store holds no records, so each record list
+    ''' is empty. The rest comes from gamedata.json.
+    ''' </summary>
+    Private Sub SendGameData(s As Session, data As GameData)
+        Dim block As Byte()
+        Using b As New ByteBuffer
+            b.WriteBoolean(data.Demo)
+            For i = 1 To 11                           ' puzzles .. quests
+                b.WriteUShort(0)
+            Next
+            b.WriteByte(0)                            ' no condition section (that needs 4)
+            b.WriteUShort(0)                          ' emoticons
+            Dim pins = Math.Max(data.Pins.Count - 1, 0)
+            b.WriteUShort(pins)                       ' the last pin index: pins 0 .. that follow
+            For i = 0 To pins
+                Dim pin = If(i < data.Pins.Count, data.Pins(i), New PinInfo)
+                b.WriteUShort(pin.Item)
+                b.WriteString(pin.Desc)
+            Next
+            For i = 0 To 5                            ' ProfessionData
+                Dim p = If(i < data.Professions.Count, data.Professions(i), New ProfessionInfo)
+                b.WriteUShort(p.Icon)
+                For x = 0 To 9
+                    Dim u = If(x < p.Upgrades.Count, p.Upgrades(x), New ProfessionUpgradeInfo)
+                    For n = 0 To 2
+                        b.WriteString(At(u.Name, n))
+                        b.WriteString(At(u.Desc, n))
+                        b.WriteString(At(u.Bonus, n))
+                        b.WriteByte(u.MaxLevel)
+                        b.WriteUShort(u.Icon)
+                    Next
+                Next
+            Next
+            With data.Newspaper                       ' NewspaperData
+                b.WriteString(.Message)
+                b.WriteString(.Url)
+                b.WriteString(.Cover)
+                b.WriteString(.EventUrl)
+                b.WriteString(.Title)
+                b.WriteByte(Date.Today.Day)           ' the server's day and month
+                b.WriteByte(Date.Today.Month)
+                b.WriteString(.PollName)
+                For i = 0 To 3
+                    b.WriteString(At(.Poll, i))
+                Next
+            End With
+            b.WriteUShort(data.EventItem)
+            For i = 0 To 1
+                b.WriteDate(At(data.WorldBoss, i))
+            Next
+            For Each name In [Enum].GetNames(GetType(MyServerMod))
+                Dim mode As ServerModInfo = Nothing
+                If Not data.ServerMods.TryGetValue(name, mode) Then mode = New ServerModInfo
+                WriteDouble(b, mode.Value)
+                b.WriteInteger(mode.Minutes)
+            Next
+            b.WriteInteger(data.GlobalVar)
+            b.WriteDate(data.DailyCheck)
+            b.WriteBoolean(False)                     ' no world bless
+            WriteDouble(b, data.Speed.Normal)
+            WriteDouble(b, data.Speed.Buff)
+            WriteDouble(b, data.Speed.Mount)
+            b.WriteByte(data.SelectMode)
+            b.WriteByte(data.Selected)
+            block = b.ToArray()
+        End Using
+        Using packed As New MemoryStream
+            Using zip As New GZipStream(packed, CompressionMode.Compress)
+                zip.Write(block, 0, block.Length)
+            End Using
+            Dim bytes = packed.ToArray()
+            Send(s, 58, Sub(b) b.WriteBytes(bytes))
+        End Using
+    End Sub
+
+    ''' <summary>SMapData (the map only when the client asks for it, then the empty map cache), and SJoinGame.</summary>
+    Private Sub OnNeedMap(s As Session, m As Message)
+        Dim c = s.Character
+        If c Is Nothing Then Return
+        Dim map = Store.LoadMap(c.Map)
+        If map Is Nothing Then Return
+        Dim use = CBool(m("needMap"))
+        Send(s, 20, Sub(b)
+                        b.WriteBoolean(use)
+                        If use Then
+                            b.WriteInteger(c.Map)
+                            WriteMap(b, map)
+                        End If
+                        b.WriteByte(0)                ' map NPCs
+                        b.WriteByte(0)                ' map items
+                        b.WriteInteger(0)             ' resources
+                        b.WriteUShort(0)              ' event count
+                        b.WriteBoolean(False)         ' travel
+                        b.WriteUShort(0)              ' events
+                        b.WriteInteger(0)             ' traps
+                    End Sub)
+        If Not s.InGame Then
+            s.InGame = True
+            Send(s, 4, Sub(b) b.WriteUShort(Store.LoadGameData().GameMenu))   ' SJoinGame
+        End If
+    End Sub
+
+    ''' <summary>The map block as the client's MapData reads it (no puzzle area).</summary>
+    Private Shared Sub WriteMap(b As ByteBuffer, map As MapInfo)
+        With map
+            b.WriteString(.Name)
+            b.WriteString(.ESName)
+            b.WriteInteger(.Revision)
+            b.WriteInteger(.Moral)
+            b.WriteByte(.MaxX)
+            b.WriteByte(.MaxY)
+            For Each v In { .Region, .Image, .Up, .Down, .Left, .Right, .BootMap, .BootX, .BootY, .Fog}
+                b.WriteInteger(v)
+            Next
+            b.WriteByte(.FogOpacity)
+            For Each v In { .FogSpeed, .TileA, .TileB, .DayNight, .Parallax}
+                b.WriteInteger(v)
+            Next
+            b.WriteByte(.ParallaxType)
+            b.WriteString(.Ambience)
+            b.WriteInteger(.NightAlpha)
+            b.WriteInteger(.InstanceMax)
+            b.WriteInteger(.MapCondition)
+            b.WriteVector2(New Vector2(0, 0))         ' puzzle area
+            b.WriteVector2(New Vector2(0, 0))
+            b.WriteVector2(New Vector2(At(.Drill, 0), At(.Drill, 1)))
+            b.WriteVector2(New Vector2(At(.Drill, 2), At(.Drill, 3)))
+            b.WriteVector2(New Vector2(At(.TileOffset, 0), At(.TileOffset, 1)))
+            For x = 0 To .MaxX
+                For y = 0 To .MaxY
+                    Dim t = .TileAt(x, y)
+                    b.WriteVector2(New Vector2(t.Type, t.DirBlock))
+                    b.WriteInteger(t.Topo)
+                    If DataTiles.Contains(t.Type) Then
+                        b.WriteInteger(t.Data1)
+                        b.WriteInteger(t.Data2)
+                        b.WriteInteger(t.Data3)
+                        b.WriteString(t.Data4)
+                    End If
+                    If DataTopos.Contains(t.Topo) Then b.WriteInteger(t.DataTopo1)
+                Next
+            Next
+            For i = 0 To 49
+                b.WriteInteger(At(.Npc, i))
+            Next
+            b.WriteString(.BackgroundColor)
+            b.WriteBoolean(.PlayerStore)
+        End With
+    End Sub
+
+    Private Sub OnLogOut(s As Session)
+        Leave(s)
+        Send(s, 125)                                  ' SLogOutOK
+    End Sub
+
+    ''' <summary>Keeps the character as it is and frees the player index.</summary>
+    Private Sub Leave(s As Session)
+        If s.Index = 0 Then Return
+        Store.SaveAccounts()
+        s.Index = 0
+        s.Slot = 0
+        s.InGame = False
+    End Sub
+
+#End Region
+
+#Region "In game"
+
+    ''' <summary>
+    ''' The position sent is the tile before the step. A step onto a blocked tile or off the map is
+    ''' refused with SPlayerXY (the kept position). Otherwise the new position is kept and echoed
+    ''' with SPlayerMove.
+    ''' </summary>
+    Private Sub OnMove(s As Session, m As Message)
+        Dim c = s.Character
+        If c Is Nothing OrElse Not s.InGame Then Return
+        Dim dir = CInt(m("dir"))
+        Dim pos = CType(m("pos"), Vector2)
+        Dim x = pos.x + If(dir = 2, -1, If(dir = 3, 1, 0))
+        Dim y = pos.y + If(dir = 0, -1, If(dir = 1, 1, 0))
+        Dim map = Store.LoadMap(c.Map)
+        c.Dir = dir
+        If map Is Nothing OrElse x < 0 OrElse y < 0 OrElse x > map.MaxX OrElse y > map.MaxY OrElse map.TileAt(x, y).Type = TileBlocked Then
+            Send(s, 16, Sub(b)                        ' SPlayerXY
+                            b.WriteByte(c.X)
+                            b.WriteByte(c.Y)
+                            b.WriteByte(c.Dir)
+                        End Sub)
+            Return
+        End If
+        c.X = x
+        c.Y = y
+        Send(s, 12, Sub(b)                            ' SPlayerMove
+                        b.WriteUShort(s.Index)
+                        b.WriteByte(c.X)
+                        b.WriteByte(c.Y)
+                        b.WriteByte(c.Dir)
+                        b.WriteUShort(0)              ' no puzzle
+                    End Sub)
+    End Sub
+
+    Private Sub OnDir(s As Session, m As Message)
+        Dim c = s.Character
+        If c Is Nothing OrElse Not s.InGame Then Return
+        c.Dir = CInt(m("dir"))
+        Send(s, 14, Sub(b)                            ' SPlayerDir
+                        b.WriteUShort(s.Index)
+                        b.WriteByte(c.Dir)
+                    End Sub)
+    End Sub
+
+    ''' <summary>SSayMsg to everyone in the game (the map channel: on the same map), the text as codes.</summary>
+    Private Sub OnSay(s As Session, m As Message)
+        Dim c = s.Character
+        If c Is Nothing OrElse Not s.InGame Then Return
+        Dim channel = CInt(m("channel"))
+        Dim header = $"[{[Enum].GetName(GetType(ChatMod), channel)}]{c.Name}: "
+        For Each o In Sessions.Where(Function(x) x.InGame AndAlso (channel <> ChatMod.Map OrElse x.Character.Map = c.Map)).ToList()
+            SendSay(o, s.Index, header, CStr(m("text")), channel, False)
+        Next
+    End Sub
+
+    ''' <summary>The whisper goes to the named player and back to the sender, or SGlobalMsg says they are not on.</summary>
+    Private Sub OnWhisper(s As Session, m As Message)
+        Dim c = s.Character
+        If c Is Nothing OrElse Not s.InGame Then Return
+        Dim name = CStr(m("name")).Trim()
+        Dim target = Sessions.FirstOrDefault(Function(x) x.InGame AndAlso String.Equals(x.Character.Name, name, StringComparison.OrdinalIgnoreCase))
+        If target Is Nothing Then
+            Send(s, 24, Sub(b)                        ' SGlobalMsg
+                            b.WriteByte(0)            ' to the chat
+                            b.WriteShort(-1)          ' no language text: show this one
+                            b.WriteString($"{name} is not in the game.")
+                            b.WriteString(White)
+                        End Sub)
+            Return
+        End If
+        SendSay(target, 0, $"@ {c.Name}: ", CStr(m("text")), ChatMod.Whisper, False)
+        SendSay(s, 0, $"@ {target.Character.Name}: ", CStr(m("text")), ChatMod.Whisper, True)
+    End Sub
+
+    Private Sub SendSay(s As Session, speaker As Integer, header As String, text As String, channel As Integer, whispered As Boolean)
+        Send(s, 47, Sub(b)                            ' SSayMsg
+                        b.WriteUShort(speaker)        ' bubble over this player (0 = none)
+                        b.WriteString(header)
+                        b.WriteString(Conv_Uni(text))
+                        b.WriteString(White)
+                        b.WriteBoolean(True)          ' the text is codes
+                        b.WriteByte(channel)
+                        b.WriteBoolean(whispered)
+                    End Sub)
+    End Sub
+
+#End Region
+
+End Class
+
+Module Program
+
+    ''' <summary>GameServer [port] [folder]: the port defaults to 7000, the client's (its connection.json); the folder to data next to the exe.</summary>
+    Sub Main(args As String())
+        Dim port = 7000
+        Dim folder = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data")
+        For Each arg In args
+            Dim number As Integer
+            If Integer.TryParse(arg, number) Then port = number Else folder = arg
+        Next
+        Dim server As New GameServer(folder)
+        Console.WriteLine("GameServer on 127.0.0.1:{0}, store {1}", server.Start(port), server.Store.Folder)
+        Thread.Sleep(Timeout.Infinite)
+    End Sub
+
+End Module
