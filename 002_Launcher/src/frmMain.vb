@@ -553,7 +553,7 @@ Jump:
 
             If Not File.Exists(sScreenshot) Then My.Computer.FileSystem.CreateDirectory(sScreenshot)
 
-            Process.Start(String.Format("{0}\screenshots", GetAppPath))
+            OpenWithShell(String.Format("{0}\screenshots", GetAppPath))
         Catch ex As Exception
             GetExceptionInfo(ex, "Screenshot folder doesn't exist!", True)
         End Try
@@ -585,7 +585,7 @@ Jump:
 
     Private Sub picSlider_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picSlider.Click
         If Not String.IsNullOrEmpty(Slider(sliderIndex).Url) Then
-            Process.Start(Slider(sliderIndex).Url)
+            OpenWithShell(Slider(sliderIndex).Url)
         End If
     End Sub
 

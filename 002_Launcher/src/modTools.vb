@@ -67,4 +67,17 @@ Module modTools
         End Try
     End Function
 
+    ''
+    ' Opens a web address or a folder with the desktop's handler. On Linux this is xdg-open, which
+    ' Mono's shell execute does not reach, and the path takes "/" for "\".
+    '
+    ' @param target The address or folder
+    Public Sub OpenWithShell(ByVal target As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", String.Format("""{0}""", target.Replace("\", "/")))
+        Else
+            Process.Start(target)
+        End If
+    End Sub
+
 End Module

@@ -113,7 +113,7 @@ AfterKill:
         ' Only absolute http or https addresses are opened.
         If Not Uri.TryCreate(Url, UriKind.Absolute, target) Then Return
         If target.Scheme <> Uri.UriSchemeHttp AndAlso target.Scheme <> Uri.UriSchemeHttps Then Return
-        System.Diagnostics.Process.Start(target.AbsoluteUri)
+        OpenWithShell(target.AbsoluteUri)
     End Sub
 
     Public Function ResizeImage(ByVal img As Image, ByVal width As Integer, ByVal height As Integer) As Image
