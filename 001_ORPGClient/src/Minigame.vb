@@ -4,12 +4,9 @@ Public Class Minigame
     Private FILEPATH As String = String.Format("{0}\data files\data\interface\minigame.cfg", Application.StartupPath)
     Public Sub load()
         Try
-            'Init
-            If Not IO.File.Exists(FILEPATH) Then Exit Sub
-
-            ' The parsed file replaces the whole list. If the file is missing, load returns before
-            ' this and the list is left as it was.
-            MinigameList = New clsJSON("").ToStruct(Of MinigameListRec())(New clsCFG(FILEPATH).LoadFile)
+            ' The parsed file replaces the whole list. If the file is missing, the list keeps its
+            ' values and is only sized below, so the editor can fill it and write the first file.
+            If IO.File.Exists(FILEPATH) Then MinigameList = New clsJSON("").ToStruct(Of MinigameListRec())(New clsCFG(FILEPATH).LoadFile)
 
             'Let's resize
             ReDim Preserve MinigameList(2)

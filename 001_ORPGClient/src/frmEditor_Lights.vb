@@ -3,6 +3,10 @@ Public Class frmEditor_Lights
     Dim LightIndex As Integer
 
     Private Sub scrlLightIndex_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles scrlLightIndex.ValueChanged
+        ' Mono raises ValueChanged while InitializeComponent sets Minimum, before the preview
+        ' target exists; .NET does not.
+        If Not IsHandleCreated Then Exit Sub
+
         ' Set the index first: the control updates below fire their change handlers, which write
         ' back into Light(LightIndex). The range is 1 to 35, from the scrollbar.
         LightIndex = scrlLightIndex.Value
@@ -64,6 +68,9 @@ Public Class frmEditor_Lights
 
     Private Sub frmEditor_Lights_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         scrlLightIndex.Value = 1
+        ' The bar already stands at 1, so ValueChanged does not fire; light 1 is loaded here,
+        ' otherwise edits would go to light 0, which is never saved.
+        scrlLightIndex_Scroll(scrlLightIndex, EventArgs.Empty)
     End Sub
 
     Private Sub txtBlinkRatio_TextChanged(sender As Object, e As EventArgs) Handles txtBlinkRatio.TextChanged

@@ -11,10 +11,11 @@ Public Class frmEditor_MapAnimation
 
     Private Sub frmEditor_MapAnimation_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        ' A ValueChanged event fires only when the value really changes, so these reload the
-        ' editor only if a scroll bar was not already at 1.
+        ' A ValueChanged event fires only when the value really changes, so the editor is
+        ' loaded once more here; otherwise edits would go to slot 0, which is never saved.
         scrlNum.Value = 1
         scrlMapNum.Value = 1
+        scrlNum_Scroll(scrlNum, EventArgs.Empty)
 
     End Sub
 

@@ -491,9 +491,8 @@ Partial Module modGameEditors
                 With frmEditor_MapAnimation
                     If Not .Visible Then
                         Editor = EDITOR_MAPANIMATION
-                        ' Shown before its combo is filled; the map scroll maximum is set
-                        ' afterwards.
-                        .Show()
+                        ' Shown after its combo is filled, because loading the form fills the
+                        ' controls from the first slot, the world combo included.
                         .cmbWorld.Items.Clear()
                         .cmbWorld.Items.Add("None")
                         For i = 1 To MaxWorld
@@ -501,6 +500,7 @@ Partial Module modGameEditors
                         Next
 
                         .scrlMapNum.Maximum = MAX_MAPS
+                        .Show()
                     End If
                 End With
                 initMapAnimationEditor = False

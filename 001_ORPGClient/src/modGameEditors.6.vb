@@ -69,7 +69,7 @@ Partial Module modGameEditors
 
         ' The file list is read even when the form is hidden. GetFiles throws if this folder does
         ' not exist.
-        TexturePath = Application.StartupPath & "\data Files\sound\"
+        TexturePath = Application.StartupPath & "\data files\sound\"
         di = New DirectoryInfo(TexturePath)
         dira = di.GetFiles("*.*")
 

@@ -1,0 +1,172 @@
+Imports System.IO
+Imports Xunit
+Imports ORPGClient
+
+''' <summary>
+''' The local editors save under the client's start-up folder, which under the test host is the
+''' host's own folder. The data folders they write are made there (the interface layout copied
+''' from the shipped data) and removed again. The client keeps its data in module state, so these
+''' tests run on their own.
+''' </summary>
+<CollectionDefinition("Local editors", DisableParallelization:=True)>
+Public Class LocalEditorsCollection
+    Implements ICollectionFixture(Of LocalEditorFolders)
+End Class
+
+Public Class LocalEditorFolders
+    Implements IDisposable
+
+    Private ReadOnly made As New List(Of String)
+
+    Public Sub New()
+        Dim root As String = GetAppPath()
+        For Each top In {"data files", "logs"}
+            If Not Directory.Exists(Path.Combine(root, top)) Then made.Add(Path.Combine(root, top))
+        Next
+        For Each folder In {"frames", "interface", "animations", "fonts", "world", "language/espanol", "language/english", "language/portuguese"}
+            Directory.CreateDirectory(Path.Combine(root, "data files", "data", folder))
+        Next
+        Directory.CreateDirectory(Path.Combine(root, "logs"))
+        For Each cfg In {"gui.cfg", "button.cfg"}
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "data", "interface", cfg), Path.Combine(root, "data files", "data", "interface", cfg), True)
+        Next
+        InitRedim()
+        ClearMapAnimations()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each folder In made
+            Directory.Delete(folder, True)
+        Next
+    End Sub
+End Class
+
+<Collection("Local editors")>
+Public Class LocalEditorTests
+
+    Private Shared Function DataFile(name As String) As String
+        Return Path.Combine(GetAppPath(), "data files", "data", name)
+    End Function
+
+    <Fact>
+    Public Sub FrameEditorSaveIsReadBackByTheFrameLoader()
+        Frames(1).Name = "Torch"
+        Frames_Changed(1) = True
+        SaveEditorData(EDITOR_FRAMES, True)
+        ClearFrame(1)
+        LoadFrames()
+        Assert.Equal("Torch", Frames(1).Name)
+    End Sub
+
+    <Fact>
+    Public Sub GuiEditorSaveKeepsTheChosenWindowAndTheRestOfTheLayout()
+        File_LoadUI()
+        File_LoadButton()
+        ' What showEditor caches and GUIEditorInit flags for the shown window.
+        CacheGUIWindow = DirectCast(GUIWindow.Clone(), GUIWindowRec())
+        CacheButtons = DirectCast(Buttons.Clone(), ButtonRec())
+        GUIWindow(1).Name = "Hotbar"
+        GUI_Changed(1) = True
+        SaveEditorData(EDITOR_GUI, True)
+        GUIWindow = Nothing
+        File_LoadUI()
+        Assert.Equal("Hotbar", GUIWindow(1).Name)
+        Assert.Equal("Login", GUIWindow(45).Name)
+    End Sub
+
+    <Fact>
+    Public Sub QuestTalkEditorSaveIsReadBackByTheQuestTalkLoader()
+        QuestTalk(1).Name = "Guard"
+        QuestTalk(1).Lang(1).Message(1) = "Hello traveller"
+        SaveEditorData(EDITOR_QUESTTALK, True)
+        QuestTalk(1).Lang(1).Message(1) = ""
+        LoadFileQuestTalk()
+        Assert.Equal("Hello traveller", QuestTalk(1).Lang(1).Message(1))
+        Assert.Equal("Guard", QuestTalk(1).Name)
+    End Sub
+
+    <Fact>
+    Public Sub LanguageEditorSaveIsReadBackByTheLanguageLoader()
+        Language(MyLanguage.EN).Text(5).Message = "Equip"
+        SaveEditorData(EDITOR_LANGUAGE, True)
+        Language(MyLanguage.EN).Text(5).Message = ""
+        Load_FileLanguage()
+        Assert.Equal("Equip", Language(MyLanguage.EN).Text(5).Message)
+    End Sub
+
+    <Fact>
+    Public Sub MapAnimationEditorSavesTheSlotItShowsOnOpening()
+        Dim editor = Global.ORPGClient.My.MyProject.Forms.frmEditor_MapAnimation
+        editor.cmbWorld.Items.Add("None")
+        editor.Show()
+        editor.scrlSprite.Value = 3
+        editor.cmdSave.PerformClick()
+        ClearMapAnimation(1)
+        LoadMapAnimation()
+        Assert.Equal(3, MapAnimation(1).Anim(1).Sprite)
+    End Sub
+
+    <Fact>
+    Public Sub FontEditorSaveIsReadBackByTheFontLoader()
+        FontData(1).Name = "Pixel"
+        SaveFileFont()
+        FontData(1).Name = ""
+        LoadFileFont()
+        Assert.Equal("Pixel", FontData(1).Name)
+    End Sub
+
+    <Fact>
+    Public Sub WorldEditorSaveIsReadBackByTheWorldLoader()
+        World(1).Name = "Aurora"
+        Save_World()
+        World(1).Name = ""
+        Load_World()
+        Assert.Equal("Aurora", World(1).Name)
+    End Sub
+
+    <Fact>
+    Public Sub LightEditorSaveIsReadBackByTheLightLoader()
+        Light(1).Name = "Lamp"
+        SaveLight()
+        Light(1).Name = ""
+        LoadLight()
+        Assert.Equal("Lamp", Light(1).Name)
+    End Sub
+
+    <Fact>
+    Public Sub ContentGuideWithoutAFileCanBeEditedSavedAndReadBack()
+        File.Delete(DataFile("interface/content.cfg"))
+        ContentGuide = New ContentGuideRec(MAX_CONTENTGUIDE) {}
+        File_ContentGuide(False)
+        ContentGuide(0).Category(0).Name = "Caves"
+        File_ContentGuide(True)
+        ContentGuide(0).Category(0).Name = ""
+        File_ContentGuide(False)
+        Assert.Equal("Caves", ContentGuide(0).Category(0).Name)
+    End Sub
+
+    <Fact>
+    Public Sub HelpEditorWithoutAFileSavesWhatItsFormEdits()
+        File.Delete(DataFile("language/help.cfg"))
+        Help = New HelpRec(MaxHelpItems) {}
+        Dim editor = Global.ORPGClient.My.MyProject.Forms.frmEditor_Help
+        editor.Show()
+        editor.txtName.Text = "Movimiento"
+        editor.btnSave.PerformClick()
+        Help = New HelpRec(MaxHelpItems) {}
+        LoadHelp()
+        Assert.Equal("Movimiento", Help(0).Name(0))
+    End Sub
+
+    <Fact>
+    Public Sub MinigameEditorWithoutAFileSavesAndReadsBack()
+        File.Delete(DataFile("interface/minigame.cfg"))
+        MinigameList = New MinigameListRec(MAX_MINIGAME_TYPE) {}
+        Call New Minigame().load()
+        MinigameList(0).slot(0).subcategory = 3
+        SaveEditorData(EDITOR_MINIGAME, True)
+        MinigameList(0).slot(0).subcategory = 0
+        Call New Minigame().load()
+        Assert.Equal(3, MinigameList(0).slot(0).subcategory)
+    End Sub
+End Class
