@@ -20,7 +20,7 @@ Public Class frmMap_Settings
     Private Sub frmEditor_MapProperties_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         ' GetFiles throws if the music folder is missing, which stops the load here.
-        Dim Dir As New System.IO.DirectoryInfo(Application.StartupPath & "\data Files\music\")   ' \music
+        Dim Dir As New System.IO.DirectoryInfo(Application.StartupPath & "\data files\music\")   ' \music
         Dim MusicFile As IO.FileInfo() = Dir.GetFiles("*.*")
         Dim y As Integer = 6
         Dim i As Integer = 19

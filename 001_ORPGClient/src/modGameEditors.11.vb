@@ -264,7 +264,8 @@ Partial Module modGameEditors
             CheckPacket(buffer, .Animation, _send)
             CheckPacket(buffer, .BindType, _send)
 
-            For i = 0 To Vitals.Vital_Count - 1
+            ' VitalMode holds three modes: HP, MP and EXP.
+            For i = 0 To 2
                 CheckPacket(buffer, .VitalMode(i), _send)
             Next
 

@@ -229,7 +229,7 @@ Partial Module modGameEditors
     Public Sub AnimationEditorInit()
         ' The sound folder is listed before the visibility check. If the folder is missing,
         ' GetFiles throws even when the form is hidden.
-        Dim di As New IO.DirectoryInfo(Application.StartupPath & "\data Files\sound\")
+        Dim di As New IO.DirectoryInfo(Application.StartupPath & "\data files\sound\")
         Dim fi As IO.FileInfo() = di.GetFiles("*.*")
         Dim dra As IO.FileInfo
 

@@ -299,8 +299,8 @@ Module modGeneral
 
     Public Sub ClearPlayerCache()
         ' Clear Player
-        ReDim PlayerProfession(MAX_PROFESSION - 1)
-        For i = 0 To MAX_PROFESSION - 1
+        ReDim PlayerProfession(MAX_PROFESSION)
+        For i = 0 To MAX_PROFESSION
             ReDim PlayerProfession(i).upgrade(0 To MAX_UPGRADE - 1)
         Next
         ReDim PlayerStore.List(MAX_PROFESSION - 1)
@@ -315,8 +315,8 @@ Module modGeneral
     Public Sub InitRedim()
 
         ReDim ServerOption.Mode(GetEnumMax(Of MyServerMod))
-        ReDim Profession(MAX_PROFESSION - 1)
-        For i = 0 To MAX_PROFESSION - 1
+        ReDim Profession(MAX_PROFESSION)
+        For i = 0 To MAX_PROFESSION
             ReDim Profession(i).Upgrade(MAX_UPGRADE - 1)
             For j As Integer = 0 To MAX_UPGRADE - 1
                 ReDim Profession(i).Upgrade(j).name(0 To 2)
@@ -391,8 +391,8 @@ Module modGeneral
             ReDim PlayerBank.Item(i).stat(5)
         Next
 
-        ReDim PlayerInv(MAX_INV - 1)
-        For i = 0 To MAX_INV - 1
+        ReDim PlayerInv(MAX_INV)
+        For i = 0 To MAX_INV
             ReDim PlayerInv(i).enhancement.upgrade(MAX_ENHANCE - 1)
         Next
 
@@ -433,9 +433,9 @@ Module modGeneral
         For i = 0 To MAX_ANIMINSTANCE
             ClearAnimInstance(CUShort(i))
         Next
-        ReDim Quest(MAX_QUESTS - 1)
+        ReDim Quest(MAX_QUESTS)
 
-        For i = 0 To MAX_QUESTS - 1
+        For i = 0 To MAX_QUESTS
             ClearQuest(CUShort(i))
         Next
 
@@ -450,8 +450,8 @@ Module modGeneral
             ReDim CharData(i).Invisible(12)
         Next
 
-        ReDim Projectil(MAX_PROJECTILES - 1)
-        For i = 0 To MAX_PROJECTILES - 1
+        ReDim Projectil(MAX_PROJECTILES)
+        For i = 0 To MAX_PROJECTILES
             ReDim Projectil(i).Int(MyProjectilInt.Count - 1)
         Next
 
@@ -462,13 +462,13 @@ Module modGeneral
         Next
 
         ReDim Frames(255)
-        ReDim Card(MAX_CARDS - 1)
-        For i = 0 To MAX_CARDS - 1
+        ReDim Card(MAX_CARDS)
+        For i = 0 To MAX_CARDS
             Card(i).Offset = New Vector2(0, 0)
         Next
 
-        ReDim Crafting(MAX_CRAFTING - 1)
-        For i = 0 To MAX_CRAFTING - 1
+        ReDim Crafting(MAX_CRAFTING)
+        For i = 0 To MAX_CRAFTING
             ReDim Crafting(i).ItemReq(MAX_CRAFT_ITEM)
             ReDim Crafting(i).ItemVal(MAX_CRAFT_ITEM)
         Next
@@ -1281,9 +1281,10 @@ Module modGeneral
                     Dim x As Byte = 0
                     Dim i As Integer
                     ' Finds the class hair entry that matches the chosen hair for the selected
-                    ' sex; index 0 and the last entry are not searched. x stays 0 when nothing
-                    ' matches and is sent as it is. An index above 255 would overflow CByte.
-                    For i = 1 To UBound(Classes(createChar.ClassSelect).Hair) - 1
+                    ' sex, over the same entries 1 to UBound that LoadCharClass offers. x stays 0
+                    ' when nothing matches and is sent as it is. An index above 255 would overflow
+                    ' CByte.
+                    For i = 1 To UBound(Classes(createChar.ClassSelect).Hair)
                         If x > 0 Then Exit For
                         If createChar.SexSelect = 0 Then
                             If Classes(createChar.ClassSelect).Hair(i).Male = createChar.Hair(createChar.HairSelect).Male Then
@@ -2282,8 +2283,8 @@ Module modGeneral
         PlayerMagicShield = Nothing
 
         ' Player Inventory
-        ReDim PlayerInv(MAX_INV - 1)
-        For i = 1 To MAX_INV - 1
+        ReDim PlayerInv(MAX_INV)
+        For i = 1 To MAX_INV
             ReDim PlayerInv(i).enhancement.upgrade(MAX_ENHANCE - 1)
         Next
 

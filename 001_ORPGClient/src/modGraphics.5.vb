@@ -223,7 +223,9 @@ Partial Module modGraphics
             ' Map loads and state switches happen only once a fade-out reaches full black, so they
             ' never show on screen.
             If AtenuarType = 1 And MontoAtenuar = 255 And fadeOut Then
-                Select Case MenuGUIs
+                ' A map change (Packet_CheckMap) loads the new map here whatever the screen, the
+                ' game's included; the fade then ends on the next frame.
+                Select Case If(MapChanging.Active, -1, MenuGUIs)
 
                     Case RenderState.InGame
                         ' The fade stays at 255 until loadingTextures exceeds 1, keeping the

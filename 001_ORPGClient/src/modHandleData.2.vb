@@ -626,8 +626,8 @@ Partial Module modHandleData
             SpellCasting = False
             playerWarp = False
 
-            ' Clears all 255 number slots.
-            For i = 1 To 255
+            ' Clears every number slot that DrawNumber draws.
+            For i = 1 To UBound(Number)
                 ClearNumber(i, False)
             Next
 

@@ -707,14 +707,14 @@ Module modInput
                     End Select
 
                     '// Acciones
-                    If KeyCode = PlayerHotkeys(HotbarKeys.Action).KeyCode Then ' Usamos o interactuamos con algo
+                    If KeyCode = PlayerHotkeys(HotbarKeys.ControlGet).KeyCode Then ' Usamos o interactuamos con algo (the pick-up key, whose latch HandleKeyUp releases)
                         ' The first KeyDown of the action key runs the get action once and latches
                         ' it. While the key stays down, repeated KeyDown events count
                         ' MultiLootTimer, and the 10th one tries CheckMapGetItem.
-                        If Not PlayerHotkeys(HotbarKeys.Action).Pressed Then
+                        If Not PlayerHotkeys(HotbarKeys.ControlGet).Pressed Then
                             modUI_Joystick.KeyAction(HotbarKeys.ControlGet, False, True)
                             MultiLootTimer = 0
-                            PlayerHotkeys(HotbarKeys.Action).Pressed = True
+                            PlayerHotkeys(HotbarKeys.ControlGet).Pressed = True
                         Else
                             MultiLootTimer += 1
 

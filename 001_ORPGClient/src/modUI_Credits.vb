@@ -323,7 +323,7 @@ Module modUI_Credits
 
     Public Sub CreditsLogic()
         'Move Credits Logic
-        If MenuGUIs = UIEnum.CREDITS Then
+        If MenuGUIs = RenderState.Credits Then
             If Not CreditsPause Then
                 For i As Integer = 0 To MaxCreditLines
                     If Not CreditLines(i).Y < -(CreditLines(i).Height + 25) Then
@@ -361,7 +361,7 @@ Module modUI_Credits
 
                             Case 162 'Close
                                 ' Closing returns to the options menu.
-                                MenuGUIs = UIEnum.OPTIONS
+                                MenuGUIs = RenderState.Settings
                                 Exit Sub
                         End Select
 

@@ -96,6 +96,7 @@ Module modUI_Settings
                             Case 161
                                 ResetTempOptions()
                                 MenuGUIs = 9
+                            Case 157 : MenuState(RenderState.Credits)
                             Case 200
                                 TempOptions.WindowsCursor = True
                             Case 201

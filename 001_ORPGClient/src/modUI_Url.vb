@@ -36,7 +36,12 @@ Module modUI_Url
             ' Anything that is not an absolute http or https URL is ignored, and failures from
             ' Process.Start are swallowed, so nothing is reported.
             If Not Uri.TryCreate(Url, UriKind.Absolute, target) OrElse (target.Scheme <> Uri.UriSchemeHttp AndAlso target.Scheme <> Uri.UriSchemeHttps) Then Exit Sub
-            System.Diagnostics.Process.Start(Url)
+            ' On Linux the desktop's handler is xdg-open, which Mono's shell execute does not reach.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                System.Diagnostics.Process.Start("xdg-open", $"""{Url}""")
+            Else
+                System.Diagnostics.Process.Start(Url)
+            End If
         Catch
         End Try
     End Sub

@@ -104,7 +104,7 @@ Public NotInheritable Class E
         Left = HotbarKeys.Left
         Right = HotbarKeys.Right
         Slot = HotbarKeys.Action
-        ShortcutsUI = HotbarKeys.ControlMap
+        ShortcutsUI = HotbarKeys.Screenshot
         PickUp = HotbarKeys.ControlGet
         Run = HotbarKeys.Shift
         togglePacketLoss = HotbarKeys.Bar1
@@ -149,7 +149,7 @@ Public NotInheritable Class E
         JoystickRB
         JoystickRT
         Target = HotbarKeys.Tab
-        Screenshot = HotbarKeys.Screenshot
+        Screenshot = HotbarKeys.Tab
     End Enum
 End Class
 
@@ -209,15 +209,15 @@ Public Enum TextID
 End Enum
 
 ''' <summary>
-''' Menu steps passed to MenuState (RenderState values: 2 logs in, 5 sends the new character, 8
-''' and 13 open screens, 19 sends the user-name request).
+''' Menu steps passed to MenuState (RenderState values: 2 logs in, 5 sends the new character, 17
+''' (account panel) and 13 open screens, 19 sends the user-name request).
 ''' </summary>
 Public Enum MenuStateType
     ClassSelect = RenderState.Login
     CharacterCreate = RenderState.AddChar
-    GameInit = RenderState.Init
+    GameInit = RenderState.Account
     Options = RenderState.Settings
-    GetUserName = RenderState.GetUsername
+    GetUserName = RenderState.Account
     SendGetUsername = RenderState.GetUsername
 End Enum
 

@@ -36,7 +36,7 @@ Public Class Session
     End Property
 End Class
 
-Public Class GameServer
+Partial Public Class GameServer
 
     ' The client's MAX_PLAYERS.
     Private Const MaxPlayers As Integer = 250
@@ -134,17 +134,76 @@ Public Class GameServer
                     Case 1 : OnRegister(s, m)           ' CRegister
                     Case 2 : OnLogin(s, m)              ' CLogin
                     Case 3 : OnAddChar(s, m)            ' CAddChar
-                    Case 4, 66 : OnUseChar(s, m)        ' CUseChar (empty sender), CRequestUseChar
-                    Case 5 : OnSay(s, m)                ' CSayMsg
+                    Case 4, 66 : OnUseChar(s, m) : SendBelongings(s)   ' CUseChar (empty sender), CRequestUseChar
+                    Case 5 : If Not IsMuted(s) Then OnSay(s, m)   ' CSayMsg (not while muted)
                     Case 9 : OnMove(s, m)               ' CPlayerMove
+                    Case 11 : OnUseItem(s, m)           ' CUseItem
                     Case 10 : OnDir(s, m)               ' CPlayerDir
+                    Case 13 : OnHotkeys(s, m)           ' CHotkeys
                     Case 18 : OnChangePassword(s, m)    ' ChangePassword
                     Case 20 : OnRevision(s, m)          ' CClientRevision
-                    Case 22 : OnNeedMap(s, m)           ' CNeedMap
+                    Case 22 : OnNeedMap(s, m) : EconomyEnter(s) : WorldEnter(s)   ' CNeedMap (then the shops and shopkeepers, the map's NPC records)
+                    Case 24 : OnDropToGround(s, m)      ' CMapDropItem (OnDropItem, then onto the ground)
+                    Case 12 : OnAttack(s)               ' CAttack
+                    Case 14 : OnPlayerInfo(s, m)        ' CPlayerInfoRequest (/info)
+                    Case 19 : OnMegaphone(s, m)         ' UseMegaphone
+                    Case 23 : OnMapGetItem(s)           ' CMapGetItem
+                    Case 39 : OnPlayerCommand(s, m)     ' PlayerCommand
+                    Case 69 : OnDefensa(s, m)           ' CDefensa
+                    Case 81 : OnProjectile(s, m)        ' CProjectilAttack
+                    Case 89 : OnDeathType(s, m)         ' CDeathType
+                    Case 96 : OnChoice(s, m)            ' CSendChoice
+                    Case 97 : OnInteraction(s, m)       ' CSendInteraction
+                    Case 42 : OnCastSpell(s, m)         ' CCastSpell
+                    Case 44 : OnSwapSlots(s, m)         ' SwapSlots
+                    Case 47 : OnUnequip(s, m)           ' CUnequip
+                    Case 49 : OnTrainStat(s, m)         ' CTrainStat
+                    Case 71 : OnHotbarChange(s, m)      ' CHotbarChange
                     Case 46 : Send(s, 38)               ' CCheckPing -> SSendPing
                     Case 67 : OnNewChar(s, m)           ' CRequestNewChar
                     Case 68 : OnDelChar(s, m)           ' CRequestDelChar
                     Case 75 : OnWhisper(s, m)           ' CWhisper
+                    Case 15 : OnWarpMeTo(s, m)          ' CWarpMeTo
+                    Case 16 : OnWarpToMe(s, m)          ' CWarpToMe
+                    Case 17 : OnAdminTask(s, m)         ' AdminTask
+                    Case 21 : OnMapData(s, m)           ' CMapData
+                    Case 25 : OnMapRespawn(s)           ' CMapRespawn
+                    Case 26 : OnReport(s, m)            ' ReportPlayer
+                    Case 30 : OnSaveRecord(s, m, "Item")        ' CSaveItem
+                    Case 31 : OnSaveRecord(s, m, "Npc")         ' CSaveNpc
+                    Case 32 : OnSaveRecord(s, m, "Shop")        ' CSaveShop
+                    Case 33 : OnSaveRecord(s, m, "Spell")       ' CSaveSpell
+                    Case 40 : OnModeration(s, m)        ' CButton (the moderation panel's)
+                    Case 45 : OnSaveRecord(s, m, "Resource")    ' CSaveResource
+                    Case 48 : OnSpawnItem(s, m)         ' CSpawnItem
+                    Case 50 : OnSaveRecord(s, m, "Animation")   ' CSaveAnimation
+                    Case 51 : OnLevelUp(s)              ' CRequestLevelUp
+                    Case 60 : OnAdminWarp(s, m)         ' CAdminWarp
+                    Case 73 : OnSaveRecord(s, m, "Quest")       ' CSaveQuest
+                    Case 80 : OnSaveRecord(s, m, "Projectile")  ' CSaveProjectil
+                    Case 82 : OnSaveRecord(s, m, "Moral")       ' CSaveMoral
+                    Case 83 : OnRequestEditor(s, m)     ' CRequestEditor
+                    Case 84 : OnSaveRecord(s, m, "Card")        ' CSaveCard
+                    Case 85 : OnRequestData(s, m)       ' CRequestData
+                    Case 86 : OnSaveRecord(s, m, "Crafting")    ' CSaveCrafting
+                    Case 93 : OnSaveRecord(s, m, "MapTopo")     ' CSaveMapTopo
+                    Case 95 : OnSaveRecord(s, m, "Condition")   ' CSaveCondition
+                    Case 98 : OnGetAdminInfo(s, m)      ' CGetAdminInfo
+                    Case 100 : OnSaveConditionVars(s, m)        ' CSaveConditionVar
+                    Case 101 : OnSaveRecord(s, m, "Puzzle")     ' CSavePuzzle
+                    Case 37 : OnSearch(s, m) : OnEconomySearch(s, m)   ' CSearch (a target; a shopkeeper or banker)
+                    Case 53 : OnCloseShop(s)            ' CloseShop
+                    Case 54 : OnBuyItem(s, m)           ' CBuyItem
+                    Case 55 : OnSellItem(s, m)          ' CSellItem
+                    Case 57 : OnDeposit(s, m)           ' CDepositItem
+                    Case 58 : OnWithdraw(s, m)          ' CWithdrawItem
+                    Case 59 : OnCloseBank(s)            ' CCloseBank
+                    Case 61 : OnTradeRequest(s, m)      ' CTradeRequest
+                    Case 62 : OnAcceptTrade(s)          ' CAcceptTrade
+                    Case 63 : OnDeclineTrade(s)         ' CDeclineTrade
+                    Case 64 : OnTradeItem(s, m)         ' CTradeItem
+                    Case 76 : OnPartyRequest(s, m)      ' CPartyRequest
+                    Case 77 : OnInvitationReply(s, m)   ' ReplyPlayerInvitation
                     Case 103 : OnLoginBack(s)           ' LoginBack
                     Case 105 : OnLogOut(s)              ' LogOut
                     Case 118 : OnResetPassword(s, m)    ' CResetPassword
@@ -314,6 +373,11 @@ Public Class GameServer
     Private Sub OnNewChar(s As Session, m As Message)
         If s.Account Is Nothing Then Return
         s.NewCharSlot = CInt(m("slot"))
+        SendClasses(s)
+    End Sub
+
+    ''' <summary>SClassesData: the classes (also what the editors' class lists show).</summary>
+    Private Sub SendClasses(s As Session)
         Dim classes = Store.LoadClasses()
         Send(s, 3, Sub(b)
                        b.WriteByte(classes.Count)
@@ -413,8 +477,8 @@ Public Class GameServer
 #Region "Joining the game"
 
     ''' <summary>
-    ''' Login OK, game data, high index, the player's data, vitals, stats and experience, then the
-    ''' map check; the client answers that with CNeedMap.
+    ''' Login OK, game data, high index, the map check (the client answers it with CNeedMap), then
+    ''' the player's data, vitals, stats and experience.
     ''' </summary>
     Private Sub OnUseChar(s As Session, m As Message)
         If s.Account Is Nothing OrElse m("slot") Is Nothing OrElse s.Index > 0 Then Return
@@ -447,7 +511,16 @@ Public Class GameServer
                        b.WriteByte(c.ClassNum)
                    End Sub)
         SendGameData(s, data)
+        SendJoinRecords(s)
         Send(s, 59, Sub(b) b.WriteUShort(Sessions.Max(Function(o) o.Index)))   ' SHighIndex
+        ' The map check comes before the player's data: the client takes the player's map at that
+        ' moment for the map it leaves, and reads its saved copy of the map only when that differs.
+        Send(s, 19, Sub(b)                            ' SCheckForMap
+                        b.WriteUShort(c.Map)
+                        b.WriteUShort(map.Revision)
+                        b.WriteUShort(map.TileA)
+                        b.WriteUShort(map.TileB)
+                    End Sub)
         SendPlayerData(s, c)
         Send(s, 7, Sub(b)                             ' PlayerVitals
                        b.WriteUShort(index)
@@ -474,12 +547,7 @@ Public Class GameServer
                         b.WriteULong(c.Exp)
                         b.WriteULong(c.Level * data.ExpPerLevel)
                     End Sub)
-        Send(s, 19, Sub(b)                            ' SCheckForMap
-                        b.WriteUShort(c.Map)
-                        b.WriteUShort(map.Revision)
-                        b.WriteUShort(map.TileA)
-                        b.WriteUShort(map.TileB)
-                    End Sub)
+        SendPlayerGameData(s, c, data, map)
     End Sub
 
     ''' <summary>SPlayerData for the player's own first load (readNewInfo False, so the position applies).</summary>
@@ -541,6 +609,81 @@ Public Class GameServer
     End Sub
 
     ''' <summary>
+    ''' SPlayerGameData: the player's key bindings, and the rest of what the player owns. The store
+    ''' keeps no coins, hotbar, spells, quests, crafts, cards, emoji, awards, pins, professions,
+    ''' inventory or player store, so those go out empty.
+    ''' </summary>
+    Private Sub SendPlayerGameData(s As Session, c As Character, data As GameData, map As MapInfo)
+        Dim keys = If(c.Hotkeys, data.Hotkeys)
+        Send(s, 91, Sub(b)
+                        b.WriteInteger(0)             ' coins
+                        For i = 0 To 63
+                            b.WriteInteger(At(keys, i))
+                        Next
+                        For i = 0 To 63               ' hotbar: no slot type
+                            b.WriteByte(0)
+                        Next
+                        For i = 1 To 42               ' spells: id, cooldown, learned
+                            b.WriteUShort(0)
+                            b.WriteUInteger(0)
+                            b.WriteBoolean(False)
+                        Next
+                        For i = 1 To 100              ' player variables
+                            b.WriteByte(0)
+                        Next
+                        b.WriteULong(c.Exp)
+                        b.WriteLong(c.Level * data.ExpPerLevel)
+                        b.WriteUShort(0)              ' quests
+                        b.WriteUShort(c.Level)        ' the available quests: level, class, region
+                        b.WriteByte(c.ClassNum)
+                        b.WriteUShort(map.Region)
+                        b.WriteUShort(0)              ' crafts
+                        b.WriteUShort(0)              ' cards
+                        b.WriteUShort(0)              ' emoji: the last index, then emoji 0 ..
+                        b.WriteShort(0)
+                        For i = 1 To 255              ' awards: none
+                            b.WriteUShort(0)
+                        Next
+                        b.WriteLong(0)                ' skulls
+                        b.WriteLong(0)
+                        b.WriteUShort(0)              ' pins: the last index, then pin 0 ..
+                        b.WriteBoolean(False)
+                        For i = 0 To 5                ' professions: level, exp, points, times, 10 upgrades
+                            b.WriteByte(1)
+                            b.WriteUInteger(0)
+                            b.WriteUShort(0)
+                            b.WriteULong(0)
+                            For u = 0 To 9
+                                b.WriteUShort(0)
+                            Next
+                        Next
+                        b.WriteString("")             ' daily check: date, count
+                        b.WriteByte(0)
+                        b.WriteUShort(0)              ' inventory
+                        b.WriteUShort(0)              ' cash inventory
+                        b.WriteUShort(0)              ' stars
+                        b.WriteByte(0)
+                        For i = 0 To 4                ' player store: no item, price
+                            b.WriteUShort(0)
+                            b.WriteUInteger(0)
+                        Next
+                        b.WriteUShort(0)              ' mole, mole sprite
+                        b.WriteUShort(0)
+                        For i = 0 To 5                ' player keys
+                            b.WriteUShort(0)
+                        Next
+                    End Sub)
+    End Sub
+
+    ''' <summary>Keeps the key bindings the player saved, for the next time they join.</summary>
+    Private Sub OnHotkeys(s As Session, m As Message)
+        Dim c = s.Character
+        If c Is Nothing Then Return
+        c.Hotkeys = CType(m("keys"), List(Of Object)).Select(Function(k) CInt(k)).ToArray()
+        Store.SaveAccounts()
+    End Sub
+
+    ''' <summary>
     ''' SGameData: after the number, a GZip block. The store holds no records, so each record list
     ''' is empty. The rest comes from gamedata.json.
     ''' </summary>
@@ -548,10 +691,7 @@ Public Class GameServer
         Dim block As Byte()
         Using b As New ByteBuffer
             b.WriteBoolean(data.Demo)
-            For i = 1 To 11                           ' puzzles .. quests
-                b.WriteUShort(0)
-            Next
-            b.WriteByte(0)                            ' no condition section (that needs 4)
+            WriteGameDataRecords(b)                   ' puzzles .. quests, conditions: the editors' records (GameServer.Admin.vb)
             b.WriteUShort(0)                          ' emoticons
             Dim pins = Math.Max(data.Pins.Count - 1, 0)
             b.WriteUShort(pins)                       ' the last pin index: pins 0 .. that follow
@@ -629,13 +769,7 @@ Public Class GameServer
                             b.WriteInteger(c.Map)
                             WriteMap(b, map)
                         End If
-                        b.WriteByte(0)                ' map NPCs
-                        b.WriteByte(0)                ' map items
-                        b.WriteInteger(0)             ' resources
-                        b.WriteUShort(0)              ' event count
-                        b.WriteBoolean(False)         ' travel
-                        b.WriteUShort(0)              ' events
-                        b.WriteInteger(0)             ' traps
+                        WriteMapCache(b, c.Map)       ' NPCs, items, resources (GameServer.World.vb)
                     End Sub)
         If Not s.InGame Then
             s.InGame = True
@@ -699,6 +833,7 @@ Public Class GameServer
     ''' <summary>Keeps the character as it is and frees the player index.</summary>
     Private Sub Leave(s As Session)
         If s.Index = 0 Then Return
+        EconomyLeave(s)
         Store.SaveAccounts()
         s.Index = 0
         s.Slot = 0
@@ -723,6 +858,7 @@ Public Class GameServer
         Dim y = pos.y + If(dir = 0, -1, If(dir = 1, 1, 0))
         Dim map = Store.LoadMap(c.Map)
         c.Dir = dir
+        If WorldStep(s, c, map, dir, x, y) Then Return  ' a warp tile or over the edge to the next map (GameServer.World.vb)
         If map Is Nothing OrElse x < 0 OrElse y < 0 OrElse x > map.MaxX OrElse y > map.MaxY OrElse map.TileAt(x, y).Type = TileBlocked Then
             Send(s, 16, Sub(b)                        ' SPlayerXY
                             b.WriteByte(c.X)

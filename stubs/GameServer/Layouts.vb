@@ -127,7 +127,7 @@ Public Module modLayouts
         "U16 id; Str name; I64 depth; 10*(U16,I64,U16) items",
         "I32 orderId; I32 result; I64 steamId; Bool failed",
         "I32 id; Rest condition",
-        "Bool isCondition; B choice; isCondition?Str textCode; isCondition?B dialogType; isCondition?U16 lineX; isCondition?B lineY",
+        "Bool isCondition; B choice; isCondition?Str textCode; B dialogType; U16 lineX; B lineY",
         "Bool click; B x; B y",
         "B info",
         "U16 line",

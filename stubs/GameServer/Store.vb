@@ -40,6 +40,9 @@ Public Class Character
     Public Property Equipment As Integer() = New Integer(15) {}
     Public Property CashEquipment As Integer() = New Integer(11) {}
     Public Property HonorDate As String = ""
+    ' The key codes of the 64 key bindings (the client's HotbarKeys order), once the player saved
+    ' their own (CHotkeys); Nothing = the store's defaults.
+    Public Property Hotkeys As Integer()
 End Class
 
 Public Class ClassInfo
@@ -94,6 +97,9 @@ Public Class GameData
     Public Property Speed As New SpeedInfo
     Public Property SelectMode As Integer
     Public Property Selected As Integer
+    ' The key bindings a character starts with: key codes in the client's HotbarKeys order (Up,
+    ' Down, Left, Right, Action, ...); those not listed are unbound.
+    Public Property Hotkeys As Integer() = {}
 End Class
 
 Public Class PinInfo

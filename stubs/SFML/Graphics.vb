@@ -215,7 +215,10 @@ Namespace SFML.Graphics
                 Case Else : Return False
             End Select
             Try
-                pixels.Save(filename, format)
+                ' Through a managed stream, so that Mono's path mapping (MONO_IOMAP) applies to the name.
+                Using file = IO.File.Create(filename)
+                    pixels.Save(file, format)
+                End Using
                 Return True
             Catch ex As Exception
                 Return False

@@ -1,0 +1,577 @@
+' Part of the stand-in for the game server: the economy and social jobs (NPC shop, bank, trade,
+' party). It is not a game server: it keeps what each job's own code needs in the store folder and
+' answers from the request and that store.
+'   economy.json   the shopkeeper NPCs (by field name, in the layout of the client's NpcData), where
+'                  they stand and what they open (a shop or the bank), and the shops
+' The items and the bag are those of GameServer.Character.vb (items.json, the character's
+' Inventory); the bank is kept with the character in accounts.json.
+
+Imports System.IO
+Imports Newtonsoft.Json
+Imports Newtonsoft.Json.Linq
+
+Public Class EconomyData
+    ' NPC records by field name (NpcLayout); those not given are 0 or "".
+    Public Property Npcs As New List(Of JObject)
+    Public Property Shops As New List(Of ShopInfo)
+    ' NPCs standing on a map: map, map NPC slot, NPC, position, and the shop or the bank it opens.
+    Public Property Keepers As New List(Of KeeperInfo)
+End Class
+
+Public Class ShopInfo
+    Public Property Id As Integer
+    Public Property Name As String = ""
+    ' Percent of an item's price paid when the player sells to this shop (0 = it buys nothing).
+    Public Property BuyRate As Integer
+    Public Property Type As Integer
+    Public Property PriceItem As Integer
+    ' Slots 1 to 36 in order.
+    Public Property Trade As New List(Of ShopTradeInfo)
+End Class
+
+Public Class ShopTradeInfo
+    Public Property Item As Integer
+    Public Property ItemValue As Integer = 1
+    Public Property CostItem As Integer
+    Public Property CostValue As Integer
+End Class
+
+Public Class KeeperInfo
+    Public Property Map As Integer
+    Public Property Slot As Integer
+    Public Property Npc As Integer
+    Public Property X As Integer
+    Public Property Y As Integer
+    Public Property Shop As Integer
+    Public Property Bank As Boolean
+End Class
+
+Partial Public Class Character
+    ' Bank slots 1 to 64 (entry 0 unused); Nothing until the character first opens the bank.
+    Public Property Bank As InvSlot()
+End Class
+
+''' <summary>What a player has open: a shop, the bank, a trade, a party.</summary>
+Public Class EconomyState
+    Public Shop As Integer
+    Public InBank As Boolean
+    ' Invitations the player got (type 1 party, 3 trade) and from whom.
+    Public Invites As New Dictionary(Of Integer, Session)
+    Public TradeWith As Session
+    ' Offers: bag slot (Num) and amount (Value), in the order they were put up.
+    Public Offer As New List(Of InvSlot)
+    Public TradeReady As Boolean
+    Public Party As List(Of Session)
+End Class
+
+Partial Public Class GameServer
+
+    Private Const MaxTrade As Integer = 12
+    ' The field order and wire types of the client's NpcData (NpcRec), in the notation of ItemLayout.
+    Private Const NpcLayout As String =
+        "Str AttackSay; B Behaviour; 16*(U16,U16,U16) Drop; B Category; Str Name; B Range; U16 RequireVar; Str AttackSound; " &
+        "U16 Light; U16 CardDrop; U16 CardId; 10*U16 Spell; 4*I16 Element; 28*Bool Bool; 23*I32 Int; V2 Vec; 6*U16 Quest; " &
+        "(U16,U16) WeakThan; V2 Offset; U16 RequireNpc; Bool LockDirectional; B CanAvoidDebuff; U16 LocationMap"
+
+    Private ReadOnly Economy As New Dictionary(Of Session, EconomyState)
+
+#Region "Store"
+
+    Private Function LoadEconomy() As EconomyData
+        Dim file = Path.Combine(Store.Folder, "economy.json")
+        If Not IO.File.Exists(file) Then Return New EconomyData
+        Return JsonConvert.DeserializeObject(Of EconomyData)(IO.File.ReadAllText(file))
+    End Function
+
+    Private Function StateOf(s As Session) As EconomyState
+        Dim e As EconomyState = Nothing
+        If Not Economy.TryGetValue(s, e) Then
+            e = New EconomyState
+            Economy(s) = e
+        End If
+        Return e
+    End Function
+
+    Private Function Stacks(num As Integer) As Boolean
+        Dim item = FindItem(num)
+        Return item IsNot Nothing AndAlso item.Value(Of Boolean)("Stackable")
+    End Function
+
+    Private Shared Function BankOf(c As Character) As InvSlot()
+        If c.Bank Is Nothing Then c.Bank = Enumerable.Range(0, 65).Select(Function(i) New InvSlot).ToArray()
+        Return c.Bank
+    End Function
+
+#End Region
+
+#Region "Entering a map"
+
+    ''' <summary>After the map: the shops, and the shopkeepers standing on it (SUpdateNpc, SSpawnNpc).</summary>
+    Private Sub EconomyEnter(s As Session)
+        Dim c = s.Character
+        If c Is Nothing OrElse Not s.InGame Then Return
+        Dim data = LoadEconomy()
+        For Each shop In data.Shops
+            Send(s, 32, Sub(b) WriteShop(b, shop))   ' SUpdateShop
+        Next
+        Dim keepers = data.Keepers.Where(Function(k) k.Map = c.Map).ToList()
+        For Each k In keepers
+            Dim npc = If(data.Npcs.FirstOrDefault(Function(n) n.Value(Of Integer)("Id") = k.Npc), New JObject)
+            Send(s, 31, Sub(b)                       ' SUpdateNpc
+                            b.WriteInteger(k.Npc)
+                            WriteRecord(b, NpcLayout, npc)
+                        End Sub)
+            Send(s, 29, Sub(b)                       ' SSpawnNpc
+                            b.WriteUShort(k.Slot)
+                            b.WriteUShort(k.Npc)
+                            b.WriteUShort(k.X)
+                            b.WriteUShort(k.Y)
+                            b.WriteByte(1)            ' facing down
+                            b.WriteLong(0)
+                            For i = 1 To 3            ' HP, MP, SP
+                                b.WriteLong(0)
+                            Next
+                            b.WriteByte(keepers.Max(Function(o) o.Slot))
+                            b.WriteBoolean(False)     ' no spawn animation
+                        End Sub)
+        Next
+    End Sub
+
+    Private Shared Sub WriteShop(b As ByteBuffer, shop As ShopInfo)
+        b.WriteInteger(shop.Id)
+        b.WriteString(shop.Name)
+        b.WriteByte(shop.BuyRate)
+        b.WriteUShort(shop.PriceItem)
+        b.WriteByte(0)                                ' order
+        b.WriteByte(shop.Type)
+        b.WriteUShort(0)                              ' picture
+        For i = 0 To 35
+            Dim t = If(i < shop.Trade.Count, shop.Trade(i), New ShopTradeInfo With {.ItemValue = 0})
+            b.WriteUShort(t.CostItem)
+            b.WriteUInteger(t.CostValue)
+            b.WriteUShort(t.Item)
+            b.WriteUInteger(t.ItemValue)
+            b.WriteLong(0)                            ' required global variable
+        Next
+    End Sub
+
+#End Region
+
+#Region "Bag"
+
+    Private Shared Function Held(c As Character, num As Integer) As Long
+        Return c.Inventory.Skip(1).Where(Function(x) x.Num = num).Sum(Function(x) CLng(Math.Max(x.Value, 1)))
+    End Function
+
+    ''' <summary>Takes amount of the item from the bag, first slot first; returns the slots changed.</summary>
+    Private Shared Function TakeFromBag(c As Character, num As Integer, amount As Long) As List(Of Integer)
+        Dim changed As New List(Of Integer)
+        For slot = 1 To 49
+            If amount <= 0 Then Exit For
+            Dim x = c.Inventory(slot)
+            If x.Num <> num Then Continue For
+            Dim take = Math.Min(amount, CLng(Math.Max(x.Value, 1)))
+            x.Value -= CInt(take)
+            amount -= take
+            If x.Value <= 0 Then c.Inventory(slot) = New InvSlot
+            changed.Add(slot)
+        Next
+        Return changed
+    End Function
+
+    ''' <summary>
+    ''' Puts the item in the bag: onto a stack of it, else into the wanted slot if it is free, else
+    ''' the first free slot. 0 when the bag is full.
+    ''' </summary>
+    Private Function PutInBag(c As Character, num As Integer, value As Integer, Optional wanted As Integer = 0) As Integer
+        Dim slot = 0
+        If Stacks(num) Then slot = Enumerable.Range(1, 49).FirstOrDefault(Function(i) c.Inventory(i).Num = num)
+        If slot = 0 AndAlso wanted >= 1 AndAlso wanted <= 49 AndAlso c.Inventory(wanted).Num = 0 Then slot = wanted
+        If slot = 0 Then slot = Enumerable.Range(1, 49).FirstOrDefault(Function(i) c.Inventory(i).Num = 0)
+        If slot = 0 Then Return 0
+        If c.Inventory(slot).Num = num Then c.Inventory(slot).Value += value Else c.Inventory(slot) = New InvSlot With {.Num = num, .Value = value}
+        Return slot
+    End Function
+
+    ''' <summary>Takes up to amount from one slot (all of it for an item that does not stack); returns what was taken.</summary>
+    Private Function TakeFromSlot(slots As InvSlot(), slot As Integer, amount As Long) As Integer
+        Dim x = slots(slot)
+        Dim taken = If(Stacks(x.Num), CInt(Math.Min(amount, x.Value)), x.Value)
+        x.Value -= taken
+        If x.Value <= 0 OrElse Not Stacks(x.Num) Then slots(slot) = New InvSlot
+        Return taken
+    End Function
+
+#End Region
+
+#Region "NPC shop and bank"
+
+    ''' <summary>CSearch on a map NPC: a shopkeeper opens his shop (SOpenShop), a banker the bank (SBank).</summary>
+    Private Sub OnEconomySearch(s As Session, m As Message)
+        Dim c = InGameCharacter(s)
+        If c Is Nothing OrElse CInt(m("type")) <> 2 Then Return
+        Dim data = LoadEconomy()
+        Dim k = data.Keepers.FirstOrDefault(Function(x) x.Map = c.Map AndAlso x.Slot = CInt(m("target")))
+        If k Is Nothing Then Return
+        Dim e = StateOf(s)
+        If k.Bank Then
+            e.InBank = True
+            Dim bank = BankOf(c)
+            Send(s, 52, Sub(b)                        ' SBank: 0 = all slots
+                            b.WriteUShort(0)
+                            b.WriteUShort(0)          ' no extra bank slots
+                            For slot = 1 To 64
+                                WriteBankSlot(b, bank, slot)
+                            Next
+                        End Sub)
+        ElseIf data.Shops.Any(Function(x) x.Id = k.Shop) Then
+            e.Shop = k.Shop
+            Send(s, 48, Sub(b)                        ' SOpenShop
+                            b.WriteUShort(k.Shop)
+                            b.WriteUShort(0)          ' no mastery reward
+                            b.WriteUShort(0)
+                        End Sub)
+        End If
+    End Sub
+
+    Private Shared Sub WriteBankSlot(b As ByteBuffer, bank As InvSlot(), slot As Integer)
+        b.WriteUShort(bank(slot).Num)
+        b.WriteUShort(bank(slot).Value)
+        b.WriteByte(slot)
+    End Sub
+
+    ''' <summary>CBuyItem: the cost is taken from the bag and the item put in it; a refusal is told in the chat.</summary>
+    Private Sub OnBuyItem(s As Session, m As Message)
+        Dim c = InGameCharacter(s)
+        If c Is Nothing Then Return
+        Dim shop = LoadEconomy().Shops.FirstOrDefault(Function(x) x.Id = StateOf(s).Shop)
+        Dim slot = CInt(m("shopSlot"))
+        Dim quantity = CInt(m("quantity"))
+        If CBool(m("cash")) OrElse shop Is Nothing OrElse slot < 1 OrElse slot > shop.Trade.Count OrElse quantity < 1 Then
+            Tell(s, "There is nothing to buy there.")
+            Return
+        End If
+        Dim t = shop.Trade(slot - 1)
+        Dim cost = CLng(t.CostValue) * quantity
+        If Held(c, t.CostItem) < cost Then
+            Tell(s, $"You need {cost} {FindItem(t.CostItem)?.Value(Of String)("Name")} for that.")
+            Return
+        End If
+        Dim changed = TakeFromBag(c, t.CostItem, cost)
+        Dim got = PutInBag(c, t.Item, t.ItemValue * quantity, CInt(m("freeSlot")))
+        If got = 0 Then
+            Tell(s, "Your inventory is full.")
+            PutInBag(c, t.CostItem, CInt(cost))
+        Else
+            changed.Add(got)
+            Console.WriteLine("  {0} bought {1} x{2} for {3}", c.Name, FindItem(t.Item)?.Value(Of String)("Name"), t.ItemValue * quantity, cost)
+        End If
+        Store.SaveAccounts()
+        For Each x In changed.Distinct()
+            SendInvSlot(s, x)
+        Next
+    End Sub
+
+    ''' <summary>CSellItem: the shop pays the item's price times its buy rate (percent), in its price item.</summary>
+    Private Sub OnSellItem(s As Session, m As Message)
+        Dim c = InGameCharacter(s)
+        If c Is Nothing Then Return
+        Dim shop = LoadEconomy().Shops.FirstOrDefault(Function(x) x.Id = StateOf(s).Shop)
+        Dim slot = CInt(m("invSlot"))
+        If shop Is Nothing OrElse slot < 1 OrElse slot > 49 OrElse c.Inventory(slot).Num = 0 Then Return
+        Dim num = c.Inventory(slot).Num
+        Dim sold = TakeFromSlot(c.Inventory, slot, CLng(m("amount")))
+        Dim price = CLng(Field(FindItem(num), "Price")) * sold * shop.BuyRate \ 100
+        Dim paid = If(price > 0, PutInBag(c, shop.PriceItem, CInt(price)), 0)
+        Console.WriteLine("  {0} sold {1} x{2} for {3}", c.Name, FindItem(num)?.Value(Of String)("Name"), sold, price)
+        Store.SaveAccounts()
+        SendInvSlot(s, slot)
+        If paid > 0 Then SendInvSlot(s, paid)
+    End Sub
+
+    Private Sub OnCloseShop(s As Session)
+        StateOf(s).Shop = 0
+    End Sub
+
+    ''' <summary>CDepositItem: from the bag into the bank (onto a stack of it or the first free bank slot).</summary>
+    Private Sub OnDeposit(s As Session, m As Message)
+        Dim c = InGameCharacter(s)
+        If c Is Nothing OrElse Not StateOf(s).InBank OrElse CBool(m("cash")) Then Return
+        Dim bank = BankOf(c)
+        Dim slot = CInt(m("invSlot"))
+        If slot < 1 OrElse slot > 49 OrElse c.Inventory(slot).Num = 0 OrElse CLng(m("amount")) < 1 Then Return
+        Dim num = c.Inventory(slot).Num
+        Dim bankSlot = If(Stacks(num), Enumerable.Range(1, 64).FirstOrDefault(Function(i) bank(i).Num = num), 0)
+        If bankSlot = 0 Then bankSlot = Enumerable.Range(1, 64).FirstOrDefault(Function(i) bank(i).Num = 0)
+        If bankSlot = 0 Then
+            Tell(s, "Your bank is full.")
+            Return
+        End If
+        Dim amount = TakeFromSlot(c.Inventory, slot, CLng(m("amount")))
+        If bank(bankSlot).Num = num Then bank(bankSlot).Value += amount Else bank(bankSlot) = New InvSlot With {.Num = num, .Value = amount}
+        Store.SaveAccounts()
+        SendBankSlot(s, bank, bankSlot)
+        SendInvSlot(s, slot)
+    End Sub
+
+    ''' <summary>CWithdrawItem: from the bank into the bag.</summary>
+    Private Sub OnWithdraw(s As Session, m As Message)
+        Dim c = InGameCharacter(s)
+        If c Is Nothing OrElse Not StateOf(s).InBank Then Return
+        Dim bank = BankOf(c)
+        Dim bankSlot = CInt(m("bankSlot"))
+        If bankSlot < 1 OrElse bankSlot > 64 OrElse bank(bankSlot).Num = 0 OrElse CLng(m("amount")) < 1 Then Return
+        Dim num = bank(bankSlot).Num
+        Dim amount = If(Stacks(num), CInt(Math.Min(CLng(m("amount")), bank(bankSlot).Value)), bank(bankSlot).Value)
+        Dim slot = PutInBag(c, num, amount)
+        If slot = 0 Then
+            Tell(s, "Your inventory is full.")
+            Return
+        End If
+        TakeFromSlot(bank, bankSlot, amount)
+        Store.SaveAccounts()
+        SendBankSlot(s, bank, bankSlot)
+        SendInvSlot(s, slot)
+    End Sub
+
+    Private Sub SendBankSlot(s As Session, bank As InvSlot(), bankSlot As Integer)
+        Send(s, 52, Sub(b)                            ' SBank: one slot
+                        b.WriteUShort(bankSlot)
+                        b.WriteUShort(0)
+                        WriteBankSlot(b, bank, bankSlot)
+                    End Sub)
+    End Sub
+
+    ''' <summary>CCloseBank: SClose for the bank window.</summary>
+    Private Sub OnCloseBank(s As Session)
+        StateOf(s).InBank = False
+        CloseWindow(s, UIEnum.BANK)
+    End Sub
+
+    Private Sub CloseWindow(s As Session, window As UIEnum, Optional textId As Integer = 0, Optional text As String = "")
+        Send(s, 55, Sub(b)                            ' SClose
+                        b.WriteUShort(window)
+                        b.WriteInteger(textId)
+                        b.WriteString(text)
+                    End Sub)
+    End Sub
+
+#End Region
+
+#Region "Invitations, trade and party"
+
+    Private Function PlayerAt(index As Integer) As Session
+        Return Sessions.FirstOrDefault(Function(o) o.InGame AndAlso o.Index = index AndAlso index > 0)
+    End Function
+
+    ''' <summary>SPlayerInvite (1 party, 2 buddy, 3 trade) to the target, kept for its reply.</summary>
+    Private Sub Invite(s As Session, target As Session, type As Integer)
+        If InGameCharacter(s) Is Nothing Then Return
+        If target Is Nothing OrElse target Is s Then
+            Tell(s, "That player is not in the game.")
+            Return
+        End If
+        StateOf(target).Invites(type) = s
+        Send(target, 67, Sub(b)
+                             b.WriteByte(type)
+                             b.WriteString(s.Character.Name)
+                         End Sub)
+    End Sub
+
+    Private Sub OnTradeRequest(s As Session, m As Message)
+        If StateOf(s).TradeWith IsNot Nothing Then Return
+        Invite(s, PlayerAt(CInt(m("target"))), 3)
+    End Sub
+
+    Private Sub OnPartyRequest(s As Session, m As Message)
+        Invite(s, PlayerAt(CInt(m("target"))), 1)
+    End Sub
+
+    ''' <summary>ReplyPlayerInvitation: an accepted trade opens the trade window on both sides, a party takes the player in.</summary>
+    Private Sub OnInvitationReply(s As Session, m As Message)
+        Dim type = CInt(m("type"))
+        Dim e = StateOf(s)
+        Dim from As Session = Nothing
+        If Not e.Invites.TryGetValue(type, from) Then Return
+        e.Invites.Remove(type)
+        If Not from.InGame OrElse from.Character Is Nothing Then Return
+        If Not CBool(m("accept")) Then
+            Tell(from, $"{s.Character.Name} said no.")
+            Return
+        End If
+        Select Case type
+            Case 3
+                For Each pair In {(s, from), (from, s)}
+                    Dim x = StateOf(pair.Item1)
+                    x.TradeWith = pair.Item2 : x.Offer.Clear() : x.TradeReady = False
+                    Send(pair.Item1, 124, Sub(b)      ' SOpenUI: the trade window, with that player
+                                              b.WriteUShort(UIEnum.TRADE)
+                                              b.WriteInteger(pair.Item2.Index)
+                                              b.WriteString("")
+                                          End Sub)
+                Next
+            Case 1
+                Dim party = If(StateOf(from).Party, New List(Of Session) From {from})
+                If party.Count >= 4 Then
+                    Tell(s, "That party is full.")
+                    Return
+                End If
+                If Not party.Contains(s) Then party.Add(s)
+                For Each member In party
+                    StateOf(member).Party = party
+                Next
+                SendParty(party)
+        End Select
+    End Sub
+
+    ''' <summary>CTradeItem: the offer is shown to both (STradeUpdate).</summary>
+    Private Sub OnTradeItem(s As Session, m As Message)
+        Dim c = InGameCharacter(s)
+        Dim e = StateOf(s)
+        If c Is Nothing OrElse e.TradeWith Is Nothing OrElse e.TradeReady OrElse CBool(m("skull")) Then Return
+        Dim slot = CInt(m("invSlot"))
+        If slot < 1 OrElse slot > 49 OrElse c.Inventory(slot).Num = 0 OrElse e.Offer.Count >= MaxTrade Then Return
+        Dim amount = CInt(Math.Max(1, Math.Min(CLng(m("amount")), Math.Max(c.Inventory(slot).Value, 1))))
+        e.Offer.RemoveAll(Function(o) o.Num = slot)
+        e.Offer.Add(New InvSlot With {.Num = slot, .Value = amount})
+        SendTrade(s)
+        SendTrade(e.TradeWith)
+    End Sub
+
+    ''' <summary>STradeUpdate: the own offer by bag slot, the other's by item (as the client reads them).</summary>
+    Private Sub SendTrade(s As Session)
+        Dim mine = StateOf(s).Offer
+        Dim other = StateOf(s).TradeWith
+        Dim theirs = StateOf(other).Offer
+        Dim theirBag = other.Character.Inventory
+        Send(s, 56, Sub(b)
+                        For i = 0 To MaxTrade - 1
+                            Dim o = If(i < mine.Count, mine(i), New InvSlot)
+                            b.WriteUShort(o.Num)
+                            b.WriteInteger(o.Value)
+                            b.WriteByte(o.Num)
+                            Dim t = If(i < theirs.Count, theirs(i), New InvSlot)
+                            b.WriteUShort(If(t.Num > 0, theirBag(t.Num).Num, 0))
+                            b.WriteInteger(t.Value)
+                            b.WriteByte(t.Num)
+                        Next
+                        For i = 0 To 1                ' skulls: none offered
+                            b.WriteLong(0)
+                            b.WriteLong(0)
+                        Next
+                    End Sub)
+    End Sub
+
+    ''' <summary>CAcceptTrade: STradeStatus to both; when both accepted, the offers change bags.</summary>
+    Private Sub OnAcceptTrade(s As Session)
+        Dim e = StateOf(s)
+        Dim other = e.TradeWith
+        If other Is Nothing Then Return
+        e.TradeReady = True
+        Send(s, 57, Sub(b)
+                        b.WriteString(s.Character.Name)
+                        b.WriteByte(2)                ' this player is ready
+                    End Sub)
+        Send(other, 57, Sub(b)
+                            b.WriteString(s.Character.Name)
+                            b.WriteByte(1)            ' the other side is ready
+                        End Sub)
+        If Not StateOf(other).TradeReady Then Return
+        Dim moved As New List(Of (Character, InvSlot))
+        For Each pair In {(s, other), (other, s)}
+            Dim bag = pair.Item1.Character.Inventory
+            For Each o In StateOf(pair.Item1).Offer
+                If bag(o.Num).Num = 0 Then Continue For
+                Dim num = bag(o.Num).Num
+                moved.Add((pair.Item2.Character, New InvSlot With {.Num = num, .Value = TakeFromSlot(bag, o.Num, o.Value)}))
+            Next
+        Next
+        For Each item In moved
+            PutInBag(item.Item1, item.Item2.Num, item.Item2.Value)
+        Next
+        Store.SaveAccounts()
+        Console.WriteLine("  trade done: {0} <-> {1}, {2} item(s) moved", s.Character.Name, other.Character.Name, moved.Count)
+        For Each x In {s, other}
+            EndTrade(x)
+            For slot = 1 To 49
+                SendInvSlot(x, slot)
+            Next
+        Next
+    End Sub
+
+    ''' <summary>CDeclineTrade: the trade window closes on both sides.</summary>
+    Private Sub OnDeclineTrade(s As Session)
+        Dim other = StateOf(s).TradeWith
+        EndTrade(s)
+        If other IsNot Nothing Then
+            EndTrade(other)
+            Tell(other, $"{s.Character.Name} declined the trade.")
+        End If
+    End Sub
+
+    Private Sub EndTrade(s As Session)
+        Dim e = StateOf(s)
+        If e.TradeWith Is Nothing Then Return
+        e.TradeWith = Nothing
+        e.Offer.Clear()
+        e.TradeReady = False
+        CloseWindow(s, UIEnum.TRADE)
+    End Sub
+
+    ''' <summary>SPartyUpdate to each member: leader, members with vitals and looks.</summary>
+    Private Sub SendParty(party As List(Of Session))
+        For Each member In party
+            Send(member, 68, Sub(b)
+                                 b.WriteBoolean(True)
+                                 b.WriteUShort(party(0).Index)
+                                 b.WriteByte(0)      ' type
+                                 b.WriteUShort(party.Max(Function(x) x.Character.Level))
+                                 b.WriteByte(party.Count)
+                                 For Each x In party
+                                     Dim c = x.Character
+                                     b.WriteUShort(x.Index)
+                                     For i = 0 To 2
+                                         b.WriteLong(At(c.MaxVitals, i))
+                                         b.WriteLong(At(c.Vitals, i))
+                                     Next
+                                     b.WriteString(c.Name)
+                                     b.WriteUShort(c.Map)
+                                     b.WriteByte(c.ClassNum)
+                                     b.WriteUShort(c.Level)
+                                     b.WriteUShort(c.Sprite)
+                                     b.WriteUShort(c.Hair)
+                                     b.WriteString(c.HairTint)
+                                     b.WriteUShort(0) ' helmet, mask
+                                     b.WriteUShort(0)
+                                 Next
+                                 b.WriteBoolean(False) ' items not shared
+                             End Sub)
+        Next
+    End Sub
+
+    ''' <summary>Leaving the party: SPartyUpdate False to the one who left, the new list to the rest.</summary>
+    Private Sub LeaveParty(s As Session)
+        Dim party = StateOf(s).Party
+        If party Is Nothing Then Return
+        party.Remove(s)
+        StateOf(s).Party = Nothing
+        Send(s, 68, Sub(b) b.WriteBoolean(False))
+        If party.Count = 1 Then
+            StateOf(party(0)).Party = Nothing
+            Send(party(0), 68, Sub(b) b.WriteBoolean(False))
+        ElseIf party.Count > 1 Then
+            SendParty(party)
+        End If
+    End Sub
+
+    ''' <summary>A trade or party ends when the player leaves the game.</summary>
+    Private Sub EconomyLeave(s As Session)
+        If Not Economy.ContainsKey(s) Then Return
+        OnDeclineTrade(s)
+        LeaveParty(s)
+        Economy.Remove(s)
+    End Sub
+
+#End Region
+
+End Class

@@ -1,0 +1,198 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports Xunit
+Imports ORPGClient
+
+''' <summary>
+''' The inventory, character window and spell jobs through the client's own code: the server's
+''' messages go through its dispatch (HandleData), the windows get the mouse at their slots, and
+''' what the client sends is read back at this end of its connection.
+''' </summary>
+Public Class CharacterTests
+    Private Const Potion As UShort = 1
+    Private Const Sword As UShort = 3
+    Private Shared peer As TcpClient
+
+    Public Sub New()
+        Dim layout As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "data", "interface")
+        InitRedim()
+        InitMessages()
+        GUIWindow = LoadJSON(Of GUIWindowRec())(Path.Combine(layout, "gui.cfg"))
+        Buttons = LoadJSON(Of ButtonRec())(Path.Combine(layout, "button.cfg"))
+        MyIndex = 1
+        ClearPlayer(MyIndex)                                     ' as the player's data (SPlayerData) leaves it
+        CurrencyMenu = 0
+        If peer IsNot Nothing Then Return
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Connection.IP = "127.0.0.1"
+        Connection.Port = CType(listener.LocalEndpoint, IPEndPoint).Port
+        Connect()
+        peer = listener.AcceptTcpClient()
+        listener.Stop()
+        peer.ReceiveTimeout = 5000
+        Assert.Equal(CLng(ClientPackets.CClientRevision), NextSent().ReadLong())
+    End Sub
+
+    ''' <summary>
+    ''' The item records (written by the client's own ItemData, as the item editor saves them) and
+    ''' the bag arrive in SItemData and SPlayerDataType; the bag then holds them.
+    ''' </summary>
+    <Fact>
+    Public Sub ItemRecordsAndBagFromTheServerFillTheInventory()
+        GiveBag()
+
+        Assert.Equal("Red Potion", Item(Potion).Name)
+        Assert.Equal(30, Item(Potion).VitalMode(0))
+        Assert.Equal(Potion, PlayerInv(1).id)
+        Assert.Equal(5US, PlayerInv(1).value)
+        Assert.Equal(Sword, PlayerInv(2).id)
+    End Sub
+
+    ''' <summary>Dragging bag slot 1 onto slot 9 sends the swap of the inventory (5); a drop on its own slot sends nothing.</summary>
+    <Fact>
+    Public Sub DraggingOneBagSlotOntoAnotherSendsTheSwap()
+        GiveBag()
+        GUIWindow(UIEnum.INVENTORY).Visible = True
+
+        MouseAt(InvSlot(1)) : Input_Inventory(MOUSE.Left, InputTypes.MouseDown)
+        Input_Inventory(MOUSE.Left, InputTypes.MouseUp)          ' back on its own slot
+        MouseAt(InvSlot(1)) : Input_Inventory(MOUSE.Left, InputTypes.MouseDown)
+        MouseAt(InvSlot(9)) : Input_Inventory(MOUSE.Left, InputTypes.MouseUp)
+
+        Dim sent = NextSent()
+        Assert.Equal(CLng(ClientPackets.SwapSlots), sent.ReadLong())
+        Assert.Equal(1, CInt(sent.ReadUShort()))
+        Assert.Equal(9, CInt(sent.ReadUShort()))
+        Assert.Equal(CByte(UIEnum.INVENTORY), sent.ReadByte())
+    End Sub
+
+    ''' <summary>
+    ''' A stat button of the character window opens the amount dialog; an empty amount (0) sends
+    ''' nothing, and 2 of the 3 points sends the training of that stat.
+    ''' </summary>
+    <Fact>
+    Public Sub StatPointsGoThroughTheAmountDialog()
+        Receive(ServerPackets.SPlayerStats, CUShort(MyIndex), 2US, 5US, 8US, 4US, 8US, 3US, 3US)
+        GUIWindow(UIEnum.CHARACTER).Visible = True
+        GraphicFiles(13).Max = 1                                 ' the button sprite start-up finds
+        Dim button = GUIWindow(UIEnum.CHARACTER).button(2)                  ' button 50: the second stat
+        MouseAt(New Vector2(GUIWindow(UIEnum.CHARACTER).X + Buttons(button).X + 5, GUIWindow(UIEnum.CHARACTER).Y + Buttons(button).Y + 5))
+        Input_Character(MOUSE.Left, InputTypes.MouseDown)
+        Input_Character(MOUSE.Left, InputTypes.MouseUp)
+        Assert.Equal(9, CInt(CurrencyMenu))
+
+        textCurrency = ""
+        AcceptCurrency()                                         ' 0: refused here
+        CurrencyMenu = 9
+        textCurrency = "2"
+        AcceptCurrency()
+
+        Dim sent = NextSent()
+        Assert.Equal(CLng(ClientPackets.CTrainStat), sent.ReadLong())
+        Assert.Equal(CByte(GetStatType(1)), sent.ReadByte())
+        Assert.True(sent.ReadBoolean())
+        Assert.Equal(2, sent.ReadInteger())
+    End Sub
+
+    ''' <summary>The worn sword (SPlayerWornEq) is taken off by a double click on its slot.</summary>
+    <Fact>
+    Public Sub DoubleClickOnAWornItemSendsTheUnequip()
+        GiveBag()
+        Dim worn As New ByteBuffer
+        For i = 1 To 16
+            worn.WriteUShort(If(i = Equipment.Weapon, Sword, 0US))
+            worn.WriteUShort(If(i = Equipment.Weapon, 1US, 0US))
+            worn.WriteByte(0)
+            If i < 13 Then worn.WriteUShort(0)
+        Next
+        Receive(ServerPackets.SPlayerWornEq, worn.ToArray())
+        Dim w = GUIWindow(UIEnum.CHARACTER)
+        MouseAt(New Vector2(w.X + 122 + 36 + 5, w.Y + 95 + 36 + 5))   ' slot 6, the weapon
+
+        Character_DoubleClick()
+
+        Dim sent = NextSent()
+        Assert.Equal(CLng(ClientPackets.CUnequip), sent.ReadLong())
+        Assert.False(sent.ReadBoolean())
+        Assert.Equal(CByte(Equipment.Weapon), sent.ReadByte())
+    End Sub
+
+    ''' <summary>The server's cooldown for a cast (SCooldown) holds the spell slot.</summary>
+    <Fact>
+    Public Sub CooldownFromTheServerHoldsTheSpellSlot()
+        Receive(ServerPackets.SCooldown, CByte(1), 1US, 3000US, False)
+
+        Assert.Equal(3000, CInt(SpellCD(1).SpellTime))
+        Assert.True(SpellCD(1).CDTimer > 0)
+    End Sub
+
+    ''' <summary>Potion (stackable, 30 HP) and sword records, then bag slot 1: 5 potions, slot 2: the sword.</summary>
+    Private Shared Sub GiveBag()
+        ClearItem(Potion) : ClearItem(Sword)
+        Item(Potion).Name = "Red Potion" : Item(Potion).Type = ItemType.Potion : Item(Potion).Stackable = True : Item(Potion).VitalMode(0) = 30
+        Item(Sword).Name = "Wooden Sword" : Item(Sword).Type = ItemType.Weapon
+        Dim records As New ByteBuffer
+        records.WriteUShort(2)
+        For Each id In {Potion, Sword}
+            records.WriteUShort(id)
+            ItemData(records, id, True)
+        Next
+        records.WriteUShort(0)                                   ' random items
+        For i = 1 To 28 : records.WriteUShort(0) : records.WriteUShort(0) : Next
+        ClearItem(Potion) : ClearItem(Sword)
+        Receive(ServerPackets.SItemData, Compress(records.ToArray()))
+
+        Dim bag As New ByteBuffer
+        bag.WriteUShort(CUShort(MyIndex)) : bag.WriteByte(PACKAGE_TYPE.YourSaveGD) : bag.WriteUShort(0)
+        For i = 1 To 49
+            Dim id = If(i = 1, Potion, If(i = 2, Sword, 0US))
+            bag.WriteUShort(id)
+            If id > 0 Then bag.WriteUShort(If(i = 1, 5US, 1US)) : bag.WriteByte(0)
+        Next
+        bag.WriteLong(0) : bag.WriteLong(0)
+        Receive(ServerPackets.SPlayerDataType, bag.ToArray())
+    End Sub
+
+    Private Shared Function InvSlot(n As Integer) As Vector2
+        With GUIWindow(UIEnum.INVENTORY)
+            Return New Vector2(.X + 13 + 36 * ((n - 1) Mod 7) + 5, .Y + 39 + 36 * ((n - 1) \ 7) + 5)
+        End With
+    End Function
+
+    Private Shared Sub MouseAt(p As Vector2)
+        GlobalX = p.x
+        GlobalY = p.y
+    End Sub
+
+    Private Shared Sub Receive(number As ServerPackets, ParamArray fields As Object())
+        Using body As New ByteBuffer, frame As New ByteBuffer
+            body.WriteLong(number)
+            For Each field In fields
+                Select Case True
+                    Case TypeOf field Is UShort : body.WriteUShort(CUShort(field))
+                    Case TypeOf field Is Byte : body.WriteByte(CByte(field))
+                    Case TypeOf field Is Boolean : body.WriteBoolean(CBool(field))
+                    Case Else : body.WriteBytes(CType(field, Byte()))
+                End Select
+            Next
+            frame.WriteLong(body.Length)
+            frame.WriteBytes(body.ToArray())
+            HandleData(frame.ToArray())
+        End Using
+    End Sub
+
+    ''' <summary>The next message the client sent.</summary>
+    Private Shared Function NextSent() As ByteBuffer
+        Dim stream = peer.GetStream()
+        Dim head(7) As Byte, got As Integer
+        While got < 8 : got += stream.Read(head, got, 8 - got) : End While
+        Dim body(CInt(BitConverter.ToInt64(head, 0)) - 1) As Byte
+        got = 0
+        While got < body.Length : got += stream.Read(body, got, body.Length - got) : End While
+        Dim fields As New ByteBuffer
+        fields.WriteBytes(body)
+        Return fields
+    End Function
+End Class

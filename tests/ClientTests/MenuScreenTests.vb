@@ -1,0 +1,253 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports Xunit
+Imports ORPGClient
+
+''' <summary>
+''' The client reads and writes its data files under its start-up folder, which under the test host
+''' is the host's own folder. The shipped data set (with the language files the client build makes)
+''' is copied there, and the folder is removed again if it was made here. The client keeps its state
+''' in modules, so these tests run on their own.
+''' </summary>
+<CollectionDefinition("Menu screens", DisableParallelization:=True)>
+Public Class MenuScreensCollection
+    Implements ICollectionFixture(Of MenuScreenFolders)
+End Class
+
+Public Class MenuScreenFolders
+    Implements IDisposable
+
+    Private ReadOnly made As String
+
+    Public Sub New()
+        Dim shipped As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files")
+        Dim target As String = Path.Combine(GetAppPath(), "data files")
+        If Not Directory.Exists(target) Then made = target
+        For Each shippedFile In Directory.GetFiles(shipped, "*", SearchOption.AllDirectories)
+            Dim copy As String = target & shippedFile.Substring(shipped.Length)
+            Directory.CreateDirectory(Path.GetDirectoryName(copy))
+            File.Copy(shippedFile, copy, True)
+        Next
+        InitRedim()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If made IsNot Nothing Then Directory.Delete(made, True)
+    End Sub
+End Class
+
+''' <summary>
+''' The menu screens, each job through the client's own input handlers, from a first start (no
+''' config.json). Answers from the server come in through the client's socket or its dispatcher.
+''' </summary>
+<Collection("Menu screens")>
+Public Class MenuScreenTests
+    Implements IDisposable
+
+    Private ReadOnly configFile As String = Path.Combine(GetAppPath(), "data files", "config.json")
+    Private listener As TcpListener
+    Private serverSide As TcpClient
+    Private server As NetworkStream
+
+    Public Sub New()
+        File.Delete(configFile)
+        File_LoadUI()
+        File_LoadButton()
+        Load_GameOptions()
+        Load_FileLanguage()
+        InitMessages()
+        GameNotify.Text = ""
+    End Sub
+
+    <Fact>
+    Public Sub SaveUsernameIsWrittenAtLoginAndFilledInAtTheNextStart()
+        idDialogue = "tester"
+        Click(AddressOf modUI_Login.Input_MenuLogin, BUTTON_LOGIN_SAVEUSER)
+        HandleData(Frame(2, Sub(b)
+                                b.WriteUShort(1)    ' my index
+                                b.WriteByte(0)      ' class
+                            End Sub))
+
+        idDialogue = ""
+        Load_GameOptions()
+        Assert.Equal("tester", idDialogue)
+    End Sub
+
+    <Fact>
+    Public Sub RegisterRefusesAShortNameWithTheClientsMessage()
+        Captcha = CreateCaptcha()
+        RegisterStr = {Nothing, "ab", "me@mail.example", "secret123", "secret123", Captcha.ToUpper()}
+        TermsOfServiceBool = True
+
+        Click(AddressOf modUI_Register.Input_MenuRegister, 89)
+
+        Assert.Equal("The account needs at least 4 characters.", GameNotify.Text)
+    End Sub
+
+    <Fact>
+    Public Sub ResetPasswordSendsTheEmailAndShowsTheAnswer()
+        ConnectClient()
+        MenuGUIs = RenderState.ResetPassword
+        ResetPassStr(1) = "me@mail.example"
+
+        Click(AddressOf modUI_ResetPassword.Input_MenuResetPassword, 364)
+
+        Dim sent = ReadFrame()
+        Assert.Equal(118L, sent.ReadLong())
+        Assert.Equal(CByte(MyLanguage.EN), sent.ReadByte())
+        sent.ReadString()                                   ' client version
+        sent.ReadUShort()                                   ' game version
+        sent.ReadByte()
+        Assert.Equal("me@mail.example", sent.ReadString())
+        Assert.True(GameNotify.Waiting)
+
+        Answer(55, Sub(b)
+                       b.WriteUShort(UIEnum.RESETPASSWORD)
+                       b.WriteInteger(0)
+                       b.WriteString("A new password was sent.")
+                   End Sub)
+        WaitFor(Function() GameNotify.Text = "A new password was sent.")
+        Assert.Equal(CByte(RenderState.Account), MenuGUIs)
+        Assert.False(GameNotify.Waiting)
+    End Sub
+
+    <Fact>
+    Public Sub CreateCharacterSendsTheChoicesFromTheClassList()
+        ConnectClient()
+        Max_Classes = 0
+        Answer(3, Sub(b)
+                      b.WriteByte(1)                        ' one class
+                      b.WriteString("Knight")
+                      For i = 1 To 6 : b.WriteByte(5) : Next
+                      For i = 1 To 3 : b.WriteLong(100) : Next
+                      WriteSprites(b, 2)
+                      WriteSprites(b, 3)
+                      b.WriteByte(2)                        ' hair tints
+                      For i = 1 To 2
+                          b.WriteString("Tint" & i)
+                          b.WriteString("10;20;30;255;")
+                          b.WriteBoolean(False)
+                      Next
+                  End Sub)
+        WaitFor(Function() Max_Classes = 1)
+        MenuGUIs = RenderState.NewChar
+        WaitChar = False
+        charDialogue = "Mira"
+
+        For Each pressed In {BUTTON_NEWCHARCLASSSELECT, BUTTON_NEWCHARSEXFEMALE, BUTTON_NEWCHARPIC,
+                            BUTTON_NEWCHARHAIR, BUTTON_NEWCHARHAIR, BUTTON_NEWCHARHAIRTINT + 1, BUTTON_NEWCHARCONFIRM}
+            Click(AddressOf modUI_CreateCharacter.Input_MenuCreateCharacter, pressed)
+        Next
+
+        Dim sent = ReadFrame()
+        Assert.Equal(3L, sent.ReadLong())
+        Assert.Equal("Mira", sent.ReadString())
+        Assert.Equal(CByte(1), sent.ReadByte())             ' female
+        Assert.Equal(CByte(1), sent.ReadByte())             ' class
+        Assert.Equal(CUShort(2), sent.ReadUShort())         ' sprite
+        Assert.Equal(CUShort(3), sent.ReadUShort())         ' the class's last hair
+        Assert.Equal(CUShort(2), sent.ReadUShort())         ' hair tint
+        Assert.Equal("EN", sent.ReadString())
+    End Sub
+
+    <Fact>
+    Public Sub SettingsAreWrittenToConfigAndReadBackAtTheNextStart()
+        Click(AddressOf modUI_Login.Input_MenuLogin, BUTTON_LOGIN_OPTIONS)
+        Assert.Equal(CByte(RenderState.Settings), MenuGUIs)
+        For Each pressed In {149, 152, 201, 203, 160}          ' Español, smaller, game cursor, JPG, save
+            Click(AddressOf modUI_Settings.Input_MenuSettings, pressed)
+        Next
+
+        Options = Nothing
+        Load_GameOptions()
+        Assert.Equal("ES", Options.Lang)
+        Assert.Equal(CByte(5), Options.Resolution)
+        Assert.False(Options.WindowsCursor)
+        Assert.Equal(".JPG", Options.ScreenShotFormat)
+    End Sub
+
+    ' Only the server side is closed: the client's pending read then ends with no bytes, as on a
+    ' server shutdown, instead of the read error that makes it test the internet connection.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        serverSide?.Close()
+        listener?.Stop()
+        PlayerSocket = Nothing
+        File.Delete(configFile)
+    End Sub
+
+    ' A press and a release of the left button on a menu button, as Input_Menu passes them.
+    Private Sub Click(handler As Action(Of Integer, Byte, Byte), buttonNum As Integer)
+        handler(buttonNum, MOUSE.Left, ButtonInputState.Down)
+        handler(buttonNum, MOUSE.Left, ButtonInputState.Up)
+    End Sub
+
+    ' The client connects to a listener here, as it connects to the game server, and sends its
+    ' revision first.
+    Private Sub ConnectClient()
+        listener = New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Connection.IP = "127.0.0.1"
+        Connection.Port = CType(listener.LocalEndpoint, IPEndPoint).Port
+        PlayerSocket = Nothing                              ' a connection left by other tests stays theirs
+        Connect()
+        Dim accepting = listener.AcceptTcpClientAsync()
+        Assert.True(accepting.Wait(5000))
+        serverSide = accepting.Result
+        serverSide.ReceiveTimeout = 5000
+        server = serverSide.GetStream()
+        Assert.Equal(20L, ReadFrame().ReadLong())
+    End Sub
+
+    Private Function ReadFrame() As ByteBuffer
+        Dim length = BitConverter.ToInt64(ReadBytes(8), 0)
+        Dim body As New ByteBuffer
+        body.WriteBytes(ReadBytes(CInt(length)))
+        Return body
+    End Function
+
+    Private Function ReadBytes(count As Integer) As Byte()
+        Dim bytes(count - 1) As Byte
+        Dim done = 0
+        While done < count
+            Dim n = server.Read(bytes, done, count - done)
+            If n = 0 Then Throw New EndOfStreamException()
+            done += n
+        End While
+        Return bytes
+    End Function
+
+    Private Shared Function Frame(number As Long, fields As Action(Of ByteBuffer)) As Byte()
+        Dim body As New ByteBuffer
+        body.WriteLong(number)
+        fields(body)
+        Dim framed As New ByteBuffer
+        framed.WriteLong(body.ToArray().Length)
+        framed.WriteBytes(body.ToArray())
+        Return framed.ToArray()
+    End Function
+
+    Private Sub Answer(number As Long, fields As Action(Of ByteBuffer))
+        Dim bytes = Frame(number, fields)
+        server.Write(bytes, 0, bytes.Length)
+    End Sub
+
+    Private Shared Sub WriteSprites(b As ByteBuffer, count As Byte)
+        b.WriteByte(count)
+        For i = 1 To count
+            b.WriteString("Look" & i)
+            For Each look In {i, i + 10, i, i + 10}       ' male, female, male face, female face
+                b.WriteInteger(look)
+            Next
+            b.WriteBoolean(False)
+        Next
+    End Sub
+
+    Private Shared Sub WaitFor(condition As Func(Of Boolean))
+        Dim deadline = Date.Now.AddSeconds(5)
+        While Not condition() AndAlso Date.Now < deadline
+            Threading.Thread.Sleep(20)
+        End While
+        Assert.True(condition())
+    End Sub
+End Class
