@@ -27,6 +27,7 @@ Public Class EconomyTests
         listener.Start()
         Connection.IP = "127.0.0.1"
         Connection.Port = CType(listener.LocalEndpoint, IPEndPoint).Port
+        PlayerSocket = Nothing                              ' a connection left by other tests stays theirs
         Connect()
         peer = listener.AcceptTcpClient()
         listener.Stop()
