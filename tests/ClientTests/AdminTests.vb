@@ -96,16 +96,4 @@ Public Class AdminTests
             Assert.Equal(1, CInt(b.ReadByte()))       ' blocked
         End Using
     End Sub
-
-    Private Shared Sub Receive(number As ServerPackets, ParamArray fields As Object())
-        Using body As New ByteBuffer, frame As New ByteBuffer
-            body.WriteLong(number)
-            For Each field In fields
-                If TypeOf field Is UShort Then body.WriteUShort(CUShort(field)) Else body.WriteBytes(CType(field, Byte()))
-            Next
-            frame.WriteLong(body.Length)
-            frame.WriteBytes(body.ToArray())
-            HandleData(frame.ToArray())
-        End Using
-    End Sub
 End Class

@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports Xunit
 Imports ORPGClient
 
@@ -10,11 +8,14 @@ Imports ORPGClient
 ''' what the client sends is read back at this end of its connection.
 ''' </summary>
 Public Class CharacterTests
+    Implements IClassFixture(Of ServerEnd)
+
+    Private ReadOnly server As ServerEnd
     Private Const Potion As UShort = 1
     Private Const Sword As UShort = 3
-    Private Shared peer As TcpClient
 
-    Public Sub New()
+    Public Sub New(server As ServerEnd)
+        Me.server = server
         Dim layout As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "data", "interface")
         InitRedim()
         InitMessages()
@@ -23,17 +24,6 @@ Public Class CharacterTests
         MyIndex = 1
         ClearPlayer(MyIndex)                                     ' as the player's data (SPlayerData) leaves it
         CurrencyMenu = 0
-        If peer IsNot Nothing Then Return
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Connection.IP = "127.0.0.1"
-        Connection.Port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        PlayerSocket = Nothing                              ' a connection left by other tests stays theirs
-        Connect()
-        peer = listener.AcceptTcpClient()
-        listener.Stop()
-        peer.ReceiveTimeout = 5000
-        Assert.Equal(CLng(ClientPackets.CClientRevision), NextSent().ReadLong())
     End Sub
 
     ''' <summary>
@@ -62,7 +52,7 @@ Public Class CharacterTests
         MouseAt(InvSlot(1)) : Input_Inventory(MOUSE.Left, InputTypes.MouseDown)
         MouseAt(InvSlot(9)) : Input_Inventory(MOUSE.Left, InputTypes.MouseUp)
 
-        Dim sent = NextSent()
+        Dim sent = server.NextSent()
         Assert.Equal(CLng(ClientPackets.SwapSlots), sent.ReadLong())
         Assert.Equal(1, CInt(sent.ReadUShort()))
         Assert.Equal(9, CInt(sent.ReadUShort()))
@@ -90,7 +80,7 @@ Public Class CharacterTests
         textCurrency = "2"
         AcceptCurrency()
 
-        Dim sent = NextSent()
+        Dim sent = server.NextSent()
         Assert.Equal(CLng(ClientPackets.CTrainStat), sent.ReadLong())
         Assert.Equal(CByte(GetStatType(1)), sent.ReadByte())
         Assert.True(sent.ReadBoolean())
@@ -114,7 +104,7 @@ Public Class CharacterTests
 
         Character_DoubleClick()
 
-        Dim sent = NextSent()
+        Dim sent = server.NextSent()
         Assert.Equal(CLng(ClientPackets.CUnequip), sent.ReadLong())
         Assert.False(sent.ReadBoolean())
         Assert.Equal(CByte(Equipment.Weapon), sent.ReadByte())
@@ -167,33 +157,4 @@ Public Class CharacterTests
         GlobalY = p.y
     End Sub
 
-    Private Shared Sub Receive(number As ServerPackets, ParamArray fields As Object())
-        Using body As New ByteBuffer, frame As New ByteBuffer
-            body.WriteLong(number)
-            For Each field In fields
-                Select Case True
-                    Case TypeOf field Is UShort : body.WriteUShort(CUShort(field))
-                    Case TypeOf field Is Byte : body.WriteByte(CByte(field))
-                    Case TypeOf field Is Boolean : body.WriteBoolean(CBool(field))
-                    Case Else : body.WriteBytes(CType(field, Byte()))
-                End Select
-            Next
-            frame.WriteLong(body.Length)
-            frame.WriteBytes(body.ToArray())
-            HandleData(frame.ToArray())
-        End Using
-    End Sub
-
-    ''' <summary>The next message the client sent.</summary>
-    Private Shared Function NextSent() As ByteBuffer
-        Dim stream = peer.GetStream()
-        Dim head(7) As Byte, got As Integer
-        While got < 8 : got += stream.Read(head, got, 8 - got) : End While
-        Dim body(CInt(BitConverter.ToInt64(head, 0)) - 1) As Byte
-        got = 0
-        While got < body.Length : got += stream.Read(body, got, body.Length - got) : End While
-        Dim fields As New ByteBuffer
-        fields.WriteBytes(body)
-        Return fields
-    End Function
 End Class

@@ -1,59 +1,6 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports Xunit
 Imports ORPGClient
-
-' The client keeps its game state in modules, so its tests run one at a time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
-''' <summary>
-''' The server's end of the client's one connection, while these tests run: a socket on this machine
-''' that reads what the client sends. Other test classes connect the client to their own end, so it
-''' is taken over here, and let go at the end, for the next class to connect anew. The end stays open:
-''' a dropped connection sends the client down its disconnect path (log out, internet check).
-''' </summary>
-Public Class ServerEnd
-    Implements IDisposable
-
-    Private Shared ReadOnly Ends As New List(Of TcpClient)
-    Public ReadOnly Peer As TcpClient
-
-    Public Sub New()
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Connection.IP = "127.0.0.1"
-        Connection.Port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        PlayerSocket = Nothing
-        Connect()
-        Dim accepting = listener.AcceptTcpClientAsync()
-        Assert.True(accepting.Wait(5000))
-        Peer = accepting.Result
-        Ends.Add(Peer)
-        listener.Stop()
-        Peer.ReceiveTimeout = 5000
-        Expect(ClientPackets.CClientRevision)
-    End Sub
-
-    ''' <summary>Reads what the client sent up to the given message, and returns its fields.</summary>
-    Public Function Expect(number As ClientPackets) As ByteBuffer
-        Dim stream = Peer.GetStream()
-        Do
-            Dim head(7) As Byte, got As Integer = 0
-            While got < 8 : got += stream.Read(head, got, 8 - got) : End While
-            Dim body(CInt(BitConverter.ToInt64(head, 0)) - 1) As Byte
-            got = 0
-            While got < body.Length : got += stream.Read(body, got, body.Length - got) : End While
-            Dim fields As New ByteBuffer
-            fields.WriteBytes(body)
-            If fields.ReadLong() = number Then Return fields
-        Loop
-    End Function
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        PlayerSocket = Nothing
-    End Sub
-End Class
 
 ''' <summary>
 ''' What follows the login, through the client's own code: the messages a game server sends go
@@ -71,29 +18,6 @@ Public Class InGameTests
         InitMessages()
         GUIWindow = LoadJSON(Of GUIWindowRec())(Path.Combine(layout, "gui.cfg"))
         Buttons = LoadJSON(Of ButtonRec())(Path.Combine(layout, "button.cfg"))
-    End Sub
-
-    ''' <summary>
-    ''' Hands one server message to the client's dispatch: its number, then each field written as
-    ''' its type (UShort, Byte, Boolean, Integer, String or raw bytes).
-    ''' </summary>
-    Private Shared Sub Receive(number As ServerPackets, ParamArray fields As Object())
-        Using body As New ByteBuffer, frame As New ByteBuffer
-            body.WriteLong(number)
-            For Each field In fields
-                Select Case True
-                    Case TypeOf field Is UShort : body.WriteUShort(CUShort(field))
-                    Case TypeOf field Is Byte : body.WriteByte(CByte(field))
-                    Case TypeOf field Is Boolean : body.WriteBoolean(CBool(field))
-                    Case TypeOf field Is Integer : body.WriteInteger(CInt(field))
-                    Case TypeOf field Is String : body.WriteString(CStr(field))
-                    Case Else : body.WriteBytes(CType(field, Byte()))
-                End Select
-            Next
-            frame.WriteLong(body.Length)
-            frame.WriteBytes(body.ToArray())
-            HandleData(frame.ToArray())
-        End Using
     End Sub
 
     ''' <summary>A 20 x 15 map with one blocked tile at (10, 7).</summary>

@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports Xunit
 Imports ORPGClient
 
@@ -10,10 +8,12 @@ Imports ORPGClient
 ''' at this end of its connection.
 ''' </summary>
 Public Class WorldTests
-    Private Shared peer As TcpClient
-    Private Shared port As Integer
+    Implements IClassFixture(Of ServerEnd)
 
-    Public Sub New()
+    Private ReadOnly server As ServerEnd
+
+    Public Sub New(server As ServerEnd)
+        Me.server = server
         InitRedim()
         InitMessages()
         MyIndex = 1
@@ -34,25 +34,7 @@ Public Class WorldTests
         Player(1).timer.walking = 0
         SetPlayerX(1, 5)
         SetPlayerY(1, 5)
-        ' Another test class may have connected the client elsewhere since.
-        If peer IsNot Nothing AndAlso Connection.Port = port Then
-            Threading.Thread.Sleep(100)       ' what an earlier test left unread
-            While peer.Available > 0
-                peer.GetStream().Read(New Byte(peer.Available - 1) {}, 0, peer.Available)
-            End While
-            Return
-        End If
-        Dim listener As New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Connection.IP = "127.0.0.1"
-        port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        Connection.Port = port
-        PlayerSocket = Nothing                              ' a connection left by other tests stays theirs
-        Connect()
-        peer = listener.AcceptTcpClient()
-        listener.Stop()
-        peer.ReceiveTimeout = 5000
-        Expect(ClientPackets.CClientRevision)
+        server.Skip()
     End Sub
 
     <Fact>
@@ -81,7 +63,7 @@ Public Class WorldTests
         DirRight = True
         Assert.False(CanMove())
         DirRight = False
-        Dim move = Expect(ClientPackets.CPlayerMove)
+        Dim move = server.Expect(ClientPackets.CPlayerMove)
         Assert.Equal(DIR_RIGHT, CInt(move.ReadByte()))
         Assert.True(move.ReadBoolean())
         Assert.True(WaitForMap)
@@ -93,14 +75,14 @@ Public Class WorldTests
         Player(1).SetDir(DIR_UP)
         HandleKeyDown(PlayerHotkeys(HotbarKeys.Rotate).KeyCode)
         PlayerHotkeys(HotbarKeys.Rotate).Pressed = False
-        Assert.Equal(CByte(DIR_RIGHT), Expect(ClientPackets.CPlayerDir).ReadByte())
+        Assert.Equal(CByte(DIR_RIGHT), server.Expect(ClientPackets.CPlayerDir).ReadByte())
     End Sub
 
     <Fact>
     Public Sub ServerCommandIsSentAndItsAnswerIsShown()
         UnicodeText = "/random"
         HandlePressEnter()
-        Dim command = Expect(ClientPackets.PlayerCommand)
+        Dim command = server.Expect(ClientPackets.PlayerCommand)
         Assert.Equal("/random", command.ReadString())
 
         Receive(ServerPackets.SGlobalMsg, CByte(0), CShort(-1), "Strider rolls 7 (1-100).", "255;255;255;255;")
@@ -118,14 +100,14 @@ Public Class WorldTests
         UnicodeText = "/nosuchcommand"
         HandlePressEnter()
         SendPing()
-        Expect(ClientPackets.CCheckPing, ClientPackets.PlayerCommand)
+        server.Expect(ClientPackets.CCheckPing, ClientPackets.PlayerCommand)
     End Sub
 
     <Fact>
     Public Sub WhisperSendsTheNameAndTheText()
         UnicodeText = "!Bob hi there"
         HandlePressEnter()
-        Dim whisper = Expect(ClientPackets.CWhisper)
+        Dim whisper = server.Expect(ClientPackets.CWhisper)
         Assert.Equal("Bob", whisper.ReadString())
         Assert.Equal(ChatMod.Whisper, CType(MoveChat, ChatMod))
     End Sub
@@ -140,7 +122,7 @@ Public Class WorldTests
         MapItem(1).pos = New Vector2(5, 5)
         PlayerHotkeys(HotbarKeys.ControlGet).Pressed = False
         HandleKeyDown(PlayerHotkeys(HotbarKeys.ControlGet).KeyCode)
-        Expect(ClientPackets.CMapGetItem)
+        server.Expect(ClientPackets.CMapGetItem)
 
         PlayerHotkeys(HotbarKeys.ControlGet).Pressed = False
 
@@ -154,7 +136,7 @@ Public Class WorldTests
         Assert.Equal(2, CInt(Choice.Max))
         ChoiceKeySelect = 1
         modUI_Joystick.KeyAction(HotbarKeys.ControlGet)
-        Dim answer = Expect(ClientPackets.CSendChoice)
+        Dim answer = server.Expect(ClientPackets.CSendChoice)
         answer.ReadBoolean()
         Assert.Equal(1, CInt(answer.ReadByte()))
         Assert.Equal(CByte(ChoiceEnum.DIALOG_YESNO_MSG), answer.ReadByte())
@@ -173,44 +155,10 @@ Public Class WorldTests
         MapNpc(1).Pos = New Vector2(6, 5)
         Player(1).SetDir(DIR_RIGHT)
         CheckAttack()
-        Expect(ClientPackets.CAttack)
+        server.Expect(ClientPackets.CAttack)
 
         Receive(ServerPackets.SNpcDead, CByte(1), 42US, 0US, CByte(6), CByte(5), 0US, "Strider")
         Assert.Equal(0, CInt(MapNpc(1).Num))
     End Sub
 
-    Private Shared Sub Receive(number As ServerPackets, ParamArray fields As Object())
-        Using body As New ByteBuffer, frame As New ByteBuffer
-            body.WriteLong(number)
-            For Each field In fields
-                Select Case True
-                    Case TypeOf field Is UShort : body.WriteUShort(CUShort(field))
-                    Case TypeOf field Is Short : body.WriteShort(CShort(field))
-                    Case TypeOf field Is Byte : body.WriteByte(CByte(field))
-                    Case TypeOf field Is Boolean : body.WriteBoolean(CBool(field))
-                    Case TypeOf field Is String : body.WriteString(CStr(field))
-                End Select
-            Next
-            frame.WriteLong(body.Length)
-            frame.WriteBytes(body.ToArray())
-            HandleData(frame.ToArray())
-        End Using
-    End Sub
-
-    ''' <summary>The fields of the next message of that number the client sent; a refused number met first fails.</summary>
-    Private Shared Function Expect(number As ClientPackets, Optional refused As ClientPackets = 0) As ByteBuffer
-        Dim stream = peer.GetStream()
-        Do
-            Dim head(7) As Byte, got As Integer
-            While got < 8 : got += stream.Read(head, got, 8 - got) : End While
-            Dim body(CInt(BitConverter.ToInt64(head, 0)) - 1) As Byte
-            got = 0
-            While got < body.Length : got += stream.Read(body, got, body.Length - got) : End While
-            Dim fields As New ByteBuffer
-            fields.WriteBytes(body)
-            Dim sent = fields.ReadLong()
-            Assert.True(refused = 0 OrElse sent <> refused, $"the client sent {refused}")
-            If sent = number Then Return fields
-        Loop
-    End Function
 End Class
