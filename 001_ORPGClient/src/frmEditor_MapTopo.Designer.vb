@@ -132,6 +132,9 @@ Partial Class frmEditor_MapTopo
         Me.lblMapTopoItem.Size = New System.Drawing.Size(59, 13)
         Me.lblMapTopoItem.TabIndex = 51
         Me.lblMapTopoItem.Text = "Item: None"
+        ' The items come before scrlMapTopo's Minimum/Value: under Mono these fire ValueChanged,
+        ' whose handler selects an item.
+        Me.cmbItem.Items.AddRange(New Object() {"None", "Baddies", "Goodies"})
         '
         'scrlMapTopo
         '
@@ -173,7 +176,6 @@ Partial Class frmEditor_MapTopo
         '
         Me.cmbItem.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cmbItem.FormattingEnabled = True
-        Me.cmbItem.Items.AddRange(New Object() {"None", "Baddies", "Goodies"})
         Me.cmbItem.Location = New System.Drawing.Point(13, 47)
         Me.cmbItem.Name = "cmbItem"
         Me.cmbItem.Size = New System.Drawing.Size(288, 21)

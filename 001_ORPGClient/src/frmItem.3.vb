@@ -315,7 +315,7 @@ Partial Public Class frmItem
 
     Private Sub TxtColor_TextChanged(sender As Object, e As EventArgs) Handles txtColor.TextChanged
         ' This runs on every keystroke, so each partial entry is stored too.
-        Item(EditorIndex).stringList(ItemString.Index) = txtColor.Text
+        Item(EditorIndex).stringList(ItemString.color) = txtColor.Text
     End Sub
 
     Private Sub numFishingLuck_ValueChanged(sender As Object, e As EventArgs) Handles numFishingLuck.ValueChanged

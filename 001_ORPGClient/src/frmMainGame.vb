@@ -494,7 +494,7 @@ Public Class frmMainGame
             'Check shift key is up
             If Key = Keys.ShiftKey Then ShiftDown = False
 
-            ' Cases are tested in order 7, 26, 27, 6, so if two of these share a key only the
+            ' Cases are tested in order 7, 26, 27, the lock-target key, 6, so if two of these share a key only the
             ' first is released.
             Select Case Key
                 Case PlayerHotkeys(7).KeyCode
@@ -503,6 +503,8 @@ Public Class frmMainGame
                     PlayerHotkeys(26).Pressed = False
                 Case PlayerHotkeys(27).KeyCode
                     PlayerHotkeys(27).Pressed = False
+                Case PlayerHotkeys(HotbarKeys.LockTarget).KeyCode
+                    PlayerHotkeys(HotbarKeys.LockTarget).Pressed = False
                 Case PlayerHotkeys(6).KeyCode
                     PlayerHotkeys(6).Pressed = False
                     If IsNothing(interfaceStrengthGameInstance) = False Then interfaceStrengthGameInstance.Increase()

@@ -67,7 +67,8 @@ Partial Public Class frmQuest
 
     Private Sub scrlTotalTasks_Scroll(sender As Object, e As EventArgs) Handles scrlTotalTasks.Scroll,
         scrlTotalTasks.ValueChanged
-        If NotValid(EditorIndex, 255) Then Exit Sub
+        ' Under Mono the designer's Minimum/Value fire this before the task types are in the list.
+        If NotValid(EditorIndex, 255) Or cmbQuestType.Items.Count = 0 Then Exit Sub
         lblSelected.Text = $"Selected Task: {scrlTotalTasks.Value}"
         ' Setting the combo raises cmbQuestType_SelectedIndexChanged, which writes the same order
         ' back and calls LoadTask. If the index is unchanged no event fires, so the next line

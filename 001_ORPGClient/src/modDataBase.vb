@@ -1135,7 +1135,7 @@ Module modDataBase
             ReDim .layer(1)
             For i = 0 To UBound(.layer)
                 .layer(i).offset = New Vector2(0, 0)
-                .layer(i).color = vbNullString
+                .layer(i).color = ""
             Next
         End With
 

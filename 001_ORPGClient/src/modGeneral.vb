@@ -2500,11 +2500,12 @@ Module modGeneral
     End Function
 
     ''' <summary>
-    ''' Returns the number of members minus one. This equals the highest value only when the values
-    ''' run 0, 1, 2 without gaps, which the ReDim calls that use it rely on.
+    ''' Returns the number of distinct values minus one (a second name for a value is not counted).
+    ''' This equals the highest value only when the values run 0, 1, 2 without gaps, which the ReDim
+    ''' calls that use it rely on.
     ''' </summary>
     Public Function GetEnumMax(Of T)() As Integer
-        Return [Enum].GetValues(GetType(T)).Length - 1
+        Return [Enum].GetValues(GetType(T)).Cast(Of Object)().Distinct().Count() - 1
     End Function
 
     Public Function GetEnumName(IndexOf As Integer, Type As Type) As String

@@ -620,7 +620,7 @@ Partial Module modHandleData
 
                     If n > 0 Then
                         ' The message is passed as the text argument only when it is not empty.
-                        CheckLogMsg(GetText(n, IIf(message <> "", New String() {message}, Nothing)), dfColor)
+                        CheckLogMsg(GetText(n, If(message <> "", New String() {message}, Nothing)), dfColor)
                     End If
                 Case UIEnum.Bank
                     InBank = False

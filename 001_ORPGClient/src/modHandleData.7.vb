@@ -410,7 +410,7 @@ Partial Module modHandleData
                 rgba = ConvStringToRGBA(buffer.ReadString(True))
             End Using
 
-            If LangNum > -1 Then msg = modLanguage.GetText(LangNum, IIf(String.IsNullOrEmpty(msg), Nothing, {msg}))
+            If LangNum > -1 Then msg = modLanguage.GetText(LangNum, If(String.IsNullOrEmpty(msg), Nothing, {msg}))
             CreateServerAnnouncement(msg)
 
         Catch ex As Exception

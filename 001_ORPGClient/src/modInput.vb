@@ -2972,7 +2972,7 @@ Module modInput
         Try
             For i = 1 To 49
                 Dim itemNum As UShort = GetInvItemNum(i)
-                If Item(itemNum).Type = ItemType.PTONext Then
+                If Item(itemNum).Type = ItemType.Potion Then
                     ' VitalMode is 0-based, so vitalType 1 reads entry 0.
                     If Item(itemNum).VitalMode(vitalType - 1) > 0 Or ServerOption.Demo Then
                         Return i

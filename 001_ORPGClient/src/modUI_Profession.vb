@@ -197,10 +197,10 @@ Module modUI_Profession
                         tempVal = HandleMouseUpByWindow(65, i, Break)
                         Select Case tempVal
                             ' To ranges compare ids by value, so they rely on ids ascending across
-                            ' these slots. Id 234 trains stat 0; other ids map to id - 320, so 322
-                            ' trains stat 2.
+                            ' these slots. Id 234 trains upgrade 0 of the selected profession; other
+                            ' ids map to id - 320, so 322 trains upgrade 2.
                             Case GUIWindow(65).button(1), GUIWindow(65).button(10) To GUIWindow(65).button(13)
-                                Send_TrainStat(IIf(tempVal = 234, 0, tempVal - 320), 1)
+                                Send_TrainStat(IIf(tempVal = 234, 0, tempVal - 320), 1, False)
                             Case GUIWindow(65).button(2) To GUIWindow(65).button(9)
                                 ' Ids 313 to 318 select professions 0 to 5; higher ids in the
                                 ' range are ignored.

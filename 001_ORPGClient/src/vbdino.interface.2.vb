@@ -26,8 +26,7 @@ Public Enum ItemType
     Enchantment = ITEM_TYPE_ENHANCEMENT
     RandomBox = ITEM_TYPE_GIFTBOX
     Artifact = ITEM_TYPE_ARTIFACT
-    PTONext = 35
-    Currency
+    Currency = 35
     Paperdoll
     BAG
     Crafting
@@ -129,7 +128,7 @@ Public NotInheritable Class E
         UI_Achievements
         UI_Guis
         UI_Close
-        UI_Friends
+        UI_Friends = HotbarKeys.OnlinesPlayer
         Delete = HotbarKeys.UI17
         Pause
         [Resume]

@@ -362,7 +362,6 @@ End Enum
 Public Enum ItemString
     color = 0
     paperdollColor
-    Index = color
 End Enum
 
 Public Enum LogEnum

@@ -284,7 +284,7 @@ Partial Public Class GameServer
         Next
     End Sub
 
-    ''' <summary>At the join: the kept map topos (SMapTopoData, all 50) and condition variables. Items, spells and morals go with SendBelongings.</summary>
+    ''' <summary>At the join: the kept map topos (SMapTopoData, all 50), condition variables and, for staff, the admin lists (#104, which the editors list). Items, spells and morals go with SendBelongings.</summary>
     Private Sub SendJoinRecords(s As Session)
         Dim topos = Records.Kind("MapTopo")
         If topos.Count > 0 Then
@@ -297,6 +297,11 @@ Partial Public Class GameServer
                         End Sub)
         End If
         If Records.ConditionVars.Any(Function(v) v <> "") Then SendConditionVars(s)
+        If s.Character IsNot Nothing AndAlso s.Character.Access >= AdminAccess Then
+            For info = 0 To 4                         ' staff: the admin lists the editors fill their lists from
+                SendAdminInfo(s, info)
+            Next
+        End If
     End Sub
 
 #End Region
@@ -670,17 +675,29 @@ Partial Public Class GameServer
     End Sub
 
     ''' <summary>
-    ''' SOpenShop for the shop at that place of the panel's list (1 = the first kept shop with a
-    ''' name). The stand-in keeps no haircut colours, sprites or forge recipes: those shop types get
-    ''' white, sprite 0 and empty recipes for their items.
+    ''' SOpenShop for the shop at that place of the panel's list (1 = the first shop with a name, by
+    ''' number: the shops of economy.json, and the shop editor's records in place of those with their
+    ''' number, as the client holds them). The stand-in keeps no haircut colours, sprites or forge
+    ''' recipes: those shop types get white, sprite 0 and empty recipes for their items.
     ''' </summary>
     Private Sub OpenShop(s As Session, place As Integer)
-        Dim named = Records.Kind("Shop").Where(Function(r) RecordName(r.Value) <> "").ToList()
+        Dim shops As New SortedDictionary(Of Integer, Byte())
+        For Each e In LoadEconomy().Shops
+            Using b As New ByteBuffer
+                WriteShop(b, e)
+                shops(e.Id) = b.ToArray().Skip(4).ToArray()   ' the record after its I32 number
+            End Using
+        Next
+        For Each r In Records.Kind("Shop")
+            shops(r.Key) = r.Value
+        Next
+        Dim named = shops.Where(Function(r) RecordName(r.Value) <> "").ToList()
         If place < 1 OrElse place > named.Count Then
             Notice(s, "Choose a shop in the list.")
             Return
         End If
         Dim shop = named(place - 1)
+        StateOf(s).Shop = shop.Key                    ' buying and selling go to this shop
         Send(s, 48, Sub(b)
                         b.WriteUShort(CUShort(shop.Key))
                         b.WriteUShort(0)              ' mastery: none
@@ -785,7 +802,10 @@ Partial Public Class GameServer
     ''' <summary>CGetAdminInfo: SGetAdminInfo with the list asked for (ADMIN_SWITCH).</summary>
     Private Sub OnGetAdminInfo(s As Session, m As Message)
         If Not IsStaff(s) Then Return
-        Dim info = CInt(m("info"))
+        SendAdminInfo(s, CInt(m("info")))
+    End Sub
+
+    Private Sub SendAdminInfo(s As Session, info As Integer)
         Dim players = InGameSessions()
         Send(s, 104, Sub(b)
                          b.WriteByte(CByte(info))

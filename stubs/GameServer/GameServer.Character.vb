@@ -27,7 +27,7 @@ Public Class InvSlot
 End Class
 
 Public Class HotbarSlot
-    ' 0 none, 1 an inventory slot, 2 a spell slot (the client's HotbarSlotType).
+    ' 0 none, 1 an item, 2 a spell (the client's HotbarSlotType); Slot is the item or spell number.
     Public Property Type As Integer
     Public Property Slot As Integer
 End Class
@@ -73,7 +73,7 @@ Partial Public Class GameServer
         "U16 Data1; I32 Data2; B Tool; U16 LevelReq; B AccessReq; U16 PaperdollSprite; V2 PaperdollOffset; U16 Pic; I32 Price; " &
         "I32 SpecialPrice; B Rarity; I64 Speed; 7*U16 StatReq; B Type; Str Desc; Bool Stackable; I32 Overol; B PaperWidth; " &
         "U16 Projectile; I32 MType; U16 HPBonus; U16 MPBonus; U16 WarpMap; B WarpX; B WarpY; I32 IsHair; I32 Amount; U16 Recipe; " &
-        "21*I32 Int; 2*Bool Bool; 4*U16 UInt16; 3*Str StringList; 3*U16 ExtraStat; 4*(U16,B) Element; 5*I16 Attribute; " &
+        "21*I32 Int; 2*Bool Bool; 4*U16 UInt16; 2*Str StringList; 3*U16 ExtraStat; 4*(U16,B) Element; 5*I16 Attribute; " &
         "I32 Revision; U16 ScriptNum; Bool Percentage"
     Private Const SpellLayout As String = "B AccessReq; B AoE; U16 CastAnim; U16 CastTime; U16 CDTime; B ClassReq; B Dir; U16 Duration; " &
         "U16 Icon; U16 Interval; Bool IsAoE; U16 LevelReq; U16 Map; U16 MPCost; Str Name; Str ESName; Str Desc; B Range; " &
@@ -245,8 +245,8 @@ Partial Public Class GameServer
                                        b.WriteByte(0)         ' no enhancement (the store's items have no upgrade slots)
                                    End If
                                Next
-                               b.WriteLong(0)                 ' skulls, bronze skulls
-                               b.WriteLong(0)
+                               b.WriteLong(SkullsOf(c)(0))    ' skulls (gold, item 1), bronze skulls (GameServer.Economy.vb)
+                               b.WriteLong(SkullsOf(c)(1))
                            End Sub)
     End Sub
 
@@ -465,10 +465,11 @@ Partial Public Class GameServer
         SendInvSlot(s, free)
     End Sub
 
-    ''' <summary>CTrainStat of the character: stat 1 to 6 gains the points, up to those left.</summary>
+    ''' <summary>CTrainStat of the character: stat 1 to 6 gains the points, up to those left (a profession's: GameServer.Skills.vb).</summary>
     Private Sub OnTrainStat(s As Session, m As Message)
         Dim c = InGameCharacter(s)
-        If c Is Nothing OrElse Not CBool(m("isCharacter")) Then Return
+        If c Is Nothing Then Return
+        If Not CBool(m("isCharacter")) Then OnTrainProfession(s, m) : Return
         Dim stat = CInt(m("stat")), value = CInt(m("value"))
         If stat < 1 OrElse stat > 6 OrElse value < 1 OrElse value > c.StatPoints Then
             Tell(s, $"You have {c.StatPoints} stat points.")
@@ -480,15 +481,81 @@ Partial Public Class GameServer
         SendStats(s)
     End Sub
 
-    ''' <summary>CHotbarChange: hotbar entry 0 to 63 takes an inventory or spell slot, or is cleared (type 0).</summary>
+    ''' <summary>
+    ''' CHotbarChange: hotbar entry 0 to 63 takes what an inventory slot (type 1) or spell slot
+    ''' (type 2) holds, kept as the item or spell number the client's hotbar reads; type 0 clears it.
+    ''' </summary>
     Private Sub OnHotbarChange(s As Session, m As Message)
         Dim c = InGameCharacter(s)
         If c Is Nothing Then Return
         Dim index = CInt(m("index")), type = CInt(m("type")), slot = CInt(m("slot"))
         If index < 0 OrElse index > 63 OrElse type > 2 Then Return
-        c.Hotbar(index) = New HotbarSlot With {.Type = type, .Slot = If(type = 0, 0, slot)}
+        Dim num = If(type = 1 AndAlso slot >= 1 AndAlso slot <= 49, c.Inventory(slot).Num,
+                     If(type = 2 AndAlso slot >= 1 AndAlso slot <= 42, c.Spells(slot), 0))
+        If type > 0 AndAlso num = 0 Then
+            Tell(s, $"Slot {slot} is empty.")
+            Return
+        End If
+        c.Hotbar(index) = New HotbarSlot With {.Type = type, .Slot = num}
         Store.SaveAccounts()
         SendHotbar(s)
+    End Sub
+
+    ''' <summary>
+    ''' GetPlayerInfo (the player menu's Info): #130 SPlayerInfoGet with the player's index, the seven
+    ''' favourite awards (none kept here) and success; a player no longer in the game is refused.
+    ''' </summary>
+    Private Sub OnGetPlayerInfo(s As Session, m As Message)
+        If InGameCharacter(s) Is Nothing Then Return
+        Dim index = CInt(m("index"))
+        Dim other = Sessions.FirstOrDefault(Function(o) o.Index = index AndAlso o.InGame AndAlso o.Character IsNot Nothing)
+        If other Is Nothing Then
+            Tell(s, "That player is not in the game.")
+            Return
+        End If
+        Send(s, 130, Sub(b)
+                         b.WriteUShort(index)
+                         For i = 0 To 6
+                             b.WriteUShort(0)
+                             b.WriteString("")
+                         Next
+                         b.WriteBoolean(True)
+                     End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' CFriendSelectionFromPrompt (a gift item, script 5, sent to a friend picked in the prompt): one
+    ''' of the item in the slot goes to that friend's bag (its stack or first free slot); #5 to both.
+    ''' </summary>
+    Private Sub OnFriendGift(s As Session, m As Message)
+        Dim c = InGameCharacter(s)
+        If c Is Nothing Then Return
+        Dim slot = CInt(m("invSlot")), name = CStr(m("name"))
+        If slot < 1 OrElse slot > 49 OrElse c.Inventory(slot).Num = 0 Then
+            Tell(s, $"Inventory slot {slot} is empty.")
+            Return
+        End If
+        Dim other = Online(name)
+        If Not FriendsOf(c.Name).Any(Function(f) String.Equals(f.Name, name, StringComparison.OrdinalIgnoreCase)) OrElse
+           other Is Nothing OrElse InGameCharacter(other) Is Nothing Then
+            Tell(s, $"{name} is not a friend in the game.")
+            Return
+        End If
+        Dim inv = c.Inventory(slot), bag = other.Character.Inventory
+        Dim stackable = FindItem(inv.Num)?.Value(Of Boolean?)("Stackable")
+        Dim target = If(stackable.GetValueOrDefault(), Enumerable.Range(1, 49).FirstOrDefault(Function(i) bag(i).Num = inv.Num), 0)
+        If target = 0 Then target = Enumerable.Range(1, 49).FirstOrDefault(Function(i) bag(i).Num = 0)
+        If target = 0 Then
+            Tell(s, $"{other.Character.Name}'s bag is full.")
+            Return
+        End If
+        bag(target) = New InvSlot With {.Num = inv.Num, .Value = bag(target).Value + 1}
+        inv.Value -= 1
+        If inv.Value <= 0 Then inv.Num = 0 : inv.Value = 0
+        Store.SaveAccounts()
+        SendInvSlot(s, slot)
+        SendInvSlot(other, target)
+        Tell(other, $"{c.Name} sent you a gift.")
     End Sub
 
 #End Region

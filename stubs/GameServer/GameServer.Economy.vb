@@ -2,7 +2,10 @@
 ' party). It is not a game server: it keeps what each job's own code needs in the store folder and
 ' answers from the request and that store.
 '   economy.json   the shopkeeper NPCs (by field name, in the layout of the client's NpcData), where
-'                  they stand and what they open (a shop or the bank), and the shops
+'                  they stand and what they open (a shop or the bank), the shops, and StartGold
+'   newspaper.json the newspaper poll's votes (character name -> option 1-4), written by the server
+' The money is item 1 (Gold) and item 150 (bronze): the client keeps them as two counts
+' (PlayerCalaveras), not in the bag; they are kept with the character as Skulls and sent in SSkulls.
 ' The items and the bag are those of GameServer.Character.vb (items.json, the character's
 ' Inventory); the bank is kept with the character in accounts.json.
 
@@ -16,6 +19,8 @@ Public Class EconomyData
     Public Property Shops As New List(Of ShopInfo)
     ' NPCs standing on a map: map, map NPC slot, NPC, position, and the shop or the bank it opens.
     Public Property Keepers As New List(Of KeeperInfo)
+    ' The gold (item 1) a character has on its first time in the game.
+    Public Property StartGold As Long
 End Class
 
 Public Class ShopInfo
@@ -49,6 +54,12 @@ End Class
 Partial Public Class Character
     ' Bank slots 1 to 64 (entry 0 unused); Nothing until the character first opens the bank.
     Public Property Bank As InvSlot()
+    ' The money: item 1 (Gold) and item 150; Nothing until first used (then StartGold).
+    Public Property Skulls As Long()
+    ' The daily check: rewards taken in this run of 28 days, the day the run began, the last day one was taken.
+    Public Property DailyCount As Integer
+    Public Property DailyStart As Date
+    Public Property DailyLast As Date
 End Class
 
 ''' <summary>What a player has open: a shop, the bank, a trade, a party.</summary>
@@ -159,13 +170,41 @@ Partial Public Class GameServer
 
 #Region "Bag"
 
-    Private Shared Function Held(c As Character, num As Integer) As Long
+    ''' <summary>The count the item's money is kept in (0 for item 1, 1 for item 150), -1 for other items.</summary>
+    Private Shared Function SkullKind(num As Integer) As Integer
+        Return If(num = 1, 0, If(num = 150, 1, -1))
+    End Function
+
+    Private Function SkullsOf(c As Character) As Long()
+        If c.Skulls Is Nothing Then c.Skulls = {LoadEconomy().StartGold, 0L}
+        Return c.Skulls
+    End Function
+
+    ''' <summary>SSkulls: both counts; amount > 0 is told in the chat as got.</summary>
+    Private Sub SendSkulls(s As Session, Optional kind As Integer = 0, Optional amount As Integer = 0)
+        Dim skulls = SkullsOf(s.Character)
+        Send(s, 9, Sub(b)
+                       b.WriteLong(skulls(0))
+                       b.WriteLong(skulls(1))
+                       b.WriteBoolean(False)
+                       b.WriteByte(If(amount > 0, 3, 0))   ' LogEnum: Chat, None
+                       b.WriteByte(kind)
+                       b.WriteInteger(amount)
+                   End Sub)
+    End Sub
+
+    Private Function Held(c As Character, num As Integer) As Long
+        If SkullKind(num) >= 0 Then Return SkullsOf(c)(SkullKind(num))
         Return c.Inventory.Skip(1).Where(Function(x) x.Num = num).Sum(Function(x) CLng(Math.Max(x.Value, 1)))
     End Function
 
     ''' <summary>Takes amount of the item from the bag, first slot first; returns the slots changed.</summary>
-    Private Shared Function TakeFromBag(c As Character, num As Integer, amount As Long) As List(Of Integer)
+    Private Function TakeFromBag(c As Character, num As Integer, amount As Long) As List(Of Integer)
         Dim changed As New List(Of Integer)
+        If SkullKind(num) >= 0 Then
+            SkullsOf(c)(SkullKind(num)) -= amount
+            Return changed
+        End If
         For slot = 1 To 49
             If amount <= 0 Then Exit For
             Dim x = c.Inventory(slot)
@@ -181,9 +220,13 @@ Partial Public Class GameServer
 
     ''' <summary>
     ''' Puts the item in the bag: onto a stack of it, else into the wanted slot if it is free, else
-    ''' the first free slot. 0 when the bag is full.
+    ''' the first free slot. 0 when the bag is full; 50 for money (kept as its count).
     ''' </summary>
     Private Function PutInBag(c As Character, num As Integer, value As Integer, Optional wanted As Integer = 0) As Integer
+        If SkullKind(num) >= 0 Then
+            SkullsOf(c)(SkullKind(num)) += value
+            Return 50
+        End If
         Dim slot = 0
         If Stacks(num) Then slot = Enumerable.Range(1, 49).FirstOrDefault(Function(i) c.Inventory(i).Num = num)
         If slot = 0 AndAlso wanted >= 1 AndAlso wanted <= 49 AndAlso c.Inventory(wanted).Num = 0 Then slot = wanted
@@ -267,9 +310,10 @@ Partial Public Class GameServer
             Console.WriteLine("  {0} bought {1} x{2} for {3}", c.Name, FindItem(t.Item)?.Value(Of String)("Name"), t.ItemValue * quantity, cost)
         End If
         Store.SaveAccounts()
-        For Each x In changed.Distinct()
+        For Each x In changed.Distinct().Where(Function(i) i < 50)
             SendInvSlot(s, x)
         Next
+        If SkullKind(t.CostItem) >= 0 OrElse got = 50 Then SendSkulls(s)
     End Sub
 
     ''' <summary>CSellItem: the shop pays the item's price times its buy rate (percent), in its price item.</summary>
@@ -286,7 +330,7 @@ Partial Public Class GameServer
         Console.WriteLine("  {0} sold {1} x{2} for {3}", c.Name, FindItem(num)?.Value(Of String)("Name"), sold, price)
         Store.SaveAccounts()
         SendInvSlot(s, slot)
-        If paid > 0 Then SendInvSlot(s, paid)
+        If paid = 50 Then SendSkulls(s, SkullKind(shop.PriceItem), CInt(price)) Else If paid > 0 Then SendInvSlot(s, paid)
     End Sub
 
     Private Sub OnCloseShop(s As Session)
@@ -354,6 +398,58 @@ Partial Public Class GameServer
                         b.WriteInteger(textId)
                         b.WriteString(text)
                     End Sub)
+    End Sub
+
+#End Region
+
+#Region "Newspaper and daily check"
+
+    ''' <summary>
+    ''' CButton on the newspaper: 1 takes today's daily-check reward (items.json DailyCheck, one a
+    ''' day, 28 in a run), answered with SDailyCheck and the bag slot; 2 is a poll vote (intValue 1-4).
+    ''' </summary>
+    Private Sub OnNewspaperButton(s As Session, m As Message)
+        Dim c = InGameCharacter(s)
+        If c Is Nothing OrElse CInt(m("interface")) <> UIEnum.NEWSPAPER Then Return
+        Select Case CInt(m("button"))
+            Case 1
+                If c.DailyCount >= 28 OrElse (c.DailyCount > 0 AndAlso c.DailyStart.AddDays(28) <= Date.Today) Then c.DailyCount = 0
+                If c.DailyCount > 0 AndAlso c.DailyLast = Date.Today Then
+                    Tell(s, "You have taken today's reward already.")
+                    Return
+                End If
+                Dim reward = Store.LoadItems().DailyCheck.ElementAtOrDefault(c.DailyCount)
+                If reward Is Nothing OrElse reward.Num = 0 Then
+                    Tell(s, "There is no reward for today.")
+                    Return
+                End If
+                Dim slot = PutInBag(c, reward.Num, reward.Value)
+                If slot = 0 Then
+                    Tell(s, "Your inventory is full.")
+                    Return
+                End If
+                If c.DailyCount = 0 Then c.DailyStart = Date.Today
+                c.DailyCount += 1
+                c.DailyLast = Date.Today
+                Store.SaveAccounts()
+                Console.WriteLine("  {0} took daily reward {1}: {2} x{3}", c.Name, c.DailyCount, FindItem(reward.Num)?.Value(Of String)("Name"), reward.Value)
+                Send(s, ServerPackets.SDailyCheck, Sub(b)
+                                                       b.WriteDate(c.DailyLast)
+                                                       b.WriteByte(c.DailyCount)
+                                                       b.WriteDate(c.DailyStart)
+                                                   End Sub)
+                If slot = 50 Then SendSkulls(s, SkullKind(reward.Num), reward.Value) Else SendInvSlot(s, slot)
+            Case 2
+                Dim poll = Store.LoadGameData().Newspaper.Poll
+                Dim choice = CInt(m("intValue"))
+                If choice < 1 OrElse choice > 4 OrElse String.IsNullOrEmpty(At(poll, choice - 1)) Then Return
+                Dim file = Path.Combine(Store.Folder, "newspaper.json")
+                Dim votes = If(IO.File.Exists(file), JsonConvert.DeserializeObject(Of Dictionary(Of String, Integer))(IO.File.ReadAllText(file)), New Dictionary(Of String, Integer))
+                votes(c.Name) = choice
+                IO.File.WriteAllText(file, JsonConvert.SerializeObject(votes, Formatting.Indented))
+                Console.WriteLine("  {0} voted for {1}", c.Name, poll(choice - 1))
+                Tell(s, $"Your vote for {poll(choice - 1)} is counted ({votes.Values.Where(Function(v) v = choice).Count()} so far).")
+        End Select
     End Sub
 
 #End Region

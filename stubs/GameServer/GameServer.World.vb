@@ -18,6 +18,8 @@ Public Class WorldNpc
     Public Property Y As Integer
     Public Property Dir As Integer
     Public Property HP As Long = 1
+    ' The hit points it takes from a player who hits it and leaves it standing (0: it never hits back).
+    Public Property Damage As Integer
     ' What the NPC asks when spoken to (a yes/no dialogue), and its answers to yes and to no.
     ' Without a question it can't be spoken to.
     Public Property Talk As String = ""
@@ -158,10 +160,18 @@ Partial Public Class GameServer
         b.WriteInteger(0)                             ' traps
     End Sub
 
-    ''' <summary>After the map: the records of the NPCs standing on it (SUpdateNpc), for their names and behaviour.</summary>
+    ''' <summary>
+    ''' After the map: the records of the NPCs standing on it (SUpdateNpc), for their names and
+    ''' behaviour, and the player's magic shield (SDefensa, down), whose HP is the character's max MP.
+    ''' </summary>
     Private Sub WorldEnter(s As Session)
         Dim c = s.Character
         If c Is Nothing OrElse Not s.InGame Then Return
+        Send(s, 62, Sub(b)
+                        b.WriteUShort(s.Index)
+                        b.WriteUShort(CInt(Math.Min(At(c.MaxVitals, 1), 65535)))
+                        b.WriteBoolean(False)
+                    End Sub)
         For Each num In LiveMap(c.Map).Npcs.Select(Function(n) n.Num).Distinct()
             Dim rec = World().Npcs.FirstOrDefault(Function(r) r.Value(Of Integer)("Id") = num)
             If rec Is Nothing Then Continue For
@@ -289,7 +299,7 @@ Partial Public Class GameServer
         Console.WriteLine("  {0}'s shot hits nothing", c.Name)
     End Sub
 
-    ''' <summary>SMapNpcVitals to the map; at 0 hit points SNpcDead instead.</summary>
+    ''' <summary>SMapNpcVitals to the map; at 0 hit points SNpcDead instead. An NPC left standing that does damage hits back (PlayerVitals; at 0 HP SPlayerDeath, and the death menu).</summary>
     Private Sub Hit(s As Session, c As Character, npc As WorldNpc, slot As Integer)
         Dim rec = World().Npcs.FirstOrDefault(Function(r) r.Value(Of Integer)("Id") = npc.Num)
         If Field(rec, "Behaviour") = FriendlyNpc Then
@@ -323,6 +333,12 @@ Partial Public Class GameServer
                             End Sub)
             End If
         Next
+        If npc.HP > 0 AndAlso npc.Damage > 0 AndAlso At(c.Vitals, 0) > 0 Then
+            c.Vitals(0) = Math.Max(0, c.Vitals(0) - npc.Damage)
+            Console.WriteLine("  {0} hits back for {1}: {2} has {3} HP", npc.Name, npc.Damage, c.Name, c.Vitals(0))
+            SendVitals(s)
+            If c.Vitals(0) = 0 Then SendDeath(s, True)
+        End If
     End Sub
 
     ''' <summary>CDeathType: the player stands up again with full vitals at the map's boot point.</summary>
@@ -481,7 +497,7 @@ Partial Public Class GameServer
                                  b.WriteString(If(cmd = "/block", known.Name, ""))
                              End Sub)
             Case "/createparty", "/kickparty", "/leaderparty"
-                Tell(s, $"{cmd}: parties are made by inviting a player (right click, party).")
+                OnPartyCommand(s, cmd, arg)           ' GameServer.Social.vb
             Case Else : Tell(s, $"{cmd} is not a command.")
         End Select
     End Sub

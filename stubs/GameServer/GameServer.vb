@@ -134,7 +134,7 @@ Partial Public Class GameServer
                     Case 1 : OnRegister(s, m)           ' CRegister
                     Case 2 : OnLogin(s, m)              ' CLogin
                     Case 3 : OnAddChar(s, m)            ' CAddChar
-                    Case 4, 66 : OnUseChar(s, m) : SendBelongings(s)   ' CUseChar (empty sender), CRequestUseChar
+                    Case 4, 66 : OnUseChar(s, m) : SendBelongings(s) : SkillsEnter(s) : TutorialJoin(s)   ' CUseChar (empty sender), CRequestUseChar (then the recipes and combo; on its way in)
                     Case 5 : If Not IsMuted(s) Then OnSay(s, m)   ' CSayMsg (not while muted)
                     Case 9 : OnMove(s, m)               ' CPlayerMove
                     Case 11 : OnUseItem(s, m)           ' CUseItem
@@ -142,7 +142,7 @@ Partial Public Class GameServer
                     Case 13 : OnHotkeys(s, m)           ' CHotkeys
                     Case 18 : OnChangePassword(s, m)    ' ChangePassword
                     Case 20 : OnRevision(s, m)          ' CClientRevision
-                    Case 22 : OnNeedMap(s, m) : EconomyEnter(s) : WorldEnter(s)   ' CNeedMap (then the shops and shopkeepers, the map's NPC records)
+                    Case 22 : OnNeedMap(s, m) : EconomyEnter(s) : WorldEnter(s) : SocialEnter(s) : TutorialEnter(s)   ' CNeedMap (then the shops and shopkeepers, the map's NPC records, the game NPCs; the entry's announcement and tutorial)
                     Case 24 : OnDropToGround(s, m)      ' CMapDropItem (OnDropItem, then onto the ground)
                     Case 12 : OnAttack(s)               ' CAttack
                     Case 14 : OnPlayerInfo(s, m)        ' CPlayerInfoRequest (/info)
@@ -169,11 +169,13 @@ Partial Public Class GameServer
                     Case 21 : OnMapData(s, m)           ' CMapData
                     Case 25 : OnMapRespawn(s)           ' CMapRespawn
                     Case 26 : OnReport(s, m)            ' ReportPlayer
+                    Case 107 : OnGetPlayerInfo(s, m)    ' GetPlayerInfo
+                    Case 120 : OnFriendGift(s, m)       ' CFriendSelectionFromPrompt
                     Case 30 : OnSaveRecord(s, m, "Item")        ' CSaveItem
                     Case 31 : OnSaveRecord(s, m, "Npc")         ' CSaveNpc
                     Case 32 : OnSaveRecord(s, m, "Shop")        ' CSaveShop
                     Case 33 : OnSaveRecord(s, m, "Spell")       ' CSaveSpell
-                    Case 40 : OnModeration(s, m)        ' CButton (the moderation panel's)
+                    Case 40 : OnModeration(s, m) : OnSocialButton(s, m) : OnNewspaperButton(s, m)   ' CButton (the moderation panel's; the party window's, the games'; the newspaper's)
                     Case 45 : OnSaveRecord(s, m, "Resource")    ' CSaveResource
                     Case 48 : OnSpawnItem(s, m)         ' CSpawnItem
                     Case 50 : OnSaveRecord(s, m, "Animation")   ' CSaveAnimation
@@ -191,7 +193,7 @@ Partial Public Class GameServer
                     Case 98 : OnGetAdminInfo(s, m)      ' CGetAdminInfo
                     Case 100 : OnSaveConditionVars(s, m)        ' CSaveConditionVar
                     Case 101 : OnSaveRecord(s, m, "Puzzle")     ' CSavePuzzle
-                    Case 37 : OnSearch(s, m) : OnEconomySearch(s, m)   ' CSearch (a target; a shopkeeper or banker)
+                    Case 37 : OnSearch(s, m) : OnEconomySearch(s, m) : SocialSearch(s, m)   ' CSearch (a target; a shopkeeper or banker; a game NPC)
                     Case 53 : OnCloseShop(s)            ' CloseShop
                     Case 54 : OnBuyItem(s, m)           ' CBuyItem
                     Case 55 : OnSellItem(s, m)          ' CSellItem
@@ -203,11 +205,16 @@ Partial Public Class GameServer
                     Case 63 : OnDeclineTrade(s)         ' CDeclineTrade
                     Case 64 : OnTradeItem(s, m)         ' CTradeItem
                     Case 76 : OnPartyRequest(s, m)      ' CPartyRequest
-                    Case 77 : OnInvitationReply(s, m)   ' ReplyPlayerInvitation
+                    Case 77 : OnBuddyReply(s, m) : OnInvitationReply(s, m)   ' ReplyPlayerInvitation (a friend request; trade, party)
+                    Case 109 : OnBuddies(s, m)          ' UIBuddies
+                    Case 114 : OnSelectMinigame(s, m)   ' SelectMinigames
                     Case 103 : OnLoginBack(s)           ' LoginBack
                     Case 105 : OnLogOut(s)              ' LogOut
                     Case 118 : OnResetPassword(s, m)    ' CResetPassword
+                    Case 113 : OnFavAwards(s, m)        ' FavAwards
                     Case 119 : OnGetUsername(s, m)      ' CGetUsername
+                    Case 87 : OnCrafting(s, m)          ' CSendCrafting
+                    Case 102 : OnSaveCombo(s, m)        ' CSaveCombo
                 End Select
             Catch ex As Exception
                 Console.WriteLine("  not answered: {0}", ex.Message)
@@ -228,7 +235,12 @@ Partial Public Class GameServer
             frame.WriteLong(body.Length)
             frame.WriteBytes(body)
             Dim data = frame.ToArray()
-            s.Stream.Write(data, 0, data.Length)
+            Try
+                s.Stream.Write(data, 0, data.Length)
+            Catch ex As Exception When TypeOf ex Is IOException OrElse TypeOf ex Is ObjectDisposedException
+                Console.WriteLine("  -> #{0} not sent: that client is gone", number)   ' it dropped its connection meanwhile
+                Return
+            End Try
         End Using
         Console.WriteLine("  -> #{0} {1} ({2} bytes)", number, [Enum].GetName(GetType(ServerPackets), number), body.Length)
     End Sub
@@ -550,10 +562,14 @@ Partial Public Class GameServer
         SendPlayerGameData(s, c, data, map)
     End Sub
 
-    ''' <summary>SPlayerData for the player's own first load (readNewInfo False, so the position applies).</summary>
-    Private Sub SendPlayerData(s As Session, c As Character)
+    ''' <summary>
+    ''' SPlayerData (readNewInfo False, so the position applies): the player's own, or that of the
+    ''' player <paramref name="about"/> whose character c is.
+    ''' </summary>
+    Private Sub SendPlayerData(s As Session, c As Character, Optional about As Session = Nothing)
+        If about Is Nothing Then about = s
         Send(s, 11, Sub(b)
-                        b.WriteUShort(s.Index)
+                        b.WriteUShort(about.Index)
                         b.WriteBoolean(False)
                         b.WriteString(c.Name)
                         b.WriteUShort(c.Level)
@@ -587,7 +603,7 @@ Partial Public Class GameServer
                             b.WriteUShort(At(c.Stats, i))
                         Next
                         b.WriteByte(c.ClassNum)
-                        b.WriteByte(s.Account.Language)
+                        b.WriteByte(about.Account.Language)
                         b.WriteBoolean(False)         ' dead
                         b.WriteUShort(0)              ' card
                         b.WriteUShort(0)              ' crafting recipes
@@ -644,8 +660,8 @@ Partial Public Class GameServer
                         For i = 1 To 255              ' awards: none
                             b.WriteUShort(0)
                         Next
-                        b.WriteLong(0)                ' skulls
-                        b.WriteLong(0)
+                        b.WriteLong(SkullsOf(c)(0))   ' skulls: gold (item 1), bronze (GameServer.Economy.vb)
+                        b.WriteLong(SkullsOf(c)(1))
                         b.WriteUShort(0)              ' pins: the last index, then pin 0 ..
                         b.WriteBoolean(False)
                         For i = 0 To 5                ' professions: level, exp, points, times, 10 upgrades
@@ -775,6 +791,31 @@ Partial Public Class GameServer
             s.InGame = True
             Send(s, 4, Sub(b) b.WriteUShort(Store.LoadGameData().GameMenu))   ' SJoinGame
         End If
+        ShowPlayers(s)
+    End Sub
+
+    ''' <summary>
+    ''' The players on the player's map and the player see each other (SPlayerData both ways, and
+    ''' the highest index in use); those on other maps let the player go (SPlayerList Quit).
+    ''' </summary>
+    Private Sub ShowPlayers(s As Session)
+        Dim high = Sessions.Max(Function(o) o.Index)
+        For Each o In Sessions.Where(Function(x) x IsNot s AndAlso x.InGame AndAlso x.Character IsNot Nothing).ToList()
+            If o.Character.Map = s.Character.Map Then
+                Send(o, 59, Sub(b) b.WriteUShort(high))  ' SHighIndex
+                SendPlayerData(o, s.Character, s)
+                SendPlayerData(s, o.Character, o)
+            Else
+                SendQuit(o, s.Index)
+            End If
+        Next
+    End Sub
+
+    Private Sub SendQuit(s As Session, index As Integer)
+        Send(s, ServerPackets.SPlayerList, Sub(b)
+                                               b.WriteUShort(index)
+                                               b.WriteByte(2)             ' the client's PacketList.Quit
+                                           End Sub)
     End Sub
 
     ''' <summary>The map block as the client's MapData reads it (no puzzle area).</summary>
@@ -834,6 +875,9 @@ Partial Public Class GameServer
     Private Sub Leave(s As Session)
         If s.Index = 0 Then Return
         EconomyLeave(s)
+        For Each o In Sessions.Where(Function(x) x IsNot s AndAlso x.InGame).ToList()
+            SendQuit(o, s.Index)
+        Next
         Store.SaveAccounts()
         s.Index = 0
         s.Slot = 0
@@ -847,7 +891,7 @@ Partial Public Class GameServer
     ''' <summary>
     ''' The position sent is the tile before the step. A step onto a blocked tile or off the map is
     ''' refused with SPlayerXY (the kept position). Otherwise the new position is kept and echoed
-    ''' with SPlayerMove.
+    ''' with SPlayerMove to the players on the map.
     ''' </summary>
     Private Sub OnMove(s As Session, m As Message)
         Dim c = s.Character
@@ -869,23 +913,27 @@ Partial Public Class GameServer
         End If
         c.X = x
         c.Y = y
-        Send(s, 12, Sub(b)                            ' SPlayerMove
+        For Each o In OnMap(c.Map)
+            Send(o, 12, Sub(b)                        ' SPlayerMove
                         b.WriteUShort(s.Index)
                         b.WriteByte(c.X)
                         b.WriteByte(c.Y)
                         b.WriteByte(c.Dir)
-                        b.WriteUShort(0)              ' no puzzle
-                    End Sub)
+                            b.WriteUShort(0)          ' no puzzle
+                        End Sub)
+        Next
     End Sub
 
     Private Sub OnDir(s As Session, m As Message)
         Dim c = s.Character
         If c Is Nothing OrElse Not s.InGame Then Return
         c.Dir = CInt(m("dir"))
-        Send(s, 14, Sub(b)                            ' SPlayerDir
-                        b.WriteUShort(s.Index)
-                        b.WriteByte(c.Dir)
-                    End Sub)
+        For Each o In OnMap(c.Map)
+            Send(o, 14, Sub(b)                        ' SPlayerDir
+                            b.WriteUShort(s.Index)
+                            b.WriteByte(c.Dir)
+                        End Sub)
+        Next
     End Sub
 
     ''' <summary>SSayMsg to everyone in the game (the map channel: on the same map), the text as codes.</summary>

@@ -65,6 +65,35 @@ Public Class AdminTests
         Assert.Equal(10, Crafting(MAX_CRAFTING).RewardVal)
     End Sub
 
+    ''' <summary>An effect (animation) the editor saves comes back into a cleared record, as in the game data at the join.</summary>
+    <Fact>
+    Public Sub SavedAnimationIsReadIntoAClearedRecord()
+        ClearAnimation(3)
+        Animation(3).Name = "Spark"
+        Animation(3).layer(1).color = "255;0;0;255;"
+        Dim record As Byte()
+        Using b As New ByteBuffer
+            AnimationData(b, 3, True)                 ' what CSaveAnimation carries after the id
+            record = b.ToArray()
+        End Using
+        ClearAnimation(3)
+
+        Receive(ServerPackets.SUpdateAnimation, 3, record)
+
+        Assert.Equal("Spark", Animation(3).Name)
+        Assert.Equal("255;0;0;255;", Animation(3).layer(1).color)
+    End Sub
+
+    ''' <summary>The map drill and quest editors are built while a record of another editor is chosen (Mono fires their scroll handlers then).</summary>
+    <Fact>
+    Public Sub DrillAndQuestEditorsAreBuiltWithARecordChosen()
+        EditorIndex = 1
+        Using drill As New frmEditor_MapTopo, quest As New frmQuest
+            Assert.Equal(0, drill.cmbItem.SelectedIndex)
+        End Using
+        EditorIndex = 0
+    End Sub
+
     ''' <summary>The map editor sends only the tiles that are not plain floor, each with its place and type.</summary>
     <Fact>
     Public Sub MapEditorSendsItsChangedTiles()
@@ -95,5 +124,70 @@ Public Class AdminTests
             b.ReadByte()                              ' direction block
             Assert.Equal(1, CInt(b.ReadByte()))       ' blocked
         End Using
+    End Sub
+End Class
+
+''' <summary>The admin panel's tasks and lists through the client's own code, over the client's connection.</summary>
+Public Class AdminPanelTests
+    Implements IClassFixture(Of ServerEnd)
+
+    Private ReadOnly server As ServerEnd
+
+    Public Sub New(server As ServerEnd)
+        Me.server = server
+        InitRedim()
+        InitMessages()
+        MyIndex = 1
+        ClearPlayer(1)
+        Player(1).access = 4
+        server.Skip()
+    End Sub
+
+    ''' <summary>Warp Map sends AdminTask 5 with the map and the place; a map out of 1-300 is refused and nothing is sent.</summary>
+    <Fact>
+    Public Sub WarpMapSendsTheTaskAndRefusesAMapOutOfRange()
+        Dim click = GetType(frmEditor_Admin).GetMethod("btnAdminWarpMap_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Using panel As New frmEditor_Admin
+            panel.txtAdminMap.Text = "999"
+            click.Invoke(panel, {Nothing, EventArgs.Empty})
+            panel.txtAdminMap.Text = "2"
+            panel.txtAdminPos.Text = "3,4"
+            click.Invoke(panel, {Nothing, EventArgs.Empty})
+        End Using
+
+        Dim task = server.NextSent()                 ' the first message sent is the task for map 2
+        Assert.Equal(CLng(ClientPackets.AdminTask), task.ReadLong())
+        Assert.Equal(5, CInt(task.ReadByte()))
+        Assert.Equal(2, task.ReadInteger())
+        Assert.Equal("3,4", task.ReadString())
+    End Sub
+
+    ''' <summary>The condition editor's Save sends each changed condition, then the 100 condition variables once.</summary>
+    <Fact>
+    Public Sub ConditionSaveSendsTheChangedConditionThenTheVariables()
+        ClearCondition(3)
+        Condition(3).Name = "Door opens"
+        Condition_Changed(3) = True
+        ConditionVars(2) = "DoorOpen"
+        SaveEditorData(EDITOR_CONDITION, True)
+
+        Assert.Equal(3, server.Expect(ClientPackets.CSaveCondition).ReadInteger())
+        Dim vars = server.Expect(ClientPackets.CSaveConditionVar, ClientPackets.CSaveCondition)
+        vars.ReadString()
+        Assert.Equal("DoorOpen", vars.ReadString())
+        ConditionVars(2) = ""
+    End Sub
+
+    ''' <summary>Refresh asks for the puzzle list (#98 with 1), and the answer fills the admin lists the editors show.</summary>
+    <Fact>
+    Public Sub RefreshAsksForTheListAndTheAnswerFillsIt()
+        SendGetAdminInfo(1)
+        Assert.Equal(1, CInt(server.Expect(ClientPackets.CGetAdminInfo).ReadByte()))
+
+        Dim names As New List(Of Object) From {CByte(ADMIN_SWITCH.ADM_PUZZLE), "Lever room"}
+        names.AddRange(Enumerable.Repeat(Of Object)("", 49))
+        Receive(ServerPackets.SGetAdminInfo, names.ToArray())
+        Assert.Equal("Lever room", AdminInfo.Puzzle(1))
+        Assert.True(AdminInfo.Update)
     End Sub
 End Class

@@ -1,4 +1,3 @@
-Imports System.IO
 Imports Xunit
 Imports ORPGClient
 
@@ -16,11 +15,7 @@ Public Class CharacterTests
 
     Public Sub New(server As ServerEnd)
         Me.server = server
-        Dim layout As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "data", "interface")
-        InitRedim()
-        InitMessages()
-        GUIWindow = LoadJSON(Of GUIWindowRec())(Path.Combine(layout, "gui.cfg"))
-        Buttons = LoadJSON(Of ButtonRec())(Path.Combine(layout, "button.cfg"))
+        StartInTheGame()
         MyIndex = 1
         ClearPlayer(MyIndex)                                     ' as the player's data (SPlayerData) leaves it
         CurrencyMenu = 0
@@ -117,6 +112,60 @@ Public Class CharacterTests
 
         Assert.Equal(3000, CInt(SpellCD(1).SpellTime))
         Assert.True(SpellCD(1).CDTimer > 0)
+    End Sub
+
+    ''' <summary>
+    ''' An inventory slot dropped on the hotbar's second row (entry 5 of page 1) sends #71 with entry 4;
+    ''' a release that is on no page button leaves the page as it is.
+    ''' </summary>
+    <Fact>
+    Public Sub DraggingABagSlotOntoTheHotbarSendsTheChange()
+        GiveBag()
+        GUIWindow(UIEnum.INVENTORY).Visible = True
+        CPlayer.hotbar.selected = 0
+
+        MouseAt(InvSlot(1)) : Input_Inventory(MOUSE.Left, InputTypes.MouseDown)
+        Dim bar = GetUIPos(UIEnum.HOTBAR, False)
+        MouseAt(New Vector2(bar.x + 4 + 5, bar.y + 54 + 5))
+        Input_Hotbar(MOUSE.Left, 2)
+
+        Dim sent = server.Expect(ClientPackets.CHotbarChange)
+        Assert.Equal(4, CInt(sent.ReadSByte()))
+        Assert.Equal(1, CInt(sent.ReadByte()))
+        Assert.Equal(1, CInt(sent.ReadUShort()))
+        Assert.Equal(0, CInt(CPlayer.hotbar.selected))
+    End Sub
+
+    ''' <summary>The HP potion key uses the first bag slot holding a consumable (type 17) that heals HP.</summary>
+    <Fact>
+    Public Sub HpPotionKeyUsesTheFirstHealingConsumable()
+        GiveBag()
+        MyPlayer.cooldown.inventory.consumable = True
+
+        UseConsumable(Vitals.HP)
+
+        Dim sent = server.Expect(ClientPackets.CUseItem)
+        Assert.Equal(1, CInt(sent.ReadByte()))
+    End Sub
+
+    ''' <summary>Info in the right-click menu of another player asks the server for that player's profile (#107).</summary>
+    <Fact>
+    Public Sub PlayerMenuInfoAsksForTheChosenPlayer()
+        Player(2).Name = "Byron" : Player(2).Pos = New Vector2(10, 7)
+        If Player_HighIndex < 2 Then Player_HighIndex = 2
+        RightPlayer_SelectedPlayer = "Byron"
+        GraphicFiles(13).Max = 1
+        GUIWindow(UIEnum.RIGHTPLAYER).X = 100 : GUIWindow(UIEnum.RIGHTPLAYER).Y = 100
+        Dim info = GetButtonPosition(UIEnum.RIGHTPLAYER, GUIWindow(UIEnum.RIGHTPLAYER).button(1))
+        MouseAt(New Vector2(info.x + 5, info.y + 5))
+
+        Input_RightPlayer(MOUSE.Left, 1)
+        Input_RightPlayer(MOUSE.Left, 2)
+
+        Dim sent = server.Expect(ClientPackets.GetPlayerInfo)
+        Assert.Equal(2, CInt(sent.ReadUShort()))
+        Assert.Equal(10, CInt(sent.ReadByte()))
+        Assert.Equal(7, CInt(sent.ReadByte()))
     End Sub
 
     ''' <summary>Potion (stackable, 30 HP) and sword records, then bag slot 1: 5 potions, slot 2: the sword.</summary>

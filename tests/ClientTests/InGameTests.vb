@@ -13,11 +13,7 @@ Public Class InGameTests
 
     Public Sub New(server As ServerEnd)
         Me.server = server
-        Dim layout As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "data", "interface")
-        InitRedim()
-        InitMessages()
-        GUIWindow = LoadJSON(Of GUIWindowRec())(Path.Combine(layout, "gui.cfg"))
-        Buttons = LoadJSON(Of ButtonRec())(Path.Combine(layout, "button.cfg"))
+        StartInTheGame()
     End Sub
 
     ''' <summary>A 20 x 15 map with one blocked tile at (10, 7).</summary>

@@ -71,6 +71,15 @@ Public Class ServerEnd
 End Class
 
 Public Module ServerMessages
+    ''' <summary>The client's tables and message handlers made anew, and the shipped window layout read, as at its start.</summary>
+    Public Sub StartInTheGame()
+        Dim layout As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "data", "interface")
+        InitRedim()
+        InitMessages()
+        GUIWindow = LoadJSON(Of GUIWindowRec())(IO.Path.Combine(layout, "gui.cfg"))
+        Buttons = LoadJSON(Of ButtonRec())(IO.Path.Combine(layout, "button.cfg"))
+    End Sub
+
     ''' <summary>
     ''' Hands one server message to the client's dispatch (HandleData): its number, then each field
     ''' written as its type (UShort, Short, Byte, Boolean, Integer, String or raw bytes).

@@ -140,7 +140,9 @@ Public Class WorldTests
         answer.ReadBoolean()
         Assert.Equal(1, CInt(answer.ReadByte()))
         Assert.Equal(CByte(ChoiceEnum.DIALOG_YESNO_MSG), answer.ReadByte())
-        Choice = New ChoiceRec
+
+        Receive(ServerPackets.SClearChoice)     ' the end of the talk closes the dialogue
+        Assert.False(GUIWindow(UIEnum.DIALOG).Visible)
     End Sub
 
     <Fact>
@@ -159,6 +161,113 @@ Public Class WorldTests
 
         Receive(ServerPackets.SNpcDead, CByte(1), 42US, 0US, CByte(6), CByte(5), 0US, "Strider")
         Assert.Equal(0, CInt(MapNpc(1).Num))
+    End Sub
+
+    <Fact>
+    Public Sub ClickOnAHostileNpcTargetsIt()
+        MapNpc_HighIndex = 1
+        MapNpc(1).Num = 42
+        MapNpc(1).Pos = New Vector2(8, 5)
+        Npc(42).behaviour = 0
+        ReDim Npc(42).bool(25)
+        MyTarget = 0
+        MyTargetType = 0
+        InShop = 0
+        InBank = False
+        CurX = 8
+        CurY = 5
+        HandleMouseDown(1)
+        Dim search = server.Expect(ClientPackets.CSearch)
+        Assert.Equal(2, CInt(search.ReadByte()))
+        Assert.Equal(1, CInt(search.ReadUShort()))
+
+        Receive(ServerPackets.STarget, 1US, CByte(2))
+        Assert.Equal(1, CInt(MyTarget))
+    End Sub
+
+    <Fact>
+    Public Sub LockTargetKeySearchesTheNearestHostileNpcOnScreen()
+        MapNpc_HighIndex = 1
+        MapNpc(1).Num = 42
+        MapNpc(1).Pos = New Vector2(7, 6)
+        Npc(42).behaviour = 0
+        ReDim Npc(42).bool(25)
+        TileView.right = 19
+        TileView.bottom = 14
+        MyTarget = 0
+        MyTargetType = 0
+        PlayerHotkeys(HotbarKeys.LockTarget).Pressed = False
+        HandleKeyDown(PlayerHotkeys(HotbarKeys.LockTarget).KeyCode)
+        PlayerHotkeys(HotbarKeys.LockTarget).Pressed = False
+        Dim search = server.Expect(ClientPackets.CSearch)
+        Assert.Equal(2, CInt(search.ReadByte()))
+        Assert.Equal(1, CInt(search.ReadUShort()))
+    End Sub
+
+    <Fact>
+    Public Sub DropFromTheBagIsSentAndLandsUnderThePlayer()
+        InBank = False
+        InShop = 0
+        InTrade = False
+        CurrencyMenu = 0
+        Item(3).Stackable = False
+        PlayerInv(3).id = 3
+        PlayerInv(3).value = 1
+        DropInventoryItem(3)
+        Dim drop = server.Expect(ClientPackets.CMapDropItem)
+        Assert.Equal(3, CInt(drop.ReadUShort()))
+
+        Receive(ServerPackets.SSpawnItem, CByte(1), CByte(1), 3US, 1US, 1, 5US, 5US)
+        Assert.Equal(3, CInt(MapItem(1).Item.num))
+        Assert.Equal(5, CInt(MapItem(1).pos.x))
+    End Sub
+
+    <Fact>
+    Public Sub MagicShieldGoesUpOnlyWithTheShieldHpTheServerGave()
+        Spell(4).Type = SpellType.Shield
+        PlayerSpells(3).Spell = 4
+        Player(1).MagicShield.status = False
+        PlayerMagicShield.status = False
+        Player(1).MagicShield.HP = 0
+        UseSpell(4, 3)                        ' no shield HP yet: nothing is sent
+        SendPing()
+        server.Expect(ClientPackets.CCheckPing, ClientPackets.CDefensa)
+
+        Receive(ServerPackets.SDefensa, 1US, 140US, False)
+        UseSpell(4, 3)
+        Assert.True(server.Expect(ClientPackets.CDefensa).ReadBoolean())
+        Assert.True(Player(1).MagicShield.status)
+
+        Receive(ServerPackets.SDefensa, 1US, 140US, False)
+        Assert.False(Player(1).MagicShield.status)
+    End Sub
+
+    <Fact>
+    Public Sub DeathOpensTheDeathMenuAndItsButtonAsksForTheHospital()
+        Dim layout As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "data", "interface")
+        GUIWindow = LoadJSON(Of GUIWindowRec())(Path.Combine(layout, "gui.cfg"))
+        Buttons = LoadJSON(Of ButtonRec())(Path.Combine(layout, "button.cfg"))
+        GraphicFiles(13).Max = 1
+        Receive(ServerPackets.SPlayerDeath, 1US, True)
+        Assert.True(GUIWindow(UIEnum.GUI_DEATH).Visible)
+
+        Map.Moral = 1
+        Moral(1).bool(_MapMoralBool.canRespawn) = True
+        Dim button = GetButtonPosition(UIEnum.GUI_DEATH, GUIWindow(UIEnum.GUI_DEATH).button(1), False)
+        GlobalX = button.x + 5
+        GlobalY = button.y + 5
+        DeathMenu_MouseDown()
+        DeathMenu_MouseUp()                   ' refused while the respawn countdown runs
+        SendPing()
+        server.Expect(ClientPackets.CCheckPing, ClientPackets.CDeathType)
+
+        TimeToRespawn = 0
+        DeathMenu_MouseDown()
+        DeathMenu_MouseUp()
+        Assert.Equal(CByte(DeathType.Hospital), server.Expect(ClientPackets.CDeathType).ReadByte())
+
+        Receive(ServerPackets.SPlayerDeath, 1US, False)
+        Assert.False(GUIWindow(UIEnum.GUI_DEATH).Visible)
     End Sub
 
 End Class

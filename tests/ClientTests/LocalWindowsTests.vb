@@ -1,0 +1,127 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Xunit
+Imports ORPGClient
+
+''' <summary>
+''' The in-game windows that work on the client's own side (options, key settings), clicked at the
+''' positions their layout gives, through the client's own input code.
+''' </summary>
+Public Class LocalWindowsTests
+    Implements IClassFixture(Of ServerEnd)
+
+    Private ReadOnly server As ServerEnd
+
+    Public Sub New(server As ServerEnd)
+        Me.server = server
+        StartInTheGame()
+        GraphicFiles(13).Max = 1              ' the button sprite the layout uses
+        MyIndex = 1
+        InGame = True
+        MenuGUIs = 11
+        OnChat = False
+        server.Skip()
+    End Sub
+
+    ''' <summary>Presses and releases the left button on a button of a window, as a click does.</summary>
+    Private Shared Sub Click(window As UIEnum, button As Integer, input As Action(Of Byte, Byte))
+        Dim p = GetButtonPosition(window, button)
+        GlobalX = p.x + 5
+        GlobalY = p.y + 5
+        input(1, 1)
+        input(1, 2)
+    End Sub
+
+    Private Shared Sub FromEscapeMenu(slot As Integer)
+        Input_EscapeKey()
+        Click(UIEnum.ESCAPEMENU, GUIWindow(UIEnum.ESCAPEMENU).button(slot), AddressOf Input_EscapeMenu)
+    End Sub
+
+    <Fact>
+    Public Sub OptionsMusicOffIsSavedToConfigAndReadAtTheNextStart()
+        Dim config = Path.Combine(GetAppPath(), "data files", "config.json")
+        Dim kept As Byte() = If(File.Exists(config), File.ReadAllBytes(config), Nothing)
+        Try
+            Options.Music = True
+            FromEscapeMenu(2)                                    ' Options
+            Assert.True(GUIWindow(UIEnum.OPTIONS).Visible)
+            Click(UIEnum.OPTIONS, 10, AddressOf Input_Options)    ' music off
+            Assert.False(Options.Music)
+
+            Options.Music = True                                 ' the next start reads the file
+            Assert.True(Load_Options())
+            Assert.False(Options.Music)
+        Finally
+            GUIAction(UIEnum.OPTIONS, True)
+            If kept Is Nothing Then File.Delete(config) Else File.WriteAllBytes(config, kept)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub KeyboardWindowRebindsAKeyRefusesEnterAndSendsTheKeysOnClose()
+        Dim keyCodes = Path.Combine(GetAppPath(), "data files", "KeyCode.ini")   ' the keys that may be bound
+        Directory.CreateDirectory(Path.GetDirectoryName(keyCodes))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "KeyCode.ini"), keyCodes, True)
+        SetHotbarKeys(True)
+        FromEscapeMenu(3)                                        ' keyboard
+        Assert.True(GUIWindow(UIEnum.KEYBOARD).Visible)
+        Click(UIEnum.KEYBOARD, GUIWindow(UIEnum.KEYBOARD).button(1), AddressOf Input_KeyBoard)   ' hotbar key 1
+        HandleKeyDown(Keys.Enter)                                ' refused: still waiting for a key
+        Assert.True(IsAdjustingKey)
+        HandleKeyDown(Keys.Q)
+        Assert.False(IsAdjustingKey)
+        Assert.Equal(CInt(Keys.Q), PlayerHotkeys(HotbarKeys.Bar1).KeyCode)
+
+        Input_CloseButton(UIEnum.KEYBOARD, False)                ' the window's close box
+        Dim sent = server.Expect(ClientPackets.CHotkeys)
+        For i = 0 To HotbarKeys.Bar1 - 1
+            sent.ReadInteger()
+        Next
+        Assert.Equal(CInt(Keys.Q), sent.ReadInteger())
+        Assert.False(GUIWindow(UIEnum.KEYBOARD).Visible)
+    End Sub
+    ''' <summary>Runs a press and release of the left button where the game window gets it.</summary>
+    Private Shared Sub ClickAt(x As Integer, y As Integer)
+        GlobalX = x
+        GlobalY = y
+        HandleMouseDown(1)
+        HandleMouseUp(1)
+    End Sub
+
+    <Fact>
+    Public Sub HelpFromTheEscapeMenuStartsATopicsTutorialButNotALockedTopic()
+        Dim cfg = Path.Combine(GetAppPath(), "data files", "data", "language", "help.cfg")
+        Directory.CreateDirectory(Path.GetDirectoryName(cfg))
+        Dim kept As Byte() = If(File.Exists(cfg), File.ReadAllBytes(cfg), Nothing)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "data", "language", "help.cfg"), cfg, True)
+        LoadHelp()                                               ' the shipped topics
+        If kept Is Nothing Then File.Delete(cfg) Else File.WriteAllBytes(cfg, kept)
+        ReDim FontData(1).Font(255)                              ' the first start's font: no widths
+        ReDim Tex_UI(255)
+        Player(1).SetLevel(1)
+        tutorialIndex = -1
+        FromEscapeMenu(1)                                        ' help
+        Assert.True(GUIWindow(UIEnum.HELP).Visible)
+        Dim row = GetUIPos(UIEnum.HELP)
+        ClickAt(row.x + 19, row.y + 20 + 5 * 18)                 ' topic 5 "Tractor": from level 5
+        Assert.Equal(-1, tutorialIndex)
+        ClickAt(row.x + 19, row.y + 20 + 1 * 18)                 ' topic 1 "Welcome"
+        Assert.Equal(0, tutorialIndex)
+        Assert.Equal("Welcome", modUI_Help.Help(tutorialIndex).Name(MyLanguage.EN))
+        tutorialIndex = -1
+        GUIAction(UIEnum.HELP, True)
+    End Sub
+    <Fact>
+    Public Sub MinimapStripTogglesTheMapButNotOnAMapWithoutImage()
+        showMiniMap = True
+        forceCloseMinimap = False                                ' the map has an image
+        ClickAt(ScreenWidth - 160, 10)
+        Assert.False(showMiniMap)
+        ClickAt(ScreenWidth - 160, 10)
+        Assert.True(showMiniMap)
+        forceCloseMinimap = True                                 ' image 0
+        ClickAt(ScreenWidth - 160, 10)
+        Assert.True(showMiniMap)
+        forceCloseMinimap = False
+    End Sub
+End Class
