@@ -638,31 +638,9 @@ Partial Public Class GameServer
                             End Sub)
             Next
         Else
-            Send(s, 19, Sub(b)
-                            b.WriteUShort(CUShort(mapNum))
-                            b.WriteUShort(CUShort(map.Revision))
-                            b.WriteUShort(CUShort(map.TileA))
-                            b.WriteUShort(CUShort(map.TileB))
-                        End Sub)
+            SendCheckForMap(s, mapNum, map)
             SendPlayerData(s, c)
         End If
-    End Sub
-
-    Private Sub SendVitals(t As Session)
-        Dim c = t.Character
-        Send(t, 7, Sub(b)
-                       b.WriteUShort(CUShort(t.Index))
-                       For i = 0 To 1
-                           b.WriteLong(At(c.MaxVitals, i))
-                           b.WriteLong(At(c.Vitals, i))
-                       Next
-                       b.WriteUShort(0)
-                       b.WriteUShort(0)
-                       If c.ClassNum = 3 Then
-                           b.WriteByte(0)
-                           b.WriteByte(0)
-                       End If
-                   End Sub)
     End Sub
 
     Private Sub SendDeath(t As Session, dead As Boolean)

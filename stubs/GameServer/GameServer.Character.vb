@@ -320,23 +320,6 @@ Partial Public Class GameServer
                     End Sub)
     End Sub
 
-    Private Sub SendOwnVitals(s As Session)
-        Dim c = s.Character
-        Send(s, 7, Sub(b)                                     ' PlayerVitals
-                       b.WriteUShort(s.Index)
-                       For i = 0 To 1
-                           b.WriteLong(At(c.MaxVitals, i))
-                           b.WriteLong(At(c.Vitals, i))
-                       Next
-                       b.WriteUShort(0)
-                       b.WriteUShort(0)
-                       If c.ClassNum = 3 Then
-                           b.WriteByte(0)
-                           b.WriteByte(0)
-                       End If
-                   End Sub)
-    End Sub
-
     ''' <summary>SGlobalMsg to the player's chat.</summary>
     Private Sub Tell(s As Session, text As String)
         Send(s, 24, Sub(b)
@@ -385,7 +368,7 @@ Partial Public Class GameServer
             Next
             inv.Value -= 1
             If inv.Value <= 0 Then inv.Num = 0 : inv.Value = 0
-            SendOwnVitals(s)
+            SendVitals(s)
         ElseIf type = TypeSpell Then
             Dim spell = Field(item, "Data1")
             Dim free = Array.IndexOf(c.Spells, 0, 1)
@@ -583,7 +566,7 @@ Partial Public Class GameServer
         End If
         c.Vitals(1) -= cost
         Store.SaveAccounts()
-        SendOwnVitals(s)
+        SendVitals(s)
         Send(s, 45, Sub(b)                                    ' SCooldown
                         b.WriteByte(slot)
                         b.WriteUShort(Field(spell, "Icon"))

@@ -193,6 +193,11 @@ Partial Public Class GameServer
                    End Sub)
     End Sub
 
+    ''' <summary>What PutInBag changed: its bag slot (SPlayerInvUpdate), or the money counts for 50.</summary>
+    Private Sub SendPut(s As Session, slot As Integer)
+        If slot = 50 Then SendSkulls(s) Else If slot > 0 Then SendInvSlot(s, slot)
+    End Sub
+
     Private Function Held(c As Character, num As Integer) As Long
         If SkullKind(num) >= 0 Then Return SkullsOf(c)(SkullKind(num))
         Return c.Inventory.Skip(1).Where(Function(x) x.Num = num).Sum(Function(x) CLng(Math.Max(x.Value, 1)))

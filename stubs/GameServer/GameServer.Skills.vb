@@ -172,7 +172,7 @@ Partial Public Class GameServer
         changed.Remove(0)
         Store.SaveAccounts()
         For Each slot In changed
-            If slot <= 49 Then SendInvSlot(s, slot)
+            SendPut(s, slot)
         Next
         Console.WriteLine("  crafted {0} x {1}", reward, ItemName(recipe.Reward))
     End Sub

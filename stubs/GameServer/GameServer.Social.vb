@@ -214,7 +214,7 @@ Partial Public Class GameServer
                 End If
                 Store.SaveAccounts()
                 Tell(s, $"The wheel gives you {FindItem(prize.Num)?.Value(Of String)("Name")} x{Math.Max(prize.Value, 1)}.")
-                If slot < 50 Then SendInvSlot(s, slot)
+                SendPut(s, slot)
         End Select
     End Sub
 

@@ -205,7 +205,7 @@ Partial Public Class GameServer
         Next
     End Sub
 
-    ''' <summary>CMapGetItem: the item lying under the player goes into the inventory (onto a stack of it, or a free slot).</summary>
+    ''' <summary>CMapGetItem: the item lying under the player goes into the inventory (PutInBag).</summary>
     Private Sub OnMapGetItem(s As Session)
         Dim c = InGameCharacter(s)
         If c Is Nothing Then Return
@@ -216,18 +216,15 @@ Partial Public Class GameServer
             Return
         End If
         Dim it = live.Items(slot - 1)
-        Dim stacks = Field(FindItem(it.Num), "Stackable") <> 0
-        Dim inv = If(stacks, Enumerable.Range(1, 49).FirstOrDefault(Function(i) c.Inventory(i).Num = it.Num), 0)
-        If inv = 0 Then inv = Enumerable.Range(1, 49).FirstOrDefault(Function(i) c.Inventory(i).Num = 0)
+        Dim inv = PutInBag(c, it.Num, it.Value)
         If inv = 0 Then
             Tell(s, "Your inventory is full.")
             Return
         End If
-        c.Inventory(inv) = New InvSlot With {.Num = it.Num, .Value = c.Inventory(inv).Value + it.Value}
         Console.WriteLine("  {0} picked up item {1} x{2} into slot {3}", c.Name, it.Num, it.Value, inv)
         it.Num = 0
         Store.SaveAccounts()
-        SendInvSlot(s, inv)
+        SendPut(s, inv)
         SendGroundSlot(c.Map, slot, s.Index)
     End Sub
 

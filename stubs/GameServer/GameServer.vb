@@ -527,15 +527,33 @@ Partial Public Class GameServer
         Send(s, 59, Sub(b) b.WriteUShort(Sessions.Max(Function(o) o.Index)))   ' SHighIndex
         ' The map check comes before the player's data: the client takes the player's map at that
         ' moment for the map it leaves, and reads its saved copy of the map only when that differs.
-        Send(s, 19, Sub(b)                            ' SCheckForMap
-                        b.WriteUShort(c.Map)
-                        b.WriteUShort(map.Revision)
-                        b.WriteUShort(map.TileA)
-                        b.WriteUShort(map.TileB)
-                    End Sub)
+        SendCheckForMap(s, c.Map, map)
         SendPlayerData(s, c)
-        Send(s, 7, Sub(b)                             ' PlayerVitals
-                       b.WriteUShort(index)
+        SendVitals(s)
+        SendStats(s)
+        Send(s, 40, Sub(b)                            ' SPlayerEXP (no star fields below the client's MAX_LEVELS)
+                        b.WriteUShort(c.Level)
+                        b.WriteULong(c.Exp)
+                        b.WriteULong(c.Level * data.ExpPerLevel)
+                    End Sub)
+        SendPlayerGameData(s, c, data, map)
+    End Sub
+
+    ''' <summary>SCheckForMap: the map the player goes to, its revision and tile sets.</summary>
+    Private Sub SendCheckForMap(s As Session, mapNum As Integer, map As MapInfo)
+        Send(s, 19, Sub(b)
+                        b.WriteUShort(CUShort(mapNum))
+                        b.WriteUShort(CUShort(map.Revision))
+                        b.WriteUShort(CUShort(map.TileA))
+                        b.WriteUShort(CUShort(map.TileB))
+                    End Sub)
+    End Sub
+
+    ''' <summary>PlayerVitals: the player's own HP and MP.</summary>
+    Private Sub SendVitals(s As Session)
+        Dim c = s.Character
+        Send(s, 7, Sub(b)
+                       b.WriteUShort(s.Index)
                        For i = 0 To 1                 ' HP, MP
                            b.WriteLong(At(c.MaxVitals, i))
                            b.WriteLong(At(c.Vitals, i))
@@ -547,19 +565,6 @@ Partial Public Class GameServer
                            b.WriteByte(0)
                        End If
                    End Sub)
-        Send(s, 10, Sub(b)                            ' SPlayerStats
-                        b.WriteUShort(index)
-                        For i = 0 To 5
-                            b.WriteUShort(At(c.Stats, i))
-                        Next
-                        b.WriteUShort(c.StatPoints)
-                    End Sub)
-        Send(s, 40, Sub(b)                            ' SPlayerEXP (no star fields below the client's MAX_LEVELS)
-                        b.WriteUShort(c.Level)
-                        b.WriteULong(c.Exp)
-                        b.WriteULong(c.Level * data.ExpPerLevel)
-                    End Sub)
-        SendPlayerGameData(s, c, data, map)
     End Sub
 
     ''' <summary>
