@@ -41,6 +41,7 @@ Public Class LocalWindowsTests
     Public Sub OptionsMusicOffIsSavedToConfigAndReadAtTheNextStart()
         Dim config = Path.Combine(GetAppPath(), "data files", "config.json")
         Dim kept As Byte() = If(File.Exists(config), File.ReadAllBytes(config), Nothing)
+        Dim zoom = (ScreenZoom, GameZoom)                       ' the read options set the zoom too
         Try
             Options.Music = True
             FromEscapeMenu(2)                                    ' Options
@@ -54,6 +55,7 @@ Public Class LocalWindowsTests
         Finally
             GUIAction(UIEnum.OPTIONS, True)
             If kept Is Nothing Then File.Delete(config) Else File.WriteAllBytes(config, kept)
+            ScreenZoom = zoom.Item1 : GameZoom = zoom.Item2
         End Try
     End Sub
 
