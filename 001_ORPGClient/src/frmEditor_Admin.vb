@@ -250,7 +250,7 @@ Public Class frmEditor_Admin
 
 
     Private Sub btnRefreshMap_Click(sender As Object, e As EventArgs) Handles btnRefreshMap.Click
-        SendGetAdminInfo(1)
+        SendGetAdminInfo(ADMIN_SWITCH.ADM_MAP)
     End Sub
 
     Private Sub lstAdminMaps_MouseClick(sender As Object, e As MouseEventArgs)

@@ -359,10 +359,10 @@ Module modGeneral
         ' Player Combo
         ReDim PlayerCombo(MAX_PLAYER_COMBO)
 
-        ReDim PlayerQuest(MAX_QUESTS - 1)
+        ReDim PlayerQuest(MAX_QUESTS)
 
         ' Player Card
-        ReDim PlayerCards(MAX_CARDS - 1)
+        ReDim PlayerCards(MAX_CARDS)
 
         ' Player Craft
         ReDim PlayerCraft(MAX_CRAFTING - 1)
@@ -1685,14 +1685,14 @@ Module modGeneral
                         End If
 
                     ' For the vendor, these buttons hide while Status is set. Otherwise they show
-                    ' only when slot numButton - 411 holds an item, so id 413 reads slot 2. Other
-                    ' players always see them.
+                    ' only when their slot (the offset from button 4) holds an item. Other players
+                    ' always see them.
                     Case GUIWindow(windowUI).button(4) To GUIWindow(windowUI).button(8)
                         If PlayerStore.Vendor = MyIndex Then
                             If PlayerStore.Status Then
                                 Return False
                             End If
-                            Return PlayerStoreData(numButton - 411).item.id > 0
+                            Return PlayerStoreData(numButton - GUIWindow(windowUI).button(4)).item.id > 0
                         End If
                         Return True
                 End Select
@@ -2263,10 +2263,10 @@ Module modGeneral
         ' Player Combo
         ReDim PlayerCombo(MAX_PLAYER_COMBO)
 
-        ReDim PlayerQuest(MAX_QUESTS - 1)
+        ReDim PlayerQuest(MAX_QUESTS)
 
         ' Player Card
-        ReDim PlayerCards(MAX_CARDS - 1)
+        ReDim PlayerCards(MAX_CARDS)
 
         ' Player Craft
         ReDim PlayerCraft(MAX_CRAFTING - 1)

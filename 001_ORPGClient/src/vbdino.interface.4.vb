@@ -286,10 +286,10 @@ Public Enum RightChatEnum
 End Enum
 
 ''' <summary>
-''' Ranking kind of SGetPlayerRank; other values are class indexes.
+''' Ranking kind of SPlayerRank that carries the PVP list; other values are MyRankType kinds.
 ''' </summary>
 Public Enum RankEnum
-    PVP = 0
+    PVP = MyRankType.ByPVP
 End Enum
 
 ''' <summary>

@@ -4,6 +4,7 @@
 '   economy.json   the shopkeeper NPCs (by field name, in the layout of the client's NpcData), where
 '                  they stand and what they open (a shop or the bank), the shops, and StartGold
 '   newspaper.json the newspaper poll's votes (character name -> option 1-4), written by the server
+' Player stores are kept while their vendor is in the game; pins with the character (economy.json StartPins).
 ' The money is item 1 (Gold) and item 150 (bronze): the client keeps them as two counts
 ' (PlayerCalaveras), not in the bag; they are kept with the character as Skulls and sent in SSkulls.
 ' The items and the bag are those of GameServer.Character.vb (items.json, the character's
@@ -21,6 +22,8 @@ Public Class EconomyData
     Public Property Keepers As New List(Of KeeperInfo)
     ' The gold (item 1) a character has on its first time in the game.
     Public Property StartGold As Long
+    ' The pins (0-based, gamedata.json Pins) a character owns on its first time in the game.
+    Public Property StartPins As New List(Of Integer)
 End Class
 
 Public Class ShopInfo
@@ -60,6 +63,9 @@ Partial Public Class Character
     Public Property DailyCount As Integer
     Public Property DailyStart As Date
     Public Property DailyLast As Date
+    ' The pins owned (0-based; Nothing until first used, then StartPins) and the one worn (1-based, 0 none).
+    Public Property Pins As List(Of Integer)
+    Public Property Pin As Integer
 End Class
 
 ''' <summary>What a player has open: a shop, the bank, a trade, a party.</summary>
@@ -73,6 +79,13 @@ Public Class EconomyState
     Public Offer As New List(Of InvSlot)
     Public TradeReady As Boolean
     Public Party As List(Of Session)
+    ' The player store: its five listings (item, amount, price in gold), its title once opened, and
+    ' the store this player is looking at.
+    Public Listing As InvSlot() = Enumerable.Range(0, 5).Select(Function(i) New InvSlot).ToArray()
+    Public Price As Integer() = New Integer(4) {}
+    Public StoreTitle As String = ""
+    Public StoreOpened As Date
+    Public Visiting As Session
 End Class
 
 Partial Public Class GameServer
@@ -125,6 +138,11 @@ Partial Public Class GameServer
         For Each shop In data.Shops
             Send(s, 32, Sub(b) WriteShop(b, shop))   ' SUpdateShop
         Next
+        For Each vendor In OnMap(c.Map).Where(Function(o) o IsNot s AndAlso StateOf(o).StoreTitle <> "")
+            SendStoreStatus(vendor, s)                ' the player stores open on this map
+        Next
+        SendPins(s)
+        If c.Pin > 0 Then SendPinWorn(s)
         Dim keepers = data.Keepers.Where(Function(k) k.Map = c.Map).ToList()
         For Each k In keepers
             Dim npc = If(data.Npcs.FirstOrDefault(Function(n) n.Value(Of Integer)("Id") = k.Npc), New JObject)
@@ -665,12 +683,220 @@ Partial Public Class GameServer
         End If
     End Sub
 
-    ''' <summary>A trade or party ends when the player leaves the game.</summary>
+    ''' <summary>A trade, party or player store ends when the player leaves the game; the store's listings go back into the bag.</summary>
     Private Sub EconomyLeave(s As Session)
         If Not Economy.ContainsKey(s) Then Return
         OnDeclineTrade(s)
         LeaveParty(s)
+        If StateOf(s).StoreTitle <> "" Then CloseStore(s)
+        For Each x In StateOf(s).Listing.Where(Function(l) l.Num > 0)
+            PutInBag(s.Character, x.Num, x.Value)
+        Next
         Economy.Remove(s)
+    End Sub
+
+#End Region
+
+#Region "Pins"
+
+    ''' <summary>The pins the character owns (0-based pin numbers), StartPins until the first change.</summary>
+    Private Function PinsOf(c As Character) As List(Of Integer)
+        If c.Pins Is Nothing Then c.Pins = New List(Of Integer)(LoadEconomy().StartPins)
+        Return c.Pins
+    End Function
+
+    ''' <summary>SPlayerDataType YourPinGD: all 51 pins, owned or not.</summary>
+    Private Sub SendPins(s As Session)
+        Dim owned = PinsOf(s.Character)
+        SendDataType(s, 7, Sub(b)
+                               For i = 0 To 50
+                                   b.WriteBoolean(owned.Contains(i))
+                               Next
+                           End Sub)
+    End Sub
+
+    ''' <summary>SPlayerCurrent: the player's worn pin (1-based, 0 none), to everyone on the map.</summary>
+    Private Sub SendPinWorn(s As Session)
+        For Each o In OnMap(s.Character.Map)
+            Send(o, ServerPackets.SPlayerCurrent, Sub(b)
+                                                      b.WriteUShort(s.Index)
+                                                      b.WriteUShort(s.Character.Pin)
+                                                      b.WriteUShort(0)      ' projectile skin
+                                                      b.WriteByte(0)        ' damage skin
+                                                  End Sub)
+        Next
+    End Sub
+
+    ''' <summary>CButton on the pins window: 1 wears pin intValue (0-based), 2 throws it away; a pin not owned gets a notice.</summary>
+    Private Sub OnPinButton(s As Session, m As Message)
+        Dim c = InGameCharacter(s)
+        If c Is Nothing OrElse CInt(m("interface")) <> UIEnum.PINS Then Return
+        Dim pin = CInt(m("intValue"))
+        If Not PinsOf(c).Contains(pin) Then
+            Tell(s, "You don't have that pin.")
+            Return
+        End If
+        Select Case CInt(m("button"))
+            Case 1
+                c.Pin = pin + 1
+                Console.WriteLine("  {0} wears pin {1}", c.Name, c.Pin)
+                SendPinWorn(s)
+            Case 2
+                PinsOf(c).Remove(pin)
+                Console.WriteLine("  {0} threw pin {1} away", c.Name, pin + 1)
+                SendPins(s)
+                If c.Pin = pin + 1 Then c.Pin = 0 : SendPinWorn(s)
+        End Select
+        Store.SaveAccounts()
+    End Sub
+
+#End Region
+
+#Region "Player store"
+
+    ''' <summary>
+    ''' CSetPlayerStoreItem: add puts amount of the bag slot up in store slot 0-4 at the price (the
+    ''' item leaves the bag), otherwise the listing goes back into the bag. SPlayerDataType YourStoreGD.
+    ''' </summary>
+    Private Sub OnSetStoreItem(s As Session, m As Message)
+        Dim c = InGameCharacter(s)
+        Dim e = StateOf(s)
+        Dim slot = CInt(m("slot"))
+        If c Is Nothing OrElse slot < 0 OrElse slot > 4 OrElse e.StoreTitle <> "" Then Return
+        If CBool(m("add")) Then
+            Dim invSlot = CInt(m("invSlot"))
+            Dim amount = CInt(m("amount"))
+            If invSlot < 1 OrElse invSlot > 49 OrElse c.Inventory(invSlot).Num = 0 OrElse e.Listing(slot).Num > 0 OrElse
+               (Stacks(c.Inventory(invSlot).Num) AndAlso (amount < 1 OrElse amount > c.Inventory(invSlot).Value)) Then
+                Tell(s, "You can't put that up for sale.")
+            Else
+                Dim num = c.Inventory(invSlot).Num
+                e.Listing(slot) = New InvSlot With {.Num = num, .Value = TakeFromSlot(c.Inventory, invSlot, amount)}
+                e.Price(slot) = CInt(m("price"))
+                SendInvSlot(s, invSlot)
+            End If
+        ElseIf e.Listing(slot).Num > 0 Then
+            SendPut(s, PutInBag(c, e.Listing(slot).Num, e.Listing(slot).Value))
+            e.Listing(slot) = New InvSlot
+            e.Price(slot) = 0
+        End If
+        SendDataType(s, 8, Sub(b) WriteListings(b, e))
+    End Sub
+
+    Private Shared Sub WriteListings(b As ByteBuffer, e As EconomyState)
+        For i = 0 To 4
+            b.WriteUShort(e.Listing(i).Num)
+            If e.Listing(i).Num > 0 Then
+                b.WriteUShort(e.Listing(i).Value)
+                b.WriteByte(0)
+            End If
+            b.WriteUInteger(CUInt(e.Price(i)))
+        Next
+    End Sub
+
+    ''' <summary>SPlayerStatus (a store's title, and its vendor or 0 when closed) to everyone on the map, or to one player.</summary>
+    Private Sub SendStoreStatus(s As Session, Optional only As Session = Nothing)
+        For Each o In If(only Is Nothing, OnMap(s.Character.Map), {only}.ToList())
+            Send(o, ServerPackets.SPlayerStatus, Sub(b)
+                                                     b.WriteUShort(s.Index)
+                                                     b.WriteUShort(0)       ' fishing
+                                                     b.WriteByte(0)         ' damage skin
+                                                     b.WriteUShort(0)       ' projectile skin
+                                                     b.WriteUShort(0)       ' mole sprite
+                                                     b.WriteUShort(If(Mounted.ContainsKey(s), Mounted(s), 0))   ' the mount ridden
+                                                     b.WriteBoolean(False)  ' invisible
+                                                     b.WriteUShort(If(StateOf(s).StoreTitle <> "", s.Index, 0))
+                                                     b.WriteString(StateOf(s).StoreTitle)
+                                                 End Sub)
+        Next
+    End Sub
+
+    ''' <summary>SOpenPlayerStore: the vendor's store, its title, seconds left and listings; update only refreshes an open window.</summary>
+    Private Sub SendStore(s As Session, vendor As Session, update As Boolean)
+        Dim e = StateOf(vendor)
+        Send(s, ServerPackets.SOpenPlayerStore, Sub(b)
+                                                    b.WriteUShort(vendor.Index)
+                                                    b.WriteBoolean(update)
+                                                    b.WriteString(e.StoreTitle)
+                                                    b.WriteInteger(28800 - CInt((Date.Now - e.StoreOpened).TotalSeconds))
+                                                    WriteListings(b, e)
+                                                End Sub)
+    End Sub
+
+    Private Sub CloseStore(s As Session)
+        StateOf(s).StoreTitle = ""
+        SendStoreStatus(s)
+        For Each o In Economy.Where(Function(kv) kv.Value.Visiting Is s).Select(Function(kv) kv.Key).ToList()
+            StateOf(o).Visiting = Nothing
+            CloseWindow(o, UIEnum.PLAYERSTORE)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' CButton on the player store: 1 opens one's own store under the title (a store needs a listing
+    ''' and a map that allows stores); 4 looks at the store of player intValue; 1 or 2 from a visitor
+    ''' buys ushValue (at least 1) of listing intValue; 0 closes one's store, or leaves the one looked at.
+    ''' </summary>
+    Private Sub OnStoreButton(s As Session, m As Message)
+        Dim c = InGameCharacter(s)
+        If c Is Nothing OrElse CInt(m("interface")) <> UIEnum.PLAYERSTORE Then Return
+        Dim e = StateOf(s)
+        Dim button = CInt(m("button"))
+        If e.Visiting IsNot Nothing AndAlso (button = 1 OrElse button = 2) Then
+            BuyFromStore(s, e.Visiting, CInt(m("intValue")), Math.Max(CInt(m("ushValue")), 1))
+        ElseIf button = 1 Then
+            If Not Store.LoadMap(c.Map).PlayerStore OrElse e.Listing.All(Function(l) l.Num = 0) OrElse e.StoreTitle <> "" Then
+                Tell(s, "You can't open a store here.")
+                Return
+            End If
+            e.StoreTitle = If(String.IsNullOrWhiteSpace(CStr(m("strValue"))), c.Name & "'s store", CStr(m("strValue")))
+            e.StoreOpened = Date.Now
+            Console.WriteLine("  {0} opened the store '{1}'", c.Name, e.StoreTitle)
+            SendStoreStatus(s)
+        ElseIf button = 4 Then
+            Dim vendor = PlayerAt(CInt(m("intValue")))
+            If vendor Is Nothing OrElse StateOf(vendor).StoreTitle = "" Then
+                Tell(s, "That store is closed.")
+                Return
+            End If
+            e.Visiting = vendor
+            SendStore(s, vendor, False)
+        ElseIf button = 0 Then
+            If e.StoreTitle <> "" Then CloseStore(s)
+            e.Visiting = Nothing
+            CloseWindow(s, UIEnum.PLAYERSTORE)
+        End If
+    End Sub
+
+    ''' <summary>The buyer pays price x amount in gold to the vendor and gets the items; both get their bag and gold, the buyer the store again.</summary>
+    Private Sub BuyFromStore(s As Session, vendor As Session, slot As Integer, amount As Integer)
+        Dim v = StateOf(vendor)
+        If slot < 0 OrElse slot > 4 OrElse v.Listing(slot).Num = 0 OrElse v.StoreTitle = "" Then Return
+        Dim x = v.Listing(slot)
+        If Not Stacks(x.Num) Then amount = x.Value
+        Dim cost = CLng(v.Price(slot)) * amount
+        If amount > x.Value Then
+            Tell(s, "The store has only " & x.Value & ".")
+        ElseIf SkullsOf(s.Character)(0) < cost Then
+            Tell(s, "You need " & cost & " Gold.")
+        Else
+            Dim put = PutInBag(s.Character, x.Num, amount)
+            If put = 0 Then
+                Tell(s, "Your inventory is full.")
+                Return
+            End If
+            SkullsOf(s.Character)(0) -= cost
+            SkullsOf(vendor.Character)(0) += cost
+            x.Value -= amount
+            If x.Value <= 0 Then v.Listing(slot) = New InvSlot : v.Price(slot) = 0
+            Store.SaveAccounts()
+            Console.WriteLine("  {0} bought {1} x{2} from {3}'s store for {4}", s.Character.Name, FindItem(x.Num)?.Value(Of String)("Name"), amount, vendor.Character.Name, cost)
+            SendPut(s, put)
+            SendSkulls(s)
+            SendSkulls(vendor, 0, CInt(cost))
+            SendDataType(vendor, 8, Sub(b) WriteListings(b, v))
+        End If
+        SendStore(s, vendor, True)
     End Sub
 
 #End Region

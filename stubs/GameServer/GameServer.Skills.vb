@@ -1,11 +1,15 @@
 ' Part of the stand-in for the game server: the skill jobs (crafting, the Knight's spell combos,
-' the achievements and their favourites, the profession upgrades).
+' the achievements and their favourites, the profession upgrades, the forge; the bestiary, the
+' master skills, the Hunter's quiver and the Stalker's master cards).
 ' It is not a game server: it keeps what each job's own code needs and answers from the request
 ' and the store.
 '   skills.json   the crafting recipes (by field name, as the client's SUpdateCrafting reads them),
 '                 the recipes every character knows, and the spells of the combo grid by class;
 '                 the achievements (awards) and the levels every character holds of them; the
-'                 points each profession starts with (the upgrades themselves: gamedata.json)
+'                 points each profession starts with (the upgrades themselves: gamedata.json); the forge recipes,
+'                 the forge shop and the smith who opens it; the monster cards of the bestiary and the
+'                 levels every character holds of them; the master shop and its keeper; the master cards a
+'                 character starts with
 ' A recipe kept by the crafting editor (records.json) stands before the one of skills.json.
 ' What a character learnt or chose is kept with it in accounts.json.
 
@@ -23,6 +27,46 @@ Public Class SkillData
     Public Property Achieved As New List(Of AchievedInfo)
     ' The upgrade points each of the six professions starts with.
     Public Property ProfessionPoints As Integer = 1
+    ' The forge recipes, the forge shop (type 2: each trade item of ItemValue n forges recipe n) and
+    ' the smith who opens it (map, map NPC slot, NPC, place) with his NPC record by field name.
+    Public Property Forges As New List(Of ForgeInfo)
+    Public Property ForgeShop As ShopInfo
+    Public Property Smith As KeeperInfo
+    Public Property SmithNpc As New Newtonsoft.Json.Linq.JObject
+    ' The monster cards (SUpdateCard) and the level every character holds of each, by card number.
+    Public Property Cards As New List(Of CardInfo)
+    Public Property CardLevels As New Dictionary(Of Integer, Integer)
+    ' The master shop (type 3: each trade item's ItemValue is a master spell) and its keeper.
+    Public Property MasterShop As ShopInfo
+    Public Property Master As KeeperInfo
+    Public Property MasterNpc As New Newtonsoft.Json.Linq.JObject
+    ' The master cards (card items, slots 1 to 30) a character starts with.
+    Public Property MasterCards As New List(Of Integer)
+End Class
+
+Public Class CardInfo
+    Public Property Id As Integer
+    Public Property Name As String = ""
+    Public Property Desc As String = ""
+    ' The card's NPC, sprite, card picture, portrait offset and element icon.
+    Public Property Npc As Integer
+    Public Property Sprite As Integer
+    Public Property Card As Integer
+    Public Property OffsetX As Integer
+    Public Property OffsetY As Integer
+    Public Property Icon As Integer = 1
+End Class
+
+Public Class ForgeInfo
+    Public Property Id As Integer
+    Public Property Name As String = ""
+    Public Property Reward As Integer
+    Public Property RewardVal As Integer = 1
+    ' Paid in the first money count (item 1).
+    Public Property Cost As Integer
+    ' Up to ten ingredients and how many of each.
+    Public Property ItemReq As New List(Of Integer)
+    Public Property ItemVal As New List(Of Integer)
 End Class
 
 ''' <summary>A character's profession (0 to 5): level, experience, upgrade points, times, the ten upgrades.</summary>
@@ -76,6 +120,8 @@ Partial Public Class Character
     Public Property FavAwards As Integer() = New Integer(6) {}
     ' The six professions; Nothing until the first join.
     Public Property Professions As List(Of ProfessionState)
+    ' The 30 master card slots (card items); Nothing until the first join.
+    Public Property MasterCards As Integer()
 End Class
 
 Partial Public Class GameServer
@@ -112,6 +158,29 @@ Partial Public Class GameServer
         SendCombo(s, data)
         SendAwards(s, data)
         SendProfessions(s, data)
+        SendCards(s, data)
+        SendMasterCards(s, data)
+    End Sub
+
+    ''' <summary>SUpdateCard for each card, then SPlayerDataType YourCardGD: the levels of cards 1 to 255.</summary>
+    Private Sub SendCards(s As Session, data As SkillData)
+        For Each card In data.Cards
+            Send(s, 77, Sub(b)
+                            b.WriteInteger(card.Id)
+                            b.WriteString(card.Name)
+                            b.WriteString(card.Desc)
+                            b.WriteInteger(card.Npc)
+                            b.WriteInteger(card.Sprite)
+                            b.WriteInteger(card.Card)
+                            b.WriteVector2(New Vector2(card.OffsetX, card.OffsetY))
+                            b.WriteInteger(card.Icon)
+                        End Sub)
+        Next
+        SendDataType(s, 3, Sub(b)
+                               For i = 1 To 255
+                                   b.WriteUShort(If(data.CardLevels.ContainsKey(i), data.CardLevels(i), 0))
+                               Next
+                           End Sub)
     End Sub
 
     ''' <summary>A recipe: the crafting editor's (records.json, CraftingData: names, 3 x (U16 item, U16 amount), U16 reward, U16 amount), else skills.json's.</summary>
@@ -234,7 +303,7 @@ Partial Public Class GameServer
                              Next
                          End Sub)
         Next
-        Dim points = data.Achieved.Sum(Function(h) data.Awards.Where(Function(a) a.Id = h.Id).SelectMany(Function(a) a.Levels.Take(h.Level)).Sum(Function(l) l.AP))
+        Dim points = AchievementPoints(data)
         For Each h In data.Achieved
             Send(s, 121, Sub(b)
                              b.WriteUShort(h.Id)
@@ -246,6 +315,11 @@ Partial Public Class GameServer
                          End Sub)
         Next
     End Sub
+
+    ''' <summary>The achievement points: the AP of the levels reached.</summary>
+    Private Shared Function AchievementPoints(data As SkillData) As Integer
+        Return data.Achieved.Sum(Function(h) data.Awards.Where(Function(a) a.Id = h.Id).SelectMany(Function(a) a.Levels.Take(h.Level)).Sum(Function(l) l.AP))
+    End Function
 
     ''' <summary>
     ''' CFavAwards: add puts a completed achievement into the first empty of the seven places,
@@ -279,6 +353,249 @@ Partial Public Class GameServer
                      End Sub)
         Console.WriteLine("  favourite achievements: {0}", String.Join(",", c.FavAwards))
     End Sub
+
+#Region "Forge"
+
+    ' The forge recipe each player has open (SOpenUI forge), and who has the forge shop open.
+    Private ReadOnly ForgeAt As New Dictionary(Of Session, Integer)
+    Private ReadOnly InForgeShop As New HashSet(Of Session)
+
+    ''' <summary>After the map: the forge shop (SUpdateShop) and the smith, when he stands on it (SUpdateNpc, SSpawnNpc).</summary>
+    Private Sub ForgeEnter(s As Session)
+        Dim c = InGameCharacter(s), data = LoadSkills()
+        If c Is Nothing OrElse data.ForgeShop Is Nothing Then Return
+        Send(s, 32, Sub(b) WriteShop(b, data.ForgeShop))
+        If data.Smith IsNot Nothing AndAlso data.Smith.Map = c.Map Then SpawnKeeper(s, data.Smith, data.SmithNpc)
+    End Sub
+
+    ''' <summary>A keeper of skills.json on the player's map: SUpdateNpc and SSpawnNpc.</summary>
+    Private Sub SpawnKeeper(s As Session, k As KeeperInfo, npc As Newtonsoft.Json.Linq.JObject)
+        Send(s, 31, Sub(b)
+                        b.WriteInteger(k.Npc)
+                        WriteRecord(b, NpcLayout, npc)
+                    End Sub)
+        Send(s, 29, Sub(b)
+                        For Each v In {k.Slot, k.Npc, k.X, k.Y}
+                            b.WriteUShort(v)
+                        Next
+                        b.WriteByte(1)
+                        For i = 0 To 3                ' the target, HP, MP, SP
+                            b.WriteLong(0)
+                        Next
+                        b.WriteByte(k.Slot)
+                        b.WriteBoolean(False)
+                    End Sub)
+    End Sub
+
+    ''' <summary>CSearch on the smith: SOpenShop of the forge shop, with the recipe of each trade item.</summary>
+    Private Sub ForgeSearch(s As Session, m As Message)
+        Dim c = InGameCharacter(s), data = LoadSkills(), k = data.Smith
+        If c Is Nothing OrElse k Is Nothing OrElse data.ForgeShop Is Nothing OrElse CInt(m("type")) <> 2 OrElse CInt(m("target")) <> k.Slot OrElse c.Map <> k.Map Then Return
+        InForgeShop.Add(s)
+        Send(s, 48, Sub(b)
+                        b.WriteUShort(data.ForgeShop.Id)
+                        b.WriteUShort(0)
+                        b.WriteUShort(0)
+                        For Each t In data.ForgeShop.Trade.Where(Function(x) x.ItemValue > 0)
+                            Dim f = If(data.Forges.FirstOrDefault(Function(x) x.Id = t.ItemValue), New ForgeInfo)
+                            b.WriteString(f.Name)
+                            b.WriteUShort(f.Reward)
+                            b.WriteLong(f.RewardVal)
+                            b.WriteInteger(f.Cost)
+                            For i = 0 To 9
+                                b.WriteUShort(If(i < f.ItemReq.Count, f.ItemReq(i), 0))
+                                b.WriteInteger(If(i < f.ItemVal.Count, f.ItemVal(i), 0))
+                            Next
+                        Next
+                    End Sub)
+    End Sub
+
+    ''' <summary>CBuyItem in the forge shop: SOpenUI opens the forge (window 64) at the slot's recipe. False for another shop.</summary>
+    Private Function OnForgeBuy(s As Session, m As Message) As Boolean
+        Return OpenFromShop(s, m, InForgeShop, LoadSkills().ForgeShop, UIEnum.FORGE, ForgeAt, "There is nothing to forge there.")
+    End Function
+
+    ''' <summary>
+    ''' CBuyItem in a shop whose trade items open a window (the forge, the master skill): SOpenUI opens that window at the
+    ''' slot's ItemValue, kept as where the player is at. False when the player is not in that shop.
+    ''' </summary>
+    Private Function OpenFromShop(s As Session, m As Message, inShop As HashSet(Of Session), shop As ShopInfo, window As UIEnum, at As Dictionary(Of Session, Integer), nothingThere As String) As Boolean
+        If Not inShop.Contains(s) Then Return False
+        Dim trade = shop.Trade, slot = CInt(m("shopSlot"))
+        If slot < 1 OrElse slot > trade.Count Then
+            Tell(s, nothingThere)
+            Return True
+        End If
+        at(s) = trade(slot - 1).ItemValue
+        Send(s, 124, Sub(b)
+                         b.WriteUShort(window)
+                         b.WriteInteger(at(s))
+                         b.WriteString("")
+                     End Sub)
+        Return True
+    End Function
+
+    ''' <summary>CloseShop: the forge shop and the forge, or the master shop, are closed.</summary>
+    Private Sub ForgeClose(s As Session)
+        InMasterShop.Remove(s)
+        InForgeShop.Remove(s)
+        ForgeAt.Remove(s)
+    End Sub
+
+    ''' <summary>
+    ''' ForgeAction (the client's forge bar is full): the open recipe takes its ingredients and cost
+    ''' and gives its reward (#5 for each slot changed, SSkulls); too few of them or a full bag: #24.
+    ''' </summary>
+    Private Sub OnForgeAction(s As Session, m As Message)
+        Dim c = InGameCharacter(s)
+        Dim f = If(c Is Nothing OrElse Not ForgeAt.ContainsKey(s), Nothing, LoadSkills().Forges.FirstOrDefault(Function(x) x.Id = ForgeAt(s)))
+        If f Is Nothing Then
+            Tell(s, "No forge is open.")
+            Return
+        End If
+        Dim needs = f.ItemReq.Select(Function(num, i) Tuple.Create(num, CLng(f.ItemVal(i)))).Append(Tuple.Create(1, CLng(f.Cost))).Where(Function(x) x.Item1 > 0 AndAlso x.Item2 > 0).ToList()
+        Dim missing = needs.FirstOrDefault(Function(x) Held(c, x.Item1) < x.Item2)
+        If missing IsNot Nothing Then
+            Tell(s, $"You need {missing.Item2} of {ItemName(missing.Item1)}.")
+            Return
+        End If
+        If Not Stacks(f.Reward) AndAlso Not c.Inventory.Skip(1).Any(Function(x) x.Num = 0) Then
+            Tell(s, "Your bag is full.")
+            Return
+        End If
+        Dim changed As New SortedSet(Of Integer)
+        For Each x In needs
+            changed.UnionWith(TakeFromBag(c, x.Item1, x.Item2))
+        Next
+        changed.Add(PutInBag(c, f.Reward, f.RewardVal))
+        Store.SaveAccounts()
+        For Each slot In changed.Where(Function(x) x > 0)
+            SendPut(s, slot)
+        Next
+        SendSkulls(s)
+        Console.WriteLine("  forged {0} x {1}", f.RewardVal, ItemName(f.Reward))
+    End Sub
+
+#End Region
+
+#Region "Master skills"
+
+    ' The master spell each player has open (SOpenUI master skill), and who has the master shop open.
+    Private ReadOnly MasterAt As New Dictionary(Of Session, Integer)
+    Private ReadOnly InMasterShop As New HashSet(Of Session)
+
+    ''' <summary>After the map: the master shop (SUpdateShop) and its keeper, when he stands on it.</summary>
+    Private Sub MasterEnter(s As Session)
+        Dim c = InGameCharacter(s), data = LoadSkills()
+        If c Is Nothing OrElse data.MasterShop Is Nothing Then Return
+        Send(s, 32, Sub(b) WriteShop(b, data.MasterShop))
+        If data.Master IsNot Nothing AndAlso data.Master.Map = c.Map Then SpawnKeeper(s, data.Master, data.MasterNpc)
+    End Sub
+
+    ''' <summary>CSearch on the master: SOpenShop of the master shop (type 3: no more fields).</summary>
+    Private Sub MasterSearch(s As Session, m As Message)
+        Dim c = InGameCharacter(s), data = LoadSkills(), k = data.Master
+        If c Is Nothing OrElse k Is Nothing OrElse data.MasterShop Is Nothing OrElse CInt(m("type")) <> 2 OrElse CInt(m("target")) <> k.Slot OrElse c.Map <> k.Map Then Return
+        InMasterShop.Add(s)
+        Send(s, 48, Sub(b)
+                        b.WriteUShort(data.MasterShop.Id)
+                        b.WriteUShort(0)
+                        b.WriteUShort(0)
+                    End Sub)
+    End Sub
+
+    ''' <summary>CBuyItem in the master shop: SOpenUI opens the master skill window (14) at the slot's master spell. False for another shop.</summary>
+    Private Function OnMasterBuy(s As Session, m As Message) As Boolean
+        Return OpenFromShop(s, m, InMasterShop, LoadSkills().MasterShop, UIEnum.MASTERSKILL, MasterAt, "There is no master skill there.")
+    End Function
+
+    ''' <summary>
+    ''' CButton of the master skill window: 1 learns its spell (Int Master) for the three star items
+    ''' (Int MasterStar and the next two), with its card held and enough achievement points:
+    ''' SSpells, #5 for each slot, SClose; known, or a card, point or star missing: #24. 0 closes
+    ''' the window (SClose).
+    ''' </summary>
+    Private Sub OnMasterButton(s As Session, m As Message)
+        Dim c = InGameCharacter(s)
+        If c Is Nothing OrElse CInt(m("interface")) <> UIEnum.MASTERSKILL Then Return
+        Dim data = LoadSkills()
+        If CInt(m("button")) = 0 Then
+            CloseMaster(s)
+        ElseIf MasterAt.ContainsKey(s) Then
+            Dim master = FindSpell(MasterAt(s)), learnt = Field(master, "Int", MySpellInt.Master), star = Field(master, "Int", MySpellInt.MasterStar)
+            Dim card = Field(master, "Int", MySpellInt.MasterCard), free = Array.IndexOf(c.Spells, 0, 1)
+            Dim missing = Enumerable.Range(star, 3).FirstOrDefault(Function(x) Held(c, x) < 1)
+            If learnt = 0 OrElse c.Spells.Contains(learnt) OrElse free < 1 Then
+                Tell(s, "You can't learn that spell.")
+            ElseIf Not data.CardLevels.ContainsKey(card) OrElse AchievementPoints(data) < Field(master, "Int", MySpellInt.MasterAP) Then
+                Tell(s, "You need its card and more achievement points.")
+            ElseIf missing > 0 Then
+                Tell(s, $"You need {ItemName(missing)}.")
+            Else
+                Dim changed = Enumerable.Range(star, 3).SelectMany(Function(x) TakeFromBag(c, x, 1)).Distinct().ToList()
+                c.Spells(free) = learnt
+                Store.SaveAccounts()
+                SendSpells(s, learnt)
+                changed.ForEach(Sub(x) SendInvSlot(s, x))
+                CloseMaster(s)
+                Console.WriteLine("  {0} learnt spell {1}", c.Name, learnt)
+            End If
+        End If
+    End Sub
+
+    Private Sub CloseMaster(s As Session)
+        MasterAt.Remove(s)
+        Send(s, 55, Sub(b)
+                        b.WriteUShort(UIEnum.MASTERSKILL)
+                        b.WriteInteger(0)
+                        b.WriteString("")
+                    End Sub)
+    End Sub
+
+#End Region
+
+#Region "Class windows"
+
+    ''' <summary>
+    ''' CButton of the Hunter's window: 0 takes the arrows of quiver slot intValue out (they stay
+    ''' in the bag, no longer loaded): SArrow; a slot without arrows: #24.
+    ''' </summary>
+    Private Sub OnHunterButton(s As Session, m As Message)
+        Dim c = InGameCharacter(s), loaded = 0
+        If c Is Nothing OrElse CInt(m("interface")) <> UIEnum.HUNTER OrElse CInt(m("button")) <> 0 Then Return
+        If CInt(m("intValue")) <> 0 OrElse Not Arrows.TryGetValue(s, loaded) OrElse loaded = 0 Then
+            Tell(s, "There are no arrows in that slot.")
+            Return
+        End If
+        Arrows.Remove(s)
+        SendArrows(s, c, 0)
+        Console.WriteLine("  {0} took out the {1}", c.Name, ItemName(loaded))
+    End Sub
+
+    ''' <summary>PlayerMaster: the 30 master card slots (the card items); master names a card just got (0 = none).</summary>
+    Private Sub SendMasterCards(s As Session, data As SkillData)
+        Dim c = s.Character
+        If c.MasterCards Is Nothing OrElse c.MasterCards.Length < 30 Then c.MasterCards = Enumerable.Range(0, 30).Select(Function(i) If(i < data.MasterCards.Count, data.MasterCards(i), 0)).ToArray()
+        Send(s, 143, Sub(b)
+                         b.WriteUShort(0)
+                         For i = 0 To 29
+                             b.WriteUShort(c.MasterCards(i))
+                         Next
+                     End Sub)
+    End Sub
+
+    ''' <summary>SwapSlots of the master card window (type 60): the two slots (1 to 30) change places, PlayerMaster.</summary>
+    Private Sub OnMasterSwap(s As Session, m As Message)
+        Dim c = InGameCharacter(s), a = CInt(m("oldSlot")), z = CInt(m("newSlot"))
+        If c Is Nothing OrElse CInt(m("type")) <> UIEnum.MASTER OrElse c.MasterCards Is Nothing OrElse a < 1 OrElse a > 30 OrElse z < 1 OrElse z > 30 Then Return
+        Dim t = c.MasterCards(a - 1)
+        c.MasterCards(a - 1) = c.MasterCards(z - 1)
+        c.MasterCards(z - 1) = t
+        Store.SaveAccounts()
+        SendMasterCards(s, LoadSkills())
+    End Sub
+
+#End Region
 
 #Region "Professions"
 

@@ -4,8 +4,8 @@
 ' the server runs it keeps what changes: an NPC's hit points, an item picked up or dropped.
 ' It answers stepping onto a warp tile or over a map's edge, attacking and shooting at an NPC,
 ' picking up and dropping items, talking to an NPC and choosing in its dialogue, the chat
-' commands the client sends (#39), the megaphone, /info, targeting, the death menu and the
-' magic shield.
+' commands the client sends (#39), the megaphone, /info, targeting, the death menu, the
+' magic shield and riding the worn mount.
 
 Imports System.IO
 Imports Newtonsoft.Json
@@ -52,6 +52,11 @@ Public Class WorldStore
     Public Property BlockLists As New Dictionary(Of String, List(Of String))(StringComparer.OrdinalIgnoreCase)
     ' The characters who hid their stats (/showstats).
     Public Property HiddenStats As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+    ' The emojis (Id, Name [es, en, pt], Command, Image, IsDefault, Animated), sent in SGameData.
+    Public Property Emoticons As New List(Of JObject)
+    ' The HP of a new character's mole (the digging helper), and each character's mole HP, written by the server.
+    Public Property MoleHP As Integer
+    Public Property Moles As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
 End Class
 
 Partial Public Class GameServer
@@ -64,6 +69,10 @@ Partial Public Class GameServer
     ' The NPC a player is talking to, by session.
     Private ReadOnly Talking As New Dictionary(Of Session, WorldNpc)
     Private WorldData As WorldStore
+    ' The mount item a player rides, by session (none: not riding).
+    Private ReadOnly Mounted As New Dictionary(Of Session, Integer)
+    ' The arrow item a hunter has loaded, by session.
+    Private ReadOnly Arrows As New Dictionary(Of Session, Integer)
 
     Private Function World() As WorldStore
         If WorldData Is Nothing Then
@@ -278,11 +287,21 @@ Partial Public Class GameServer
         Hit(s, c, npc, slot)
     End Sub
 
-    ''' <summary>CProjectilAttack: the first NPC within 6 tiles in the direction shot.</summary>
+    ''' <summary>
+    ''' CProjectilAttack: one loaded arrow leaves the bag (SPlayerInvUpdate, SArrow), and flies in
+    ''' the direction aimed (0-3; 4, no aim: the way the player faces) to the first NPC within 6 tiles.
+    ''' </summary>
     Private Sub OnProjectile(s As Session, m As Message)
-        Dim c = InGameCharacter(s)
+        Dim c = InGameCharacter(s), loaded = 0
         If c Is Nothing Then Return
-        c.Dir = CInt(m("dir"))
+        If CInt(m("dir")) < 4 Then c.Dir = CInt(m("dir"))
+        Dim slot0 = If(Arrows.TryGetValue(s, loaded), Array.FindIndex(c.Inventory, Function(i) i IsNot Nothing AndAlso i.Num = loaded AndAlso i.Value > 0), -1)
+        If slot0 < 1 Then Tell(s, "You have no arrows loaded.") : Return
+        c.Inventory(slot0).Value -= 1
+        If c.Inventory(slot0).Value = 0 Then c.Inventory(slot0).Num = 0
+        Store.SaveAccounts()
+        SendInvSlot(s, slot0)
+        SendArrows(s, c, loaded)
         Dim map = Store.LoadMap(c.Map)
         For i = 1 To 6
             Dim p = Ahead(c, i), slot = 0
@@ -294,6 +313,26 @@ Partial Public Class GameServer
             End If
         Next
         Console.WriteLine("  {0}'s shot hits nothing", c.Name)
+    End Sub
+
+    ''' <summary>CUseItem of an arrow (type 22): that kind is loaded, all of it the bag holds (SArrow). False for any other item.</summary>
+    Private Function LoadArrows(s As Session, m As Message) As Boolean
+        Dim c = InGameCharacter(s), slot = CInt(m("invSlot"))
+        If c Is Nothing OrElse slot < 1 OrElse slot > 49 OrElse c.Inventory(slot) Is Nothing OrElse Field(FindItem(c.Inventory(slot).Num), "Type") <> 22 Then Return False
+        Arrows(s) = c.Inventory(slot).Num
+        SendArrows(s, c, Arrows(s))
+        Return True
+    End Function
+
+    ''' <summary>SArrow: the four arrow kinds (item, count); kind 0 is the loaded item, counted in the bag.</summary>
+    Private Sub SendArrows(s As Session, c As Character, num As Integer)
+        Dim count = c.Inventory.Where(Function(i) i IsNot Nothing AndAlso i.Num = num).Sum(Function(i) i.Value)
+        Send(s, 89, Sub(b)
+                        For i = 0 To 3
+                            b.WriteUShort(If(i = 0 AndAlso count > 0, num, 0))
+                            b.WriteInteger(If(i = 0, count, 0))
+                        Next
+                    End Sub)
     End Sub
 
     ''' <summary>SMapNpcVitals to the map; at 0 hit points SNpcDead instead. An NPC left standing that does damage hits back (PlayerVitals; at 0 HP SPlayerDeath, and the death menu).</summary>
@@ -391,6 +430,46 @@ Partial Public Class GameServer
                     End Sub)
     End Sub
 
+    ''' <summary>CCastSpell of a mount spell (type 20): the player rides the worn mount (SPlayerStatus to the map).</summary>
+    Private Sub MountCast(s As Session, m As Message)
+        Dim c = InGameCharacter(s), slot = CInt(m("slot"))
+        If c Is Nothing OrElse slot < 1 OrElse slot > 42 OrElse Field(FindSpell(c.Spells(slot)), "Type") <> 20 Then Return
+        If At(c.Equipment, 15) = 0 Then Tell(s, "You have no mount.") : Return
+        Mounted(s) = c.Equipment(15)
+        SendStoreStatus(s)
+    End Sub
+
+    ''' <summary>CancelAction: a rider gets off (SPlayerStatus with no mount to the map).</summary>
+    Private Sub OnCancelAction(s As Session)
+        If InGameCharacter(s) Is Nothing OrElse Not Mounted.Remove(s) Then Return
+        SendStoreStatus(s)
+    End Sub
+
+    ''' <summary>The character's mole HP (world.json's MoleHP until it first digs).</summary>
+    Private Function MoleOf(c As Character) As Integer
+        Dim hp As Integer
+        Return If(World().Moles.TryGetValue(c.Name, hp), hp, World().MoleHP)
+    End Function
+
+    ''' <summary>CDig: a start (1) costs the mole 1 HP and the drill runs (STopo 1, with that HP, to the map); an end (2, 3) stops it (STopo).</summary>
+    Private Sub OnDig(s As Session, m As Message)
+        Dim c = InGameCharacter(s), mode = CInt(m("mode"))
+        If c Is Nothing Then Return
+        If mode = 1 Then
+            If MoleOf(c) = 0 Then Tell(s, "Your mole has no strength left.") : Return
+            World().Moles(c.Name) = MoleOf(c) - 1
+            SaveWorld()
+        End If
+        For Each o In OnMap(c.Map)
+            Send(o, 94, Sub(b)
+                            b.WriteUShort(s.Index)
+                            b.WriteByte(mode)
+                            b.WriteSByte(CSByte(m("dir")))
+                            If mode = 1 Then b.WriteUShort(MoleOf(c))
+                        End Sub)
+        Next
+    End Sub
+
 #End Region
 
 #Region "Talking"
@@ -443,19 +522,22 @@ Partial Public Class GameServer
 
 #Region "Chat commands"
 
-    ''' <summary>PlayerCommand: the chat commands the client leaves to the server, and emojis (emoji > 0).</summary>
+    ''' <summary>PlayerCommand: the chat commands the client leaves to the server, and emojis (by their command).</summary>
     Private Sub OnPlayerCommand(s As Session, m As Message)
         Dim c = InGameCharacter(s)
         If c Is Nothing Then Return
-        Dim cmd = CStr(m("command")).ToLowerInvariant(), arg = If(CStr(m("variable")), "").Trim(), emoji = CInt(m("emoji"))
+        Dim cmd = CStr(m("command")).ToLowerInvariant(), arg = If(CStr(m("variable")), "").Trim()
         Dim blocked As List(Of String) = Nothing
         If Not World().BlockLists.TryGetValue(c.Name, blocked) Then blocked = New List(Of String)
-        If emoji > 0 Then
+        Dim emo = World().Emoticons.FirstOrDefault(Function(e) e.Value(Of String)("Command") = CStr(m("command")))
+        If emo IsNot Nothing Then
+            ' A default emoji is everyone's; the player owns no other (SPlayerGameData sends none).
+            If Not If(emo.Value(Of Boolean?)("IsDefault"), False) Then Tell(s, "You don't have that emoji.") : Return
             For Each o In OnMap(c.Map)
                 Send(o, 150, Sub(b)
                                  b.WriteBoolean(False)
                                  b.WriteUShort(s.Index)
-                                 b.WriteUShort(emoji)
+                                 b.WriteUShort(emo.Value(Of Integer)("Id"))
                              End Sub)
             Next
             Return
@@ -497,6 +579,21 @@ Partial Public Class GameServer
                 OnPartyCommand(s, cmd, arg)           ' GameServer.Social.vb
             Case Else : Tell(s, $"{cmd} is not a command.")
         End Select
+    End Sub
+
+    ''' <summary>SGameData's emojis: the count, then each one's number and record (as the client's EmoticonData reads it).</summary>
+    Private Sub WriteEmoticons(b As ByteBuffer)
+        b.WriteUShort(World().Emoticons.Count)
+        For Each e In World().Emoticons
+            b.WriteUShort(e.Value(Of Integer)("Id"))
+            For i = 0 To 2
+                b.WriteString(If(e("Name")?(i)?.ToString(), ""))
+            Next
+            b.WriteString(e.Value(Of String)("Command"))
+            b.WriteUShort(Field(e, "Image"))
+            b.WriteBoolean(If(e.Value(Of Boolean?)("IsDefault"), False))
+            b.WriteBoolean(If(e.Value(Of Boolean?)("Animated"), False))
+        Next
     End Sub
 
     ''' <summary>UseMegaphone: the text goes to everyone in the game.</summary>

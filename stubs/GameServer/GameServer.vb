@@ -134,15 +134,15 @@ Partial Public Class GameServer
                     Case 1 : OnRegister(s, m)           ' CRegister
                     Case 2 : OnLogin(s, m)              ' CLogin
                     Case 3 : OnAddChar(s, m)            ' CAddChar
-                    Case 4, 66 : OnUseChar(s, m) : SendBelongings(s) : SkillsEnter(s) : TutorialJoin(s)   ' CUseChar (empty sender), CRequestUseChar (then the recipes and combo; on its way in)
+                    Case 4, 66 : SendClasses(s) : OnUseChar(s, m) : SendBelongings(s) : SkillsEnter(s) : TutorialJoin(s) : CashEnter(s) : QuestsJoin(s)   ' CUseChar (empty sender), CRequestUseChar (first the classes, which the class window at SLoginOk reads; then the recipes and combo; on its way in; the points and cash inventory)
                     Case 5 : If Not IsMuted(s) Then OnSay(s, m)   ' CSayMsg (not while muted)
                     Case 9 : OnMove(s, m)               ' CPlayerMove
-                    Case 11 : OnUseItem(s, m)           ' CUseItem
+                    Case 11 : If Not LoadArrows(s, m) Then OnUseItem(s, m)   ' CUseItem (arrows: loaded; other items: used)
                     Case 10 : OnDir(s, m)               ' CPlayerDir
                     Case 13 : OnHotkeys(s, m)           ' CHotkeys
                     Case 18 : OnChangePassword(s, m)    ' ChangePassword
                     Case 20 : OnRevision(s, m)          ' CClientRevision
-                    Case 22 : OnNeedMap(s, m) : EconomyEnter(s) : WorldEnter(s) : SocialEnter(s) : TutorialEnter(s)   ' CNeedMap (then the shops and shopkeepers, the map's NPC records, the game NPCs; the entry's announcement and tutorial)
+                    Case 22 : OnNeedMap(s, m) : EconomyEnter(s) : WorldEnter(s) : SocialEnter(s) : TutorialEnter(s) : ForgeEnter(s) : MasterEnter(s) : QuestsEnter(s)   ' CNeedMap (then the shops and shopkeepers, the map's NPC records, the game NPCs; the entry's announcement and tutorial; the forge shop and smith, the master shop and master; the quest givers, last: their spawn gives the highest map NPC slot)
                     Case 24 : OnDropToGround(s, m)      ' CMapDropItem (OnDropItem, then onto the ground)
                     Case 12 : OnAttack(s)               ' CAttack
                     Case 14 : OnPlayerInfo(s, m)        ' CPlayerInfoRequest (/info)
@@ -152,11 +152,13 @@ Partial Public Class GameServer
                     Case 69 : OnDefensa(s, m)           ' CDefensa
                     Case 81 : OnProjectile(s, m)        ' CProjectilAttack
                     Case 89 : OnDeathType(s, m)         ' CDeathType
-                    Case 96 : OnChoice(s, m)            ' CSendChoice
+                    Case 96 : OnChoice(s, m) : QuestChoice(s, m)   ' CSendChoice (the talk; a quest giver's offer)
                     Case 97 : OnInteraction(s, m)       ' CSendInteraction
-                    Case 42 : OnCastSpell(s, m)         ' CCastSpell
-                    Case 44 : OnSwapSlots(s, m)         ' SwapSlots
-                    Case 47 : OnUnequip(s, m)           ' CUnequip
+                    Case 42 : OnCastSpell(s, m) : MountCast(s, m)   ' CCastSpell (a mount spell: riding)
+                    Case 117 : OnCancelAction(s)        ' CancelAction (off the mount)
+                    Case 91 : OnDig(s, m)               ' CDig
+                    Case 44 : OnSwapSlots(s, m) : OnCashSwap(s, m) : OnMasterSwap(s, m)   ' SwapSlots (the inventory, spells; the cash inventory; the master cards)
+                    Case 47 : OnUnequip(s, m) : OnCashUnequip(s, m)   ' CUnequip (worn; worn from the cash inventory)
                     Case 49 : OnTrainStat(s, m)         ' CTrainStat
                     Case 71 : OnHotbarChange(s, m)      ' CHotbarChange
                     Case 46 : Send(s, 38)               ' CCheckPing -> SSendPing
@@ -175,7 +177,7 @@ Partial Public Class GameServer
                     Case 31 : OnSaveRecord(s, m, "Npc")         ' CSaveNpc
                     Case 32 : OnSaveRecord(s, m, "Shop")        ' CSaveShop
                     Case 33 : OnSaveRecord(s, m, "Spell")       ' CSaveSpell
-                    Case 40 : OnModeration(s, m) : OnSocialButton(s, m) : OnNewspaperButton(s, m)   ' CButton (the moderation panel's; the party window's, the games'; the newspaper's)
+                    Case 40 : OnModeration(s, m) : OnSocialButton(s, m) : OnNewspaperButton(s, m) : OnStoreButton(s, m) : OnPinButton(s, m) : OnMasterButton(s, m) : OnHunterButton(s, m)   ' CButton (the moderation panel's; the party window's, the games'; the newspaper's; the player store's, the pins'; the master skill's, the Hunter's)
                     Case 45 : OnSaveRecord(s, m, "Resource")    ' CSaveResource
                     Case 48 : OnSpawnItem(s, m)         ' CSpawnItem
                     Case 50 : OnSaveRecord(s, m, "Animation")   ' CSaveAnimation
@@ -193,9 +195,10 @@ Partial Public Class GameServer
                     Case 98 : OnGetAdminInfo(s, m)      ' CGetAdminInfo
                     Case 100 : OnSaveConditionVars(s, m)        ' CSaveConditionVar
                     Case 101 : OnSaveRecord(s, m, "Puzzle")     ' CSavePuzzle
-                    Case 37 : OnSearch(s, m) : OnEconomySearch(s, m) : SocialSearch(s, m)   ' CSearch (a target; a shopkeeper or banker; a game NPC)
-                    Case 53 : OnCloseShop(s)            ' CloseShop
-                    Case 54 : OnBuyItem(s, m)           ' CBuyItem
+                    Case 37 : OnSearch(s, m) : OnEconomySearch(s, m) : SocialSearch(s, m) : QuestSearch(s, m) : ForgeSearch(s, m) : MasterSearch(s, m)   ' CSearch (a target; a shopkeeper or banker; a game NPC; the smith; the master)
+                    Case 52 : OnSetStoreItem(s, m)      ' CSetPlayerStoreItem
+                    Case 53 : OnCloseShop(s) : ForgeClose(s)   ' CloseShop (a shop; the forge, the master shop)
+                    Case 54 : If CBool(m("cash")) Then OnCashBuy(s, m) Else If Not OnForgeBuy(s, m) AndAlso Not OnMasterBuy(s, m) Then OnBuyItem(s, m)   ' CBuyItem (the cash shop's; the forge shop's, the master shop's; a shop's)
                     Case 55 : OnSellItem(s, m)          ' CSellItem
                     Case 57 : OnDeposit(s, m)           ' CDepositItem
                     Case 58 : OnWithdraw(s, m)          ' CWithdrawItem
@@ -210,11 +213,15 @@ Partial Public Class GameServer
                     Case 114 : OnSelectMinigame(s, m)   ' SelectMinigames
                     Case 103 : OnLoginBack(s)           ' LoginBack
                     Case 105 : OnLogOut(s)              ' LogOut
+                    Case 106 : OnUseCashItem(s, m)      ' UseCashItem
+                    Case 111 : OnCoupon(s, m)           ' Coupon
+                    Case 112 : OnCashShop(s, m)         ' UICashShop
                     Case 118 : OnResetPassword(s, m)    ' CResetPassword
                     Case 113 : OnFavAwards(s, m)        ' FavAwards
                     Case 119 : OnGetUsername(s, m)      ' CGetUsername
                     Case 87 : OnCrafting(s, m)          ' CSendCrafting
                     Case 102 : OnSaveCombo(s, m)        ' CSaveCombo
+                    Case 116 : OnForgeAction(s, m)      ' ForgeAction
                 End Select
             Catch ex As Exception
                 Console.WriteLine("  not answered: {0}", ex.Message)
@@ -688,7 +695,7 @@ Partial Public Class GameServer
                             b.WriteUShort(0)
                             b.WriteUInteger(0)
                         Next
-                        b.WriteUShort(0)              ' mole, mole sprite
+                        b.WriteUShort(MoleOf(c))      ' mole HP (GameServer.World.vb), mole sprite
                         b.WriteUShort(0)
                         For i = 0 To 5                ' player keys
                             b.WriteUShort(0)
@@ -713,7 +720,7 @@ Partial Public Class GameServer
         Using b As New ByteBuffer
             b.WriteBoolean(data.Demo)
             WriteGameDataRecords(b)                   ' puzzles .. quests, conditions: the editors' records (GameServer.Admin.vb)
-            b.WriteUShort(0)                          ' emoticons
+            WriteEmoticons(b)                         ' emoticons: world.json (GameServer.World.vb)
             Dim pins = Math.Max(data.Pins.Count - 1, 0)
             b.WriteUShort(pins)                       ' the last pin index: pins 0 .. that follow
             For i = 0 To pins

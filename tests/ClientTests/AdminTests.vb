@@ -178,16 +178,74 @@ Public Class AdminPanelTests
         ConditionVars(2) = ""
     End Sub
 
-    ''' <summary>Refresh asks for the puzzle list (#98 with 1), and the answer fills the admin lists the editors show.</summary>
+    ''' <summary>
+    ''' Each other server-saved editor's Save sends its changed record. Most come back as sent (the server
+    ''' returns the id and the record bytes); the projectile, recipe and drill messages carry the name after the id.
+    ''' </summary>
     <Fact>
-    Public Sub RefreshAsksForTheListAndTheAnswerFillsIt()
-        SendGetAdminInfo(1)
-        Assert.Equal(1, CInt(server.Expect(ClientPackets.CGetAdminInfo).ReadByte()))
+    Public Sub EachEditorSaveSendsItsChangedRecord()
+        ClearNpc(5) : ClearSpell(5) : ClearShop(5) : ClearResource(5) : ClearQuest(5) : ClearMoral(5) : ClearCard(5) : ClearPuzzle(5) : ClearProjectile(5) : ClearCrafting(5) : ClearMapTopo(5)
+        Receive(ServerPackets.SUpdateNpc, Saved(EDITOR_NPC, Npc(5).Name, NPC_Changed, ClientPackets.CSaveNpc))
+        Receive(ServerPackets.SUpdateSpell, Saved(EDITOR_SPELL, Spell(5).Name, Spell_Changed, ClientPackets.CSaveSpell))
+        Receive(ServerPackets.SUpdateShop, Saved(EDITOR_SHOP, Shop(5).Name, Shop_Changed, ClientPackets.CSaveShop))
+        Receive(ServerPackets.SUpdateResource, Saved(EDITOR_RESOURCE, Resource(5).Name, Resource_Changed, ClientPackets.CSaveResource))
+        Receive(ServerPackets.SUpdateQuest, Saved(EDITOR_QUEST, Quest(5).Name, Quest_Changed, ClientPackets.CSaveQuest))
+        Receive(ServerPackets.SUpdateMoral, Saved(EDITOR_MORAL, Moral(5).Name, Moral_Changed, ClientPackets.CSaveMoral))
+        Receive(ServerPackets.SUpdateCard, Saved(EDITOR_CARD, Card(5).Name, Card_Changed, ClientPackets.CSaveCard))
+        Receive(ServerPackets.SUpdatePuzzle, Saved(EDITOR_PUZZLE, Puzzle(5).Name, Puzzle_Changed, ClientPackets.CSavePuzzle))
+        Assert.Equal({"Rec", "Rec", "Rec", "Rec", "Rec", "Rec", "Rec", "Rec"}, {Npc(5).Name, Spell(5).Name, Shop(5).Name, Resource(5).Name, Quest(5).Name, Moral(5).Name, Card(5).Name, Puzzle(5).Name})
+        Assert.Equal("Rec", NameAfter(Saved(EDITOR_PROJECTIL, Projectil(5).Name, Projectil_Changed, ClientPackets.CSaveProjectil), 4))
+        Assert.Equal("Rec", NameAfter(Saved(EDITOR_CRAFTING, Crafting(5).Name, Crafting_Changed, ClientPackets.CSaveCrafting), 4))
+        Assert.Equal("Rec", NameAfter(Saved(EDITOR_MAPTOPO, MapTopo(5).Name, MapTopo_Changed, ClientPackets.CSaveMapTopo), 2))
+    End Sub
 
-        Dim names As New List(Of Object) From {CByte(ADMIN_SWITCH.ADM_PUZZLE), "Lever room"}
-        names.AddRange(Enumerable.Repeat(Of Object)("", 49))
-        Receive(ServerPackets.SGetAdminInfo, names.ToArray())
-        Assert.Equal("Lever room", AdminInfo.Puzzle(1))
+    ''' <summary>Record 5 named and flagged, the editor's Save run; the name is then cleared and the save message's fields (after its number) returned.</summary>
+    Private Function Saved(editor As Byte, ByRef name As String, changed As Boolean(), save As ClientPackets) As Byte()
+        name = "Rec"
+        changed(5) = True
+        SaveEditorData(editor, True)
+        name = ""
+        Dim sent = server.Expect(save)
+        Return sent.ReadBytes(sent.Length)
+    End Function
+
+    Private Shared Function NameAfter(fields As Byte(), idSize As Integer) As String
+        Using b As New ByteBuffer
+            b.WriteBytes(fields)
+            b.ReadBytes(idSize)
+            Return b.ReadString()
+        End Using
+    End Function
+
+    ''' <summary>The System tab's Update asks for the map list (#98 with 0), and the answer fills the map names the panel lists.</summary>
+    <Fact>
+    Public Sub RefreshAsksForTheMapListAndTheAnswerFillsIt()
+        Using panel As New frmEditor_Admin
+            GetType(frmEditor_Admin).GetMethod("btnRefreshMap_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(panel, {Nothing, EventArgs.Empty})
+        End Using
+        Assert.Equal(CInt(ADMIN_SWITCH.ADM_MAP), CInt(server.Expect(ClientPackets.CGetAdminInfo).ReadByte()))
+
+        Dim maps As New List(Of Object) From {CByte(ADMIN_SWITCH.ADM_MAP)}
+        For i = 1 To 300
+            maps.Add(If(i = 2, "East meadow", "")) : maps.Add(0US)
+        Next
+        Receive(ServerPackets.SGetAdminInfo, maps.ToArray())
+        Assert.Equal("East meadow", AdminInfo.Map(2))
         Assert.True(AdminInfo.Update)
+    End Sub
+
+    ''' <summary>The moderation panel's report button asks for the reports (#40, moderation, button 0), and the answer (#148) fills the report list.</summary>
+    <Fact>
+    Public Sub ModerationReportButtonAsksAndTheAnswerFillsTheList()
+        Using panel As New frmEditor_Moderation
+            GetType(frmEditor_Moderation).GetMethod("btnGetReportList_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(panel, {Nothing, EventArgs.Empty})
+        End Using
+        Dim ask = server.Expect(ClientPackets.CButton)
+        Assert.Equal(CInt(UIEnum.MODERATION), CInt(ask.ReadUShort()))
+        Assert.Equal(0, CInt(ask.ReadByte()))
+
+        Receive(ServerPackets.GetModInfo, CByte(MODINFO.Reports), 1, "Rook: bad words", "")
+        Assert.Equal("Rook: bad words", ReportedList(0))
+        ModerationPanel = False
     End Sub
 End Class

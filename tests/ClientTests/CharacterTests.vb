@@ -168,6 +168,54 @@ Public Class CharacterTests
         Assert.Equal(7, CInt(sent.ReadByte()))
     End Sub
 
+    ''' <summary>
+    ''' A gift (script 5) opens the friend prompt and is not used; OK before a friend is picked sends
+    ''' nothing; with the friend's name clicked, OK sends #120 with that friend and the bag slot.
+    ''' </summary>
+    <Fact>
+    Public Sub GiftGoesToTheFriendPickedInThePrompt()
+        Dim screen As New PressedScreen
+        GameWindow = New SFML.Graphics.RenderWindow(screen.Handle)
+        ClearItem(7) : Item(7).Type = ItemType.Scripted : Item(7).scriptnum = 5
+        Moral(Map.Moral).bool(_MapMoralBool._canUseItem) = True
+        MyPlayer.cooldown.inventory.consumable = True
+        CPlayer.friends.allFriends(1).name = "Byron" : CPlayer.friends.allFriends(1).Class = 1
+        GraphicFiles(13).Max = 1
+        Try
+            Assert.False(CanUseItem(7, 7))
+            Dim w = GetUIPos(UIEnum.FRIENDSELECTIONPROMPT), ok = Buttons(GUIWindow(UIEnum.FRIENDSELECTIONPROMPT).button(1))
+            For Each pick In {False, True}
+                If pick Then                                     ' the first friend's name
+                    curCursor = New GCursor(w.x + 25, w.y + 43 + 5, 0, 0)
+                    MouseAt(New Vector2(curCursor.x, curCursor.y)) : screen.Press()
+                End If
+                MouseAt(New Vector2(w.x + ok.X + 5, w.y + ok.Y + 5))
+                GUI_MouseDown(UIEnum.FRIENDSELECTIONPROMPT, MOUSE.Left)
+                screen.Press()
+            Next
+
+            Dim sent = server.NextSent()
+            Assert.Equal(CLng(ClientPackets.CFriendSelectionFromPrompt), sent.ReadLong())
+            Assert.Equal("Byron", sent.ReadString())
+            Assert.Equal(7, CInt(sent.ReadUShort()))
+            Assert.False(GUIWindow(UIEnum.FRIENDSELECTIONPROMPT).Visible)
+        Finally
+            CloseUI(UIEnum.FRIENDSELECTIONPROMPT)
+            Moral(Map.Moral).bool(_MapMoralBool._canUseItem) = False
+            CPlayer.friends.allFriends(1) = Nothing : ClearItem(7)
+            GameWindow = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>The game screen: a press on it reaches the SFML window's handlers.</summary>
+    Private Class PressedScreen
+        Inherits System.Windows.Forms.Control
+        Public Sub Press()
+            OnMouseDown(New System.Windows.Forms.MouseEventArgs(System.Windows.Forms.MouseButtons.Left, 1, 0, 0, 0))
+            GameWindow.DispatchEvents()
+        End Sub
+    End Class
+
     ''' <summary>Potion (stackable, 30 HP) and sword records, then bag slot 1: 5 potions, slot 2: the sword.</summary>
     Private Shared Sub GiveBag()
         ClearItem(Potion) : ClearItem(Sword)

@@ -19,6 +19,7 @@ Public Class EconomyTests
         ReDim Tex_UI(233)                          ' the window sprites the bank and trade windows load
         Item(Gold).Name = "Gold"
         Item(Gold).Stackable = True
+        ClearItem(0)                               ' no item: the empty store listings read it
     End Sub
 
     <Fact>
@@ -146,6 +147,116 @@ Public Class EconomyTests
         Assert.Equal(CUShort(UIEnum.NEWSPAPER), sent.ReadUShort())
         Assert.Equal(CByte(1), sent.ReadByte())
     End Sub
+
+    <Fact>
+    Public Sub NewspaperLinkGoesThroughTheUrlPromptAndAnEmptyEventLinkOpensNothing()
+        Newspaper.Url = "http://news.example/a" : Newspaper.EventUrl = ""
+        Click(UIEnum.NEWSPAPER, 4, AddressOf Input_Newspaper)     ' the event link: none was sent
+        Assert.False(GUIWindow(UIEnum.URL).Visible)
+
+        Click(UIEnum.NEWSPAPER, 2, AddressOf Input_Newspaper)
+
+        Assert.True(GUIWindow(UIEnum.URL).Visible)
+        Assert.Equal("http://news.example/a", PromotionURL)
+        Click(UIEnum.URL, 2, AddressOf Input_Url)                 ' close: nothing is opened
+        Assert.False(GUIWindow(UIEnum.URL).Visible)
+        Assert.Null(PromotionURL)
+    End Sub
+
+    <Fact>
+    Public Sub PlayerStoreItemIsSetWithItsAmountAndPriceAndShownToItsVendor()
+        ClearItem(Potion)
+        Item(Potion).Stackable = True
+        Receive(ServerPackets.SPlayerInvUpdate, CByte(1), Potion, 7US, CByte(0), False)
+        ReDim PlayerStoreData(4)                   ' no listings yet, as the join sends them
+        UI_PlayerStore.Open(4)
+        UI_PlayerStore.Update(MyIndex, "", 0, PlayerStoreData)
+        GUIWindow(UIEnum.INVENTORY).Visible = True
+        Try
+            Input_SellItem(1, True)                              ' the bag slot's amount, then its price
+            textCurrency = "3" : AcceptCurrency()
+            textCurrency = "5" : AcceptCurrency()
+
+            Dim sent = server.Expect(ClientPackets.CSetPlayerStoreItem)
+            Assert.Equal(CByte(0), sent.ReadByte())
+            Assert.True(sent.ReadBoolean())
+            Assert.Equal(CByte(1), sent.ReadByte())
+            Assert.Equal(3US, sent.ReadUShort())
+            Assert.Equal(5UI, sent.ReadUInteger())
+            Dim slot = GUIWindow(UIEnum.PLAYERSTORE).button(4)
+            Assert.True(CanDrawButton(UIEnum.PLAYERSTORE, slot))      ' the vendor sees only the listed slots
+            Assert.False(CanDrawButton(UIEnum.PLAYERSTORE, slot + 1))
+        Finally
+            UI_PlayerStore.Close(True)
+            GUIWindow(UIEnum.INVENTORY).Visible = False
+            ReDim PlayerStoreData(4)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PlayerStoreFromTheServerSellsTheAmountAskedAndRefusesTooLittleGold()
+        ClearItem(Potion)
+        Item(Potion).Stackable = True
+        Player(2).Name = "Sella"
+        Receive(ServerPackets.SSkulls, BitConverter.GetBytes(12L), BitConverter.GetBytes(0L), False, CByte(0), CByte(0), 0)
+        Receive(ServerPackets.SOpenPlayerStore, 2US, False, "Potions", 28800, Listing(Potion, 3, 5), Listing(Potion, 1, 500),
+                Listing(0, 0, 0), Listing(0, 0, 0), Listing(0, 0, 0))
+        Assert.True(GUIWindow(UIEnum.PLAYERSTORE).Visible)
+        Assert.Equal("Potions", Player(2).Temp.store.Title)
+        Click(UIEnum.PLAYERSTORE, 5, AddressOf InputUI_PlayerStore)   ' 500 gold: refused by the client itself
+
+        Click(UIEnum.PLAYERSTORE, 4, AddressOf InputUI_PlayerStore)
+        textCurrency = "2" : AcceptCurrency()
+
+        Dim sent = server.Expect(ClientPackets.CButton)
+        Assert.Equal(CUShort(UIEnum.PLAYERSTORE), sent.ReadUShort())
+        Assert.Equal(CByte(1), sent.ReadByte())
+        Assert.Equal(0, sent.ReadInteger())
+        Assert.Equal(2US, sent.ReadUShort())
+        Receive(ServerPackets.SClose, CUShort(UIEnum.PLAYERSTORE), 0, "")
+        Assert.False(GUIWindow(UIEnum.PLAYERSTORE).Visible)
+    End Sub
+
+    <Fact>
+    Public Sub PinIsWornOnlyWhenOwnedAndTheServerShowsItOnThePlayer()
+        Pins(0).Item = Potion : Pins(1).Item = 3
+        Receive(ServerPackets.SPlayerDataType, 1US, CByte(PACKAGE_TYPE.YourPinGD), 0US,
+                Enumerable.Range(0, 51).Select(Function(i) CByte(If(i = 0, 1, 0))).SelectMany(Function(v) {v, CByte(0)}).ToArray())
+        Try
+            UI_Pins.PinSelectedIndex = 2               ' not owned: refused by the client itself
+            Click(UIEnum.PINS, 1, AddressOf UI_Pins.Input)
+            UI_Pins.PinSelectedIndex = 1
+            Click(UIEnum.PINS, 1, AddressOf UI_Pins.Input)
+
+            Dim sent = server.Expect(ClientPackets.CButton)
+            Assert.Equal(CUShort(UIEnum.PINS), sent.ReadUShort())
+            Assert.Equal(CByte(1), sent.ReadByte())
+            Assert.Equal(0, sent.ReadInteger())
+            Receive(ServerPackets.SPlayerCurrent, 1US, 1US, 0US, CByte(0))
+            Assert.Equal(1, CInt(Player(1).Pin))
+        Finally
+            UI_Pins.PinSelectedIndex = 0
+            Player(1).Pin = 0
+        End Try
+    End Sub
+
+    ''' <summary>Presses and releases the left button on a window's button slot, as a click does.</summary>
+    Private Shared Sub Click(window As UIEnum, slot As Integer, input As Action(Of Byte, Byte))
+        GraphicFiles(13).Max = 1                   ' the button sprite the layout uses
+        Dim p = GetButtonPosition(window, GUIWindow(window).button(slot))
+        GlobalX = p.x + 5
+        GlobalY = p.y + 5
+        input(1, 1)
+        input(1, 2)
+    End Sub
+
+    Private Shared Function Listing(num As UShort, value As UShort, price As UInteger) As Byte()
+        Dim b As New ByteBuffer
+        b.WriteUShort(num)
+        If num > 0 Then b.WriteUShort(value) : b.WriteByte(0)
+        b.WriteUInteger(price)
+        Return b.ToArray()
+    End Function
 
     Private Shared Function Dates(taken As Date, count As Byte, start As Date) As Byte()
         Dim b As New ByteBuffer

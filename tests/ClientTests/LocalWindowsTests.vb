@@ -126,4 +126,47 @@ Public Class LocalWindowsTests
         Assert.True(showMiniMap)
         forceCloseMinimap = False
     End Sub
+    <Fact>
+    Public Sub JoystickWindowFromOptionsTurnsSupportOnAndSavesIt()
+        Dim config = Path.Combine(GetAppPath(), "data files", "config.json")
+        Dim kept As Byte() = If(File.Exists(config), File.ReadAllBytes(config), Nothing)
+        Dim keys = PlayerHotkeys.Select(Function(k) k.KeyCode).ToArray()
+        Dim zoom = (ScreenZoom, GameZoom)                       ' the read options set the zoom too
+        Try
+            Options.MyJoystick.Active = False
+            GUIAction(UIEnum.OPTIONS)
+            Click(UIEnum.OPTIONS, 252, AddressOf Input_Options)       ' joystick
+            Assert.True(GUIWindow(UIEnum.JOYSTICK).Visible)
+            Click(UIEnum.JOYSTICK, 268, AddressOf Input_Joystick)     ' controller support
+            Assert.True(Options.MyJoystick.Active, "clicked")
+            Options.MyJoystick.Active = False
+            Assert.True(Load_Options())
+            Assert.True(Options.MyJoystick.Active, "X")
+        Finally
+            Options.MyJoystick.Active = False
+            For i = 0 To keys.Length - 1 : PlayerHotkeys(i).KeyCode = keys(i) : Next
+            GUIAction(UIEnum.JOYSTICK, True)
+            ScreenZoom = zoom.Item1 : GameZoom = zoom.Item2
+            If kept Is Nothing Then File.Delete(config) Else File.WriteAllBytes(config, kept)
+        End Try
+    End Sub
+    <Fact>
+    Public Sub InventoryMapButtonOpensTheWorldMapOnlyOnAMapInAWorld()
+        Dim kept = (GraphicFiles(30).Max, MapAnimation(1).World, World(1).Sprite)
+        Try
+            Player(MyIndex).SetMap(1)
+            GraphicFiles(30).Max = 1
+            ReDim Tex_Worldmap(1)
+            World(1).Sprite = 1
+            MapAnimation(1).World = 0                                 ' a map in no world
+            Click(UIEnum.INVENTORY, 46, AddressOf Input_Inventory)
+            Assert.False(GUIWindow(UIEnum.WORLDMAP).Visible)
+            MapAnimation(1).World = 1
+            Click(UIEnum.INVENTORY, 46, AddressOf Input_Inventory)
+            Assert.True(GUIWindow(UIEnum.WORLDMAP).Visible)
+        Finally
+            GUIAction(UIEnum.WORLDMAP, True)
+            GraphicFiles(30).Max = kept.Item1 : MapAnimation(1).World = kept.Item2 : World(1).Sprite = kept.Item3
+        End Try
+    End Sub
 End Class

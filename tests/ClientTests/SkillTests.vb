@@ -130,6 +130,174 @@ Public Class SkillTests
         SelectedProfession = 0
     End Sub
 
+    ''' <summary>
+    ''' A forge shop (type 2) sends its recipe with SOpenShop and the forge opens at it (SOpenUI): with
+    ''' three of the four ores the Forge button does not start; with four it does, and the full bar
+    ''' sends ForgeAction.
+    ''' </summary>
+    <Fact>
+    Public Sub ForgeStartsOnlyWithTheIngredientsAndSendsTheAction()
+        Dim tutorial = PlayerVars(PlayerVariable.Tutorial), shopSlot = SelectedShopSlot
+        ClearItem(Ore) : Item(Ore).Stackable = True
+        ClearShop(2) : Shop(2).Type = ShopType.Forge : Shop(2).TradeItem(1).Item = 9 : Shop(2).TradeItem(1).ItemValue = 1   ' as SUpdateShop leaves it
+        PlayerVars(PlayerVariable.Tutorial) = 1
+        Dim recipe As New List(Of Object) From {2US, 0US, 0US, "Wooden Sword", Sword, BitConverter.GetBytes(1L), 0, Ore, 4}
+        For i = 2 To 10 : recipe.AddRange({0US, 0}) : Next
+        Try
+            Receive(ServerPackets.SOpenShop, recipe.ToArray())
+            Close_Shop(False)
+            Receive(ServerPackets.SOpenUI, CUShort(UIEnum.FORGE), 1, "")
+            Assert.Equal(Ore, Forge(1).requirement(1).num)
+            Receive(ServerPackets.SPlayerInvUpdate, CByte(4), Ore, 3US, CByte(0), False)
+            ClickButton(UIEnum.FORGE, 1)
+            Assert.False(ForgeActive)
+            Receive(ServerPackets.SPlayerInvUpdate, CByte(4), Ore, 4US, CByte(0), False)
+            ClickButton(UIEnum.FORGE, 1)
+            Assert.True(ForgeActive)
+
+            ForgeTimer = 30 : Send_ForgeAction()                 ' the game loop's, when the bar is full
+            Dim sent = server.Expect(ClientPackets.ForgeAction)
+            Assert.Equal(30, CInt(sent.ReadByte()))
+        Finally
+            Close_Forge(False, True)
+            PlayerVars(PlayerVariable.Tutorial) = tutorial : SelectedShopSlot = shopSlot : ClearShop(2)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The bestiary stays shut until the player's first card (SPlayerDataType YourCardGD, all 255
+    ''' levels) is held; then it opens on the cards of SUpdateCard, and only a held card is selected.
+    ''' </summary>
+    <Fact>
+    Public Sub BestiaryShowsOnlyTheHeldCards()
+        Receive(ServerPackets.SUpdateCard, 1, "Wolf", "", 44, 0, 0, 0, 0, 1)
+        Receive(ServerPackets.SUpdateCard, 2, "Training dummy", "", 42, 0, 0, 0, 0, 2)
+        Dim levels = New Byte(509) {}
+        Try
+            Receive(ServerPackets.SPlayerDataType, 1US, CByte(PACKAGE_TYPE.YourCardGD), 0US, levels)
+            GUIAction(UIEnum.BESTIARY)                           ' the Bestiary key: no card yet
+            Assert.False(GUIWindow(UIEnum.BESTIARY).Visible)
+            levels(0) = 1 : levels(508) = 3                      ' card 1 at level 1, card 255 at 3
+            Receive(ServerPackets.SPlayerDataType, 1US, CByte(PACKAGE_TYPE.YourCardGD), 0US, levels)
+            Assert.Equal(CByte(3), PlayerCards(255).Level)
+            GUIAction(UIEnum.BESTIARY)
+            Assert.True(GUIWindow(UIEnum.BESTIARY).Visible)
+
+            Dim w = GUIWindow(UIEnum.BESTIARY)
+            MouseAt(w.X + 10 + 37 + 5, w.Y + 39 + 5)             ' card 2: not held
+            Input_Card(MOUSE.Left, 1)
+            Assert.Equal(0, CardSelectedIndex)
+            MouseAt(w.X + 10 + 5, w.Y + 39 + 5)                  ' card 1
+            Input_Card(MOUSE.Left, 1)
+            Assert.Equal(1, CardSelectedIndex)
+            Assert.Equal(44, Card(CardSelectedIndex).Num)
+        Finally
+            GUIAction(UIEnum.BESTIARY, True)
+            CardSelectedIndex = 0
+            Array.Clear(PlayerCards, 0, PlayerCards.Length)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The master skill window opened by the stand-in (SOpenUI) at a master spell of three star
+    ''' items, a held card and 5 points: with a star missing from the bag its learn button sends
+    ''' nothing; with the three it sends CButton(MASTERSKILL, 1); SClose shuts the window.
+    ''' </summary>
+    <Fact>
+    Public Sub MasterSkillIsLearntOnlyWithTheThreeStars()
+        ClearSpell(10)
+        Spell(10).Int(MySpellInt.Master) = 7 : Spell(10).Int(MySpellInt.MasterCard) = 1
+        Spell(10).Int(MySpellInt.MasterAP) = 5 : Spell(10).Int(MySpellInt.MasterStar) = 12
+        PlayerCards(1).Level = 1
+        Receive(ServerPackets.SPlayerUpdateAchievement, 1US, 10US, 1US, 100, "1/12/2026", False)
+        Try
+            Receive(ServerPackets.SOpenUI, CUShort(UIEnum.MASTERSKILL), 10, "")
+            Assert.True(GUIWindow(UIEnum.MASTERSKILL).Visible)
+            Receive(ServerPackets.SPlayerInvUpdate, CByte(10), 12US, 1US, CByte(0), False)
+            Receive(ServerPackets.SPlayerInvUpdate, CByte(11), 13US, 1US, CByte(0), False)
+            ClickButton(UIEnum.MASTERSKILL, 1)                   ' the third star missing: refused
+            Receive(ServerPackets.SPlayerInvUpdate, CByte(12), 14US, 1US, CByte(0), False)
+            ClickButton(UIEnum.MASTERSKILL, 1)
+
+            Dim sent = server.NextSent()
+            Assert.Equal(CLng(ClientPackets.CButton), sent.ReadLong())
+            Assert.Equal(New Integer() {UIEnum.MASTERSKILL, 1, 0}, New Integer() {sent.ReadUShort(), sent.ReadByte(), sent.ReadInteger()})
+            Threading.Thread.Sleep(100)
+            Assert.Equal(0, server.Peer.Available)               ' the refused learn sent nothing
+            Receive(ServerPackets.SClose, CUShort(UIEnum.MASTERSKILL), 0, "")
+            Assert.False(GUIWindow(UIEnum.MASTERSKILL).Visible)
+            Assert.Equal(0, MasterSkill)
+        Finally
+            If GUIWindow(UIEnum.MASTERSKILL).Visible Then GUIAction(UIEnum.MASTERSKILL, True)
+            MasterSkill = 0 : PlayerCards(1).Level = 0 : ClearSpell(10)
+            For slot As Byte = 10 To 12 : Receive(ServerPackets.SPlayerInvUpdate, slot, 0US, False) : Next
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A Hunter's window (shown by SLoginOk's class byte) with arrows in the first quiver slot
+    ''' (SArrow): a right click on the empty second slot sends nothing; on the first it sends
+    ''' CButton(HUNTER, 0, slot 0). The click goes through the game's mouse routing.
+    ''' </summary>
+    <Fact>
+    Public Sub HunterQuiverSlotIsTakenOutByARightClick()
+        Dim cls = Player(MyIndex).GetClass(), classes = Max_Classes
+        Max_Classes = 4                                          ' as SClassesData leaves it
+        Dim w = GUIWindow(UIEnum.HUNTER)
+        Try
+            Receive(ServerPackets.SLoginOk, 1US, CByte(4))
+            Assert.True(GUIWindow(UIEnum.HUNTER).Visible)
+            Player(MyIndex).SetClass(4)                          ' as SPlayerData leaves it
+            Receive(ServerPackets.SArrow, 11US, 30, 0US, 0, 0US, 0, 0US, 0)
+            MouseAt(w.X + 11 + 34 + 5, w.Y + 2 + 5)                ' the empty second slot
+            HandleMouseDown(2)
+            MouseAt(w.X + 11 + 5, w.Y + 2 + 5)                     ' the first
+            HandleMouseDown(2)
+
+            Dim sent = server.NextSent()
+            Assert.Equal(CLng(ClientPackets.CButton), sent.ReadLong())
+            Assert.Equal(New Integer() {UIEnum.HUNTER, 0, 0}, New Integer() {sent.ReadUShort(), sent.ReadByte(), sent.ReadInteger()})
+            Threading.Thread.Sleep(100)
+            Assert.Equal(0, server.Peer.Available)                 ' the empty slot sent nothing
+        Finally
+            GUIWindow(UIEnum.HUNTER).Visible = False
+            Player(MyIndex).SetClass(cls) : Max_Classes = classes
+            Receive(ServerPackets.SArrow, 0US, 0, 0US, 0, 0US, 0, 0US, 0)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The Stalker's master cards (PlayerMaster) in their window: a card of rarity 0 dragged onto
+    ''' slot 4 (rarity 1 only) sends nothing; dragged onto slot 2 it sends SwapSlots of the window.
+    ''' </summary>
+    <Fact>
+    Public Sub MasterCardIsSwappedOnlyIntoASlotOfItsRarity()
+        ClearItem(20)
+        Dim slots = New Byte(59) {}
+        slots(0) = 20
+        Dim w = GUIWindow(UIEnum.MASTER)
+        Try
+            Receive(ServerPackets.PlayerMaster, 0US, slots)
+            GUIAction(UIEnum.MASTER)                             ' the Stalker's class key
+            For Each target In {4, 2}
+                MouseAt(w.X + 25 + 5, w.Y + 56 + 5)              ' slot 1
+                Input_Master(MOUSE.Left, InputTypes.MouseDown)
+                MouseAt(w.X + 25 + 41 * (target - 1) + 5, w.Y + 56 + 5)
+                Input_Master(MOUSE.Left, InputTypes.MouseUp)
+            Next
+
+            Dim sent = server.NextSent()
+            Assert.Equal(CLng(ClientPackets.SwapSlots), sent.ReadLong())
+            Assert.Equal(New Integer() {1, 2, UIEnum.MASTER}, New Integer() {sent.ReadUShort(), sent.ReadUShort(), sent.ReadByte()})
+            Threading.Thread.Sleep(100)
+            Assert.Equal(0, server.Peer.Available)               ' slot 4 refused it
+        Finally
+            GUIAction(UIEnum.MASTER, True)
+            DragMaster = 0
+            Array.Clear(PlayerMaster, 0, PlayerMaster.Length)
+        End Try
+    End Sub
+
     ''' <summary>The six professions (level 1, 2 points) with upgrade 0 of the second at upgrade.</summary>
     Private Shared Function Professions(upgrade As UShort) As Byte()
         Dim bytes As New List(Of Byte)
@@ -151,8 +319,12 @@ Public Class SkillTests
         MouseAt(GUIWindow(window).X + b.X + 5, GUIWindow(window).Y + b.Y + 5)
         If window = UIEnum.CRAFT Then
             Input_Crafting(MOUSE.Left, InputTypes.MouseDown) : Input_Crafting(MOUSE.Left, InputTypes.MouseUp)
+        ElseIf window = UIEnum.FORGE Then
+            Input_Forge(MOUSE.Left, InputTypes.MouseDown) : Input_Forge(MOUSE.Left, InputTypes.MouseUp)
         ElseIf window = UIEnum.PROFESSION Then
             Input_Profession(MOUSE.Left, InputTypes.MouseDown) : Input_Profession(MOUSE.Left, InputTypes.MouseUp)
+        ElseIf window = UIEnum.MASTERSKILL Then
+            Input_MasterSkill(MOUSE.Left, InputTypes.MouseDown) : Input_MasterSkill(MOUSE.Left, InputTypes.MouseUp)
         Else
             Input_Combo(MOUSE.Left, InputTypes.MouseDown) : Input_Combo(MOUSE.Left, InputTypes.MouseUp)
         End If

@@ -270,4 +270,66 @@ Public Class WorldTests
         Assert.False(GUIWindow(UIEnum.GUI_DEATH).Visible)
     End Sub
 
+    <Fact>
+    Public Sub MountSpellWhileRidingSendsTheCancelAndTheServerTakesTheMountAway()
+        Spell(5).Type = SpellType.Mount
+        WaitForMap = False
+        Receive(ServerPackets.SPlayerStatus, 1US, 0US, CByte(0), 0US, 0US, 10US, False, 0US, "")
+        Assert.Equal(10, CInt(Player(1).Temp.Mount))
+        UseSpell(5, 4)
+        server.Expect(ClientPackets.CancelAction)
+
+        Receive(ServerPackets.SPlayerStatus, 1US, 0US, CByte(0), 0US, 0US, 0US, False, 0US, "")
+        Assert.Equal(0, CInt(Player(1).Temp.Mount))
+    End Sub
+
+    <Fact>
+    Public Sub EmojiClickedInTheWindowIsSentByItsCommandAndShownOverThePlayer()
+        GUIWindow = LoadJSON(Of GUIWindowRec())(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "data", "interface", "gui.cfg"))
+        Emoticons(1).Command = "/smile" : Emoticons(1).IsDefault = True
+        Emoticons(2).Command = "/laugh" : Emoticons(2).IsDefault = True
+        Try
+            EmojiPage = 1
+            ShowEmojis = True
+            Dim icon = GetEmoticonPosition(2, True)
+            GlobalX = icon.x + 5
+            GlobalY = icon.y + 5
+            Assert.True(Input_Emojis())
+            Assert.Equal("/laugh", server.Expect(ClientPackets.PlayerCommand).ReadString())
+            Assert.False(ShowEmojis)
+
+            Receive(ServerPackets.ShowEmoticon, False, 1US, 2US)
+            Assert.Equal(2, CInt(Player(1).Emoticon.Num))
+        Finally
+            ShowEmojis = False
+            Emoticons(1).Command = "" : Emoticons(2).Command = ""
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub HunterLoadsTheArrowsOfTheBagAndThenShoots()
+        Item(3).Tool = 0
+        Item(11).Type = ItemType.Arrow
+        Player(1).SetClass(4)
+        Player(1).equipment.normal(Equipment.Weapon).id = 3
+        Player(1).Attacking = 0
+        Player(1).timer.attacking = 0
+        PlayerInv(9).id = 11
+        PlayerInv(9).value = 20
+        PlayerSpells(2).Spell = 3             ' the attack key: the basic attack spell in slot 2
+        ReDim Spell(3).Int(20)                ' its arrow cost (Int 6): 0
+        Try
+            CheckAttack(3, 2)                 ' nothing loaded: the bag's arrows are used
+            Assert.Equal(9, CInt(server.Expect(ClientPackets.CUseItem).ReadByte()))
+
+            Receive(ServerPackets.SArrow, 11US, 20, 0US, 0, 0US, 0, 0US, 0)
+            CheckAttack(3, 2)
+            server.Expect(ClientPackets.CProjectilAttack)
+        Finally
+            Receive(ServerPackets.SArrow, 0US, 0, 0US, 0, 0US, 0, 0US, 0)
+            PlayerInv(9).id = 0
+            PlayerSpells(2).Spell = 0
+        End Try
+    End Sub
+
 End Class
