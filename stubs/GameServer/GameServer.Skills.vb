@@ -9,7 +9,7 @@
 '                 points each profession starts with (the upgrades themselves: gamedata.json); the forge recipes,
 '                 the forge shop and the smith who opens it; the monster cards of the bestiary and the
 '                 levels every character holds of them; the master shop and its keeper; the master cards a
-'                 character starts with
+'                 character starts with; the Mage's elements and the Knight's two solar values
 ' A recipe kept by the crafting editor (records.json) stands before the one of skills.json.
 ' What a character learnt or chose is kept with it in accounts.json.
 
@@ -42,6 +42,14 @@ Public Class SkillData
     Public Property MasterNpc As New Newtonsoft.Json.Linq.JObject
     ' The master cards (card items, slots 1 to 30) a character starts with.
     Public Property MasterCards As New List(Of Integer)
+    ' The Mage's elements (number and icon) and the Knight's two solar values every character holds.
+    Public Property Elements As New List(Of ElementInfo)
+    Public Property Solar As Integer() = New Integer(1) {}
+End Class
+
+Public Class ElementInfo
+    Public Property Num As Integer
+    Public Property Icon As Integer
 End Class
 
 Public Class CardInfo
@@ -122,6 +130,8 @@ Partial Public Class Character
     Public Property Professions As List(Of ProfessionState)
     ' The 30 master card slots (card items); Nothing until the first join.
     Public Property MasterCards As Integer()
+    ' The class window's choice (CSelected): the Mage's element, the Knight's solar, the Hunter's quiver slot.
+    Public Property Selected As Integer
 End Class
 
 Partial Public Class GameServer
@@ -160,6 +170,7 @@ Partial Public Class GameServer
         SendProfessions(s, data)
         SendCards(s, data)
         SendMasterCards(s, data)
+        SendClassWindow(s, data)
     End Sub
 
     ''' <summary>SUpdateCard for each card, then SPlayerDataType YourCardGD: the levels of cards 1 to 255.</summary>
@@ -593,6 +604,37 @@ Partial Public Class GameServer
         c.MasterCards(z - 1) = t
         Store.SaveAccounts()
         SendMasterCards(s, LoadSkills())
+    End Sub
+
+    ''' <summary>The class window's data: a Mage's elements (SPlayerElement, none just gained), a Knight's two solar values (SSolar).</summary>
+    Private Sub SendClassWindow(s As Session, data As SkillData)
+        If s.Character.ClassNum = 3 Then
+            Send(s, ServerPackets.SPlayerElement, Sub(b)
+                                                      b.WriteUShort(0)
+                                                      b.WriteByte(CByte(data.Elements.Count))
+                                                      For Each e In data.Elements
+                                                          b.WriteUShort(e.Num)
+                                                          b.WriteUShort(e.Icon)
+                                                      Next
+                                                  End Sub)
+        ElseIf s.Character.ClassNum = 1 Then
+            For i = 0 To 1
+                Dim n = i
+                Send(s, ServerPackets.SSolar, Sub(b)
+                                                  b.WriteByte(CByte(n))
+                                                  b.WriteUShort(data.Solar(n))
+                                              End Sub)
+            Next
+        End If
+    End Sub
+
+    ''' <summary>CSelected: the class window's choice is kept with the character.</summary>
+    Private Sub OnSelected(s As Session, m As Message)
+        Dim c = InGameCharacter(s)
+        If c Is Nothing Then Return
+        c.Selected = CInt(m("value"))
+        Store.SaveAccounts()
+        Console.WriteLine("  {0} selected {1}", c.Name, c.Selected)
     End Sub
 
 #End Region

@@ -298,6 +298,66 @@ Public Class SkillTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A Mage's window (shown by SLoginOk's class byte) with two elements (SPlayerElement): a click
+    ''' on the third place selects nothing; on the second element it selects it for the game loop's
+    ''' CSelected. The clicks go through the game's mouse routing.
+    ''' </summary>
+    <Fact>
+    Public Sub MageElementClickedIsSelectedForTheServer()
+        Dim cls = Player(MyIndex).GetClass(), classes = Max_Classes
+        Max_Classes = 4                                          ' as SClassesData leaves it
+        Dim w = GUIWindow(UIEnum.MAGE)
+        Try
+            Receive(ServerPackets.SLoginOk, 1US, CByte(3))
+            Assert.True(GUIWindow(UIEnum.MAGE).Visible)
+            Player(MyIndex).SetClass(3)                          ' as SPlayerData leaves it
+            Receive(ServerPackets.SPlayerElement, 0US, CByte(2), 1US, 1US, 2US, 2US)
+            Selected = 1
+            MouseAt(w.X + 88 + 5, w.Y + 49 + 5)                  ' the third place: no element
+            HandleMouseDown(1)
+            Assert.False(SaveSelected)
+            MouseAt(w.X + 10 + 5, w.Y + 49 + 5)                  ' the second element
+            HandleMouseDown(1)
+            Assert.Equal(2, CInt(Selected))
+            Assert.True(SaveSelected)
+        Finally
+            GUIWindow(UIEnum.MAGE).Visible = False
+            Player(MyIndex).SetClass(cls) : Max_Classes = classes
+            Receive(ServerPackets.SPlayerElement, 0US, CByte(0))
+            Array.Clear(PlayerElement, 0, PlayerElement.Length)
+            Selected = 0 : SaveSelected = False
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The Mage's elements window (the class key) with two elements: a click on the third selects
+    ''' nothing, on the first it selects it; its close box closes the window.
+    ''' </summary>
+    <Fact>
+    Public Sub ElementsWindowSelectsOnlyAHeldElement()
+        Dim w = GUIWindow(UIEnum.ELEMENTS)
+        Try
+            Receive(ServerPackets.SPlayerElement, 0US, CByte(2), 1US, 1US, 2US, 2US)
+            GUIAction(UIEnum.ELEMENTS)
+            Selected = 2
+            MouseAt(w.X + 26 + 68 + 5, w.Y + 40 + 5)             ' the third
+            Input_Elements(MOUSE.Left, InputTypes.MouseDown)
+            Assert.Equal(2, CInt(Selected))
+            MouseAt(w.X + 26 + 5, w.Y + 40 + 5)                  ' the first
+            Input_Elements(MOUSE.Left, InputTypes.MouseDown)
+            Assert.Equal(1, CInt(Selected))
+            MouseAt(w.X + w.CloseX + 5, w.Y + w.CloseY + 5)
+            Input_Elements(MOUSE.Left, InputTypes.MouseUp)
+            Assert.False(GUIWindow(UIEnum.ELEMENTS).Visible)
+        Finally
+            GUIWindow(UIEnum.ELEMENTS).Visible = False
+            Receive(ServerPackets.SPlayerElement, 0US, CByte(0))
+            Array.Clear(PlayerElement, 0, PlayerElement.Length)
+            Selected = 0
+        End Try
+    End Sub
+
     ''' <summary>The six professions (level 1, 2 points) with upgrade 0 of the second at upgrade.</summary>
     Private Shared Function Professions(upgrade As UShort) As Byte()
         Dim bytes As New List(Of Byte)

@@ -332,4 +332,52 @@ Public Class WorldTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub DrillSpellArmsTheDrillAndAClickBesideThePlayerDigsWhereTheMoralAllows()
+        Spell(6).Type = SpellType.Topo
+        PlayerMole.hp = 3
+        canDrill = True                       ' as a map's load leaves it
+        Try
+            UseSpell(6, 5)                    ' the moral forbids drilling: a red line, not armed
+            Assert.False(getDrillOn)
+            TryDig(New Vector2(6, 5))
+
+            Moral(Map.Moral).bool(_MapMoralBool.canDrill) = True
+            UseSpell(6, 5)
+            Assert.True(getDrillOn)
+            TryDig(New Vector2(5, 4))         ' the tile above the player
+            Dim dig = server.NextSent()       ' the first message since: nothing went out before
+            Assert.Equal(CLng(ClientPackets.CDig), dig.ReadLong())
+            Assert.Equal(CByte(DigStatus.start), dig.ReadByte())
+            Assert.Equal(CByte(DIR_UP), dig.ReadByte())
+        Finally
+            Moral(Map.Moral).bool(_MapMoralBool.canDrill) = False
+            getDrillOn = False
+            canDrill = True
+            PlayerMole.hp = 0
+            Spell(6).Type = 0
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MegaphoneSendsItsLineOnlyWithAnItemChosen()
+        Item(12).Type = ItemType.Item
+        Item(12).scriptnum = 2
+        PlayerCashInv(1).num = 12
+        Megaphone = New MegaphoneRec With {.Message = "hello all", .Type = 2, .cashInvItem = 1}
+        Try
+            Send_UseMegaphone()               ' no bag item chosen: nothing is sent
+            Megaphone.invItem = 1
+            Send_UseMegaphone()
+            Dim m = server.NextSent()         ' the first message since
+            Assert.Equal(CLng(ClientPackets.UseMegaphone), m.ReadLong())
+            Assert.Equal(CByte(2), m.ReadByte())
+            Assert.Equal("hello all", m.ReadString())
+        Finally
+            Megaphone = Nothing
+            PlayerCashInv(1).num = 0
+            Item(12).Type = 0 : Item(12).scriptnum = 0
+        End Try
+    End Sub
+
 End Class
