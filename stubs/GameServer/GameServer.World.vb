@@ -5,7 +5,8 @@
 ' It answers stepping onto a warp tile or over a map's edge, attacking and shooting at an NPC,
 ' picking up and dropping items, talking to an NPC and choosing in its dialogue, the chat
 ' commands the client sends (#39), the megaphone, /info, targeting, the death menu, the
-' magic shield and riding the worn mount.
+' magic shield, riding the worn mount and fishing (world.json Fishing: the spots, Map, X, Y, the Fish
+' caught there, its Difficulty in seconds and Speed).
 
 Imports System.IO
 Imports Newtonsoft.Json
@@ -57,6 +58,7 @@ Public Class WorldStore
     ' The HP of a new character's mole (the digging helper), and each character's mole HP, written by the server.
     Public Property MoleHP As Integer
     Public Property Moles As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
+    Public Property Fishing As New List(Of JObject)
 End Class
 
 Partial Public Class GameServer
@@ -280,6 +282,7 @@ Partial Public Class GameServer
         If c Is Nothing Then Return
         Dim p = Ahead(c, 1), slot = 0
         Dim npc = NpcAt(c.Map, p.x, p.y, slot)
+        If npc Is Nothing AndAlso StartFishing(s, c, p) Then Return
         If npc Is Nothing Then
             Console.WriteLine("  {0} swings at nothing", c.Name)
             Return
@@ -468,6 +471,35 @@ Partial Public Class GameServer
                             If mode = 1 Then b.WriteUShort(MoleOf(c))
                         End Sub)
         Next
+    End Sub
+
+    ' The fishing spot a player fishes at, by session.
+    Private ReadOnly Fishing As New Dictionary(Of Session, JObject)
+
+    ''' <summary>CAttack with a rod (Tool 4) worn, facing a fishing spot: ProfessionStart (the spot's difficulty, fish and speed).</summary>
+    Private Function StartFishing(s As Session, c As Character, p As Vector2) As Boolean
+        Dim spot = World().Fishing.FirstOrDefault(Function(f) CInt(f("Map")) = c.Map AndAlso CInt(f("X")) = p.x AndAlso CInt(f("Y")) = p.y)
+        If spot Is Nothing OrElse Field(FindItem(c.Equipment(EquipSlotOfType(1) - 1)), "Tool") <> 4 Then Return False
+        Fishing(s) = spot
+        Console.WriteLine("  {0} casts the rod at {1},{2}", c.Name, p.x, p.y)
+        Send(s, ServerPackets.ProfessionStart, Sub(b)
+                                                   b.WriteByte(0)
+                                                   b.WriteInteger(CInt(spot("Difficulty")))
+                                                   b.WriteInteger(CInt(spot("Fish")))
+                                                   b.WriteInteger(CInt(spot("Speed")))
+                                               End Sub)
+        Return True
+    End Function
+
+    ''' <summary>ProfessionEnd: the time ran out with the fish held (time 0 or less): the fish goes into the bag (#5); ended by misses, it got away (#24).</summary>
+    Private Sub OnProfessionEnd(s As Session, m As Message)
+        Dim c = InGameCharacter(s), spot As JObject = Nothing
+        If c Is Nothing OrElse Not Fishing.TryGetValue(s, spot) Then Return
+        Fishing.Remove(s)
+        Dim inv = If(CInt(m("time")) <= 0, PutInBag(c, CInt(spot("Fish")), 1), -1)
+        If inv <= 0 Then Tell(s, If(inv = 0, "Your inventory is full.", "The fish got away.")) : Return
+        Store.SaveAccounts()
+        SendPut(s, inv)
     End Sub
 
 #End Region

@@ -157,6 +157,7 @@ Partial Public Class GameServer
                     Case 42 : OnCastSpell(s, m) : MountCast(s, m)   ' CCastSpell (a mount spell: riding)
                     Case 117 : OnCancelAction(s)        ' CancelAction (off the mount)
                     Case 91 : OnDig(s, m)               ' CDig
+                    Case 6 : OnProfessionEnd(s, m)      ' ProfessionEnd
                     Case 74 : OnSelected(s, m)           ' CSelected (the class window's choice)
                     Case 44 : OnSwapSlots(s, m) : OnCashSwap(s, m) : OnMasterSwap(s, m)   ' SwapSlots (the inventory, spells; the cash inventory; the master cards)
                     Case 47 : OnUnequip(s, m) : OnCashUnequip(s, m)   ' CUnequip (worn; worn from the cash inventory)

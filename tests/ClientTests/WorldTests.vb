@@ -380,4 +380,30 @@ Public Class WorldTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub FishingStartsOnTheServersWordAndEndsWhenTheMissesUseUpTheRod()
+        Item(13).Tool = Tool.rod
+        Item(13).amount = 1                   ' one miss ends it
+        Player(1).equipment.normal(Equipment.Weapon).id = 13
+        If PlayerProfession(3).upgrade Is Nothing Then ReDim PlayerProfession(3).upgrade(9)
+        Try
+            Receive(ServerPackets.ProfessionStart, CByte(0), 1, 14, 0)
+            Assert.True(FishingActive)
+            Assert.Equal(1000, FishingTime)
+            CheckAttack()                     ' no swing while fishing
+            FishingPos = 100 : FishingCount = 0
+            FishingLogic()
+            Dim fin = server.NextSent()
+            Assert.Equal(CLng(ClientPackets.ProfessionEnd), fin.ReadLong())
+            fin.ReadInteger() : fin.ReadInteger()
+            Assert.Equal(CByte(0), fin.ReadByte())
+            Assert.Equal(1000, fin.ReadInteger())  ' time left: the fish got away
+            Assert.False(FishingActive)
+        Finally
+            FishingActive = False
+            Item(13).Tool = 0 : Item(13).amount = 0
+            Player(1).equipment.normal(Equipment.Weapon).id = 0
+        End Try
+    End Sub
+
 End Class
