@@ -169,4 +169,23 @@ Public Class LocalWindowsTests
             GraphicFiles(30).Max = kept.Item1 : MapAnimation(1).World = kept.Item2 : World(1).Sprite = kept.Item3
         End Try
     End Sub
+    <Fact>
+    Public Sub WikiHelpKeyOpensHelpWithoutQuest39AndTheContentGuideWithIt()
+        Dim key = PlayerHotkeys(HotbarKeys.WikiHelp).KeyCode
+        Try
+            PlayerHotkeys(HotbarKeys.WikiHelp).KeyCode = Keys.F7       ' unbound by default
+            Receive(ServerPackets.SPlayerQuest, 0US, 0US, 0US)          ' no quests
+            HandleKeyDown(Keys.F7)
+            Assert.True(GUIWindow(UIEnum.HELP).Visible)
+            Assert.False(GUIWindow(UIEnum.CONTENTGUIDE).Visible)
+            GUIAction(UIEnum.HELP, True)
+            Receive(ServerPackets.SPlayerQuest, 0US, 0US, 1US, 39US, CByte(2), CByte(1), 0)   ' quest 39 done
+            HandleKeyDown(Keys.F7)
+            Assert.True(GUIWindow(UIEnum.CONTENTGUIDE).Visible)
+        Finally
+            PlayerHotkeys(HotbarKeys.WikiHelp).KeyCode = key
+            GUIAction(UIEnum.HELP, True) : GUIAction(UIEnum.CONTENTGUIDE, True)
+            Receive(ServerPackets.SPlayerQuest, 0US, 0US, 0US)
+        End Try
+    End Sub
 End Class
