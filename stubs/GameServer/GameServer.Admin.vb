@@ -94,19 +94,9 @@ Partial Public Class GameServer
     Private Function IsStaff(s As Session) As Boolean
         If s.Character IsNot Nothing AndAlso s.Character.Access >= AdminAccess Then Return True
         Console.WriteLine("  refused: {0} is not staff", If(s.Character?.Name, "(nobody)"))
-        Notice(s, "You need to be a high enough staff member to do this!")
+        Tell(s, "You need to be a high enough staff member to do this!")
         Return False
     End Function
-
-    ''' <summary>SGlobalMsg to the chat.</summary>
-    Private Sub Notice(s As Session, text As String)
-        Send(s, 24, Sub(b)
-                        b.WriteByte(0)
-                        b.WriteShort(-1)
-                        b.WriteString(text)
-                        b.WriteString(White)
-                    End Sub)
-    End Sub
 
 #Region "Editors"
 
@@ -508,7 +498,7 @@ Partial Public Class GameServer
     ''' <summary>The named player in the game, or a notice to the admin and Nothing.</summary>
     Private Function Target(s As Session, name As String) As Session
         Dim t = FindPlayer(name)
-        If t Is Nothing Then Notice(s, $"{Trim(name)} is not in the game.")
+        If t Is Nothing Then Tell(s, $"{Trim(name)} is not in the game.")
         Return t
     End Function
 
@@ -546,7 +536,7 @@ Partial Public Class GameServer
                 Dim xy = var2.Split(New Char() {","c, " "c, ";"c}, StringSplitOptions.RemoveEmptyEntries)
                 Dim x, y As Integer
                 If xy.Length <> 2 OrElse Not Integer.TryParse(xy(0), x) OrElse Not Integer.TryParse(xy(1), y) Then
-                    Notice(s, $"The position ""{var2}"" is not x,y.")
+                    Tell(s, $"The position ""{var2}"" is not x,y.")
                     Return
                 End If
                 Warp(s, var1, x, y)
@@ -556,12 +546,12 @@ Partial Public Class GameServer
                 If CInt(m("task")) = 6 Then
                     Dim minutes = If(var1 > 0, var1, 5)
                     Muted(t.Character.Name) = Date.Now.AddMinutes(minutes)
-                    Notice(t, $"You are muted for {minutes} minutes.")
-                    Notice(s, $"{t.Character.Name} is muted for {minutes} minutes.")
+                    Tell(t, $"You are muted for {minutes} minutes.")
+                    Tell(s, $"{t.Character.Name} is muted for {minutes} minutes.")
                 Else
                     Warp(t, Records.Jail.Map, Records.Jail.X, Records.Jail.Y)
-                    Notice(t, $"You are jailed for {var1} hours.")
-                    Notice(s, $"{t.Character.Name} is jailed for {var1} hours.")
+                    Tell(t, $"You are jailed for {var1} hours.")
+                    Tell(s, $"{t.Character.Name} is jailed for {var1} hours.")
                 End If
             Case 7                                    ' Time: day and night swap for everyone
                 DayTime = Not DayTime
@@ -575,7 +565,7 @@ Partial Public Class GameServer
                 Dim into As Integer
                 Dim from As Byte() = Nothing
                 If Not Integer.TryParse(var2, into) OrElse Not Records.Kind("Condition").TryGetValue(var1, from) Then
-                    Notice(s, $"Condition {var1} can't be cloned into ""{var2}"".")
+                    Tell(s, $"Condition {var1} can't be cloned into ""{var2}"".")
                     Return
                 End If
                 Records.Kind("Condition")(into) = from
@@ -619,7 +609,7 @@ Partial Public Class GameServer
         Dim c = s.Character
         Dim map = Store.LoadMap(mapNum)
         If map Is Nothing OrElse x < 0 OrElse y < 0 OrElse x > map.MaxX OrElse y > map.MaxY Then
-            Notice(s, $"There is no place {x},{y} on map {mapNum}.")
+            Tell(s, $"There is no place {x},{y} on map {mapNum}.")
             Return
         End If
         Dim sameMap = c.Map = mapNum
@@ -671,7 +661,7 @@ Partial Public Class GameServer
         Next
         Dim named = shops.Where(Function(r) RecordName(r.Value) <> "").ToList()
         If place < 1 OrElse place > named.Count Then
-            Notice(s, "Choose a shop in the list.")
+            Tell(s, "Choose a shop in the list.")
             Return
         End If
         Dim shop = named(place - 1)
@@ -724,7 +714,7 @@ Partial Public Class GameServer
         If Not IsStaff(s) Then Return
         Dim item = CInt(m("item"))
         If Not KeptRecords("Item").ContainsKey(item) Then
-            Notice(s, $"There is no item {item}.")
+            Tell(s, $"There is no item {item}.")
             Return
         End If
         Dim c = s.Character
@@ -774,7 +764,7 @@ Partial Public Class GameServer
                             WriteEmptyMapCache(b)
                         End Sub)
         Next
-        Notice(s, $"Map {mapNum} respawned.")
+        Tell(s, $"Map {mapNum} respawned.")
     End Sub
 
     ''' <summary>CGetAdminInfo: SGetAdminInfo with the list asked for (ADMIN_SWITCH).</summary>
@@ -863,7 +853,7 @@ Partial Public Class GameServer
     Private Function IsMuted(s As Session) As Boolean
         Dim until As Date
         If s.Character Is Nothing OrElse Not Muted.TryGetValue(s.Character.Name, until) OrElse until < Date.Now Then Return False
-        Notice(s, "You are muted.")
+        Tell(s, "You are muted.")
         Return True
     End Function
 

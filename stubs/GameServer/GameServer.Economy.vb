@@ -146,24 +146,30 @@ Partial Public Class GameServer
         Dim keepers = data.Keepers.Where(Function(k) k.Map = c.Map).ToList()
         For Each k In keepers
             Dim npc = If(data.Npcs.FirstOrDefault(Function(n) n.Value(Of Integer)("Id") = k.Npc), New JObject)
-            Send(s, 31, Sub(b)                       ' SUpdateNpc
-                            b.WriteInteger(k.Npc)
-                            WriteRecord(b, NpcLayout, npc)
-                        End Sub)
-            Send(s, 29, Sub(b)                       ' SSpawnNpc
-                            b.WriteUShort(k.Slot)
-                            b.WriteUShort(k.Npc)
-                            b.WriteUShort(k.X)
-                            b.WriteUShort(k.Y)
-                            b.WriteByte(1)            ' facing down
-                            b.WriteLong(0)
-                            For i = 1 To 3            ' HP, MP, SP
-                                b.WriteLong(0)
-                            Next
-                            b.WriteByte(keepers.Max(Function(o) o.Slot))
-                            b.WriteBoolean(False)     ' no spawn animation
-                        End Sub)
+            SpawnMapNpc(s, k.Slot, k.Npc, k.X, k.Y, npc, keepers.Max(Function(o) o.Slot))
         Next
+    End Sub
+
+    ''' <summary>
+    ''' A map NPC standing at its slot: SUpdateNpc with its record, then SSpawnNpc (facing down, no target or vitals, no
+    ''' spawn animation) with the highest map NPC slot the client is to keep.
+    ''' </summary>
+    Private Sub SpawnMapNpc(s As Session, slot As Integer, num As Integer, x As Integer, y As Integer, npc As JObject, highestSlot As Integer)
+        Send(s, 31, Sub(b)                           ' SUpdateNpc
+                        b.WriteInteger(num)
+                        WriteRecord(b, NpcLayout, npc)
+                    End Sub)
+        Send(s, 29, Sub(b)                           ' SSpawnNpc
+                        For Each v In {slot, num, x, y}
+                            b.WriteUShort(CUShort(v))
+                        Next
+                        b.WriteByte(1)                ' facing down
+                        For i = 0 To 3                ' the target, HP, MP, SP
+                            b.WriteLong(0)
+                        Next
+                        b.WriteByte(CByte(highestSlot))
+                        b.WriteBoolean(False)         ' no spawn animation
+                    End Sub)
     End Sub
 
     Private Shared Sub WriteShop(b As ByteBuffer, shop As ShopInfo)

@@ -156,19 +156,7 @@ Partial Public Class GameServer
         If c Is Nothing Then Return
         For Each g In QuestsOf().Givers.Where(Function(x) x.Map = c.Map)
             Dim npc = If(QuestsOf().Npcs.FirstOrDefault(Function(n) n.Value(Of Integer)("Id") = g.Npc), New JObject)
-            Send(s, 31, Sub(b)
-                            b.WriteInteger(g.Npc)
-                            WriteRecord(b, NpcLayout, npc)
-                        End Sub)
-            Send(s, 29, Sub(b)
-                            b.WriteUShort(CUShort(g.Slot)) : b.WriteUShort(CUShort(g.Npc))
-                            b.WriteUShort(CUShort(g.X)) : b.WriteUShort(CUShort(g.Y)) : b.WriteByte(1)
-                            For i = 0 To 3
-                                b.WriteLong(0)
-                            Next
-                            b.WriteByte(CByte(g.Slot))        ' the highest map NPC slot: the givers come last
-                            b.WriteBoolean(False)
-                        End Sub)
+            SpawnMapNpc(s, g.Slot, g.Npc, g.X, g.Y, npc, g.Slot)   ' the highest map NPC slot: the givers come last
         Next
     End Sub
 

@@ -376,26 +376,7 @@ Partial Public Class GameServer
         Dim c = InGameCharacter(s), data = LoadSkills()
         If c Is Nothing OrElse data.ForgeShop Is Nothing Then Return
         Send(s, 32, Sub(b) WriteShop(b, data.ForgeShop))
-        If data.Smith IsNot Nothing AndAlso data.Smith.Map = c.Map Then SpawnKeeper(s, data.Smith, data.SmithNpc)
-    End Sub
-
-    ''' <summary>A keeper of skills.json on the player's map: SUpdateNpc and SSpawnNpc.</summary>
-    Private Sub SpawnKeeper(s As Session, k As KeeperInfo, npc As Newtonsoft.Json.Linq.JObject)
-        Send(s, 31, Sub(b)
-                        b.WriteInteger(k.Npc)
-                        WriteRecord(b, NpcLayout, npc)
-                    End Sub)
-        Send(s, 29, Sub(b)
-                        For Each v In {k.Slot, k.Npc, k.X, k.Y}
-                            b.WriteUShort(v)
-                        Next
-                        b.WriteByte(1)
-                        For i = 0 To 3                ' the target, HP, MP, SP
-                            b.WriteLong(0)
-                        Next
-                        b.WriteByte(k.Slot)
-                        b.WriteBoolean(False)
-                    End Sub)
+        If data.Smith IsNot Nothing AndAlso data.Smith.Map = c.Map Then SpawnMapNpc(s, data.Smith.Slot, data.Smith.Npc, data.Smith.X, data.Smith.Y, data.SmithNpc, data.Smith.Slot)
     End Sub
 
     ''' <summary>CSearch on the smith: SOpenShop of the forge shop, with the recipe of each trade item.</summary>
@@ -500,7 +481,7 @@ Partial Public Class GameServer
         Dim c = InGameCharacter(s), data = LoadSkills()
         If c Is Nothing OrElse data.MasterShop Is Nothing Then Return
         Send(s, 32, Sub(b) WriteShop(b, data.MasterShop))
-        If data.Master IsNot Nothing AndAlso data.Master.Map = c.Map Then SpawnKeeper(s, data.Master, data.MasterNpc)
+        If data.Master IsNot Nothing AndAlso data.Master.Map = c.Map Then SpawnMapNpc(s, data.Master.Slot, data.Master.Npc, data.Master.X, data.Master.Y, data.MasterNpc, data.Master.Slot)
     End Sub
 
     ''' <summary>CSearch on the master: SOpenShop of the master shop (type 3: no more fields).</summary>

@@ -92,23 +92,7 @@ Partial Public Class GameServer
         Dim spots = Social().Games.Where(Function(g) g.Map = c.Map).ToList()
         For Each g In spots
             Dim npc = If(Social().Npcs.FirstOrDefault(Function(n) n.Value(Of Integer)("Id") = g.Npc), New JObject)
-            Send(s, 31, Sub(b)                       ' SUpdateNpc
-                            b.WriteInteger(g.Npc)
-                            WriteRecord(b, NpcLayout, npc)
-                        End Sub)
-            Send(s, 29, Sub(b)                       ' SSpawnNpc
-                            b.WriteUShort(g.Slot)
-                            b.WriteUShort(g.Npc)
-                            b.WriteUShort(g.X)
-                            b.WriteUShort(g.Y)
-                            b.WriteByte(1)
-                            b.WriteLong(0)
-                            For i = 1 To 3
-                                b.WriteLong(0)
-                            Next
-                            b.WriteByte(spots.Max(Function(o) o.Slot))
-                            b.WriteBoolean(False)
-                        End Sub)
+            SpawnMapNpc(s, g.Slot, g.Npc, g.X, g.Y, npc, spots.Max(Function(o) o.Slot))
         Next
     End Sub
 

@@ -968,12 +968,7 @@ Partial Public Class GameServer
         Dim name = CStr(m("name")).Trim()
         Dim target = Sessions.FirstOrDefault(Function(x) x.InGame AndAlso String.Equals(x.Character.Name, name, StringComparison.OrdinalIgnoreCase))
         If target Is Nothing Then
-            Send(s, 24, Sub(b)                        ' SGlobalMsg
-                            b.WriteByte(0)            ' to the chat
-                            b.WriteShort(-1)          ' no language text: show this one
-                            b.WriteString($"{name} is not in the game.")
-                            b.WriteString(White)
-                        End Sub)
+            Tell(s, $"{name} is not in the game.")
             Return
         End If
         SendSay(target, 0, $"@ {c.Name}: ", CStr(m("text")), ChatMod.Whisper, False)
