@@ -174,6 +174,7 @@ Module modGeneral
                     DestroyGame()
                     Exit Sub
                 End If
+                GameCardSteam = New clsGameCard().getGameCards()
             End If
 
             SetStatus("Loading Graphics")

@@ -77,6 +77,8 @@ Public Class EconomyState
     Public TradeWith As Session
     ' Offers: bag slot (Num) and amount (Value), in the order they were put up.
     Public Offer As New List(Of InvSlot)
+    ' The gold and bronze offered (CTradeItem with skull set, by its count 0 or 1).
+    Public OfferSkulls As Long() = {0L, 0L}
     Public TradeReady As Boolean
     Public Party As List(Of Session)
     ' The player store: its five listings (item, amount, price in gold), its title once opened, and
@@ -549,13 +551,19 @@ Partial Public Class GameServer
         End Select
     End Sub
 
-    ''' <summary>CTradeItem: the offer is shown to both (STradeUpdate).</summary>
+    ''' <summary>CTradeItem: the offer (gold or bronze: up to the count held) is shown to both (STradeUpdate).</summary>
     Private Sub OnTradeItem(s As Session, m As Message)
         Dim c = InGameCharacter(s)
         Dim e = StateOf(s)
-        If c Is Nothing OrElse e.TradeWith Is Nothing OrElse e.TradeReady OrElse CBool(m("skull")) Then Return
+        If c Is Nothing OrElse e.TradeWith Is Nothing OrElse e.TradeReady Then Return
         Dim slot = CInt(m("invSlot"))
-        If slot < 1 OrElse slot > 49 OrElse c.Inventory(slot).Num = 0 OrElse e.Offer.Count >= MaxTrade Then Return
+        If CBool(m("skull")) AndAlso slot <= 1 Then
+            e.OfferSkulls(slot) = Math.Max(0, Math.Min(CLng(m("amount")), SkullsOf(c)(slot)))
+            SendTrade(s)
+            SendTrade(e.TradeWith)
+            Return
+        End If
+        If CBool(m("skull")) OrElse slot < 1 OrElse slot > 49 OrElse c.Inventory(slot).Num = 0 OrElse e.Offer.Count >= MaxTrade Then Return
         Dim amount = CInt(Math.Max(1, Math.Min(CLng(m("amount")), Math.Max(c.Inventory(slot).Value, 1))))
         e.Offer.RemoveAll(Function(o) o.Num = slot)
         e.Offer.Add(New InvSlot With {.Num = slot, .Value = amount})
@@ -580,12 +588,17 @@ Partial Public Class GameServer
                             b.WriteInteger(t.Value)
                             b.WriteByte(t.Num)
                         Next
-                        For i = 0 To 1                ' skulls: none offered
-                            b.WriteLong(0)
-                            b.WriteLong(0)
+                        For i = 0 To 1                ' gold, then bronze: own offer, the other's
+                            b.WriteLong(StateOf(s).OfferSkulls(i))
+                            b.WriteLong(StateOf(other).OfferSkulls(i))
                         Next
                     End Sub)
     End Sub
+
+    ''' <summary>The client's trade fee (GetTradeFee): 1 % from 5,000 gold, 2 % from 20,000, 3 % from 50,000, 4 % from 100,000.</summary>
+    Private Shared Function TradeFee(amount As Long) As Long
+        Return CLng(amount * {5000L, 20000L, 50000L, 100000L}.Count(Function(x) amount >= x) / 100)
+    End Function
 
     ''' <summary>CAcceptTrade: STradeStatus to both; when both accepted, the offers change bags.</summary>
     Private Sub OnAcceptTrade(s As Session)
@@ -610,6 +623,12 @@ Partial Public Class GameServer
                 Dim num = bag(o.Num).Num
                 moved.Add((pair.Item2.Character, New InvSlot With {.Num = num, .Value = TakeFromSlot(bag, o.Num, o.Value)}))
             Next
+            For k = 0 To 1                    ' money: the other gets it less the fee the trade window shows
+                Dim given = Math.Min(StateOf(pair.Item1).OfferSkulls(k), SkullsOf(pair.Item1.Character)(k))
+                If given <= 0 Then Continue For
+                SkullsOf(pair.Item1.Character)(k) -= given
+                moved.Add((pair.Item2.Character, New InvSlot With {.Num = If(k = 0, 1, 150), .Value = CInt(given - TradeFee(given))}))
+            Next
         Next
         For Each item In moved
             PutInBag(item.Item1, item.Item2.Num, item.Item2.Value)
@@ -621,6 +640,7 @@ Partial Public Class GameServer
             For slot = 1 To 49
                 SendInvSlot(x, slot)
             Next
+            SendSkulls(x)
         Next
     End Sub
 
@@ -639,6 +659,7 @@ Partial Public Class GameServer
         If e.TradeWith Is Nothing Then Return
         e.TradeWith = Nothing
         e.Offer.Clear()
+        e.OfferSkulls = {0L, 0L}
         e.TradeReady = False
         CloseWindow(s, UIEnum.TRADE)
     End Sub

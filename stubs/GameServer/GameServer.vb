@@ -904,8 +904,8 @@ Partial Public Class GameServer
 
     ''' <summary>
     ''' The position sent is the tile before the step. A step onto a blocked tile or off the map is
-    ''' refused with SPlayerXY (the kept position). Otherwise the new position is kept and echoed
-    ''' with SPlayerMove to the players on the map.
+    ''' refused with SPlayerXY (the kept position). Otherwise the new position is kept and sent
+    ''' with SPlayerMove to the other players on the map (the client moves its own player itself).
     ''' </summary>
     Private Sub OnMove(s As Session, m As Message)
         Dim c = s.Character
@@ -927,7 +927,7 @@ Partial Public Class GameServer
         End If
         c.X = x
         c.Y = y
-        For Each o In OnMap(c.Map)
+        For Each o In OnMap(c.Map).Where(Function(p) p IsNot s)
             Send(o, 12, Sub(b)                        ' SPlayerMove
                         b.WriteUShort(s.Index)
                         b.WriteByte(c.X)

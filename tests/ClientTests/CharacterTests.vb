@@ -105,13 +105,23 @@ Public Class CharacterTests
         Assert.Equal(CByte(Equipment.Weapon), sent.ReadByte())
     End Sub
 
-    ''' <summary>The server's cooldown for a cast (SCooldown) holds the spell slot.</summary>
+    ''' <summary>The server's cooldown for a cast (SCooldown, in seconds) holds the spell slot until it has run out.</summary>
     <Fact>
-    Public Sub CooldownFromTheServerHoldsTheSpellSlot()
-        Receive(ServerPackets.SCooldown, CByte(1), 1US, 3000US, False)
+    Public Sub CooldownFromTheServerHoldsTheSpellSlotForItsSeconds()
+        GraphicFiles(MyTexture.spell).Max = 1                    ' the spell icon start-up finds
+        PlayerSpells(1).Spell = 1
+        Try
+            Receive(ServerPackets.SCooldown, CByte(1), 1US, 3US, False)
+            Dim start = SpellCD(1).CDTimer + Ping
 
-        Assert.Equal(3000, CInt(SpellCD(1).SpellTime))
-        Assert.True(SpellCD(1).CDTimer > 0)
+            SpellLogic(start + 2999)
+            Assert.True(SpellCD(1).CDTimer > 0)
+            SpellLogic(start + 3001)
+            Assert.Equal(0, CInt(SpellCD(1).CDTimer))
+        Finally
+            GraphicFiles(MyTexture.spell).Max = 0
+            PlayerSpells(1).Spell = 0
+        End Try
     End Sub
 
     ''' <summary>

@@ -117,6 +117,31 @@ Public Class EconomyTests
         Receive(ServerPackets.SClose, CUShort(UIEnum.TRADE), 0, "")
     End Sub
 
+    ''' <summary>In a trade the gold button offers gold: #64 with the amount; the offers of both sides come back in #56.</summary>
+    <Fact>
+    Public Sub GoldOfferedInATradeIsSentWithItsAmountAndBothOffersAreShown()
+        Receive(ServerPackets.SSkulls, BitConverter.GetBytes(50L), BitConverter.GetBytes(0L), False, CByte(0), CByte(0), 0)
+        Receive(ServerPackets.SOpenUI, CUShort(UIEnum.TRADE), 2, "")
+        Click(UIEnum.INVENTORY, 5, AddressOf Input_Inventory)     ' the gold button (483)
+        textCurrency = "40" : AcceptCurrency()
+
+        Dim sent = server.Expect(ClientPackets.CTradeItem)
+        Assert.Equal(CByte(0), sent.ReadByte())
+        Assert.Equal(40L, sent.ReadLong())
+        Assert.True(sent.ReadBoolean())
+        Dim offers As New ByteBuffer
+        For i = 1 To 2 * MaxTrade                                 ' no items on either side
+            offers.WriteUShort(0) : offers.WriteInteger(0) : offers.WriteByte(0)
+        Next
+        For Each amount In {40L, 10L, 0L, 0L}                     ' gold (own, the other's), then bronze
+            offers.WriteLong(amount)
+        Next
+        Receive(ServerPackets.STradeUpdate, offers.ToArray())
+        Assert.Equal(40L, CLng(tradeYourSkull(0)))
+        Assert.Equal(10L, CLng(tradeTheirSkull(0)))
+        Receive(ServerPackets.SClose, CUShort(UIEnum.TRADE), 0, "")
+    End Sub
+
     <Fact>
     Public Sub TradeInvitationIsAnsweredWithItsTypeOnEscape()
         dialogueIndex = 0
