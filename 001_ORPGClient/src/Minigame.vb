@@ -4,9 +4,12 @@ Public Class Minigame
     Private FILEPATH As String = String.Format("{0}\data files\data\interface\minigame.cfg", Application.StartupPath)
     Public Sub load()
         Try
-            ' The parsed file replaces the whole list. If the file is missing, the list keeps its
-            ' values and is only sized below, so the editor can fill it and write the first file.
-            If IO.File.Exists(FILEPATH) Then MinigameList = New clsJSON("").ToStruct(Of MinigameListRec())(New clsCFG(FILEPATH).LoadFile)
+            'Init
+            If Not IO.File.Exists(FILEPATH) Then Exit Sub
+
+            ' The parsed file replaces the whole list. If the file is missing, load returns before
+            ' this and the list is left as it was.
+            MinigameList = New clsJSON("").ToStruct(Of MinigameListRec())(New clsCFG(FILEPATH).LoadFile)
 
             'Let's resize
             ReDim Preserve MinigameList(2)

@@ -27,10 +27,6 @@ Public Class frmEditor_Help
 
         ' The bound is inclusive, so MaxHelpItems + 1 entries are listed.
         For i As Integer = 0 To MaxHelpItems
-            ' Without help.cfg LoadHelp leaves the entries unsized; they get their three language
-            ' slots here, as LoadHelp gives them, so the first help.cfg can be written.
-            If IsNothing(Help(i).Name) Then ReDim Help(i).Name(0 To 2)
-            If IsNothing(Help(i).Text) Then ReDim Help(i).Text(0 To 2)
             Me.cmbIndex.Items.Add(String.Format("{0}: {1}", i, Help(i).Name(0)))
         Next
 

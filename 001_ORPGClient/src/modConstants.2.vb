@@ -6,14 +6,6 @@ Partial Module modConstants
     Public Const BarHP As Byte = 1
     Public Const BarSP As Byte = 3
 
-    ' Mouse action codes (the Handle argument) and buttons of the bank and cash shop screens.
-    Public Const MOUSE_DOWN As Byte = HANDLE_MOUSE_DOWN
-    Public Const MOUSE_UP As Byte = HANDLE_MOUSE_UP
-    Public Const MOUSE_DOUBLE As Byte = HANDLE_MOUSE_DOBLECLICK
-    Public Const MOUSE_MOVE As Byte = HANDLE_MOUSE_MOVE
-    Public Const MOUSE_LEFT As Byte = MOUSE.Left
-    Public Const MOUSE_MIDDLE As Byte = MOUSE.Middle
-
     ' Menu windows of the login, user-name and character creation screens (clsMenuUI numbers).
     Public Const GUIWINDOW_LOGIN As Byte = UIEnum.UI_MENU_LOGIN
     Public Const GUIWINDOW_GETNAME As Byte = UIEnum.GETUSERNAME
@@ -46,15 +38,15 @@ Partial Module modConstants
 
     ' Login and user-name screen buttons (button.cfg ids). Nothing fixes them; they are numbered
     ' in a block no other screen uses.
-    Public Const BUTTON_LOGIN_LOGIN As Integer = 410
-    Public Const BUTTON_LOGIN_REGISTER As Integer = 411
-    Public Const BUTTON_LOGIN_FORGOT As Integer = 412
-    Public Const BUTTON_LOGIN_ACCCONFIG As Integer = 413
-    Public Const BUTTON_LOGIN_OPTIONS As Integer = 414
-    Public Const BUTTON_LOGIN_WRITING1 As Integer = 415
-    Public Const BUTTON_LOGIN_WRITING2 As Integer = 416
-    Public Const BUTTON_LOGIN_SAVEUSER As Integer = 417
-    Public Const BUTTON_LOGIN_EXIT As Integer = 418
+    Public Const BUTTON_LOGIN_LOGIN As Integer = 383
+    Public Const BUTTON_LOGIN_REGISTER As Integer = 384
+    Public Const BUTTON_LOGIN_FORGOT As Integer = 385
+    Public Const BUTTON_LOGIN_ACCCONFIG As Integer = 386
+    Public Const BUTTON_LOGIN_OPTIONS As Integer = 387
+    Public Const BUTTON_LOGIN_WRITING1 As Integer = 388
+    Public Const BUTTON_LOGIN_WRITING2 As Integer = 389
+    Public Const BUTTON_LOGIN_SAVEUSER As Integer = 390
+    Public Const BUTTON_LOGIN_EXIT As Integer = 391
     Public Const BUTTON_GETUSERVOLTAR As Integer = 419
     Public Const BUTTON_GETUSERWRITING1 As Integer = 420
     Public Const BUTTON_GETUSERWRITING2 As Integer = 421

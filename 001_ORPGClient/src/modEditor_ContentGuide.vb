@@ -63,9 +63,10 @@ Module modEditor_ContentGuide
 
                 Case Else
 
-                    ' If the file is missing, the guides already in memory keep their values. They
-                    ' are still sized below, so the editor can fill them and write the first file.
-                    If FileExist(filename) Then ContentGuide = New clsJSON().ToStruct(Of ContentGuideRec())(New clsCFG(filename).LoadFile())
+                    ' If the file is missing, the guides already in memory stay untouched.
+                    If (Not FileExist(filename)) Then Return
+
+                    ContentGuide = New clsJSON().ToStruct(Of ContentGuideRec())(New clsCFG(filename).LoadFile())
 
                     ' The file may hold any number of guides. This trims or pads to exactly seven
                     ' so the loops below stay in range.

@@ -1685,14 +1685,14 @@ Module modGeneral
                         End If
 
                     ' For the vendor, these buttons hide while Status is set. Otherwise they show
-                    ' only when their slot (the offset from button 4) holds an item. Other players
-                    ' always see them.
+                    ' only when slot numButton - 411 holds an item, so id 413 reads slot 2. Other
+                    ' players always see them.
                     Case GUIWindow(windowUI).button(4) To GUIWindow(windowUI).button(8)
                         If PlayerStore.Vendor = MyIndex Then
                             If PlayerStore.Status Then
                                 Return False
                             End If
-                            Return PlayerStoreData(numButton - GUIWindow(windowUI).button(4)).item.id > 0
+                            Return PlayerStoreData(numButton - 411).item.id > 0
                         End If
                         Return True
                 End Select

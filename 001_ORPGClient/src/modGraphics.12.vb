@@ -325,9 +325,11 @@ Partial Module modGraphics
                          Optional ByVal render As SFML.Graphics.RenderWindow = Nothing, _
                          Optional ByVal requester As SFML.Graphics.RenderWindow = Nothing, _
                          Optional ByVal font As Integer = 0, _
-                         Optional ByVal Ratio As Single = 0)
+                         Optional ByVal Ratio As Single = 0, _
+                         Optional ByVal centered As Integer = 0)
 
         ' render and requester name the target window, font the FontType and Ratio the fontZoom.
+        ' centered is taken as the dungeon window passes it; nothing here reads it.
         If target Is Nothing Then target = If(render, If(requester, GameWindow))
         If font > 0 Then FontType = font
         If Ratio > 0 Then fontZoom = Ratio

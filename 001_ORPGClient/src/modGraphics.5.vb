@@ -308,9 +308,20 @@ Partial Module modGraphics
     ''' </summary>
     ''' <returns></returns>
     Public Function GetScreenResolution() As Vector2
-        ' The physical desktop size (GDI's DESKTOPHORZRES/DESKTOPVERTRES); gdi32.dll is
-        ' Windows-only, and Mono does not scale the screen bounds by DPI.
-        Return New Vector2(Screen.PrimaryScreen.Bounds.Width, Screen.PrimaryScreen.Bounds.Height)
+        ' gdi32.dll is Windows-only; on Linux Mono does not scale the screen bounds by DPI, so
+        ' they are the physical desktop size.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Return New Vector2(Screen.PrimaryScreen.Bounds.Width, Screen.PrimaryScreen.Bounds.Height)
+        End If
+        Using e As Graphics = frmMainGame.CreateGraphics
+            Dim m As IntPtr = e.GetHdc
+            ' GDI indices 118 and 117 are DESKTOPHORZRES and DESKTOPVERTRES, the physical desktop
+            ' size rather than the DPI-scaled one.
+            GetScreenResolution = New Vector2(GetDeviceCaps(m, 118), GetDeviceCaps(m, 117))
+            e.Dispose()
+        End Using
+
+        Return GetScreenResolution
     End Function
 
     ''' <summary>

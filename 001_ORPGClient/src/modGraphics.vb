@@ -109,9 +109,9 @@ Partial Module modGraphics
         ' Only the first Case that lists a sprite runs, so a sprite already listed in an earlier
         ' Case is not affected by adding it to a later one.
         Select Case sprite
-            Case 1, 2, 4, 7, 8, 14 To 17, 18 To 19, 21, 23, 26, 30 To 31, 35, 37, 39, 221, 41 To 43, 49 To 55, 57, 57 To 60, 64 To 65, 67, 70, 72 To 77, 79 To 80, 90 To 91, 93, 96, 99, 167, 102 To 105, 119, 121, 123, 135 To 140, 144, 146 To 151, 153 To 154, 161, 166, 168, 170, 174, 176, 71, 169, 129 To 134, 177, 180 To 181, 185 To 186, 213, 172, 142 To 143, 152, 155 To 160, 214
+            Case 1, 2, 4, 7, 8, 14 To 17, 18 To 19, 21, 23, 26, 30 To 31, 35, 37, 39, 221, 41 To 43, 49, 51 To 55, 57, 57 To 60, 64 To 65, 67, 70, 72 To 77, 79 To 80, 90 To 91, 93, 96, 99, 167, 102 To 105, 119, 121, 123, 135 To 140, 144, 146 To 151, 153 To 154, 161, 166, 168, 170, 174, 176, 71, 169, 129 To 134, 177, 180 To 181, 185 To 186, 213, 172, 142 To 143, 152, 155 To 160, 214
                 If uiIndex = UIEnum.GUI_GAMEMENU Then Tex_UI(sprite).Default = True
-            Case 24, 73, 79, 104, 213
+            Case 73, 79, 104, 213
                 If uiIndex = UIEnum.SHOP Then Tex_UI(sprite).Default = True
             Case 9, 188
                 If uiIndex = UIEnum.RANK Or uiIndex = UIEnum.EVENTS Then Tex_UI(sprite).Default = True

@@ -180,7 +180,6 @@ Module modTemp
                 Buttons(ButtonType.Windowed).state = 0
             End If
         End With
-        Save_Options()
     End Sub
 
     Public QuestTabSelected As Byte = 1

@@ -13,13 +13,13 @@ Module modUI_Dungeon
         DrawUITitle(UIEnum.DUNGEON, New Vector2(topLeftPosition.x, topLeftPosition.y - 1))
 
         modUI_ContentGuide.draw_ContentBanner(31, "Toys' Factory", New Vector2(topLeftPosition.x + 8, topLeftPosition.y + 67))
-        DrawFonte("Lv.36-56", dfColor, topLeftPosition.x + 77, topLeftPosition.y + 70, render:=GameWindow)
+        DrawFonte("Lv.36-56", dfColor, topLeftPosition.x + 77, topLeftPosition.y + 70, render:=GameWindow, centered:=5)
 
         modUI_ContentGuide.draw_ContentBanner(30, "Nef Khara", New Vector2(topLeftPosition.x + 142, topLeftPosition.y + 67))
-        DrawFonte("Lv.56-66", dfColor, topLeftPosition.x + 212, topLeftPosition.y + 70, render:=GameWindow)
+        DrawFonte("Lv.56-66", dfColor, topLeftPosition.x + 212, topLeftPosition.y + 70, render:=GameWindow, centered:=5)
 
         modUI_ContentGuide.draw_ContentBanner(32, "World Boss!", New Vector2(topLeftPosition.x + 276, topLeftPosition.y + 67))
-        DrawFonte("Lv.60+", dfColor, topLeftPosition.x + 360, topLeftPosition.y + 70, render:=GameWindow)
+        DrawFonte("Lv.60+", dfColor, topLeftPosition.x + 360, topLeftPosition.y + 70, render:=GameWindow, centered:=5)
 
     End Sub
 

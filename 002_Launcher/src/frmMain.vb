@@ -131,7 +131,7 @@ Public Class frmMain
 
             Try
                 Maintenance = Load_GameStatus()
-                LastVer = Integer.Parse(Load_GameVersion())
+                LastVer = Convert.ToInt32(Load_GameVersion())
             Catch ex As Exception
                 GetExceptionInfo(ex, "Cannot read the version file!", True)
                 Exit Sub

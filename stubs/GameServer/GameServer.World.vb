@@ -584,8 +584,6 @@ Partial Public Class GameServer
                 If Not hidden.Remove(c.Name) Then hidden.Add(c.Name)
                 SaveWorld()
                 Tell(s, If(hidden.Contains(c.Name), "Your stats are now hidden from other players.", "Other players can see your stats again."))
-            Case "/skullbonus" : Tell(s, "You have no skulls, so no skull bonus.")
-            Case "/honor" : Tell(s, $"{c.Name} has no honor points yet.")
             Case "/blocklist" : Tell(s, If(blocked.Count = 0, "Your block list is empty.", "Blocked: " & String.Join(", ", blocked)))
             Case "/block", "/unblock"
                 Dim known = Store.FindCharacter(arg)

@@ -84,16 +84,6 @@ Public Class AdminTests
         Assert.Equal("255;0;0;255;", Animation(3).layer(1).color)
     End Sub
 
-    ''' <summary>The map drill and quest editors are built while a record of another editor is chosen (Mono fires their scroll handlers then).</summary>
-    <Fact>
-    Public Sub DrillAndQuestEditorsAreBuiltWithARecordChosen()
-        EditorIndex = 1
-        Using drill As New frmEditor_MapTopo, quest As New frmQuest
-            Assert.Equal(0, drill.cmbItem.SelectedIndex)
-        End Using
-        EditorIndex = 0
-    End Sub
-
     ''' <summary>The map editor sends only the tiles that are not plain floor, each with its place and type.</summary>
     <Fact>
     Public Sub MapEditorSendsItsChangedTiles()

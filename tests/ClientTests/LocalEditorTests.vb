@@ -27,8 +27,8 @@ Public Class LocalEditorFolders
             Directory.CreateDirectory(Path.Combine(root, "data files", "data", folder))
         Next
         Directory.CreateDirectory(Path.Combine(root, "logs"))
-        For Each cfg In {"gui.cfg", "button.cfg"}
-            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "data", "interface", cfg), Path.Combine(root, "data files", "data", "interface", cfg), True)
+        For Each cfg In {"interface/gui.cfg", "interface/button.cfg", "interface/content.cfg", "interface/minigame.cfg", "language/help.cfg"}
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "data", cfg), Path.Combine(root, "data files", "data", cfg), True)
         Next
         InitRedim()
         ClearMapAnimations()
@@ -107,66 +107,98 @@ Public Class LocalEditorTests
     End Sub
 
     <Fact>
-    Public Sub FontEditorSaveIsReadBackByTheFontLoader()
-        FontData(1).Name = "Pixel"
-        SaveFileFont()
+    Public Sub FontEditorSavesTheNameTypedForTheFirstFont()
+        Dim editor = Global.ORPGClient.My.MyProject.Forms.frmEditor_Font
+        editor.cmbFont.Items.Add("a")
+        NameTheFirstEntryAndSave(editor, editor.lstIndex, editor.txtName, editor.btnSave, "Pixel")
         FontData(1).Name = ""
         LoadFileFont()
         Assert.Equal("Pixel", FontData(1).Name)
     End Sub
 
     <Fact>
-    Public Sub WorldEditorSaveIsReadBackByTheWorldLoader()
-        World(1).Name = "Aurora"
-        Save_World()
+    Public Sub WorldEditorSavesTheNameTypedForTheFirstWorld()
+        Dim editor = Global.ORPGClient.My.MyProject.Forms.frmEditor_World
+        editor.cmbMap.Items.Add("None")
+        NameTheFirstEntryAndSave(editor, editor.lstIndex, editor.txtName, editor.btnSave, "Aurora")
         World(1).Name = ""
         Load_World()
         Assert.Equal("Aurora", World(1).Name)
     End Sub
 
     <Fact>
-    Public Sub LightEditorSaveIsReadBackByTheLightLoader()
-        Light(1).Name = "Lamp"
-        SaveLight()
+    Public Sub LightEditorSavesTheNameTypedForTheFirstLight()
+        ReDim Tex_UI(233)                                    ' its preview draws UI sprite 156
+        AsStaff(Sub() showEditor(EditorEnum.lighting))
+        With Global.ORPGClient.My.MyProject.Forms.frmEditor_Lights
+            .txtName.Text = "Lamp"
+            .btnSave.PerformClick()
+            .Close()
+        End With
         Light(1).Name = ""
         LoadLight()
         Assert.Equal("Lamp", Light(1).Name)
     End Sub
 
     <Fact>
-    Public Sub ContentGuideWithoutAFileCanBeEditedSavedAndReadBack()
-        File.Delete(DataFile("interface/content.cfg"))
-        ContentGuide = New ContentGuideRec(MAX_CONTENTGUIDE) {}
-        File_ContentGuide(False)
-        ContentGuide(0).Category(0).Name = "Caves"
-        File_ContentGuide(True)
+    Public Sub ContentGuideEditorSavesTheShippedGuidesWithTheCategoryTyped()
+        File_ContentGuide(False)                             ' the shipped content.cfg, as at the start
+        AsStaff(Sub() OpenEditor(EditorEnum.contentguide))
+        With Global.ORPGClient.My.MyProject.Forms.frmEditor_ContentGuide
+            .txtCategory.Text = "Caves"
+            .btnSave.PerformClick()
+            .Close()
+        End With
         ContentGuide(0).Category(0).Name = ""
         File_ContentGuide(False)
         Assert.Equal("Caves", ContentGuide(0).Category(0).Name)
+        Assert.Equal("Hunting", ContentGuide(1).Name)
     End Sub
 
     <Fact>
-    Public Sub HelpEditorWithoutAFileSavesWhatItsFormEdits()
-        File.Delete(DataFile("language/help.cfg"))
-        Help = New HelpRec(MaxHelpItems) {}
+    Public Sub HelpEditorSavesWhatItsFormEdits()
+        LoadHelp()                                           ' the shipped help.cfg, as at the start
         Dim editor = Global.ORPGClient.My.MyProject.Forms.frmEditor_Help
         editor.Show()
         editor.txtName.Text = "Movimiento"
         editor.btnSave.PerformClick()
+        editor.Close()
         Help = New HelpRec(MaxHelpItems) {}
         LoadHelp()
         Assert.Equal("Movimiento", Help(0).Name(0))
     End Sub
 
     <Fact>
-    Public Sub MinigameEditorWithoutAFileSavesAndReadsBack()
-        File.Delete(DataFile("interface/minigame.cfg"))
-        MinigameList = New MinigameListRec(MAX_MINIGAME_TYPE) {}
-        Call New Minigame().load()
-        MinigameList(0).slot(0).subcategory = 3
-        SaveEditorData(EDITOR_MINIGAME, True)
+    Public Sub MinigameEditorSavesTheShippedListWithTheSubcategoryChosen()
+        File_ContentGuide(False)                             ' the editor lists the guides by name
+        Call New Minigame().load()                           ' the shipped minigame.cfg, as at the start
+        AsStaff(Sub() OpenEditor(EditorEnum.minigame))
+        With Global.ORPGClient.My.MyProject.Forms.frmEditor_Minigame
+            .cmbSubCategory.SelectedIndex = 3
+            .btnSave.PerformClick()
+            .Close()
+        End With
         MinigameList(0).slot(0).subcategory = 0
         Call New Minigame().load()
         Assert.Equal(3, MinigameList(0).slot(0).subcategory)
+        Assert.Equal(2, MinigameList(1).slot(2).subcategory)
+    End Sub
+
+    ' The editor shown with its first entry listed and chosen, as it opens; a name typed, then Save.
+    Private Shared Sub NameTheFirstEntryAndSave(editor As Windows.Forms.Form, list As Windows.Forms.ListBox, name As Windows.Forms.TextBox, save As Windows.Forms.Button, typed As String)
+        list.Items.Add("#1")
+        editor.Show()
+        list.SelectedIndex = 0
+        name.Text = typed
+        save.PerformClick()
+        editor.Close()
+    End Sub
+
+    ' A staff character on the login menu, where the editors open.
+    Private Shared Sub AsStaff(open As Action)
+        Dim kept = (MenuGUIs, Player(MyIndex).access)
+        MenuGUIs = RenderState.Menu : Player(MyIndex).access = 4
+        open()
+        MenuGUIs = kept.Item1 : Player(MyIndex).access = kept.Item2
     End Sub
 End Class

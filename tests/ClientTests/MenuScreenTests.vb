@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports Xunit
 Imports ORPGClient
 
@@ -39,18 +37,17 @@ End Class
 
 ''' <summary>
 ''' The menu screens, each job through the client's own input handlers, from a first start (no
-''' config.json). Answers from the server come in through the client's socket or its dispatcher.
+''' config.json). Answers from the server come in through the client's dispatcher.
 ''' </summary>
 <Collection("Menu screens")>
 Public Class MenuScreenTests
-    Implements IDisposable
+    Implements IClassFixture(Of ServerEnd), IDisposable
 
     Private ReadOnly configFile As String = Path.Combine(GetAppPath(), "data files", "config.json")
-    Private listener As TcpListener
-    Private serverSide As TcpClient
-    Private server As NetworkStream
+    Private ReadOnly server As ServerEnd
 
-    Public Sub New()
+    Public Sub New(server As ServerEnd)
+        Me.server = server
         File.Delete(configFile)
         File_LoadUI()
         File_LoadButton()
@@ -64,10 +61,7 @@ Public Class MenuScreenTests
     Public Sub SaveUsernameIsWrittenAtLoginAndFilledInAtTheNextStart()
         idDialogue = "tester"
         Click(AddressOf modUI_Login.Input_MenuLogin, BUTTON_LOGIN_SAVEUSER)
-        HandleData(Frame(2, Sub(b)
-                                b.WriteUShort(1)    ' my index
-                                b.WriteByte(0)      ' class
-                            End Sub))
+        Receive(ServerPackets.SLoginOk, 1US, CByte(0))      ' my index, class
 
         idDialogue = ""
         Load_GameOptions()
@@ -87,14 +81,12 @@ Public Class MenuScreenTests
 
     <Fact>
     Public Sub ResetPasswordSendsTheEmailAndShowsTheAnswer()
-        ConnectClient()
         MenuGUIs = RenderState.ResetPassword
         ResetPassStr(1) = "me@mail.example"
 
         Click(AddressOf modUI_ResetPassword.Input_MenuResetPassword, 364)
 
-        Dim sent = ReadFrame()
-        Assert.Equal(118L, sent.ReadLong())
+        Dim sent = server.Expect(ClientPackets.CResetPassword)
         Assert.Equal(CByte(MyLanguage.EN), sent.ReadByte())
         sent.ReadString()                                   ' client version
         sent.ReadUShort()                                   ' game version
@@ -102,35 +94,29 @@ Public Class MenuScreenTests
         Assert.Equal("me@mail.example", sent.ReadString())
         Assert.True(GameNotify.Waiting)
 
-        Answer(55, Sub(b)
-                       b.WriteUShort(UIEnum.RESETPASSWORD)
-                       b.WriteInteger(0)
-                       b.WriteString("A new password was sent.")
-                   End Sub)
-        WaitFor(Function() GameNotify.Text = "A new password was sent.")
+        Receive(ServerPackets.SClose, CUShort(UIEnum.RESETPASSWORD), 0, "A new password was sent.")
+        Assert.Equal("A new password was sent.", GameNotify.Text)
         Assert.Equal(CByte(RenderState.Account), MenuGUIs)
         Assert.False(GameNotify.Waiting)
     End Sub
 
     <Fact>
     Public Sub CreateCharacterSendsTheChoicesFromTheClassList()
-        ConnectClient()
-        Max_Classes = 0
-        Answer(3, Sub(b)
-                      b.WriteByte(1)                        ' one class
-                      b.WriteString("Knight")
-                      For i = 1 To 6 : b.WriteByte(5) : Next
-                      For i = 1 To 3 : b.WriteLong(100) : Next
-                      WriteSprites(b, 2)
-                      WriteSprites(b, 3)
-                      b.WriteByte(2)                        ' hair tints
-                      For i = 1 To 2
-                          b.WriteString("Tint" & i)
-                          b.WriteString("10;20;30;255;")
-                          b.WriteBoolean(False)
-                      Next
-                  End Sub)
-        WaitFor(Function() Max_Classes = 1)
+        Dim b As New ByteBuffer
+        b.WriteByte(1)                                      ' one class
+        b.WriteString("Knight")
+        For i = 1 To 6 : b.WriteByte(5) : Next
+        For i = 1 To 3 : b.WriteLong(100) : Next
+        WriteSprites(b, 2)
+        WriteSprites(b, 3)
+        b.WriteByte(2)                                      ' hair tints
+        For i = 1 To 2
+            b.WriteString("Tint" & i)
+            b.WriteString("10;20;30;255;")
+            b.WriteBoolean(False)
+        Next
+        Receive(ServerPackets.SClassesData, b.ToArray())
+        Assert.Equal(1, CInt(Max_Classes))
         MenuGUIs = RenderState.NewChar
         WaitChar = False
         charDialogue = "Mira"
@@ -140,8 +126,7 @@ Public Class MenuScreenTests
             Click(AddressOf modUI_CreateCharacter.Input_MenuCreateCharacter, pressed)
         Next
 
-        Dim sent = ReadFrame()
-        Assert.Equal(3L, sent.ReadLong())
+        Dim sent = server.Expect(ClientPackets.CAddChar)
         Assert.Equal("Mira", sent.ReadString())
         Assert.Equal(CByte(1), sent.ReadByte())             ' female
         Assert.Equal(CByte(1), sent.ReadByte())             ' class
@@ -152,12 +137,13 @@ Public Class MenuScreenTests
     End Sub
 
     <Fact>
-    Public Sub SettingsAreWrittenToConfigAndReadBackAtTheNextStart()
+    Public Sub SettingsAreWrittenToConfigWhenACharacterEntersTheGameAndReadAtTheNextStart()
         Click(AddressOf modUI_Login.Input_MenuLogin, BUTTON_LOGIN_OPTIONS)
         Assert.Equal(CByte(RenderState.Settings), MenuGUIs)
         For Each pressed In {149, 152, 201, 203, 160}          ' Español, smaller, game cursor, JPG, save
             Click(AddressOf modUI_Settings.Input_MenuSettings, pressed)
         Next
+        Receive(ServerPackets.SLoginOk, 1US, CByte(0))         ' a character enters the game
 
         Options = Nothing
         Load_GameOptions()
@@ -167,12 +153,7 @@ Public Class MenuScreenTests
         Assert.Equal(".JPG", Options.ScreenShotFormat)
     End Sub
 
-    ' Only the server side is closed: the client's pending read then ends with no bytes, as on a
-    ' server shutdown, instead of the read error that makes it test the internet connection.
     Public Sub Dispose() Implements IDisposable.Dispose
-        serverSide?.Close()
-        listener?.Stop()
-        PlayerSocket = Nothing
         File.Delete(configFile)
     End Sub
 
@@ -180,56 +161,6 @@ Public Class MenuScreenTests
     Private Sub Click(handler As Action(Of Integer, Byte, Byte), buttonNum As Integer)
         handler(buttonNum, MOUSE.Left, ButtonInputState.Down)
         handler(buttonNum, MOUSE.Left, ButtonInputState.Up)
-    End Sub
-
-    ' The client connects to a listener here, as it connects to the game server, and sends its
-    ' revision first.
-    Private Sub ConnectClient()
-        listener = New TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Connection.IP = "127.0.0.1"
-        Connection.Port = CType(listener.LocalEndpoint, IPEndPoint).Port
-        PlayerSocket = Nothing                              ' a connection left by other tests stays theirs
-        Connect()
-        Dim accepting = listener.AcceptTcpClientAsync()
-        Assert.True(accepting.Wait(5000))
-        serverSide = accepting.Result
-        serverSide.ReceiveTimeout = 5000
-        server = serverSide.GetStream()
-        Assert.Equal(20L, ReadFrame().ReadLong())
-    End Sub
-
-    Private Function ReadFrame() As ByteBuffer
-        Dim length = BitConverter.ToInt64(ReadBytes(8), 0)
-        Dim body As New ByteBuffer
-        body.WriteBytes(ReadBytes(CInt(length)))
-        Return body
-    End Function
-
-    Private Function ReadBytes(count As Integer) As Byte()
-        Dim bytes(count - 1) As Byte
-        Dim done = 0
-        While done < count
-            Dim n = server.Read(bytes, done, count - done)
-            If n = 0 Then Throw New EndOfStreamException()
-            done += n
-        End While
-        Return bytes
-    End Function
-
-    Private Shared Function Frame(number As Long, fields As Action(Of ByteBuffer)) As Byte()
-        Dim body As New ByteBuffer
-        body.WriteLong(number)
-        fields(body)
-        Dim framed As New ByteBuffer
-        framed.WriteLong(body.ToArray().Length)
-        framed.WriteBytes(body.ToArray())
-        Return framed.ToArray()
-    End Function
-
-    Private Sub Answer(number As Long, fields As Action(Of ByteBuffer))
-        Dim bytes = Frame(number, fields)
-        server.Write(bytes, 0, bytes.Length)
     End Sub
 
     Private Shared Sub WriteSprites(b As ByteBuffer, count As Byte)
@@ -241,13 +172,5 @@ Public Class MenuScreenTests
             Next
             b.WriteBoolean(False)
         Next
-    End Sub
-
-    Private Shared Sub WaitFor(condition As Func(Of Boolean))
-        Dim deadline = Date.Now.AddSeconds(5)
-        While Not condition() AndAlso Date.Now < deadline
-            Threading.Thread.Sleep(20)
-        End While
-        Assert.True(condition())
     End Sub
 End Class

@@ -92,12 +92,15 @@ Public Class SocialTests
     End Sub
 
     <Fact>
-    Public Sub SpinnerWheelKeepsTurningUntilClicked()
+    Public Sub SpinnerWheelTurnsToTheServersResultOnceClicked()
         Receive(ServerPackets.SOpenUI, CUShort(UIEnum.SPINNERWHEEL), 0, "2")
+        Threading.Thread.Sleep(2100)                          ' a click counts 2 s after it opens
+        GlobalX = 0 : GlobalY = 0                             ' outside its button
+        interfaceSpinnerWheelInstance.MouseUp(MOUSE.Left)
         For i = 1 To 72
             interfaceSpinnerWheelInstance.Rotate()
         Next
-        Assert.False(interfaceSpinnerWheelInstance.result)   ' not clicked: it keeps turning
+        Assert.True(interfaceSpinnerWheelInstance.result)    ' it turned to 2 x 5 degrees and stopped
         CloseUI(UIEnum.SPINNERWHEEL)
     End Sub
 

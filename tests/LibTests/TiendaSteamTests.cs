@@ -77,7 +77,7 @@ public class TiendaSteamTests : IDisposable
     [Fact]
     public void PaidPurchaseCompletesAndIsSavedAtTheBackOffice()
     {
-        new WebClient().UploadString(url + "/standin/paid", "");
+        standIn.Paid = true;
         var result = Buy();
         Assert.Equal(0, (int)result["resultado"]);
         Assert.Equal("Transaction Complete", (string)result["mensaje"]);
