@@ -94,12 +94,13 @@ Partial Module modDataBase
     End Sub
 
     ''' <summary>
-    ''' Loads graphics\GUI\{index}.DSO once, and only for a sprite flagged Default (by
-    ''' loadUIDefault for the current screen, or by the caller just before the call).
+    ''' Loads graphics\GUI\{index}.DSO once. initUI calls it for every sprite, and other callers
+    ''' for the one they draw (such as 107 of the player store), flagged Default or not; the sizes
+    ''' of the buy and sell shops (24) and the footprints (50) come from sprites no list flags.
     ''' </summary>
     Public Sub loadUITexture(ByVal index As Integer)
         If IsNothing(Tex_UI) OrElse index < 1 OrElse index > UBound(Tex_UI) Then Exit Sub
-        If Not Tex_UI(index).Default OrElse Tex_UI(index).graphic.loaded Then Exit Sub
+        If Tex_UI(index).graphic.loaded Then Exit Sub
         Dim filePath As String = $"{GetAppPath()}\data files\graphics\GUI\{index}.DSO"
         If Not System.IO.File.Exists(filePath) Then Exit Sub
         Tex_UI(index).graphic.loaded = BitMapToTexture(Tex_UI(index).graphic.texture, ReadFile(filePath))
