@@ -2089,7 +2089,7 @@ Module modGeneral
     ''' skipped without notice, and a failed start shows the download notice.
     ''' </summary>
     Public Sub RunLauncher()
-        Dim appPath = String.Format("{0}\Launcher.exe", GetAppPath())
+        Dim appPath = Path.Combine(GetAppPath(), "Launcher.exe")
 
         Try
             If FileExist(appPath) Then

@@ -182,7 +182,7 @@ AfterKill:
                 System.Diagnostics.Process.Start("steam://rungameid/1020780")
 
             Case Else
-                System.Diagnostics.Process.Start(String.Format("{0}\{1}", GetAppPath(), Launcher.Game.Executable))
+                System.Diagnostics.Process.Start(Path.Combine(GetAppPath(), Launcher.Game.Executable))
         End Select
 
     End Sub

@@ -6,7 +6,7 @@ Imports Xunit
 Imports Launcher
 
 Public Class UpdateTests
-    Private Shared Function MakePatch(dir As String, ParamArray entries() As String) As String
+    Friend Shared Function MakePatch(dir As String, ParamArray entries() As String) As String
         Dim zipPath As String = Path.Combine(dir, "2.zip")
         Using zip As New ZipOutputStream(File.Create(zipPath))
             For Each name In entries

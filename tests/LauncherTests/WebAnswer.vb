@@ -14,10 +14,13 @@ Friend NotInheritable Class WebAnswer
     Private ReadOnly SavedProxy As IWebProxy = WebRequest.DefaultWebProxy
     Public ReadOnly Asked As New List(Of String)
     Private ReadOnly Server As Task
+    ''' <summary>The proxy's address, for a program started with http_proxy.</summary>
+    Public ReadOnly Address As String
 
     ''' <summary>Answers the next count requests with reply(requested URL).</summary>
     Public Sub New(count As Integer, reply As Func(Of String, Byte()))
         Listener.Start()
+        Address = "http://" & Listener.LocalEndpoint.ToString()
         WebRequest.DefaultWebProxy = New WebProxy("127.0.0.1", CType(Listener.LocalEndpoint, IPEndPoint).Port)
         Server = Task.Run(Sub()
                               For i = 1 To count
