@@ -28,8 +28,9 @@ Public Class GameFolderTests
         Next
     End Sub
 
-    ' The launcher is up to date; Play (clicked at its place in the launcher's window) starts the client, which asks
-    ' for the latest version. Its request is left unanswered until the client is stopped.
+    ' The launcher is up to date; Play, clicked in the middle of its button (629, 474 in the launcher's window under
+    ' Mono), starts the client, which asks for the latest version. That request is left unanswered until the client
+    ' is stopped, so the client goes no further.
     <Fact>
     Public Sub PlayStartsTheClient()
         Dim version = BitConverter.ToInt32(File.ReadAllBytes(VersionFile), 2)
@@ -44,7 +45,7 @@ Public Class GameFolderTests
                                         End Function)
             Try
                 Start("Launcher.exe", web)
-                Dim click = Process.Start("xdotool", "search --sync --onlyvisible --name ^Launcher$ sleep 1 mousemove --window %1 629 474 click 1")
+                Dim click = Process.Start("xdotool", "search --sync --onlyvisible --name ^Launcher$ sleep 1 windowraise %1 mousemove --window %1 629 474 click 1")
                 If Not click.WaitForExit(30000) Then click.Kill()
                 Assert.True(clientAsked.Wait(30000), "the client did not start")
             Finally
