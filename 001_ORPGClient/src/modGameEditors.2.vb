@@ -155,7 +155,7 @@ Partial Module modGameEditors
             frmItem.numStatReq.Value = .Stat_Req(frmItem.cmbStatReq.SelectedIndex + 1)
             frmItem.cmbClassReq.Items.Clear()
             frmItem.cmbClassReq.Items.Add("None")
-            For I = 1 To Max_Classes
+            For I = 1 To 6
                 frmItem.cmbClassReq.Items.Add(Classes(I).Name)
             Next
             frmItem.cmbClassReq.SelectedIndex = 0

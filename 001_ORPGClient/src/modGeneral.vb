@@ -1281,10 +1281,9 @@ Module modGeneral
                     Dim x As Byte = 0
                     Dim i As Integer
                     ' Finds the class hair entry that matches the chosen hair for the selected
-                    ' sex, over the same entries 1 to UBound that LoadCharClass offers. x stays 0
-                    ' when nothing matches and is sent as it is. An index above 255 would overflow
-                    ' CByte.
-                    For i = 1 To UBound(Classes(createChar.ClassSelect).Hair)
+                    ' sex; index 0 and the last entry are not searched. x stays 0 when nothing
+                    ' matches and is sent as it is. An index above 255 would overflow CByte.
+                    For i = 1 To UBound(Classes(createChar.ClassSelect).Hair) - 1
                         If x > 0 Then Exit For
                         If createChar.SexSelect = 0 Then
                             If Classes(createChar.ClassSelect).Hair(i).Male = createChar.Hair(createChar.HairSelect).Male Then

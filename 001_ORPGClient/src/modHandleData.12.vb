@@ -13,6 +13,8 @@ Partial Module modHandleData
     '''     B hairCount,   then per hair:    Str name, I32 male, I32 female, I32 maleFace, I32 femaleFace, Bool premium
     '''     B tintCount,   then per tint:    Str name, Str colour "R;G;B;A;", Bool premium
     ''' Every list is stored 1-based, so index 0 stays empty and a count of 0 leaves only index 0.
+    ''' The hair list keeps one empty entry after the last, which the hair search of Create
+    ''' (MenuState 5) leaves out. The class the creation screen shows is loaded from the new list.
     ''' </summary>
     Private Sub Packet_ClassesData(ByVal data() As Byte)
         Try
@@ -36,6 +38,7 @@ Partial Module modHandleData
                         Next
                         .Sprite = ReadClassSprites(buffer)
                         .Hair = ReadClassSprites(buffer)
+                        ReDim Preserve .Hair(UBound(.Hair) + 1)
                         ReDim .HairTint(buffer.ReadByte(True))
                         For n As Integer = 1 To UBound(.HairTint)
                             .HairTint(n).Name = buffer.ReadString(True)
@@ -47,6 +50,7 @@ Partial Module modHandleData
 
                 Classes = newClasses
                 Max_Classes = classCount
+                LoadCharClass(createChar.ClassSelect)
             End Using
         Catch ex As Exception
             GetExceptionInfo(ex)

@@ -112,10 +112,18 @@ Public Class MenuScreenTests
         Assert.False(GameNotify.Waiting)
     End Sub
 
+    ''' <summary>
+    ''' New on an empty slot asks for the class list; the class the screen shows at the start (1) is
+    ''' loaded from it, so Create sends it without a class button clicked.
+    ''' </summary>
     <Fact>
     Public Sub CreateCharacterSendsTheChoicesFromTheClassList()
         ConnectClient()
         Max_Classes = 0
+        createChar = New createCharRec With {.ClassSelect = 1}  ' as the client's start leaves it
+        SelectedChar = 1 : CharData(1) = Nothing
+        Click(AddressOf modUI_Characters.Input_MenuCharacters, 41)
+        Assert.Equal(67L, ReadFrame().ReadLong())
         Answer(3, Sub(b)
                       b.WriteByte(1)                        ' one class
                       b.WriteString("Knight")
@@ -130,12 +138,11 @@ Public Class MenuScreenTests
                           b.WriteBoolean(False)
                       Next
                   End Sub)
-        WaitFor(Function() Max_Classes = 1)
-        MenuGUIs = RenderState.NewChar
+        WaitFor(Function() createChar.HairSelect = 1)        ' the last thing loading the class sets
         WaitChar = False
         charDialogue = "Mira"
 
-        For Each pressed In {BUTTON_NEWCHARCLASSSELECT, BUTTON_NEWCHARSEXFEMALE, BUTTON_NEWCHARPIC,
+        For Each pressed In {BUTTON_NEWCHARSEXFEMALE, BUTTON_NEWCHARPIC,
                             BUTTON_NEWCHARHAIR, BUTTON_NEWCHARHAIR, BUTTON_NEWCHARHAIRTINT + 1, BUTTON_NEWCHARCONFIRM}
             Click(AddressOf modUI_CreateCharacter.Input_MenuCreateCharacter, pressed)
         Next

@@ -242,7 +242,7 @@ Public Class SkillTests
     <Fact>
     Public Sub HunterQuiverSlotIsTakenOutByARightClick()
         Dim cls = Player(MyIndex).GetClass(), classes = Max_Classes
-        Max_Classes = 4                                          ' as SClassesData leaves it
+        Max_Classes = 6                                          ' as SClassesData leaves it
         Dim w = GUIWindow(UIEnum.HUNTER)
         Try
             Receive(ServerPackets.SLoginOk, 1US, CByte(4))
@@ -306,7 +306,7 @@ Public Class SkillTests
     <Fact>
     Public Sub MageElementClickedIsSelectedForTheServer()
         Dim cls = Player(MyIndex).GetClass(), classes = Max_Classes
-        Max_Classes = 4                                          ' as SClassesData leaves it
+        Max_Classes = 6                                          ' as SClassesData leaves it
         Dim w = GUIWindow(UIEnum.MAGE)
         Try
             Receive(ServerPackets.SLoginOk, 1US, CByte(3))
