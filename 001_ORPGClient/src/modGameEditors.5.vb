@@ -855,6 +855,10 @@ Partial Module modGameEditors
                         .lstIndex.Items.Clear()
                         .cmbSpawnAtDeath.Items.Clear()
                         .cmbSpawnAtDeath.Items.Add("Ninguno")
+                        ' Mono's DomainUpDown keeps its selected index through Items.Clear and moves
+                        ' it one on with each Add, so on a reopen the refilled list would hold it past
+                        ' its end, and NpcEditorInit's SelectedIndex would throw. It is let go first.
+                        .dudNpcRequiredId.SelectedIndex = -1
                         .dudNpcRequiredId.Items.Clear()
                         .dudNpcRequiredId.Items.Add("Ninguno")
 
@@ -868,6 +872,7 @@ Partial Module modGameEditors
                         Next i
 
                         'Loot
+                        .dudDeathAnimation.SelectedIndex = -1
                         .dudDeathAnimation.Items.Clear()
                         .dudDeathAnimation.Items.Add("Ninguno")
                         For i = 1 To MAX_ANIMATION

@@ -49,6 +49,9 @@ Partial Public Class GameServer
 
     ' The client's PLAYER_ADMIN: the panel's tasks and the editors ask for this access or more.
     Private Const AdminAccess As Integer = 4
+    ' The client's PLAYER_MOD: from this access on (below 4) Insert opens the moderation panel, with
+    ' its reports, go to, bring, jail and mute, and the chat takes /info, /warpmeto and /tptome.
+    Private Const ModAccess As Integer = 1
 
     ''' <summary>One editor's records: its editor number, the message that saves one and the one that sends one back.</summary>
     Private Class RecordKind
@@ -90,9 +93,9 @@ Partial Public Class GameServer
         Return Sessions.Where(Function(x) x.InGame AndAlso x.Character IsNot Nothing).ToList()
     End Function
 
-    ''' <summary>Staff only: other players get a notice and nothing is done.</summary>
-    Private Function IsStaff(s As Session) As Boolean
-        If s.Character IsNot Nothing AndAlso s.Character.Access >= AdminAccess Then Return True
+    ''' <summary>Staff only (admins, or from the given access on): other players get a notice and nothing is done.</summary>
+    Private Function IsStaff(s As Session, Optional access As Integer = AdminAccess) As Boolean
+        If s.Character IsNot Nothing AndAlso s.Character.Access >= access Then Return True
         Console.WriteLine("  refused: {0} is not staff", If(s.Character?.Name, "(nobody)"))
         Tell(s, "You need to be a high enough staff member to do this!")
         Return False
@@ -302,7 +305,7 @@ Partial Public Class GameServer
     ''' </summary>
     Private Shared Function JsonLayout(name As String) As String
         Select Case name
-            Case "Item" : Return ItemLayout.Replace("2*Str StringList", "3*Str StringList")   ' ItemData sends GetEnumMax(ItemString) + 1 = 3 strings
+            Case "Item" : Return ItemLayout
             Case "Spell" : Return SpellLayout
             Case "Moral" : Return MoralLayout
         End Select
@@ -400,6 +403,16 @@ Partial Public Class GameServer
             map = ReadEditorMap(r)
         End Using
         Dim old = Store.LoadMap(number)
+        ' The client keeps Data1-4 only of the DataTiles types, so a warp or other tile it got from
+        ' the map comes back with them empty: that tile keeps the store's data, if the type is the same.
+        For x = 0 To map.MaxX
+            For y = 0 To map.MaxY
+                Dim t = map.TileAt(x, y), was = If(old?.TileAt(x, y), New TileInfo)
+                If Not DataTiles.Contains(t.Type) AndAlso t.Type = was.Type AndAlso t.Data1 = 0 AndAlso t.Data2 = 0 AndAlso t.Data3 = 0 AndAlso t.Data4 = "" Then
+                    t.Data1 = was.Data1 : t.Data2 = was.Data2 : t.Data3 = was.Data3 : t.Data4 = was.Data4
+                End If
+            Next
+        Next
         map.Revision = Math.Max(map.Revision, If(old Is Nothing, 0, old.Revision)) + 1
         Directory.CreateDirectory(Path.Combine(Store.Folder, "maps"))
         File.WriteAllText(Path.Combine(Store.Folder, "maps", $"map{number}.json"), JsonConvert.SerializeObject(map, Formatting.Indented))
@@ -504,7 +517,7 @@ Partial Public Class GameServer
 
     ''' <summary>AdminTask (the client's AdminTask enum): B task; I32 var1; Str var2.</summary>
     Private Sub OnAdminTask(s As Session, m As Message)
-        If Not IsStaff(s) Then Return
+        If Not IsStaff(s, If({6, 9, 10, 11}.Contains(CInt(m("task"))), ModAccess, AdminAccess)) Then Return
         Dim c = s.Character
         Dim var1 = CInt(m("var1"))
         Dim var2 = CStr(m("var2"))
@@ -584,13 +597,13 @@ Partial Public Class GameServer
     End Sub
 
     Private Sub OnWarpMeTo(s As Session, m As Message)
-        If Not IsStaff(s) Then Return
+        If Not IsStaff(s, ModAccess) Then Return
         Dim t = Target(s, CStr(m("name")))
         If t IsNot Nothing Then Warp(s, t.Character.Map, t.Character.X, t.Character.Y)
     End Sub
 
     Private Sub OnWarpToMe(s As Session, m As Message)
-        If Not IsStaff(s) Then Return
+        If Not IsStaff(s, ModAccess) Then Return
         Dim t = Target(s, CStr(m("name")))
         If t IsNot Nothing Then Warp(t, s.Character.Map, s.Character.X, s.Character.Y)
     End Sub
@@ -603,7 +616,8 @@ Partial Public Class GameServer
 
     ''' <summary>
     ''' On the same map the player and everyone there get the new place (SPlayerXYMap). To another
-    ''' map: the map check and the player's data; the client then asks for the map (CNeedMap).
+    ''' map: the map check; the client asks for the map (CNeedMap) once its fade ends, and the
+    ''' player's data with the new place follow the map (OnNeedMap).
     ''' </summary>
     Private Sub Warp(s As Session, mapNum As Integer, x As Integer, y As Integer)
         Dim c = s.Character
@@ -629,7 +643,6 @@ Partial Public Class GameServer
             Next
         Else
             SendCheckForMap(s, mapNum, map)
-            SendPlayerData(s, c)
         End If
     End Sub
 
@@ -643,14 +656,13 @@ Partial Public Class GameServer
     End Sub
 
     ''' <summary>
-    ''' SOpenShop for the shop at that place of the panel's list (1 = the first shop with a name, by
-    ''' number: the shops of economy.json, and the shop editor's records in place of those with their
-    ''' number, as the client holds them). The stand-in keeps no haircut colours, sprites or forge
-    ''' recipes: those shop types get white, sprite 0 and empty recipes for their items.
+    ''' Every shop by number, as the client holds them: those of economy.json, the forge and master
+    ''' shops of skills.json, and the shop editor's records in place of those with their number.
     ''' </summary>
-    Private Sub OpenShop(s As Session, place As Integer)
+    Private Function AllShops() As SortedDictionary(Of Integer, Byte())
         Dim shops As New SortedDictionary(Of Integer, Byte())
-        For Each e In LoadEconomy().Shops
+        Dim skills = LoadSkills()
+        For Each e In LoadEconomy().Shops.Concat({skills.ForgeShop, skills.MasterShop}).Where(Function(x) x IsNot Nothing)
             Using b As New ByteBuffer
                 WriteShop(b, e)
                 shops(e.Id) = b.ToArray().Skip(4).ToArray()   ' the record after its I32 number
@@ -659,13 +671,23 @@ Partial Public Class GameServer
         For Each r In Records.Kind("Shop")
             shops(r.Key) = r.Value
         Next
-        Dim named = shops.Where(Function(r) RecordName(r.Value) <> "").ToList()
+        Return shops
+    End Function
+
+    ''' <summary>
+    ''' SOpenShop for the shop at that place of the panel's list (1 = the first shop with a name, by
+    ''' number, of AllShops). The stand-in keeps no haircut colours, sprites or forge
+    ''' recipes: those shop types get white, sprite 0 and empty recipes for their items.
+    ''' </summary>
+    Private Sub OpenShop(s As Session, place As Integer)
+        Dim named = AllShops().Where(Function(r) RecordName(r.Value) <> "").ToList()
         If place < 1 OrElse place > named.Count Then
             Tell(s, "Choose a shop in the list.")
             Return
         End If
         Dim shop = named(place - 1)
         StateOf(s).Shop = shop.Key                    ' buying and selling go to this shop
+        Console.WriteLine("  {0} opens shop {1} ""{2}""", s.Character.Name, shop.Key, RecordName(shop.Value))
         Send(s, 48, Sub(b)
                         b.WriteUShort(CUShort(shop.Key))
                         b.WriteUShort(0)              ' mastery: none
@@ -813,7 +835,7 @@ Partial Public Class GameServer
 
     ''' <summary>CButton on the moderation panel: 0 the reports, 1 drop one, 2 the OX questions (GetModInfo).</summary>
     Private Sub OnModeration(s As Session, m As Message)
-        If CInt(m("interface")) <> UIEnum.MODERATION OrElse Not IsStaff(s) Then Return
+        If CInt(m("interface")) <> UIEnum.MODERATION OrElse Not IsStaff(s, ModAccess) Then Return
         Select Case CInt(m("button"))
             Case 1
                 Dim i = CInt(m("intValue"))

@@ -130,13 +130,16 @@ Partial Public Class GameServer
 
 #Region "Entering a map"
 
-    ''' <summary>After the map: the shops, and the shopkeepers standing on it (SUpdateNpc, SSpawnNpc).</summary>
+    ''' <summary>After the map: every shop (AllShops), and the shopkeepers standing on it (SUpdateNpc, SSpawnNpc).</summary>
     Private Sub EconomyEnter(s As Session)
         Dim c = s.Character
         If c Is Nothing OrElse Not s.InGame Then Return
         Dim data = LoadEconomy()
-        For Each shop In data.Shops
-            Send(s, 32, Sub(b) WriteShop(b, shop))   ' SUpdateShop
+        For Each shop In AllShops()
+            Send(s, 32, Sub(b)                        ' SUpdateShop
+                            b.WriteInteger(shop.Key)
+                            b.WriteBytes(shop.Value)
+                        End Sub)
         Next
         For Each vendor In OnMap(c.Map).Where(Function(o) o IsNot s AndAlso StateOf(o).StoreTitle <> "")
             SendStoreStatus(vendor, s)                ' the player stores open on this map

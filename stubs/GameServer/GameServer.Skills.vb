@@ -371,11 +371,10 @@ Partial Public Class GameServer
     Private ReadOnly ForgeAt As New Dictionary(Of Session, Integer)
     Private ReadOnly InForgeShop As New HashSet(Of Session)
 
-    ''' <summary>After the map: the forge shop (SUpdateShop) and the smith, when he stands on it (SUpdateNpc, SSpawnNpc).</summary>
+    ''' <summary>After the map: the smith, when he stands on it (SUpdateNpc, SSpawnNpc); the forge shop goes with every shop (EconomyEnter).</summary>
     Private Sub ForgeEnter(s As Session)
         Dim c = InGameCharacter(s), data = LoadSkills()
         If c Is Nothing OrElse data.ForgeShop Is Nothing Then Return
-        Send(s, 32, Sub(b) WriteShop(b, data.ForgeShop))
         If data.Smith IsNot Nothing AndAlso data.Smith.Map = c.Map Then SpawnMapNpc(s, data.Smith.Slot, data.Smith.Npc, data.Smith.X, data.Smith.Y, data.SmithNpc, data.Smith.Slot)
     End Sub
 
@@ -476,11 +475,10 @@ Partial Public Class GameServer
     Private ReadOnly MasterAt As New Dictionary(Of Session, Integer)
     Private ReadOnly InMasterShop As New HashSet(Of Session)
 
-    ''' <summary>After the map: the master shop (SUpdateShop) and its keeper, when he stands on it.</summary>
+    ''' <summary>After the map: the master shop's keeper, when he stands on it; the shop goes with every shop (EconomyEnter).</summary>
     Private Sub MasterEnter(s As Session)
         Dim c = InGameCharacter(s), data = LoadSkills()
         If c Is Nothing OrElse data.MasterShop Is Nothing Then Return
-        Send(s, 32, Sub(b) WriteShop(b, data.MasterShop))
         If data.Master IsNot Nothing AndAlso data.Master.Map = c.Map Then SpawnMapNpc(s, data.Master.Slot, data.Master.Npc, data.Master.X, data.Master.Y, data.MasterNpc, data.Master.Slot)
     End Sub
 

@@ -641,7 +641,7 @@ Partial Public Class GameServer
 
     ''' <summary>CPlayerInfoRequest (/info name): staff learn where the player is.</summary>
     Private Sub OnPlayerInfo(s As Session, m As Message)
-        If InGameCharacter(s) Is Nothing OrElse Not IsStaff(s) Then Return
+        If InGameCharacter(s) Is Nothing OrElse Not IsStaff(s, ModAccess) Then Return
         Dim name = CStr(m("name")).Trim()
         Dim t = Sessions.FirstOrDefault(Function(o) o.InGame AndAlso String.Equals(o.Character.Name, name, StringComparison.OrdinalIgnoreCase))
         If t Is Nothing Then

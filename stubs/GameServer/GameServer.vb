@@ -786,7 +786,7 @@ Partial Public Class GameServer
         End Using
     End Sub
 
-    ''' <summary>SMapData (the map only when the client asks for it, then the empty map cache), and SJoinGame.</summary>
+    ''' <summary>SMapData (the map only when the client asks for it, then the empty map cache), and SJoinGame or, after a warp, the player's data.</summary>
     Private Sub OnNeedMap(s As Session, m As Message)
         Dim c = s.Character
         If c Is Nothing Then Return
@@ -801,6 +801,9 @@ Partial Public Class GameServer
                         End If
                         WriteMapCache(b, c.Map)       ' NPCs, items, resources (GameServer.World.vb)
                     End Sub)
+        ' After a warp: the new place only now, as the client draws the old map at the player's
+        ' place until its fade ends and it loads the new one.
+        If s.InGame Then SendPlayerData(s, c)
         If Not s.InGame Then
             s.InGame = True
             Send(s, 4, Sub(b) b.WriteUShort(Store.LoadGameData().GameMenu))   ' SJoinGame

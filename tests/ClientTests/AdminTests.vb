@@ -13,30 +13,6 @@ Public Class AdminTests
         InitMessages()
     End Sub
 
-    ''' <summary>The server's answer to the editor request opens the item editor, and a saved item sent back is the item again.</summary>
-    <Fact>
-    Public Sub SavedItemComesBackThroughTheUpdateHandler()
-        ClearItem(9)
-        Item(9).Name = "Iron Sword"
-        Item(9).price = 25
-        Item(9).stringList(1) = "1;2;3;255;"
-        Dim record As Byte()
-        Using b As New ByteBuffer
-            ItemData(b, 9, True)                     ' what CSaveItem carries after the id
-            record = b.ToArray()
-        End Using
-        ClearItem(9)
-
-        Receive(ServerPackets.SUpdateItem, 9US, record)
-        Receive(ServerPackets.SEditor, CUShort(EDITOR_ITEM))
-
-        Assert.Equal("Iron Sword", Item(9).Name)
-        Assert.Equal(25, Item(9).price)
-        Assert.Equal("1;2;3;255;", Item(9).stringList(1))
-        Assert.True(InitItemEditor)
-        InitItemEditor = False
-    End Sub
-
     ''' <summary>The highest projectile (100) and recipe (255) numbers the editors save are kept when they come back.</summary>
     <Fact>
     Public Sub LastProjectileAndRecipeNumbersAreKept()
@@ -94,7 +70,7 @@ Public Class AdminTests
         EditorIndex = 0
     End Sub
 
-    ''' <summary>The map editor sends only the tiles that are not plain floor, each with its place and type.</summary>
+    ''' <summary>The map editor sends only the tiles that are not plain floor, each with its place and type, and a warp with its place to go.</summary>
     <Fact>
     Public Sub MapEditorSendsItsChangedTiles()
         MyIndex = 1
@@ -104,7 +80,9 @@ Public Class AdminTests
         Map.MaxX = 2
         Map.MaxY = 2
         ReDim Map.Tile(2, 2)
-        Map.Tile(1, 2).Type = 1
+        Map.Tile(1, 2).Type = TileType.Warp
+        Map.Tile(1, 2).Data1 = 2
+        Map.Tile(1, 2).Data3 = 5
 
         Using b As New ByteBuffer
             b.WriteBytes(ServerMapData())
@@ -122,7 +100,8 @@ Public Class AdminTests
             Assert.Equal(1, CInt(place.x))
             Assert.Equal(2, CInt(place.y))
             b.ReadByte()                              ' direction block
-            Assert.Equal(1, CInt(b.ReadByte()))       ' blocked
+            Assert.Equal(CInt(TileType.Warp), CInt(b.ReadByte()))
+            Assert.Equal({2, 0, 5}, {b.ReadInteger(), b.ReadInteger(), b.ReadInteger()})
         End Using
     End Sub
 End Class
@@ -197,6 +176,18 @@ Public Class AdminPanelTests
         Assert.Equal("Rec", NameAfter(Saved(EDITOR_PROJECTIL, Projectil(5).Name, Projectil_Changed, ClientPackets.CSaveProjectil), 4))
         Assert.Equal("Rec", NameAfter(Saved(EDITOR_CRAFTING, Crafting(5).Name, Crafting_Changed, ClientPackets.CSaveCrafting), 4))
         Assert.Equal("Rec", NameAfter(Saved(EDITOR_MAPTOPO, MapTopo(5).Name, MapTopo_Changed, ClientPackets.CSaveMapTopo), 2))
+    End Sub
+
+    ''' <summary>The item editor's Save sends the changed item, and the record sent back (SUpdateItem) is the item again, past its strings.</summary>
+    <Fact>
+    Public Sub SavedItemComesBackThroughTheUpdateHandler()
+        ClearItem(5)
+        Item(5).scriptnum = 2
+        Dim record = Saved(EDITOR_ITEM, Item(5).Name, Item_Changed, ClientPackets.CSaveItem)
+        ClearItem(5)
+        Receive(ServerPackets.SUpdateItem, record)
+        Assert.Equal("Rec", Item(5).Name)
+        Assert.Equal(2, CInt(Item(5).scriptnum))
     End Sub
 
     ''' <summary>Record 5 named and flagged, the editor's Save run; the name is then cleared and the save message's fields (after its number) returned.</summary>
