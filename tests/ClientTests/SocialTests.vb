@@ -95,6 +95,8 @@ Public Class SocialTests
     Public Sub SpinnerWheelTurnsToTheServersResultOnceClicked()
         Receive(ServerPackets.SOpenUI, CUShort(UIEnum.SPINNERWHEEL), 0, "2")
         Threading.Thread.Sleep(2100)                          ' a click counts 2 s after it opens
+        Dim kept = GraphicFiles(13).Max
+        GraphicFiles(13).Max = 1                              ' the button sprite start-up finds
         GlobalX = 0 : GlobalY = 0                             ' outside its button
         interfaceSpinnerWheelInstance.MouseUp(MOUSE.Left)
         For i = 1 To 72
@@ -102,6 +104,7 @@ Public Class SocialTests
         Next
         Assert.True(interfaceSpinnerWheelInstance.result)    ' it turned to 2 x 5 degrees and stopped
         CloseUI(UIEnum.SPINNERWHEEL)
+        GraphicFiles(13).Max = kept
     End Sub
 
     <Fact>
