@@ -30,6 +30,7 @@ Public Class ServerEnd
         Peer = accepting.Result
         Ends.Add(Peer)
         listener.Stop()
+        Peer.Client.Blocking = True                         ' Mono may hand the accepted socket on non-blocking
         Peer.ReceiveTimeout = 5000
         Expect(ClientPackets.CClientRevision)
     End Sub
