@@ -365,7 +365,7 @@ Module modGeneral
         ReDim PlayerCards(MAX_CARDS)
 
         ' Player Craft
-        ReDim PlayerCraft(MAX_CRAFTING - 1)
+        ReDim PlayerCraft(MAX_CRAFTING)
 
         ' Player Elements to Mage
         ReDim PlayerElement(Elements.Count - 1)
@@ -2269,7 +2269,7 @@ Module modGeneral
         ReDim PlayerCards(MAX_CARDS)
 
         ' Player Craft
-        ReDim PlayerCraft(MAX_CRAFTING - 1)
+        ReDim PlayerCraft(MAX_CRAFTING)
 
         ' Player Elements to Mage
         ReDim PlayerElement(Elements.Count - 1)

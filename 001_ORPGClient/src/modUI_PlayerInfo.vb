@@ -3,7 +3,7 @@ Imports SFML.Graphics
 Module modUI_PlayerInfo
     ''' <summary>
     ''' GetPlayerInfo sizes the arrays: equipment 0 to 16 and CashEquip 0 to 12 (both used from 1),
-    ''' Stats 0 to 6, FavAwards 0 to 6 and Vital 0 to 2.
+    ''' Stats 0 to 6, FavAwards 0 to 6 and Vital 0 to 3.
     ''' </summary>
     Structure PlayerInfoRec
         Dim name As String
@@ -581,7 +581,7 @@ Module modUI_PlayerInfo
             ReDim PlayerInfo.CashEquip(12)
             ReDim PlayerInfo.Stats(6)
             ReDim PlayerInfo.FavAwards(6)
-            ReDim PlayerInfo.Vital(2)
+            ReDim PlayerInfo.Vital(3)
 
             For i As Integer = 0 To 16
                 ' Every equipment entry needs six upgrade bytes before the copy loop below writes

@@ -148,10 +148,13 @@ Public Class CharacterTests
         Assert.Equal(1, CInt(sent.ReadByte()))
     End Sub
 
-    ''' <summary>Info in the right-click menu of another player asks the server for that player's profile (#107).</summary>
+    ''' <summary>
+    ''' Info in the right-click menu of another player asks the server for that player's profile (#107);
+    ''' the answer (#130) opens the profile.
+    ''' </summary>
     <Fact>
-    Public Sub PlayerMenuInfoAsksForTheChosenPlayer()
-        Player(2).Name = "Byron" : Player(2).Pos = New Vector2(10, 7)
+    Public Sub PlayerMenuInfoOpensTheChosenPlayersProfile()
+        ClearPlayer(2) : Player(2).Name = "Byron" : Player(2).Pos = New Vector2(10, 7)
         If Player_HighIndex < 2 Then Player_HighIndex = 2
         RightPlayer_SelectedPlayer = "Byron"
         GraphicFiles(13).Max = 1
@@ -166,6 +169,19 @@ Public Class CharacterTests
         Assert.Equal(2, CInt(sent.ReadUShort()))
         Assert.Equal(10, CInt(sent.ReadByte()))
         Assert.Equal(7, CInt(sent.ReadByte()))
+
+        Dim known = Classes, answer As New List(Of Object) From {2US}
+        For i = 0 To 6 : answer.Add(0US) : answer.Add("") : Next
+        answer.Add(False)
+        Classes = New ClassRec(1) {} : Classes(1).Sprite = {New ClassSpriteRec} : Classes(1).Hair = {New ClassSpriteRec}
+        Player(2).SetClass(1)                                    ' a class without sprites, as SClassesData leaves it
+        ReDim Tex_UI(233)                                        ' the profile loads its window sprite (178)
+        Try
+            Receive(ServerPackets.SPlayerInfoGet, answer.ToArray())
+            Assert.True(GUIWindow(UIEnum.PLAYERINFO).Visible)
+        Finally
+            Classes = known : GUIWindow(UIEnum.PLAYERINFO).Visible = False
+        End Try
     End Sub
 
     ''' <summary>

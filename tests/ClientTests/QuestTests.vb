@@ -69,8 +69,7 @@ Public Class QuestTests
         Receive(ServerPackets.SPlayerQuest, 0US, 0US, 1US, 1US, CByte(1), CByte(1), 0)
         QuestLog = New List(Of Integer) From {1}
         QuestTabSelected = 1
-        Dim font = FontData(1).Font
-        FontData(1).Font = Enumerable.Repeat(CByte(6), 256).ToArray()   ' the names' widths (no font file here)
+        LoadShippedFontData()                                    ' the names' widths
         Try
             Dim pos = GetUIPos(UIEnum.QUESTBOOK)
             GlobalX = CInt(pos.x + 22 * ScreenZoom) : GlobalY = CInt(pos.y + (47 + 18) * ScreenZoom) + 2
@@ -80,8 +79,37 @@ Public Class QuestTests
             Assert.Empty(QuestLog)
         Finally
             QuestTabSelected = 0
-            FontData(1).Font = font
+            FontData(1).Font = New Byte(255) {}
         End Try
+    End Sub
+
+    ''' <summary>A press on the quest book's completed tab (227) shows the completed quests.</summary>
+    <Fact>
+    Public Sub BookCompletedTabShowsTheCompletedQuests()
+        GraphicFiles(13).Max = 1                   ' the button sprite the layout uses
+        Dim tab = GetButtonPosition(UIEnum.QUESTBOOK, 227)
+        GlobalX = tab.x + 5 : GlobalY = tab.y + 5
+
+        UI_QuestBook.MouseInput(MOUSE.Left, InputTypes.MouseDown)
+        UI_QuestBook.MouseInput(MOUSE.Left, InputTypes.MouseUp)
+
+        Assert.Equal(2, CInt(QuestTabSelected))
+        QuestTabSelected = 0
+    End Sub
+
+    ''' <summary>A press on the ranking window's Quest tab (233) shows the quest ranking.</summary>
+    <Fact>
+    Public Sub RankingQuestTabShowsTheQuestRanking()
+        GraphicFiles(13).Max = 1
+        RankTab = MyRankType.Level : RankSubTab = 2              ' as opening the window leaves them
+        Dim tab = GetButtonPosition(UIEnum.RANK, 233)
+        GlobalX = tab.x + 5 : GlobalY = tab.y + 5
+
+        Input_Rank(MOUSE.Left, InputTypes.MouseDown)
+        Input_Rank(MOUSE.Left, InputTypes.MouseUp)
+
+        Assert.Equal(MyRankType.Quest, CType(RankTab, MyRankType))
+        RankTab = MyRankType.Level
     End Sub
 
     ''' <summary>The level ranking the server sends fills the ranking window's Level tab.</summary>

@@ -80,6 +80,14 @@ Public Module ServerMessages
         Buttons = LoadJSON(Of ButtonRec())(IO.Path.Combine(layout, "button.cfg"))
     End Sub
 
+    ''' <summary>The shipped font data (fonts/font.dat) put where the client reads it, and read by its LoadFileFont.</summary>
+    Public Sub LoadShippedFontData()
+        Dim fonts As String = IO.Path.Combine(GetAppPath(), "data files", "data", "fonts")
+        IO.Directory.CreateDirectory(fonts)
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "data", "fonts", "font.dat"), IO.Path.Combine(fonts, "font.dat"), True)
+        LoadFileFont()
+    End Sub
+
     ''' <summary>
     ''' Hands one server message to the client's dispatch (HandleData): its number, then each field
     ''' written as its type (UShort, Short, Byte, Boolean, Integer, String or raw bytes).

@@ -34,12 +34,19 @@ Public Class SocialTests
         Assert.Equal(0, CInt(Party.Leader))
     End Sub
 
+    ''' <summary>
+    ''' Find with no friend selected sends nothing; a click on the online friend's row (its name, as
+    ''' wide as the shipped font data make it) selects it, and Find sends its list slot.
+    ''' </summary>
     <Fact>
-    Public Sub FindSendsTheListSlotOfTheOnlineFriendAndRefusesNoSelection()
+    Public Sub FindSendsTheListSlotOfTheClickedFriendAndRefusesNoSelection()
         Receive(ServerPackets.SPlayerBuddies, Buddies("Birch", True))
         BuddiesSelected = 0
         FindPlayerBuddies()
-        BuddiesSelected = 1
+        LoadShippedFontData()
+        Dim pos = GetUIPos(UIEnum.BUDDIES)
+        GlobalX = CInt(pos.x + 47 * ScreenZoom) : GlobalY = CInt(pos.y + (27 + 18 + 5) * ScreenZoom)   ' the first row's name
+        UI_Buddies.MouseInput(MOUSE.Left, InputTypes.MouseDown)
 
         FindPlayerBuddies()
 
@@ -47,7 +54,7 @@ Public Class SocialTests
         Assert.Equal(CLng(ClientPackets.UIBuddies), sent.ReadLong())
         Assert.Equal(CByte(2), sent.ReadByte())
         Assert.Equal(CByte(1), sent.ReadByte())
-        BuddiesSelected = 0
+        BuddiesSelected = 0 : FontData(1).Font = New Byte(255) {}
     End Sub
 
     <Fact>
