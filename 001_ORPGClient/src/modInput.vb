@@ -1214,8 +1214,8 @@ Module modInput
                     With GUIWindow(i)
                         If Not .Up Then
 
-                            If GUIWindow(i).Visible Then
-                                If IsTriggerBox(New Vector2(GlobalX, GlobalY), GetUIPos(i, False), GetUISize(i), False) Then
+                            If IsTriggerBox(New Vector2(GlobalX, GlobalY), GetUIPos(i, False), GetUISize(i), False) Then
+                                If GUIWindow(i).Visible Then
                                     Select Case i
                                         ' The chat keeps the click only while OnChat; otherwise
                                         ' the click also reaches the map.
