@@ -234,8 +234,8 @@ Module modUI_CreateCharacter
                                 If Not WaitChar Then
                                     ' From character select, back returns to login; otherwise it
                                     ' only closes the connection if one is open.
-                                    If MenuGUIs = RenderState.Characters Then
-                                        MenuGUIs = RenderState.Menu
+                                    If MenuGUIs = InterfaceWindow.UI_Charselect Then
+                                        MenuGUIs = InterfaceWindow.UI_Login
                                     Else
                                         If IsConnected() Then
                                             PlayerSocket.Close()

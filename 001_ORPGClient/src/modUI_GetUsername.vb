@@ -69,7 +69,7 @@ Module modUI_GetUsername
 
                         Select Case buttonNum
                             Case BUTTON_GETUSERVOLTAR
-                                MenuGUIs = RenderState.Menu
+                                MenuGUIs = InterfaceWindow.UI_MainMenu
 
                             Case BUTTON_GETUSERWRITING1 To BUTTON_GETUSERWRITING2
                                 ' The two writing buttons select field 1 or 2, matching

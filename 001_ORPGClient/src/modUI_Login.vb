@@ -89,7 +89,7 @@ Module modUI_Login
                                     ' field selected, five fields emptied and a new captcha. The
                                     ' recovery screen uses the same Captcha variable.
                                     InitUI(UIEnum.REGISTER)
-                                    MenuGUIs = RenderState.Register
+                                    MenuGUIs = InterfaceWindow.UI_CreateAccount
                                     TermsOfServiceBool = False
                                     registerSelBox = 1
                                     For i = 1 To 5

@@ -221,6 +221,17 @@ Public Enum MenuStateType
 End Enum
 
 ''' <summary>
+''' Menu screens under their window names (MenuGUIs values): the creation screen, the login screen
+''' and the register screen.
+''' </summary>
+Public Enum InterfaceWindow
+    UI_CreateAccount = RenderState.Register
+    UI_Charselect = RenderState.CreateChar
+    UI_Login = RenderState.Menu
+    UI_MainMenu = RenderState.Menu
+End Enum
+
+''' <summary>
 ''' Button states and mouse actions of the login, user-name and character creation screens:
 ''' Down and Up are the mouse action codes, Empty and Pressed the Buttons().state values.
 ''' </summary>

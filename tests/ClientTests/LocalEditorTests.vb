@@ -128,7 +128,11 @@ Public Class LocalEditorTests
 
     <Fact>
     Public Sub LightEditorSavesTheNameTypedForTheFirstLight()
-        ReDim Tex_UI(233)                                    ' its preview draws UI sprite 156
+        ReDim Tex_UI(233)
+        Dim gui As String = Path.Combine(GetAppPath(), "data files", "graphics", "GUI")
+        Directory.CreateDirectory(gui)                       ' its preview draws UI sprite 156, loaded at the start
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "graphics", "GUI", "24.DSO"), Path.Combine(gui, "156.DSO"), True)
+        loadUITexture(156)
         AsStaff(Sub() showEditor(EditorEnum.lighting))
         With Global.ORPGClient.My.MyProject.Forms.frmEditor_Lights
             .txtName.Text = "Lamp"

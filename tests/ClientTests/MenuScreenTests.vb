@@ -143,6 +143,16 @@ Public Class MenuScreenTests
         Assert.Equal("EN", sent.ReadString())
     End Sub
 
+    ''' <summary>Back on the creation screen returns to the login screen, the connection kept for the next login.</summary>
+    <Fact>
+    Public Sub BackOnTheCreationScreenReturnsToTheLoginScreen()
+        MenuGUIs = RenderState.CreateChar
+        WaitChar = False
+        Click(AddressOf modUI_CreateCharacter.Input_MenuCreateCharacter, BUTTON_NEWCHARBACK)
+        Assert.Equal(CByte(RenderState.Menu), MenuGUIs)
+        Assert.True(IsConnected())
+    End Sub
+
     <Fact>
     Public Sub SettingsAreWrittenToConfigWhenACharacterEntersTheGameAndReadAtTheNextStart()
         Click(AddressOf modUI_Login.Input_MenuLogin, BUTTON_LOGIN_OPTIONS)

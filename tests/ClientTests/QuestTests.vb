@@ -25,6 +25,7 @@ Public Class QuestTests
         Quest(1).Task(1).order = QuestTaskType.talk
         Quest(1).Task(1).Amount = 1
         QuestLog = Nothing
+        IO.Directory.CreateDirectory(IO.Path.Combine(GetAppPath(), "data files"))    ' the client's folder holds it
         saveOptionsQuestLog(True)                  ' a blank questlog.json (the test host's is shared)
         loadOptionsQuestLog()
         server.Skip()
