@@ -162,7 +162,7 @@ Partial Public Class GameServer
     Private Sub SpawnMapNpc(s As Session, slot As Integer, num As Integer, x As Integer, y As Integer, npc As JObject, highestSlot As Integer)
         Send(s, 31, Sub(b)                           ' SUpdateNpc
                         b.WriteInteger(num)
-                        WriteRecord(b, NpcLayout, npc)
+                        WriteNpcRecord(b, num, npc)
                     End Sub)
         Send(s, 29, Sub(b)                           ' SSpawnNpc
                         For Each v In {slot, num, x, y}
@@ -175,6 +175,12 @@ Partial Public Class GameServer
                         b.WriteByte(CByte(highestSlot))
                         b.WriteBoolean(False)         ' no spawn animation
                     End Sub)
+    End Sub
+
+    ''' <summary>The NPC's record for SUpdateNpc: the one the NPC editor kept with its number (as AllShops does for shops), or else the given one.</summary>
+    Private Sub WriteNpcRecord(b As ByteBuffer, num As Integer, npc As JObject)
+        Dim kept As Byte() = Nothing
+        If Records.Kind("Npc").TryGetValue(num, kept) Then b.WriteBytes(kept) Else WriteRecord(b, NpcLayout, npc)
     End Sub
 
     Private Shared Sub WriteShop(b As ByteBuffer, shop As ShopInfo)

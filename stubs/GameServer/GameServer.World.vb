@@ -188,7 +188,7 @@ Partial Public Class GameServer
             If rec Is Nothing Then Continue For
             Send(s, 31, Sub(b)
                             b.WriteInteger(num)
-                            WriteRecord(b, NpcLayout, rec)
+                            WriteNpcRecord(b, num, rec)
                         End Sub)
         Next
     End Sub
