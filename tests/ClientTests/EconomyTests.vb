@@ -43,6 +43,34 @@ Public Class EconomyTests
         Assert.Equal(0, InShop)
     End Sub
 
+    ''' <summary>In a shop an item's description labels its required level with the shipped texts (59, and 682 for a mastery item), in English and Spanish, without an error.</summary>
+    <Fact>
+    Public Sub ShopItemDescriptionDrawsTheRequiredLevelLabel()
+        Dim shipped = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "data", "language")
+        For Each file In IO.Directory.GetFiles(shipped, "text*.lang", IO.SearchOption.AllDirectories)
+            Dim copy = IO.Path.Combine(GetAppPath(), "data files", "data", "language") & file.Substring(shipped.Length)
+            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(copy))
+            IO.File.Copy(file, copy, True)
+        Next
+        Load_FileLanguage()
+        Dim errors = IO.Path.Combine(GetAppPath(), "logs", "errors.txt")
+        Dim logged = If(IO.File.Exists(errors), IO.File.ReadAllText(errors).Length, 0)
+        ClearItem(Potion) : Item(Potion).Type = ItemType.Arrow : Item(Potion).LevelReq = 3    ' a type drawn without a frame sprite
+        Dim kept = Options.Lang
+        InShop = 1
+        Try
+            For Each code In {"EN", "ES"}
+                Options.Lang = code
+                Item(Potion).Rarity = ItemRarity.normal : DrawItemDescription(Potion, 100, 100, 1)
+                Item(Potion).Rarity = ItemRarity.mastery : DrawItemDescription(Potion, 100, 100, 1)
+            Next
+        Finally
+            Options.Lang = kept : InShop = 0 : ClearItem(Potion)
+        End Try
+
+        Assert.DoesNotContain("DrawItemDescription", If(IO.File.Exists(errors), IO.File.ReadAllText(errors).Substring(logged), ""))
+    End Sub
+
     <Fact>
     Public Sub BankSentByTheServerOpensAndDepositSendsTheBagSlot()
         Receive(ServerPackets.SBank, 0US, 0US, Enumerable.Range(1, 64).SelectMany(Function(i) Slot(0, 0, i)).ToArray())
@@ -157,20 +185,27 @@ Public Class EconomyTests
         Assert.False(sent.ReadBoolean())
     End Sub
 
+    ''' <summary>The newspaper's daily-check button opens the window; its claim button and close box are clicked where the shipped layout places them.</summary>
     <Fact>
     Public Sub DailyCheckIsTakenOnceADay()
         DailyCheck(2).num = Potion : DailyCheck(2).value = 2
+        MenuGUIs = 11                              ' the game screen
+        Click(UIEnum.NEWSPAPER, 5, AddressOf Input_Newspaper)     ' the newspaper's daily-check button
+        Dim claim = GetButtonPosition(UIEnum.DAILYCHECK, GUIWindow(UIEnum.DAILYCHECK).button(1))
         Receive(ServerPackets.SDailyCheck, Dates(Date.Today, 1, Date.Today))
-        TryDailyCheck()                            ' taken today already: refused by the client itself
+        ClickAt(claim.x + 5, claim.y + 5)          ' taken today already: refused by the client itself
         Threading.Thread.Sleep(100)
         Assert.Equal(0, server.Peer.Available)
         Receive(ServerPackets.SDailyCheck, Dates(Date.Today.AddDays(-1), 1, Date.Today.AddDays(-1)))
 
-        TryDailyCheck()
+        ClickAt(claim.x + 5, claim.y + 5)
 
         Dim sent = server.Expect(ClientPackets.CButton)
         Assert.Equal(CUShort(UIEnum.NEWSPAPER), sent.ReadUShort())
         Assert.Equal(CByte(1), sent.ReadByte())
+        Dim window = GetUIPos(UIEnum.DAILYCHECK)
+        ClickAt(window.x + GUIWindow(UIEnum.DAILYCHECK).CloseX + 5, window.y + GUIWindow(UIEnum.DAILYCHECK).CloseY + 5)
+        Assert.False(GUIWindow(UIEnum.DAILYCHECK).Visible)
     End Sub
 
     <Fact>
@@ -273,6 +308,15 @@ Public Class EconomyTests
         GlobalY = p.y + 5
         input(1, 1)
         input(1, 2)
+    End Sub
+
+    ''' <summary>Moves the mouse to x, y and presses and releases the left button there, as the game window gets them.</summary>
+    Private Shared Sub ClickAt(x As Integer, y As Integer)
+        GlobalX = x
+        GlobalY = y
+        HandleMouseMove(x, y, 0)
+        HandleMouseDown(1)
+        HandleMouseUp(1)
     End Sub
 
     Private Shared Function Listing(num As UShort, value As UShort, price As UInteger) As Byte()
