@@ -105,4 +105,23 @@ Public Class InGameTests
         Input_EscapeMenu(1, InputTypes.MouseUp)
         server.Expect(ClientPackets.LogOut)
     End Sub
+
+    ''' <summary>Each race's hair is drawn in the game over the shipped paper-doll offsets (paperdoll.dso), read as at the start.</summary>
+    <Fact>
+    Public Sub HairIsDrawnOverTheShippedPaperdollOffsets()
+        Dim data As String = Path.Combine(GetAppPath(), "data files", "data")
+        Dim made As Boolean = Not Directory.Exists(Path.GetDirectoryName(data))
+        Directory.CreateDirectory(data)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "data", "paperdoll.dso"), Path.Combine(data, "paperdoll.dso"), True)
+        File_PaperdollOffset(False)
+        File.Delete(Path.Combine(data, "paperdoll.dso"))
+        If made Then Directory.Delete(Path.GetDirectoryName(data), True)
+        ClearPlayer(1) : ClearItem(0)         ' no mount
+        GraphicFiles(MyTexture.hair).Max = 1  ' the hair sprite start-up finds
+        ReDim Tex_Hair(1) : ReDim Tex_Misc(20)
+        Dim head As New CharacterSprite(1)
+        For race As Byte = 1 To 3             ' the first frame: all the 32x32 placeholder body gives
+            head.DrawHair(1, race, head.GetCharacterPos(New Vector2(64, 64), New Vector2(0, 0), New Vector2(0, 0)), dfColor, False, 1)
+        Next
+    End Sub
 End Class
