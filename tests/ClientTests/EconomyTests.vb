@@ -46,13 +46,7 @@ Public Class EconomyTests
     ''' <summary>In a shop an item's description labels its required level with the shipped texts (59, and 682 for a mastery item), in English and Spanish, without an error.</summary>
     <Fact>
     Public Sub ShopItemDescriptionDrawsTheRequiredLevelLabel()
-        Dim shipped = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "data", "language")
-        For Each file In IO.Directory.GetFiles(shipped, "text*.lang", IO.SearchOption.AllDirectories)
-            Dim copy = IO.Path.Combine(GetAppPath(), "data files", "data", "language") & file.Substring(shipped.Length)
-            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(copy))
-            IO.File.Copy(file, copy, True)
-        Next
-        Load_FileLanguage()
+        LoadShippedTexts()
         Dim errors = IO.Path.Combine(GetAppPath(), "logs", "errors.txt")
         Dim logged = If(IO.File.Exists(errors), IO.File.ReadAllText(errors).Length, 0)
         ClearItem(Potion) : Item(Potion).Type = ItemType.Arrow : Item(Potion).LevelReq = 3    ' a type drawn without a frame sprite

@@ -89,6 +89,17 @@ Public Module ServerMessages
         LoadFileFont()
     End Sub
 
+    ''' <summary>The shipped texts (language/*/text*.lang) put where the client reads them, and read by its Load_FileLanguage.</summary>
+    Public Sub LoadShippedTexts()
+        Dim shipped As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data files", "data", "language")
+        For Each file In IO.Directory.GetFiles(shipped, "text*.lang", IO.SearchOption.AllDirectories)
+            Dim copy As String = IO.Path.Combine(GetAppPath(), "data files", "data", "language") & file.Substring(shipped.Length)
+            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(copy))
+            IO.File.Copy(file, copy, True)
+        Next
+        Load_FileLanguage()
+    End Sub
+
     ''' <summary>
     ''' Hands one server message to the client's dispatch (HandleData): its number, then each field
     ''' written as its type (UShort, Short, Byte, Boolean, Integer, String or raw bytes).

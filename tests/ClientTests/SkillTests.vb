@@ -130,6 +130,20 @@ Public Class SkillTests
         SelectedProfession = 0
     End Sub
 
+    ''' <summary>The mouse on an upgrade's icon in the profession window draws its description under the shipped labels (716, 717).</summary>
+    <Fact>
+    Public Sub ProfessionUpgradeDescriptionDrawsItsLabels()
+        LoadShippedTexts()
+        Receive(ServerPackets.SPlayerDataType, 1US, CByte(PACKAGE_TYPE.YourProfessionsGD), 0US, Professions(0))
+        curCursor = New GCursor(400, 300, 0, 0)                  ' as the game window's mouse move sets it
+        Dim kept = Options.Lang
+        For Each code In {"EN", "ES"}
+            Options.Lang = code
+            DrawUpgradeDesc(1)
+        Next
+        Options.Lang = kept
+    End Sub
+
     ''' <summary>
     ''' A forge shop (type 2) sends its recipe with SOpenShop and the forge opens at it (SOpenUI): with
     ''' three of the four ores the Forge button does not start; with four it does, and the full bar
