@@ -304,15 +304,6 @@ Public Class EconomyTests
         input(1, 2)
     End Sub
 
-    ''' <summary>Moves the mouse to x, y and presses and releases the left button there, as the game window gets them.</summary>
-    Private Shared Sub ClickAt(x As Integer, y As Integer)
-        GlobalX = x
-        GlobalY = y
-        HandleMouseMove(x, y, 0)
-        HandleMouseDown(1)
-        HandleMouseUp(1)
-    End Sub
-
     Private Shared Function Listing(num As UShort, value As UShort, price As UInteger) As Byte()
         Dim b As New ByteBuffer
         b.WriteUShort(num)

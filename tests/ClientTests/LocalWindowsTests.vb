@@ -82,13 +82,6 @@ Public Class LocalWindowsTests
         Assert.Equal(CInt(Keys.Q), sent.ReadInteger())
         Assert.False(GUIWindow(UIEnum.KEYBOARD).Visible)
     End Sub
-    ''' <summary>Runs a press and release of the left button where the game window gets it.</summary>
-    Private Shared Sub ClickAt(x As Integer, y As Integer)
-        GlobalX = x
-        GlobalY = y
-        HandleMouseDown(1)
-        HandleMouseUp(1)
-    End Sub
 
     <Fact>
     Public Sub HelpFromTheEscapeMenuStartsATopicsTutorialButNotALockedTopic()

@@ -100,6 +100,15 @@ Public Module ServerMessages
         Load_FileLanguage()
     End Sub
 
+    ''' <summary>Moves the mouse to x, y and runs a press and release of the left button there, as the game window gets them.</summary>
+    Public Sub ClickAt(x As Integer, y As Integer)
+        GlobalX = x
+        GlobalY = y
+        HandleMouseMove(x, y, 0)
+        HandleMouseDown(1)
+        HandleMouseUp(1)
+    End Sub
+
     ''' <summary>
     ''' Hands one server message to the client's dispatch (HandleData): its number, then each field
     ''' written as its type (UShort, Short, Byte, Boolean, Integer, String or raw bytes).
