@@ -24,6 +24,9 @@ Public Class ServerEnd
         Connection.IP = "127.0.0.1"
         Connection.Port = CType(listener.LocalEndpoint, IPEndPoint).Port
         PlayerSocket = Nothing
+        ' The client's globals (with the forms they hold) made on this thread, as at its start: first
+        ' met on the connect callback's thread, their forms may fail to be made there.
+        Runtime.CompilerServices.RuntimeHelpers.RunClassConstructor(GetType(modGlobals).TypeHandle)
         Connect()
         Dim accepting = listener.AcceptTcpClientAsync()
         Assert.True(accepting.Wait(5000))
