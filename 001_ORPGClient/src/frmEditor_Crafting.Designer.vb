@@ -106,7 +106,10 @@ Partial Class frmEditor_Crafting
         Me.scrlCrafting.LargeChange = 1
         Me.scrlCrafting.Location = New System.Drawing.Point(14, 16)
         Me.scrlCrafting.Maximum = 10
+        ' Mono raises ValueChanged when Minimum passes Value; .NET moves the value silently.
+        RemoveHandler Me.scrlCrafting.ValueChanged, AddressOf scrlCrafting_Scroll
         Me.scrlCrafting.Minimum = 1
+        AddHandler Me.scrlCrafting.ValueChanged, AddressOf scrlCrafting_Scroll
         Me.scrlCrafting.Name = "scrlCrafting"
         Me.scrlCrafting.Size = New System.Drawing.Size(211, 15)
         Me.scrlCrafting.TabIndex = 11

@@ -59,7 +59,10 @@ Partial Class frmEditor_Lights
         Me.scrlLightIndex.LargeChange = 1
         Me.scrlLightIndex.Location = New System.Drawing.Point(15, 24)
         Me.scrlLightIndex.Maximum = 35
+        ' Mono raises ValueChanged when Minimum passes Value; .NET moves the value silently.
+        RemoveHandler Me.scrlLightIndex.ValueChanged, AddressOf scrlLightIndex_Scroll
         Me.scrlLightIndex.Minimum = 1
+        AddHandler Me.scrlLightIndex.ValueChanged, AddressOf scrlLightIndex_Scroll
         Me.scrlLightIndex.Name = "scrlLightIndex"
         Me.scrlLightIndex.Size = New System.Drawing.Size(340, 15)
         Me.scrlLightIndex.TabIndex = 71

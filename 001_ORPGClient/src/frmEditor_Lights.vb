@@ -3,10 +3,6 @@ Public Class frmEditor_Lights
     Dim LightIndex As Integer
 
     Private Sub scrlLightIndex_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles scrlLightIndex.ValueChanged
-        ' Mono raises ValueChanged while InitializeComponent sets Minimum, before the preview
-        ' target exists; .NET does not.
-        If Not IsHandleCreated Then Exit Sub
-
         ' Set the index first: the control updates below fire their change handlers, which write
         ' back into Light(LightIndex). The range is 1 to 35, from the scrollbar.
         LightIndex = scrlLightIndex.Value

@@ -96,7 +96,10 @@ Partial Class frmEditor_MapAnimation
         Me.scrlNum.LargeChange = 1
         Me.scrlNum.Location = New System.Drawing.Point(9, 18)
         Me.scrlNum.Maximum = 25
+        ' Mono raises ValueChanged when Minimum passes Value; .NET moves the value silently.
+        RemoveHandler Me.scrlNum.ValueChanged, AddressOf scrlNum_Scroll
         Me.scrlNum.Minimum = 1
+        AddHandler Me.scrlNum.ValueChanged, AddressOf scrlNum_Scroll
         Me.scrlNum.Name = "scrlNum"
         Me.scrlNum.Size = New System.Drawing.Size(303, 15)
         Me.scrlNum.TabIndex = 55
@@ -132,7 +135,10 @@ Partial Class frmEditor_MapAnimation
         '
         Me.scrlMapNum.LargeChange = 1
         Me.scrlMapNum.Location = New System.Drawing.Point(15, 22)
+        ' Mono raises ValueChanged when Minimum passes Value; .NET moves the value silently.
+        RemoveHandler Me.scrlMapNum.ValueChanged, AddressOf scrlNum_Scroll
         Me.scrlMapNum.Minimum = 1
+        AddHandler Me.scrlMapNum.ValueChanged, AddressOf scrlNum_Scroll
         Me.scrlMapNum.Name = "scrlMapNum"
         Me.scrlMapNum.Size = New System.Drawing.Size(322, 15)
         Me.scrlMapNum.TabIndex = 61

@@ -31,10 +31,6 @@ Public Class frmEditor_MapAnimation
     ''' current map and slot.
     ''' </summary>
     Private Sub scrlNum_Scroll(sender As Object, e As EventArgs) Handles scrlNum.ValueChanged, scrlMapNum.ValueChanged
-        ' Mono raises ValueChanged while InitializeComponent sets Minimum, before the lists are
-        ' filled; .NET does not.
-        If Not IsHandleCreated Then Exit Sub
-
         ' Must be set before the loads below, because each load raises that control's change
         ' handler, which writes back into slot MapIndex.
         MapIndex = scrlNum.Value

@@ -141,7 +141,10 @@ Partial Class frmEditor_MapTopo
         Me.scrlMapTopo.LargeChange = 1
         Me.scrlMapTopo.Location = New System.Drawing.Point(14, 16)
         Me.scrlMapTopo.Maximum = 10
+        ' Mono raises ValueChanged when Minimum passes Value; .NET moves the value silently.
+        RemoveHandler Me.scrlMapTopo.ValueChanged, AddressOf scrlMapTopo_Scroll
         Me.scrlMapTopo.Minimum = 1
+        AddHandler Me.scrlMapTopo.ValueChanged, AddressOf scrlMapTopo_Scroll
         Me.scrlMapTopo.Name = "scrlMapTopo"
         Me.scrlMapTopo.Size = New System.Drawing.Size(291, 15)
         Me.scrlMapTopo.TabIndex = 11

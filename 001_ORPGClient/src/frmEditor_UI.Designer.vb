@@ -626,7 +626,10 @@ Partial Class frmEditor_UI
         Me.scrlButtons.LargeChange = 1
         Me.scrlButtons.Location = New System.Drawing.Point(12, 21)
         Me.scrlButtons.Maximum = 10
+        ' Mono raises ValueChanged when Minimum passes Value; .NET moves the value silently.
+        RemoveHandler Me.scrlButtons.ValueChanged, AddressOf scrlButtons_Scroll
         Me.scrlButtons.Minimum = 1
+        AddHandler Me.scrlButtons.ValueChanged, AddressOf scrlButtons_Scroll
         Me.scrlButtons.Name = "scrlButtons"
         Me.scrlButtons.Size = New System.Drawing.Size(170, 15)
         Me.scrlButtons.TabIndex = 11

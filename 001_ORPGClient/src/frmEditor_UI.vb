@@ -33,10 +33,6 @@ Public Class frmEditor_UI
     End Sub
 
     Private Sub scrlButtons_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles scrlButtons.ValueChanged, scrlButtons.Scroll
-        ' Mono raises ValueChanged while InitializeComponent sets Minimum, before a window is
-        ' chosen; .NET does not.
-        If Not IsHandleCreated Then Exit Sub
-
         ' GUIIndex must be set before anything else, because every per-button handler finds its
         ' record through GUIWindow(EditorIndex).button(GUIIndex).
         GUIIndex = scrlButtons.Value

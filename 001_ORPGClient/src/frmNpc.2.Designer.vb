@@ -427,7 +427,10 @@ Partial Class frmNpc
         Me.scrlSpell.LargeChange = 1
         Me.scrlSpell.Location = New System.Drawing.Point(6, 16)
         Me.scrlSpell.Maximum = 10
+        ' Mono raises ValueChanged when Minimum passes Value; .NET moves the value silently.
+        RemoveHandler Me.scrlSpell.ValueChanged, AddressOf scrlSpell_Scroll
         Me.scrlSpell.Minimum = 1
+        AddHandler Me.scrlSpell.ValueChanged, AddressOf scrlSpell_Scroll
         Me.scrlSpell.Name = "scrlSpell"
         Me.scrlSpell.Size = New System.Drawing.Size(172, 15)
         Me.scrlSpell.TabIndex = 11

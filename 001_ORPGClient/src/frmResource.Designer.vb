@@ -255,7 +255,10 @@ Partial Class frmResource
         'scrlSelectItem
         '
         Me.scrlSelectItem.LargeChange = 1
+        ' Mono raises ValueChanged when Minimum passes Value; .NET moves the value silently.
+        RemoveHandler Me.scrlSelectItem.ValueChanged, AddressOf scrlSelectItem_ValueChanged
         Me.scrlSelectItem.Minimum = 1
+        AddHandler Me.scrlSelectItem.ValueChanged, AddressOf scrlSelectItem_ValueChanged
         Me.scrlSelectItem.Maximum = 10
         Me.scrlSelectItem.Value = 1
         Me.scrlSelectItem.Location = New System.Drawing.Point(428, 211)

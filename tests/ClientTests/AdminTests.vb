@@ -60,6 +60,23 @@ Public Class AdminTests
         Assert.Equal("255;0;0;255;", Animation(3).layer(1).color)
     End Sub
 
+    ''' <summary>
+    ''' The staff editors are made with the record that another editor left in EditorIndex: under Mono their designers'
+    ''' slot bars change value while the form is made, and the bars' handlers must not read that record then.
+    ''' </summary>
+    <Fact>
+    Public Sub EditorsAreMadeAfterAnotherEditorLeftItsIndex()
+        EditorIndex = 5
+        ClearCrafting(5) : ClearMapTopo(5) : ClearResource(5)
+        Crafting(5).ItemReq(1) = 7                    ' the recipe and topo combos hold 3 entries until the editor fills them
+        MapTopo(5).Item(1) = 7
+        Resource(5).reward.all(1).id = MAX_ITEMS + 1
+        Dim editors As System.Windows.Forms.Form() = {New frmEditor_Crafting, New frmEditor_MapTopo, New frmResource, New frmNpc, New frmEditor_UI, New frmEditor_Lights, New frmEditor_MapAnimation}
+        For Each made In editors
+            made.Dispose()
+        Next
+    End Sub
+
     ''' <summary>The map editor sends only the tiles that are not plain floor, each with its place and type, and a warp with its place to go.</summary>
     <Fact>
     Public Sub MapEditorSendsItsChangedTiles()
