@@ -33,8 +33,8 @@ Partial Module modGraphics
         If InTrade = True Then modUI_Trade.DrawTradeItemDesc()
         If GUIWindow(modEnumerations.UIEnum.Spells).Visible = True Then modUI_Spell.DrawPlayerSpellDesc()
         If modTypes.GUIWindow(modEnumerations.UIEnum.PlayerInfo).Visible Then modUI_PlayerInfo.DrawPlayerInfoItemDesc()
-        ' This always runs, passing whether the current click target is a checkbox.
-        DrawDailyCheckItemDesc(modTemp.ClickOnGUI = UIEnum.DAILYCHECK)
+        ' This always runs, passing whether the current click target is the newspaper.
+        DrawDailyCheckItemDesc(modTemp.ClickOnGUI = UIEnum.NEWSPAPER)
 
         If GUIWindow(modEnumerations.UIEnum.MEGAPHONE).Visible Then
             DrawMegaphoneItemDesc()

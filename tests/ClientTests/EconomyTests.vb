@@ -179,9 +179,10 @@ Public Class EconomyTests
         Assert.False(sent.ReadBoolean())
     End Sub
 
-    ''' <summary>The newspaper's daily-check button opens the window; its claim button and close box are clicked where the shipped layout places them.</summary>
+    ''' <summary>The newspaper's daily-check button opens the window; its claim button and close box are clicked where the shipped layout places them. A second claim in a day is refused in words.</summary>
     <Fact>
     Public Sub DailyCheckIsTakenOnceADay()
+        LoadShippedTexts()
         DailyCheck(2).num = Potion : DailyCheck(2).value = 2
         MenuGUIs = 11                              ' the game screen
         Click(UIEnum.NEWSPAPER, 5, AddressOf Input_Newspaper)     ' the newspaper's daily-check button
@@ -190,6 +191,8 @@ Public Class EconomyTests
         ClickAt(claim.x + 5, claim.y + 5)          ' taken today already: refused by the client itself
         Threading.Thread.Sleep(100)
         Assert.Equal(0, server.Peer.Available)
+        Assert.Equal(GetText(461), LogMsg(1).Msg)     ' the refusal's words in the chat
+        Assert.NotEmpty(LogMsg(1).Msg)
         Receive(ServerPackets.SDailyCheck, Dates(Date.Today.AddDays(-1), 1, Date.Today.AddDays(-1)))
 
         ClickAt(claim.x + 5, claim.y + 5)
@@ -200,6 +203,34 @@ Public Class EconomyTests
         Dim window = GetUIPos(UIEnum.DAILYCHECK)
         ClickAt(window.x + GUIWindow(UIEnum.DAILYCHECK).CloseX + 5, window.y + GUIWindow(UIEnum.DAILYCHECK).CloseY + 5)
         Assert.False(GUIWindow(UIEnum.DAILYCHECK).Visible)
+    End Sub
+
+    ''' <summary>The mouse on the first reward, in the daily-check window and then in the newspaper, draws its description there (its frame sprite is drawn).</summary>
+    <Fact>
+    Public Sub MouseOnARewardDrawsItsDescriptionInEachWindow()
+        Dim frame As New SFML.Graphics.Texture(300, 436)             ' the description's frame: each draw sets its smoothing off
+        Tex_UI(146).graphic.texture = frame
+        ClearItem(Potion) : Item(Potion).Type = ItemType.Potion : DailyCheck(1).num = Potion
+        Dim level = Player(MyIndex).GetLevel
+        Player(MyIndex).SetLevel(10)                                  ' below level 2 a tutorial box stands instead
+        MenuGUIs = 11
+        Using screen As New PictureBox
+            GameWindow = New SFML.Graphics.RenderWindow(screen.Handle)
+            Try
+                For Each reward In {(UIEnum.DAILYCHECK, 23, 65), (UIEnum.NEWSPAPER, 23, 283)}
+                    GUIAction(reward.Item1)
+                    frame.Smooth = True
+                    Dim window = GetUIPos(reward.Item1)
+                    GlobalX = window.x + reward.Item2 + 10 : GlobalY = window.y + reward.Item3 + 10
+                    HandleMouseMove(GlobalX, GlobalY, 0)
+                    DrawDescription()
+                    Assert.False(frame.Smooth, reward.Item1.ToString())
+                Next
+            Finally
+                GUIAction(UIEnum.NEWSPAPER, True) : GUIAction(UIEnum.DAILYCHECK, True)
+                GameWindow = Nothing : Tex_UI(146).graphic.texture = Nothing : Player(MyIndex).SetLevel(level)
+            End Try
+        End Using
     End Sub
 
     <Fact>

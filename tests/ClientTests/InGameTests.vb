@@ -124,4 +124,49 @@ Public Class InGameTests
             head.DrawHair(1, race, head.GetCharacterPos(New Vector2(64, 64), New Vector2(0, 0), New Vector2(0, 0)), dfColor, False, 1)
         Next
     End Sub
+
+    ''' <summary>The client as its build leaves it, beside this repository's tests.</summary>
+    Private Shared ReadOnly BuiltClient As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "001_ORPGClient", "src", "bin", "Debug", "net48", "data files"))
+
+    ''' <summary>
+    ''' With the build's pictures, the client's count reaches the item picture (531), map animation (21) and parallax (1)
+    ''' that the newspaper, the NPC dialog and the world map draw; the shipped day names have three letters and the
+    ''' newspaper's two-line label (493) has its two lines.
+    ''' </summary>
+    <Fact>
+    Public Sub BuiltPicturesAndShippedTextsReachWhatTheNewspaperDialogAndWorldMapDraw()
+        For Each folder In {"icons", "mapanim", "parallax"}
+            Dim copy = Path.Combine(GetAppPath(), "data files", "graphics", folder)
+            Directory.CreateDirectory(copy)
+            For Each file In Directory.GetFiles(Path.Combine(BuiltClient, "graphics", folder))
+                IO.File.Copy(file, Path.Combine(copy, Path.GetFileName(file)), True)
+            Next
+        Next
+        Dim counted = {MyTexture.item, MyTexture.MapAnimation, MyTexture.Parallax}, drawn = {531, 21, 1}
+        Dim counts = counted.Select(Function(kind) GraphicFiles(kind).Max).ToArray()
+        Try
+            For i = 0 To 2
+                CheckGraphicFiles(counted(i))
+                Assert.InRange(GraphicFiles(counted(i)).Max, drawn(i), 2000)
+            Next
+        Finally
+            For i = 0 To 2 : GraphicFiles(counted(i)).Max = counts(i) : Next
+        End Try
+        LoadShippedTexts()
+        Dim kept = Options.Lang
+        For Each code In {"EN", "ES"}
+            Options.Lang = code
+            For day = 395 To 401
+                Assert.InRange(GetText(day).Length, 3, 20)
+            Next
+            Assert.Equal(2, GetText(493).Split(vbLf).Length)
+        Next
+        Options.Lang = kept
+    End Sub
+
+    ''' <summary>The build makes the folder that the client caches each map in (data files/maps).</summary>
+    <Fact>
+    Public Sub BuildMakesTheMapCacheFolder()
+        Assert.True(Directory.Exists(Path.Combine(BuiltClient, "maps")))
+    End Sub
 End Class

@@ -181,4 +181,46 @@ Public Class LocalWindowsTests
             Receive(ServerPackets.SPlayerQuest, 0US, 0US, 0US)
         End Try
     End Sub
+
+    ''' <summary>At 1024x768 and at 960x640 the content guide is centred once, and its close box there closes it.</summary>
+    <Fact>
+    Public Sub ContentGuideCloseBoxClosesItAtEachResolution()
+        Dim kept = (ScreenWidth, ScreenHeight)
+        ReDim Tex_UI(233) : GraphicFiles(MyTexture.UI).Max = 233
+        Try
+            For Each size In {(1024, 768), (960, 640)}
+                ScreenWidth = size.Item1 : ScreenHeight = size.Item2
+                InitialiseGUI(True)                                     ' as a change of resolution places the windows
+                GUIAction(UIEnum.CONTENTGUIDE)
+                ClickAt(ScreenWidth \ 2 - 240 + 458 + 5, ScreenHeight \ 2 - 240 + 4 + 5)
+                Assert.False(GUIWindow(UIEnum.CONTENTGUIDE).Visible, size.ToString())
+            Next
+        Finally
+            GUIAction(UIEnum.CONTENTGUIDE, True)
+            ScreenWidth = kept.Item1 : ScreenHeight = kept.Item2
+            GraphicFiles(MyTexture.UI).Max = 0
+        End Try
+    End Sub
+
+    ''' <summary>The mouse on a stat row of the character window picks that row's tip (an attribute, and the last combat row); on the quest book's hover box it sets the hover.</summary>
+    <Fact>
+    Public Sub CharacterStatRowsPickTheirTipAndTheQuestBookBoxIsHovered()
+        Try
+            GUIAction(UIEnum.CHARACTER)
+            Dim sheet = GetUIPos(UIEnum.CHARACTER)
+            For Each row In {(1, 20, 110 + 18 + 5), (17, 150, 241 + 5 * 22 + 5)}
+                GlobalX = sheet.x + row.Item2 : GlobalY = sheet.y + row.Item3
+                HandleMouseMove(GlobalX, GlobalY, 0)
+                Assert.Equal(row.Item1, CInt(characterStatsTip))
+            Next
+            GUIAction(UIEnum.CHARACTER, True)
+            GUIAction(UIEnum.QUESTBOOK)
+            Dim book = GetUIPos(UIEnum.QUESTBOOK)
+            GlobalX = book.x + 298 + 5 : GlobalY = book.y + 128 + 5
+            HandleMouseMove(GlobalX, GlobalY, 0)
+            Assert.True(UI_QuestBook.Hover)
+        Finally
+            GUIAction(UIEnum.CHARACTER, True) : GUIAction(UIEnum.QUESTBOOK, True)
+        End Try
+    End Sub
 End Class
