@@ -164,9 +164,10 @@ Public Class InGameTests
         Options.Lang = kept
     End Sub
 
-    ''' <summary>The build makes the folder that the client caches each map in (data files/maps).</summary>
+    ''' <summary>The build makes the folders that the client caches each map in (maps) and that the UI and effect editors list (sound).</summary>
     <Fact>
-    Public Sub BuildMakesTheMapCacheFolder()
+    Public Sub BuildMakesTheMapCacheAndSoundFolders()
         Assert.True(Directory.Exists(Path.Combine(BuiltClient, "maps")))
+        Assert.True(Directory.Exists(Path.Combine(BuiltClient, "sound")))
     End Sub
 End Class

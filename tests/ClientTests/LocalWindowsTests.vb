@@ -202,17 +202,27 @@ Public Class LocalWindowsTests
         End Try
     End Sub
 
-    ''' <summary>The mouse on a stat row of the character window picks that row's tip (an attribute, and the last combat row); on the quest book's hover box it sets the hover.</summary>
+    ''' <summary>
+    ''' The mouse on a stat row of the character window picks that row's tip (strength, and the last combat row), and
+    ''' the strength tip draws with the shipped texts; on the quest book's hover box the mouse sets the hover.
+    ''' </summary>
     <Fact>
     Public Sub CharacterStatRowsPickTheirTipAndTheQuestBookBoxIsHovered()
+        LoadShippedTexts()
+        Dim classes = Max_Classes
+        Max_Classes = 6                                                ' as SClassesData leaves it
+        ReDim Tex_UI(233) : Tex_UI(20).graphic.texture = New SFML.Graphics.Texture(96, 32)   ' the tip's box
+        Dim screen As New PictureBox
+        GameWindow = New SFML.Graphics.RenderWindow(screen.Handle)
         Try
             GUIAction(UIEnum.CHARACTER)
             Dim sheet = GetUIPos(UIEnum.CHARACTER)
-            For Each row In {(1, 20, 110 + 18 + 5), (17, 150, 241 + 5 * 22 + 5)}
+            For Each row In {(17, 150, 241 + 5 * 22 + 5), (2, 20, 110 + 2 * 18 + 5)}
                 GlobalX = sheet.x + row.Item2 : GlobalY = sheet.y + row.Item3
                 HandleMouseMove(GlobalX, GlobalY, 0)
                 Assert.Equal(row.Item1, CInt(characterStatsTip))
             Next
+            drawStatsTips()
             GUIAction(UIEnum.CHARACTER, True)
             GUIAction(UIEnum.QUESTBOOK)
             Dim book = GetUIPos(UIEnum.QUESTBOOK)
@@ -221,6 +231,7 @@ Public Class LocalWindowsTests
             Assert.True(UI_QuestBook.Hover)
         Finally
             GUIAction(UIEnum.CHARACTER, True) : GUIAction(UIEnum.QUESTBOOK, True)
+            Max_Classes = classes : GameWindow = Nothing : screen.Dispose()
         End Try
     End Sub
 End Class
