@@ -221,8 +221,7 @@ Public Class EconomyTests
                     GUIAction(reward.Item1)
                     frame.Smooth = True
                     Dim window = GetUIPos(reward.Item1)
-                    GlobalX = window.x + reward.Item2 + 10 : GlobalY = window.y + reward.Item3 + 10
-                    HandleMouseMove(GlobalX, GlobalY, 0)
+                    MoveMouseTo(window.x + reward.Item2 + 10, window.y + reward.Item3 + 10)
                     DrawDescription()
                     Assert.False(frame.Smooth, reward.Item1.ToString())
                 Next

@@ -218,16 +218,14 @@ Public Class LocalWindowsTests
             GUIAction(UIEnum.CHARACTER)
             Dim sheet = GetUIPos(UIEnum.CHARACTER)
             For Each row In {(17, 150, 241 + 5 * 22 + 5), (2, 20, 110 + 2 * 18 + 5)}
-                GlobalX = sheet.x + row.Item2 : GlobalY = sheet.y + row.Item3
-                HandleMouseMove(GlobalX, GlobalY, 0)
+                MoveMouseTo(sheet.x + row.Item2, sheet.y + row.Item3)
                 Assert.Equal(row.Item1, CInt(characterStatsTip))
             Next
             drawStatsTips()
             GUIAction(UIEnum.CHARACTER, True)
             GUIAction(UIEnum.QUESTBOOK)
             Dim book = GetUIPos(UIEnum.QUESTBOOK)
-            GlobalX = book.x + 298 + 5 : GlobalY = book.y + 128 + 5
-            HandleMouseMove(GlobalX, GlobalY, 0)
+            MoveMouseTo(book.x + 298 + 5, book.y + 128 + 5)
             Assert.True(UI_QuestBook.Hover)
         Finally
             GUIAction(UIEnum.CHARACTER, True) : GUIAction(UIEnum.QUESTBOOK, True)

@@ -103,11 +103,16 @@ Public Module ServerMessages
         Load_FileLanguage()
     End Sub
 
-    ''' <summary>Moves the mouse to x, y and runs a press and release of the left button there, as the game window gets them.</summary>
-    Public Sub ClickAt(x As Integer, y As Integer)
+    ''' <summary>Moves the mouse to x, y, as the game window hands the move on.</summary>
+    Public Sub MoveMouseTo(x As Integer, y As Integer)
         GlobalX = x
         GlobalY = y
         HandleMouseMove(x, y, 0)
+    End Sub
+
+    ''' <summary>Moves the mouse to x, y and runs a press and release of the left button there, as the game window gets them.</summary>
+    Public Sub ClickAt(x As Integer, y As Integer)
+        MoveMouseTo(x, y)
         HandleMouseDown(1)
         HandleMouseUp(1)
     End Sub
