@@ -527,9 +527,9 @@ Public Class frmMainGame
         DoTheResChange = True
 
         Select Case MenuGUIs
-            Case 0, 9 'Pre game
+            Case 0, 9, RenderState.Logo 'Pre game
                 menuShowLine = "l"
-                ' A form opened with MenuGUIs 0 is moved to 9, so login always shows first.
+                ' A form opened with MenuGUIs 0, or on the logo while the textures load, is moved to 9, so login always shows first.
                 MenuGUIs = 9 'Show login window by default.
                 createChar.ClassSelect = 1
                 CheckDirectories()

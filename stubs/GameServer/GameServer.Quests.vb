@@ -84,7 +84,7 @@ Partial Public Class GameServer
     Private Sub QuestsJoin(s As Session)
         Dim c = s.Character
         If c Is Nothing OrElse s.Index = 0 Then Return
-        For Each q In QuestsOf().Quests
+        For Each q In QuestsOf().Quests.Where(Function(x) Not Records.Kind("Quest").ContainsKey(x.Id))   ' the quest editor's kept ones came with SGameData
             Send(s, 63, Sub(b)
                             b.WriteInteger(q.Id)
                             WriteQuest(b, q)

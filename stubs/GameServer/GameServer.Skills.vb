@@ -145,7 +145,7 @@ Partial Public Class GameServer
         Dim c = s.Character
         If c Is Nothing OrElse s.Index = 0 Then Return
         Dim data = LoadSkills()
-        For Each r In data.Recipes
+        For Each r In data.Recipes.Where(Function(x) Not Records.Kind("Crafting").ContainsKey(x.Id))   ' the crafting editor's kept ones came with SGameData
             Send(s, 79, Sub(b)
                             b.WriteUShort(r.Id)
                             b.WriteString(r.Name)
@@ -175,7 +175,7 @@ Partial Public Class GameServer
 
     ''' <summary>SUpdateCard for each card, then SPlayerDataType YourCardGD: the levels of cards 1 to 255.</summary>
     Private Sub SendCards(s As Session, data As SkillData)
-        For Each card In data.Cards
+        For Each card In data.Cards.Where(Function(x) Not Records.Kind("Card").ContainsKey(x.Id))   ' the card editor's kept ones came with SGameData
             Send(s, 77, Sub(b)
                             b.WriteInteger(card.Id)
                             b.WriteString(card.Name)

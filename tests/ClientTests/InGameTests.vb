@@ -129,28 +129,28 @@ Public Class InGameTests
     Private Shared ReadOnly BuiltClient As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "001_ORPGClient", "src", "bin", "Debug", "net48", "data files"))
 
     ''' <summary>
-    ''' With the build's pictures, the client's count reaches the item picture (531), map animation (21) and parallax (1)
-    ''' that the newspaper, the NPC dialog and the world map draw; the shipped day names have three letters and the
+    ''' With the build's pictures, the client's count reaches the item picture (531), NPC sprite (31), map animation (21)
+    ''' and parallax (1) that the newspaper, the NPC dialog and the world map draw; the shipped day names have three letters and the
     ''' newspaper's two-line label (493) has its two lines.
     ''' </summary>
     <Fact>
     Public Sub BuiltPicturesAndShippedTextsReachWhatTheNewspaperDialogAndWorldMapDraw()
-        For Each folder In {"icons", "mapanim", "parallax"}
+        For Each folder In {"icons", "sprites/sprite_npc", "mapanim", "parallax"}
             Dim copy = Path.Combine(GetAppPath(), "data files", "graphics", folder)
             Directory.CreateDirectory(copy)
             For Each file In Directory.GetFiles(Path.Combine(BuiltClient, "graphics", folder))
                 IO.File.Copy(file, Path.Combine(copy, Path.GetFileName(file)), True)
             Next
         Next
-        Dim counted = {MyTexture.item, MyTexture.MapAnimation, MyTexture.Parallax}, drawn = {531, 21, 1}
+        Dim counted = {MyTexture.item, MyTexture.npc, MyTexture.MapAnimation, MyTexture.Parallax}, drawn = {531, 31, 21, 1}
         Dim counts = counted.Select(Function(kind) GraphicFiles(kind).Max).ToArray()
         Try
-            For i = 0 To 2
+            For i = 0 To 3
                 CheckGraphicFiles(counted(i))
                 Assert.InRange(GraphicFiles(counted(i)).Max, drawn(i), 2000)
             Next
         Finally
-            For i = 0 To 2 : GraphicFiles(counted(i)).Max = counts(i) : Next
+            For i = 0 To 3 : GraphicFiles(counted(i)).Max = counts(i) : Next
         End Try
         LoadShippedTexts()
         Dim kept = Options.Lang
@@ -163,11 +163,42 @@ Public Class InGameTests
         Next
         Options.Lang = kept
     End Sub
-
-    ''' <summary>The build makes the folders that the client caches each map in (maps) and that the UI and effect editors list (sound).</summary>
+    ''' <summary>
+    ''' With the shipped texts, in each language, each class window's tip and a level-1 character's item description (the
+    ''' bag's three-line box that stands for it below level 2) draw their words.
+    ''' </summary>
     <Fact>
-    Public Sub BuildMakesTheMapCacheAndSoundFolders()
-        Assert.True(Directory.Exists(Path.Combine(BuiltClient, "maps")))
-        Assert.True(Directory.Exists(Path.Combine(BuiltClient, "sound")))
+    Public Sub ShippedTextsDrawTheClassTipsAndALevelOneItemDescription()
+        LoadShippedTexts() : LoadShippedFontData()
+        Dim letters As New SFML.Graphics.Texture(540, 80)              ' one letter sheet for every font: each draw sets its smoothing off
+        Dim sheets = GraphicFiles(MyTexture.Font).Max, kept = (Options.Lang, MyIndex, DailyCheck(1).num, Tex_UI, CType(FontData.Clone(), FontDataRec()), MenuGUIs)
+        ReDim Tex_UI(233) : Tex_UI(20).graphic.texture = New SFML.Graphics.Texture(96, 32)   ' the boxes' frame
+        For i = 0 To UBound(FontData) : FontData(i).Sprite = 1 : Next  ' the shipped widths name no sheet: none is shipped
+        GraphicFiles(MyTexture.Font).Max = 1 : Tex_Fonts = {Nothing, letters}
+        MenuGUIs = RenderState.InGame : MyIndex = 1 : ClearItem(8) : Item(8).Type = ItemType.Potion : DailyCheck(1).num = 8
+        Dim level = Player(MyIndex).GetLevel
+        Player(MyIndex).SetLevel(1)
+        Using screen As New PictureBox
+            GameWindow = New SFML.Graphics.RenderWindow(screen.Handle)
+            Try
+                GUIAction(UIEnum.DAILYCHECK)
+                For Each code In {"EN", "ES"}
+                    Options.Lang = code
+                    For tip = 1 To 4
+                        characterHabTip = tip : letters.Smooth = True
+                        drawHabTips()
+                        Assert.False(letters.Smooth, $"{code} tip {tip}")
+                    Next
+                    characterHabTip = 0 : letters.Smooth = True
+                    MoveMouseTo(GetUIPos(UIEnum.DAILYCHECK).x + 33, GetUIPos(UIEnum.DAILYCHECK).y + 75)
+                    DrawDescription()
+                    Assert.False(letters.Smooth, code)
+                Next
+            Finally
+                GUIAction(UIEnum.DAILYCHECK, True) : Player(MyIndex).SetLevel(level)
+                GraphicFiles(MyTexture.Font).Max = sheets : Tex_Fonts = Nothing : GameWindow = Nothing
+                Options.Lang = kept.Item1 : MyIndex = kept.Item2 : DailyCheck(1).num = kept.Item3 : Tex_UI = kept.Item4 : FontData = kept.Item5 : MenuGUIs = kept.Item6
+            End Try
+        End Using
     End Sub
 End Class

@@ -191,3 +191,33 @@ Public Class MenuScreenTests
         Next
     End Sub
 End Class
+
+''' <summary>The client's start: its main window shown while the logo waits for the textures to load.</summary>
+<Collection("Menu screens")>
+Public Class StartTests
+    Private Shared ReadOnly Kept As New List(Of System.Net.Sockets.TcpClient)
+
+    <Fact>
+    Public Sub MainWindowShownOnTheLogoPicksTheKnightMakesTheFoldersAndConnects()
+        Dim folders = {"music", "maps", "sound"}.Select(Function(name) Path.Combine(GetAppPath(), "data files", name)).ToArray()
+        For Each folder In folders.Where(AddressOf Directory.Exists) : Directory.Delete(folder, True) : Next
+        Dim listener As New System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0)
+        listener.Start()
+        Connection.IP = "127.0.0.1"
+        Connection.Port = CType(listener.LocalEndpoint, System.Net.IPEndPoint).Port
+        PlayerSocket = Nothing
+        createChar.ClassSelect = 0
+        MenuState(RenderState.Logo)
+        Using window As New frmMainGame
+            window.Show()
+            Dim accepting = listener.AcceptTcpClientAsync()
+            Assert.True(accepting.Wait(5000))
+            Kept.Add(accepting.Result)                          ' left open, as the test server ends are
+        End Using
+        listener.Stop()
+        PlayerSocket = Nothing
+        Assert.Equal(1, createChar.ClassSelect)
+        Assert.Equal(CInt(RenderState.Menu), CInt(MenuGUIs))
+        Assert.All(folders, Sub(folder) Assert.True(Directory.Exists(folder)))
+    End Sub
+End Class
