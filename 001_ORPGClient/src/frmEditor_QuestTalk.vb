@@ -71,7 +71,7 @@ Public Class frmEditor_QuestTalk
 
     Private Sub btnReadJSON_Click(sender As Object, e As EventArgs) Handles btnReadJSON.Click
         Dim MyArray(25) As QuestBubbleRec
-        MyArray = LoadJSON(Of QuestBubbleRec)(GetAppPath() & "\editor\translator\bubble\bubble" & QuestIndex & ".json")
+        MyArray = LoadJSON(Of QuestBubbleRec())(GetAppPath() & "\editor\translator\bubble\bubble" & QuestIndex & ".json")
 
         Dim i As Integer
         ' Paste data

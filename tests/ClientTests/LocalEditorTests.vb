@@ -85,6 +85,20 @@ Public Class LocalEditorTests
         Assert.Equal("Guard", QuestTalk(1).Name)
     End Sub
 
+    ''' <summary>The quest bubbles editor's Serializar writes its bubbles as JSON into the folder the build makes, and Read JSON reads that file back.</summary>
+    <Fact>
+    Public Sub QuestBubblesJsonIsWrittenAndReadBack()
+        Dim folder As String = Path.Combine(GetAppPath(), "editor", "translator", "bubble")
+        Directory.CreateDirectory(folder)
+        Using editor As New frmEditor_QuestTalk                  ' a new editor stands on dialogue 0
+            editor.Show()
+            editor.btnSaveJSON.PerformClick()
+            editor.btnReadJSON.PerformClick()
+        End Using
+        Assert.Equal(26, Newtonsoft.Json.Linq.JArray.Parse(File.ReadAllText(Path.Combine(folder, "bubble0.json"))).Count)
+        Directory.Delete(Path.Combine(GetAppPath(), "editor"), True)
+    End Sub
+
     <Fact>
     Public Sub LanguageEditorSaveIsReadBackByTheLanguageLoader()
         Language(MyLanguage.EN).Text(5).Message = "Equip"

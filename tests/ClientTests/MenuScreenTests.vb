@@ -199,8 +199,10 @@ Public Class StartTests
 
     <Fact>
     Public Sub MainWindowShownOnTheLogoPicksTheKnightMakesTheFoldersAndConnects()
-        Dim folders = {"music", "maps", "sound"}.Select(Function(name) Path.Combine(GetAppPath(), "data files", name)).ToArray()
+        Dim dataFiles = Path.Combine(GetAppPath(), "data files")
+        Dim folders = {"music", "maps", "sound"}.Select(Function(name) Path.Combine(dataFiles, name)).ToArray()
         For Each folder In folders.Where(AddressOf Directory.Exists) : Directory.Delete(folder, True) : Next
+        Dim found = Directory.GetDirectories(dataFiles, "*", SearchOption.AllDirectories)
         Dim listener As New System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0)
         listener.Start()
         Connection.IP = "127.0.0.1"
@@ -208,16 +210,23 @@ Public Class StartTests
         PlayerSocket = Nothing
         createChar.ClassSelect = 0
         MenuState(RenderState.Logo)
-        Using window As New frmMainGame
-            window.Show()
-            Dim accepting = listener.AcceptTcpClientAsync()
-            Assert.True(accepting.Wait(5000))
-            Kept.Add(accepting.Result)                          ' left open, as the test server ends are
-        End Using
+        Dim window = Global.ORPGClient.My.MyProject.Forms.frmMainGame
+        window.Visible = True                                   ' as UpdateUI shows it once frmmaingamevisible is set
+        Dim accepting = listener.AcceptTcpClientAsync()
+        Assert.True(accepting.Wait(5000))
+        Dim peer = accepting.Result
+        Kept.Add(peer)                                          ' left open, as the test server ends are
+        peer.Client.Blocking = True : peer.ReceiveTimeout = 5000
+        Assert.True(peer.GetStream().Read(New Byte(7) {}, 0, 8) > 0)   ' the client's first message: its connection is made
+        window.tmrConnect.Enabled = False : window.Visible = False      ' closing the window would end the game
         listener.Stop()
         PlayerSocket = Nothing
         Assert.Equal(1, createChar.ClassSelect)
         Assert.Equal(CInt(RenderState.Menu), CInt(MenuGUIs))
         Assert.All(folders, Sub(folder) Assert.True(Directory.Exists(folder)))
+        ' The folders made here go again: a lower-case graphics/gui beside the shipped GUI would take the other tests' pictures.
+        For Each made In Directory.GetDirectories(dataFiles, "*", SearchOption.AllDirectories).Except(found).OrderByDescending(Function(f) f.Length)
+            If Directory.Exists(made) Then Directory.Delete(made, True)
+        Next
     End Sub
 End Class
