@@ -224,7 +224,7 @@ Public Class StartTests
         Assert.Equal(1, createChar.ClassSelect)
         Assert.Equal(CInt(RenderState.Menu), CInt(MenuGUIs))
         Assert.All(folders, Sub(folder) Assert.True(Directory.Exists(folder)))
-        ' The folders made here go again: a lower-case graphics/gui beside the shipped GUI would take the other tests' pictures.
+        ' The folders made here go again: a lower-case graphics/gui left beside the shipped GUI kept a later test's light editor from showing.
         For Each made In Directory.GetDirectories(dataFiles, "*", SearchOption.AllDirectories).Except(found).OrderByDescending(Function(f) f.Length)
             If Directory.Exists(made) Then Directory.Delete(made, True)
         Next
