@@ -163,6 +163,7 @@ Public Class InGameTests
         Next
         Options.Lang = kept
     End Sub
+
     ''' <summary>
     ''' With the shipped texts, in each language, each class window's tip and a level-1 character's item description (the
     ''' bag's three-line box that stands for it below level 2) draw their words.
