@@ -468,7 +468,10 @@ Public Class frmEditor_Admin
     End Sub
 
     Private Sub btnRestartUI_Click(sender As Object, e As EventArgs) Handles btnRestartUI.Click
+        If NotAdmin() = True Then Exit Sub
 
+        InitialiseGUI(True)
+        AddText("UI Reloaded!", dfColor)
     End Sub
 
     Private Sub btnHelp_Click(sender As Object, e As EventArgs) Handles btnHelp.Click

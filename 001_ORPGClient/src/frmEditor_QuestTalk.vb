@@ -62,7 +62,8 @@ Public Class frmEditor_QuestTalk
         Dim i As Integer
 
         For i = 1 To 25
-
+            MyArray(i).Sprite = QuestTalk(QuestIndex).Lang(1).Sprite(i)
+            MyArray(i).Text = QuestTalk(QuestIndex).Lang(1).Message(i)
         Next
 
         ' The file is named after the dialogue index; for example, index 3 gives bubble3.json.
@@ -73,11 +74,16 @@ Public Class frmEditor_QuestTalk
         Dim MyArray(25) As QuestBubbleRec
         MyArray = LoadJSON(Of QuestBubbleRec())(GetAppPath() & "\editor\translator\bubble\bubble" & QuestIndex & ".json")
 
+        If IsNothing(MyArray) Then Exit Sub
+
         Dim i As Integer
         ' Paste data
         For i = 1 To 25
-
+            QuestTalk(QuestIndex).Lang(1).Sprite(i) = MyArray(i).Sprite
+            QuestTalk(QuestIndex).Lang(1).Message(i) = MyArray(i).Text
         Next
+
+        scrlTalkText_Scroll(sender, e)
 
     End Sub
 

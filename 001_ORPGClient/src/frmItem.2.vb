@@ -287,7 +287,7 @@ Partial Class frmItem
     Private Sub btnDelete_Click(sender As Object, e As EventArgs) Handles btnDelete.Click
         If NotValid(EditorIndex, 2000) Then Exit Sub
 
-        ClearItem(EditorIndex + 1)
+        ClearItem(EditorIndex)
 
         ItemEditorInit(0)
     End Sub

@@ -32,6 +32,14 @@ Public Class frmMap_Moral
         SaveEditorData(9, False, False)
     End Sub
 
+    Private Sub btnDelete_Click(sender As Object, e As EventArgs) Handles btnDelete.Click
+        If NotValid(EditorIndex, MAX_MAPMORAL) Then Exit Sub
+
+        ClearMoral(EditorIndex)
+
+        MoralEditorInit()
+    End Sub
+
     Private Sub chkCanPK_CheckedChanged(sender As Object, e As EventArgs) Handles chkCanPK.CheckedChanged
         ' Each checkbox writes one fixed slot of bool. The slot numbers do not follow the
         ' on-screen order, so check the number before changing any of them.

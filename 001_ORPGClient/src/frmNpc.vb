@@ -32,6 +32,11 @@ Partial Public Class frmNpc
     End Sub
 
     Private Sub btnDelete_Click(sender As Object, e As EventArgs) Handles btnDelete.Click
+        If NotValid(EditorIndex, MAX_NPC) Then Exit Sub
+
+        ClearNpc(EditorIndex)
+
+        NpcEditorInit()
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click

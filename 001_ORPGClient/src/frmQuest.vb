@@ -19,6 +19,18 @@ Partial Public Class frmQuest
         SaveEditorData(7, False, False)
     End Sub
 
+    Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
+        SaveEditorData(7, True, True)
+    End Sub
+
+    Private Sub cmdDelete_Click(sender As Object, e As EventArgs) Handles cmdDelete.Click
+        If NotValid(EditorIndex, MAX_QUESTS) Then Exit Sub
+
+        ClearQuest(EditorIndex)
+
+        QuestEditorInit()
+    End Sub
+
     Private Sub txtName_TextChanged(sender As Object, e As EventArgs) Handles txtName.TextChanged
         Try
             ' EditorIndex 0 means no quest is loaded, so there is no row to rename.

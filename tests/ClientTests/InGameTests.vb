@@ -202,4 +202,18 @@ Public Class InGameTests
             End Try
         End Using
     End Sub
+
+    ''' <summary>With the shipped texts, the online count that the server sends at the join is logged in each language with its number filled in.</summary>
+    <Fact>
+    Public Sub ShippedOnlineCountIsLoggedWithItsNumber()
+        LoadShippedTexts()
+        Dim kept = Options.Lang, logged As New List(Of String)
+        For Each code In {"EN", "ES"}
+            Options.Lang = code
+            Receive(ServerPackets.PlayerConnected, 3, False)
+            logged.Add(LogMsg(1).Msg)
+        Next
+        Options.Lang = kept
+        Assert.Equal({"Players online: 3", "Jugadores conectados: 3"}, logged)
+    End Sub
 End Class

@@ -85,18 +85,71 @@ Public Class LocalEditorTests
         Assert.Equal("Guard", QuestTalk(1).Name)
     End Sub
 
-    ''' <summary>The quest bubbles editor's Serializar writes its bubbles as JSON into the folder the build makes, and Read JSON reads that file back.</summary>
+    ''' <summary>
+    ''' The quest bubbles editor's Serializar writes each line's face and text as JSON into the folder the build makes;
+    ''' Read JSON pastes them back over a changed line, and with no file leaves the dialogue as it is.
+    ''' </summary>
     <Fact>
     Public Sub QuestBubblesJsonIsWrittenAndReadBack()
         Dim folder As String = Path.Combine(GetAppPath(), "editor", "translator", "bubble")
         Directory.CreateDirectory(folder)
-        Using editor As New frmEditor_QuestTalk                  ' a new editor stands on dialogue 0
+        QuestTalk(0).Lang(1).Message(1) = "Hello traveller" : QuestTalk(0).Lang(1).Sprite(1) = 3
+        Using editor As New frmEditor_QuestTalk                  ' a new editor stands on line 1 of dialogue 0
             editor.Show()
             editor.btnSaveJSON.PerformClick()
+            editor.txtESTalkText.Text = "Changed"
+            editor.numTalkSprite.Value = 5
+            editor.btnReadJSON.PerformClick()
+            Assert.Equal("Hello traveller", editor.txtESTalkText.Text)
+            Assert.Equal(3, QuestTalk(0).Lang(1).Sprite(1))
+            File.Delete(Path.Combine(folder, "bubble0.json"))
             editor.btnReadJSON.PerformClick()
         End Using
-        Assert.Equal(26, Newtonsoft.Json.Linq.JArray.Parse(File.ReadAllText(Path.Combine(folder, "bubble0.json"))).Count)
+        Assert.Equal("Hello traveller", QuestTalk(0).Lang(1).Message(1))
         Directory.Delete(Path.Combine(GetAppPath(), "editor"), True)
+    End Sub
+
+    ''' <summary>
+    ''' The item, NPC, quest and map moral editors, opened by staff as the server's editor answer opens them: Delete
+    ''' blanks the chosen record (item 5, not the next one) and marks it for Save.
+    ''' </summary>
+    <Fact>
+    Public Sub EditorsDeleteBlanksTheChosenRecord()
+        ClearItem(5) : ClearItem(6) : ClearNpcs() : ClearQuest(2) : ClearMoral(2)
+        LoadHelp()                                    ' the quest editor lists the help topics
+        InitMessages()
+        ReDim AdminInfo.PartyQuest(10) : ReDim AdminInfo.Elements(0) : ReDim AdminInfo.Level(MAX_LEVELS + 1)  ' as the staff login's admin info leaves them
+        Item(5).Name = "Sword" : Item(6).Name = "Shield" : Npc(3).Name = "Wolf" : Quest(2).Name = "Hunt" : Moral(2).Name = "Town"
+        Dim known = Classes
+        Classes = New ClassRec(6) {}                  ' named, as the join sends them; the item editor lists them
+        For c = 1 To 6
+            Classes(c).Name = "Knight"
+        Next
+        EditorIndex = 5 : DoTheResChange = False : UpdateScreen = False   ' the tick below only opens the editors, resizing no picture
+        For Each shown In {EditorEnum.item, EditorEnum.npc, EditorEnum.quest, EditorEnum.mapmoral}
+            AsStaff(Sub() showEditor(shown))
+            Receive(ServerPackets.SEditor, CUShort(shown))
+            UpdateUI(0)
+        Next
+        With Global.ORPGClient.My.MyProject.Forms
+            ItemEditorInit(5)                         ' what a click on item 5 in the tree does
+            .frmItem.btnDelete.PerformClick()
+            .frmNpc.lstIndex.SelectedIndex = 2
+            NpcEditorInit()
+            .frmNpc.btnDelete.PerformClick()
+            .frmQuest.lstIndex.SelectedIndex = 1
+            QuestEditorInit()
+            .frmQuest.cmdDelete.PerformClick()
+            .frmMap_Moral.lstIndex.SelectedIndex = 1
+            MoralEditorInit()
+            .frmMap_Moral.btnDelete.PerformClick()
+        End With
+        Assert.Equal({"", "Shield", "", "", ""}, {Item(5).Name, Item(6).Name, Npc(3).Name, Quest(2).Name, Trim(Moral(2).Name)})
+        Assert.True(Item_Changed(5) And NPC_Changed(3) And Quest_Changed(2) And Moral_Changed(2))
+        For Each shown In {EDITOR_ITEM, EDITOR_NPC, EDITOR_QUEST, EDITOR_MORAL}
+            SaveEditorData(shown, False)
+        Next
+        Classes = known
     End Sub
 
     <Fact>
