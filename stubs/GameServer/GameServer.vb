@@ -807,6 +807,10 @@ Partial Public Class GameServer
         If Not s.InGame Then
             s.InGame = True
             Send(s, 4, Sub(b) b.WriteUShort(Store.LoadGameData().GameMenu))   ' SJoinGame
+            Send(s, 146, Sub(b)                       ' PlayerConnected: how many are in the game, without their names
+                             b.WriteInteger(Sessions.Where(Function(x) x.InGame).Count())
+                             b.WriteBoolean(False)
+                         End Sub)
         End If
         ShowPlayers(s)
     End Sub
