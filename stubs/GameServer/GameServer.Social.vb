@@ -41,7 +41,7 @@ Partial Public Class GameServer
     Private ReadOnly Targets As New Dictionary(Of Session, Integer)
     ' The wheel stop each player's spin will land on.
     Private ReadOnly Spins As New Dictionary(Of Session, Integer)
-    ' The character each connection's friend list was sent for.
+    ' The character each connection's friend list was sent for, until it leaves the game.
     Private ReadOnly Listed As New Dictionary(Of Session, String)
 
     Private Function Social() As SocialData

@@ -896,6 +896,7 @@ Partial Public Class GameServer
     Private Sub Leave(s As Session)
         If s.Index = 0 Then Return
         EconomyLeave(s)
+        Listed.Remove(s)                              ' the friend list goes again at the next entry (GameServer.Social.vb)
         For Each o In Sessions.Where(Function(x) x IsNot s AndAlso x.InGame).ToList()
             SendQuit(o, s.Index)
         Next
