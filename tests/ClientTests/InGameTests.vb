@@ -216,4 +216,23 @@ Public Class InGameTests
         Options.Lang = kept
         Assert.Equal({"Players online: 3", "Jugadores conectados: 3"}, logged)
     End Sub
+
+    ''' <summary>With the shipped texts, a party and a friend invitation open the Yes/No box with its title and the inviter's name in its words, in each language.</summary>
+    <Fact>
+    Public Sub ShippedInvitationBoxesCarryTheirTitleAndTheInvitersName()
+        LoadShippedTexts()
+        Dim kept = Options.Lang, shown As New List(Of String)
+        For Each code In {"EN", "ES"}
+            Options.Lang = code
+            For Each type As Byte In {1, 2}
+                dialogueIndex = 0
+                Receive(ServerPackets.SPlayerInvite, type, "Sella")
+                shown.Add(GetText(If(dialogueIndex = 3, Lang.titlePartyInvitation, Lang.titleBuddiesInvitation)) & ": " & Dialogue_TextCaption)
+                GUIAction(UIEnum.CUSTOMDIALOGUE, True)
+            Next
+        Next
+        dialogueIndex = 0 : Options.Lang = kept
+        Assert.Equal({"Party invitation: Sella invites you to join their party.", "Friend request: Sella wants to add you as a friend.",
+                      "Invitacion de grupo: Sella te invita a unirte a su grupo.", "Solicitud de amistad: Sella quiere agregarte como amigo."}, shown)
+    End Sub
 End Class
