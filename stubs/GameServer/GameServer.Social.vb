@@ -239,6 +239,10 @@ Partial Public Class GameServer
                 mine.RemoveAt(index - 1)
                 SaveSocial()
                 SendBuddies(s)
+                Send(s, 133, Sub(b)                   ' SPlayerBuddiesAction 0: clears the slot the list no longer fills
+                                 b.WriteByte(0)
+                                 b.WriteByte(CByte(mine.Count + 1))
+                             End Sub)
             Case 2
                 Dim o = Online(pick.Name)
                 If o Is Nothing Then
