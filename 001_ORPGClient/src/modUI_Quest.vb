@@ -581,7 +581,7 @@ Module modUI_Quest
             End If
 
             RenderTexture(Tex_UI(tempPic).graphic.texture, X, Y, 0, 0, Size.x, Size.y, Size.x, Size.y, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
-            DrawUITitle(UIEnum.QUESTBOOK, New Vector2(X, Y + 2), Lang.titleQuestBook, $"({QuestCompleted.Length}/{AvailableQuestCount})", 4)
+            DrawUITitle(UIEnum.QUESTBOOK, New Vector2(X, Y + 2), Lang.titleQuestBook, $"({UBound(QuestCompleted)}/{AvailableQuestCount})", 4)
 
             Dim TWidth As Integer = X + 299
             ' The scroll range is the list length minus the 16 rows that fit on screen.

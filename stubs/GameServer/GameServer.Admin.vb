@@ -270,10 +270,15 @@ Partial Public Class GameServer
 
     Private Sub WriteRecordList(b As ByteBuffer, name As String)
         Dim list = Records.Kind(name)
-        b.WriteUShort(CUShort(list.Count))
+        Dim shipped = If(name = "Quest", QuestsOf().Quests.Where(Function(x) Not list.ContainsKey(x.Id)).ToList(), New List(Of QuestInfo))   ' quests.json's, which the client counts here
+        b.WriteUShort(CUShort(list.Count + shipped.Count))
         For Each r In list
             b.WriteUShort(CUShort(r.Key))
             b.WriteBytes(r.Value)
+        Next
+        For Each q In shipped
+            b.WriteUShort(CUShort(q.Id))
+            WriteQuest(b, q)
         Next
     End Sub
 

@@ -80,16 +80,10 @@ Partial Public Class GameServer
         Return QuestsOf().Quests.FirstOrDefault(Function(q) q.Id = id)
     End Function
 
-    ''' <summary>On joining: the quest records (SUpdateQuest), the character's quests (SPlayerQuest, whole list) and the rankings.</summary>
+    ''' <summary>On joining (the quest records came with SGameData): the character's quests (SPlayerQuest, whole list) and the rankings.</summary>
     Private Sub QuestsJoin(s As Session)
         Dim c = s.Character
         If c Is Nothing OrElse s.Index = 0 Then Return
-        For Each q In QuestsOf().Quests.Where(Function(x) Not Records.Kind("Quest").ContainsKey(x.Id))   ' the quest editor's kept ones came with SGameData
-            Send(s, 63, Sub(b)
-                            b.WriteInteger(q.Id)
-                            WriteQuest(b, q)
-                        End Sub)
-        Next
         Send(s, 64, Sub(b)
                         b.WriteUShort(CUShort(If(Store.LoadMap(c.Map)?.Region, 0)))
                         b.WriteUShort(0)                      ' the whole list
