@@ -1698,6 +1698,8 @@ Module modClientTCP
 
         Try
             If Choice.myChoice = 0 Or Choice.Max = 0 Then Exit Sub
+            CanMoveNow = True
+            ChoiceSelected = True
             Using buffer = New ByteBuffer()
                 buffer.WriteLong(ClientPackets.CSendChoice)
                 buffer.WriteBoolean(Choice.isCondition)
@@ -1710,8 +1712,6 @@ Module modClientTCP
                 buffer.WriteByte(Choice.ConditionLine.y)
                 SendData(buffer.ToArray())
             End Using
-            CanMoveNow = True
-            ChoiceSelected = True
         Catch ex As Exception
             GetExceptionInfo(ex, "", False)
         End Try

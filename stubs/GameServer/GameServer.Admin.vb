@@ -112,9 +112,18 @@ Partial Public Class GameServer
         Send(s, 76, Sub(b) b.WriteUShort(CUShort(editor)))
     End Sub
 
-    ''' <summary>CRequestData (an editor closed without saving): its records again.</summary>
+    ''' <summary>CRequestData (an editor closed without saving): its records again, with those the join and the map entry send from the data files.</summary>
     Private Sub OnRequestData(s As Session, m As Message)
-        SendRecordsOf(s, CInt(m("type")))
+        Dim editor = CInt(m("type"))
+        SendRecordsOf(s, editor)
+        If s.Character Is Nothing Then Return
+        Select Case editor
+            Case 2 : SendShippedNpcs(s)
+            Case 4 : SendShops(s)
+            Case 7 : SendShippedQuests(s)
+            Case 11 : SendCards(s, LoadSkills())
+            Case 13 : SendRecipes(s, LoadSkills())
+        End Select
     End Sub
 
     Private Sub SendRecordsOf(s As Session, editor As Integer)

@@ -137,12 +137,7 @@ Partial Public Class GameServer
         Dim c = s.Character
         If c Is Nothing OrElse Not s.InGame Then Return
         Dim data = LoadEconomy()
-        For Each shop In AllShops()
-            Send(s, 32, Sub(b)                        ' SUpdateShop
-                            b.WriteInteger(shop.Key)
-                            b.WriteBytes(shop.Value)
-                        End Sub)
-        Next
+        SendShops(s)
         For Each vendor In OnMap(c.Map).Where(Function(o) o IsNot s AndAlso StateOf(o).StoreTitle <> "")
             SendStoreStatus(vendor, s)                ' the player stores open on this map
         Next
@@ -155,15 +150,21 @@ Partial Public Class GameServer
         Next
     End Sub
 
+    Private Sub SendShops(s As Session)
+        For Each shop In AllShops()
+            Send(s, 32, Sub(b)                        ' SUpdateShop
+                            b.WriteInteger(shop.Key)
+                            b.WriteBytes(shop.Value)
+                        End Sub)
+        Next
+    End Sub
+
     ''' <summary>
     ''' A map NPC standing at its slot: SUpdateNpc with its record, then SSpawnNpc (facing down, no target or vitals, no
     ''' spawn animation) with the highest map NPC slot the client is to keep.
     ''' </summary>
     Private Sub SpawnMapNpc(s As Session, slot As Integer, num As Integer, x As Integer, y As Integer, npc As JObject, highestSlot As Integer)
-        Send(s, 31, Sub(b)                           ' SUpdateNpc
-                        b.WriteInteger(num)
-                        WriteNpcRecord(b, num, npc)
-                    End Sub)
+        SendNpcRecord(s, num, npc)
         Send(s, 29, Sub(b)                           ' SSpawnNpc
                         For Each v In {slot, num, x, y}
                             b.WriteUShort(CUShort(v))
@@ -175,6 +176,21 @@ Partial Public Class GameServer
                         b.WriteByte(CByte(highestSlot))
                         b.WriteBoolean(False)         ' no spawn animation
                     End Sub)
+    End Sub
+
+    Private Sub SendNpcRecord(s As Session, num As Integer, npc As JObject)
+        Send(s, 31, Sub(b)                           ' SUpdateNpc
+                        b.WriteInteger(num)
+                        WriteNpcRecord(b, num, npc)
+                    End Sub)
+    End Sub
+
+    ''' <summary>Every NPC of the data files (SUpdateNpc).</summary>
+    Private Sub SendShippedNpcs(s As Session)
+        Dim skills = LoadSkills()
+        For Each npc In World().Npcs.Concat(LoadEconomy().Npcs).Concat(Social().Npcs).Concat(QuestsOf().Npcs).Concat({skills.SmithNpc, skills.MasterNpc})
+            SendNpcRecord(s, npc.Value(Of Integer)("Id"), npc)
+        Next
     End Sub
 
     ''' <summary>The NPC's record for SUpdateNpc: the one the NPC editor kept with its number (as AllShops does for shops), or else the given one.</summary>

@@ -99,6 +99,16 @@ Partial Public Class GameServer
         SendRank(s, 8)
     End Sub
 
+    ''' <summary>The quests of quests.json (SUpdateQuest) but those the quest editor kept, which go with these.</summary>
+    Private Sub SendShippedQuests(s As Session)
+        For Each q In QuestsOf().Quests.Where(Function(x) Not Records.Kind("Quest").ContainsKey(x.Id))
+            Send(s, 63, Sub(b)
+                            b.WriteInteger(q.Id)
+                            WriteQuest(b, q)
+                        End Sub)
+        Next
+    End Sub
+
     ''' <summary>The client's QuestData layout: only the fields the quests use are taken from the store.</summary>
     Private Shared Sub WriteQuest(b As ByteBuffer, q As QuestInfo)
         b.WriteString(q.Name) : b.WriteString("") : b.WriteBoolean(False) : b.WriteString(q.QuestLog)

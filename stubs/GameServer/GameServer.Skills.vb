@@ -145,19 +145,7 @@ Partial Public Class GameServer
         Dim c = s.Character
         If c Is Nothing OrElse s.Index = 0 Then Return
         Dim data = LoadSkills()
-        For Each r In data.Recipes.Where(Function(x) Not Records.Kind("Crafting").ContainsKey(x.Id))   ' the crafting editor's kept ones came with SGameData
-            Send(s, 79, Sub(b)
-                            b.WriteUShort(r.Id)
-                            b.WriteString(r.Name)
-                            b.WriteString(r.Desc)
-                            For i = 0 To 2
-                                b.WriteUShort(r.ItemReq(i))
-                                b.WriteInteger(r.ItemVal(i))
-                            Next
-                            b.WriteUShort(r.Reward)
-                            b.WriteInteger(r.RewardVal)
-                        End Sub)
-        Next
+        SendRecipes(s, data)
         For Each id In data.Crafts
             Send(s, 80, Sub(b)
                             b.WriteUShort(id)
@@ -171,6 +159,22 @@ Partial Public Class GameServer
         SendCards(s, data)
         SendMasterCards(s, data)
         SendClassWindow(s, data)
+    End Sub
+
+    Private Sub SendRecipes(s As Session, data As SkillData)
+        For Each r In data.Recipes.Where(Function(x) Not Records.Kind("Crafting").ContainsKey(x.Id))   ' the crafting editor's kept ones came with SGameData
+            Send(s, 79, Sub(b)
+                            b.WriteUShort(r.Id)
+                            b.WriteString(r.Name)
+                            b.WriteString(r.Desc)
+                            For i = 0 To 2
+                                b.WriteUShort(r.ItemReq(i))
+                                b.WriteInteger(r.ItemVal(i))
+                            Next
+                            b.WriteUShort(r.Reward)
+                            b.WriteInteger(r.RewardVal)
+                        End Sub)
+        Next
     End Sub
 
     ''' <summary>SUpdateCard for each card, then SPlayerDataType YourCardGD: the levels of cards 1 to 255.</summary>

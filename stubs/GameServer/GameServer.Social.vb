@@ -79,6 +79,11 @@ Partial Public Class GameServer
         If Listed.TryGetValue(s, name) AndAlso name = s.Character.Name Then Return
         Listed(s) = s.Character.Name
         SendBuddies(s)
+        TellFriends(s)
+    End Sub
+
+    ''' <summary>Its online mark (their friend list again) to the players in the game who have it among their friends; on joining and on leaving.</summary>
+    Private Sub TellFriends(s As Session)
         For Each o In Sessions.Where(Function(x) x IsNot s AndAlso x.InGame AndAlso x.Character IsNot Nothing).ToList()
             If FriendsOf(o.Character.Name).Any(Function(f) String.Equals(f.Name, s.Character.Name, StringComparison.OrdinalIgnoreCase)) Then SendBuddies(o)
         Next

@@ -186,10 +186,7 @@ Partial Public Class GameServer
         For Each num In LiveMap(c.Map).Npcs.Select(Function(n) n.Num).Distinct()
             Dim rec = World().Npcs.FirstOrDefault(Function(r) r.Value(Of Integer)("Id") = num)
             If rec Is Nothing Then Continue For
-            Send(s, 31, Sub(b)
-                            b.WriteInteger(num)
-                            WriteNpcRecord(b, num, rec)
-                        End Sub)
+            SendNpcRecord(s, num, rec)
         Next
     End Sub
 

@@ -897,13 +897,14 @@ Partial Public Class GameServer
         If s.Index = 0 Then Return
         EconomyLeave(s)
         Listed.Remove(s)                              ' the friend list goes again at the next entry (GameServer.Social.vb)
+        s.InGame = False
+        TellFriends(s)                                ' its friends in the game now read it Offline
         For Each o In Sessions.Where(Function(x) x IsNot s AndAlso x.InGame).ToList()
             SendQuit(o, s.Index)
         Next
         Store.SaveAccounts()
         s.Index = 0
         s.Slot = 0
-        s.InGame = False
     End Sub
 
 #End Region
