@@ -115,11 +115,13 @@ Partial Public Class GameServer
     ''' <summary>CRequestData (an editor closed without saving): its records again, with those the join and the map entry send from the data files.</summary>
     Private Sub OnRequestData(s As Session, m As Message)
         Dim editor = CInt(m("type"))
+        If editor = 4 Then
+            SendShops(s)                              ' AllShops holds the kept shops in place of the shipped ones
+            Return
+        End If
         SendRecordsOf(s, editor)
-        If s.Character Is Nothing Then Return
         Select Case editor
             Case 2 : SendShippedNpcs(s)
-            Case 4 : SendShops(s)
             Case 7 : SendShippedQuests(s)
             Case 11 : SendCards(s, LoadSkills())
             Case 13 : SendRecipes(s, LoadSkills())
@@ -279,7 +281,7 @@ Partial Public Class GameServer
 
     Private Sub WriteRecordList(b As ByteBuffer, name As String)
         Dim list = Records.Kind(name)
-        Dim shipped = If(name = "Quest", QuestsOf().Quests.Where(Function(x) Not list.ContainsKey(x.Id)).ToList(), New List(Of QuestInfo))   ' quests.json's, which the client counts here
+        Dim shipped = If(name = "Quest", ShippedQuests(), New List(Of QuestInfo))   ' quests.json's, which the client counts here
         b.WriteUShort(CUShort(list.Count + shipped.Count))
         For Each r In list
             b.WriteUShort(CUShort(r.Key))

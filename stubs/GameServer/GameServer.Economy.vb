@@ -185,11 +185,12 @@ Partial Public Class GameServer
                     End Sub)
     End Sub
 
-    ''' <summary>Every NPC of the data files (SUpdateNpc).</summary>
+    ''' <summary>Every NPC of the data files (SUpdateNpc) but those the NPC editor kept with their number, which go beside them.</summary>
     Private Sub SendShippedNpcs(s As Session)
         Dim skills = LoadSkills()
         For Each npc In World().Npcs.Concat(LoadEconomy().Npcs).Concat(Social().Npcs).Concat(QuestsOf().Npcs).Concat({skills.SmithNpc, skills.MasterNpc})
-            SendNpcRecord(s, npc.Value(Of Integer)("Id"), npc)
+            Dim num = npc.Value(Of Integer)("Id")
+            If Not Records.Kind("Npc").ContainsKey(num) Then SendNpcRecord(s, num, npc)
         Next
     End Sub
 

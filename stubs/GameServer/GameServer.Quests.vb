@@ -99,9 +99,14 @@ Partial Public Class GameServer
         SendRank(s, 8)
     End Sub
 
-    ''' <summary>The quests of quests.json (SUpdateQuest) but those the quest editor kept, which go with these.</summary>
+    ''' <summary>The quests of quests.json but those the quest editor kept with their number, which go beside them.</summary>
+    Private Function ShippedQuests() As List(Of QuestInfo)
+        Return QuestsOf().Quests.Where(Function(x) Not Records.Kind("Quest").ContainsKey(x.Id)).ToList()
+    End Function
+
+    ''' <summary>SUpdateQuest for each of ShippedQuests.</summary>
     Private Sub SendShippedQuests(s As Session)
-        For Each q In QuestsOf().Quests.Where(Function(x) Not Records.Kind("Quest").ContainsKey(x.Id))
+        For Each q In ShippedQuests()
             Send(s, 63, Sub(b)
                             b.WriteInteger(q.Id)
                             WriteQuest(b, q)
