@@ -620,8 +620,8 @@ Partial Public Class GameServer
                         b.WriteByte(about.Account.Language)
                         b.WriteBoolean(False)         ' dead
                         b.WriteUShort(0)              ' card
-                        b.WriteUShort(0)              ' crafting recipes
-                        b.WriteUShort(0)              ' quests
+                        b.WriteUShort(LoadSkills().Crafts.Count)   ' crafting recipes, as SPlayerCrafting counts them
+                        b.WriteUShort(c.Quests.Count)                ' quests, as SPlayerQuest counts them
                         b.WriteByte(0)                ' combo
                         b.WriteBoolean(False)         ' magic shield on
                         b.WriteUShort(0)              ' magic shield HP
