@@ -817,7 +817,7 @@ Partial Public Class GameServer
 
     ''' <summary>
     ''' The players on the player's map and the player see each other (SPlayerData both ways, and
-    ''' the highest index in use); those on other maps let the player go (SPlayerList Quit).
+    ''' the highest index in use); those on other maps and the player let each other go (SPlayerList Quit).
     ''' </summary>
     Private Sub ShowPlayers(s As Session)
         Dim high = Sessions.Max(Function(o) o.Index)
@@ -828,6 +828,7 @@ Partial Public Class GameServer
                 SendPlayerData(s, o.Character, o)
             Else
                 SendQuit(o, s.Index)
+                SendQuit(s, o.Index)
             End If
         Next
     End Sub
