@@ -1,4 +1,0 @@
-Partial Class frmNpc
-    Inherits System.Windows.Forms.Form
-
-End Class
