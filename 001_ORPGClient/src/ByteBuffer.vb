@@ -44,7 +44,7 @@ Public Class ByteBuffer
                     If sendpacket Then
                         Me.WriteBytes(CType(value, Byte()))
                     Else
-                        value = Me.ReadBytes(Me.Count() - 8, True)
+                        value = Me.ReadBytes(Me.Length(), True)
                     End If
 
 
@@ -132,6 +132,7 @@ Public Class ByteBuffer
 
         Catch ex As Exception
             Call GetExceptionInfo(ex, value.GetType().Name, False)
+            Throw
         End Try
     End Sub
     Public Sub WriteBytes(ByVal input() As Byte)
@@ -180,7 +181,7 @@ Public Class ByteBuffer
     Public Sub WriteSByte(ByVal input As SByte)
         Dim sbyteToByte As Byte
         If input < 0 Then
-            sbyteToByte = CShort(Convert.ToByte(CSByte(127)) + Math.Abs(input))
+            sbyteToByte = CShort(Convert.ToByte(CSByte(127)) + Math.Abs(CShort(input)))
         Else
             sbyteToByte = input
         End If
@@ -200,7 +201,7 @@ Public Class ByteBuffer
     End Sub
 
     Public Sub WriteUnicodeString(ByVal input As String)
-        If input = Nothing Then Exit Sub
+        If input Is Nothing Then Exit Sub
 
         input = Conv_Uni(input)
 
@@ -351,7 +352,7 @@ Public Class ByteBuffer
         Catch ex As Exception
             MsgBox("READSTRING" + GetExceptionInfo(ex, "", False).ToString)
 
-            Return Nothing
+            Throw
         End Try
     End Function
 
@@ -378,7 +379,7 @@ Public Class ByteBuffer
         Catch ex As Exception
             MsgBox("READBYTES" + GetExceptionInfo(ex, "", False).ToString)
 
-            Return Nothing
+            Throw
         End Try
     End Function
 
@@ -552,7 +553,7 @@ Public Class ByteBuffer
                 buffUpdated = False
             End If
 
-            Dim ret As Long = BitConverter.ToUInt64(readBuff, readpos)
+            Dim ret As ULong = BitConverter.ToUInt64(readBuff, readpos)
 
             If peek And Buff.Count > readpos Then
                 readpos += 8
