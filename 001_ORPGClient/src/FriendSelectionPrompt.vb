@@ -28,12 +28,10 @@ Partial Public Class FriendSelectionPrompt
     End Sub
 
     ''' <summary>
-    ''' The handlers added here are removed only in HandleClose, so every open needs a matching
-    ''' close or they keep firing.
+    ''' The handlers added here are removed in HandleClose, so an open prompt keeps receiving
+    ''' input until it is closed.
     ''' </summary>
     Public Sub OpenPrompt(ByVal callbackFunction As Action(Of Object, UShort))
-        AddHandler GameWindow.MouseWheelScrolled, AddressOf HandleWheelMove
-        AddHandler GameWindow.MouseButtonPressed, AddressOf HandleInput
         ' Set the callback function
         Me.callbackFunction = callbackFunction
         ' Set the friend list
@@ -41,6 +39,10 @@ Partial Public Class FriendSelectionPrompt
         ' The friend list is filled and the window action run only when inString() is False.
         ' Entries are appended and the list is emptied only in HandleClose.
         If Not inString() Then
+            RemoveHandler GameWindow.MouseWheelScrolled, AddressOf HandleWheelMove
+            RemoveHandler GameWindow.MouseButtonPressed, AddressOf HandleInput
+            AddHandler GameWindow.MouseWheelScrolled, AddressOf HandleWheelMove
+            AddHandler GameWindow.MouseButtonPressed, AddressOf HandleInput
             For i As Integer = 0 To MAX_FRIENDS
                 ' Slots whose Class is 0 are skipped, so list positions do not match friend slot
                 ' numbers.
@@ -162,7 +164,7 @@ Partial Public Class FriendSelectionPrompt
         For Each [friend] In friendList
             ' The first test reduces to I >= scrollPosition, so rows above the scrolled view are
             ' not hit-tested.
-            If (I >= scrollPosition - (I - scrollPosition)) And (I < (scrollPosition + (maxFriendsOnScreen + 1))) Then
+            If (I >= scrollPosition - (I - scrollPosition)) And (I < (scrollPosition + maxFriendsOnScreen)) Then
                 Dim X As Integer = GetUIPos(modEnumerations.UIEnum.FRIENDSELECTIONPROMPT).x + (25 * ScreenZoom)
                 ' Same layout as Draw, scaled by ScreenZoom. For example, scrollPosition 2 and I =
                 ' 3 gives 25 + 2 * 18 = 61 units below the top.
@@ -185,7 +187,7 @@ Partial Public Class FriendSelectionPrompt
         RenderTexture(Tex_UI(GUIWindow(UIEnum.FRIENDSELECTIONPROMPT).pic).graphic.texture, x, y, 0, 0, size.x, size.y, size.x, size.y, dfColor, GameWindow)
         DrawUITitle(UIEnum.FRIENDSELECTIONPROMPT, New Vector2(x, y))
         ' scroll bar
-        DrawScrollBar(New Vector2(x + 151, y + 57), ColorRGBA(90, 20, 77, 255), scrollPosition, friendList.Count - 16, 187)
+        DrawScrollBar(New Vector2(x + 151, y + 57), ColorRGBA(90, 20, 77, 255), scrollPosition, friendList.Count - maxFriendsOnScreen, 187)
         ' Load up promptPosition
         promptPosition = New Vector2(x, y)
         ' items
