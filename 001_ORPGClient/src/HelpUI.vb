@@ -13,7 +13,7 @@ Public Class HelpUI
                         For i As Integer = 1 To modUI_Help.MaxHelpItems
                             ' The first test reduces to i > Scroll, so the first visible topic is
                             ' Scroll + 1.
-                            If (i > modUI.UI_Help.Scroll - (i - modUI.UI_Help.Scroll)) And (i < (modUI.UI_Help.Scroll + (modUI_Help.MaxHelpItems + 1))) Then
+                            If (i > modUI.UI_Help.Scroll - (i - modUI.UI_Help.Scroll)) And (i < (modUI.UI_Help.Scroll + (modUI_Help.MaxHelpList + 1))) Then
                                 Dim X As Integer = GetUIPos(UIEnum.HELP).x + (19 * ScreenZoom)
                                 ' Row offset is 20 + (i - Scroll) * 18 units scaled by ScreenZoom.
                                 ' The first visible row sits 38 units below the top.
