@@ -351,7 +351,7 @@ Module modTypes
                     Case 5
                         upgradeLevel = modPlayer.PlayerProfession(4).upgrade(3)
                 End Select
-                If upgradeLevel > 0 Then salePrice = salePrice + Int(CInt(0.5 * upgradeLevel))
+                If upgradeLevel > 0 Then salePrice = salePrice + Microsoft.VisualBasic.Conversion.Int(CInt(0.5 * upgradeLevel))
             Catch ex As Exception
                 ' Exceptions are passed to GetExceptionInfo and not rethrown, so callers always
                 ' get a number back.
