@@ -118,7 +118,7 @@ Public Class clsUI_Currency
                             textCurrency = CStr(IIf(textCurrency = "0", nChar, tmpValue)).ToString
                         End If
                     Else
-                        If maxValue < tmpValue Then
+                        If maxValue < GetMaxPlayerStoreStack() Then
                             textCurrency = maxValue.ToString
                         Else
                             textCurrency = GetMaxPlayerStoreStack.ToString
