@@ -460,11 +460,13 @@ Public Class frmEditor_Admin
 
     Private Sub btnMod_Click(sender As Object, e As EventArgs) Handles btnMod.Click
         frmEditor_Moderation.Show()
+        Dim found As String = ""
         For i = 1 To 2000
             If Item(i).UInt16(0) > 0 Then
-                MsgBox(i)
+                found &= i & " "
             End If
         Next
+        If found <> "" Then MsgBox(found)
     End Sub
 
     Private Sub btnRestartUI_Click(sender As Object, e As EventArgs) Handles btnRestartUI.Click
