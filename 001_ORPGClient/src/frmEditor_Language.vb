@@ -57,9 +57,9 @@ Public Class frmEditor_Language
 
     Private Sub cmbText_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbText.SelectedIndexChanged
         txtLanguage.Text = Language(TextIndex).Text(cmbText.SelectedIndex).Message
+        fraText.Text = "Text: " & cmbText.SelectedIndex
         If Language(TextIndex).Text(cmbText.SelectedIndex).Tutorial < 0 Then Exit Sub
         numTutorial.Value = Language(TextIndex).Text(cmbText.SelectedIndex).Tutorial
-        fraText.Text = "Text: " & cmbText.SelectedIndex
     End Sub
 
     Private Sub numTutorial_ValueChanged(sender As Object, e As EventArgs) Handles numTutorial.ValueChanged
