@@ -23,11 +23,13 @@ Public Class frmEditor_Minigame
 
     Private Sub cmbCategory_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbCategory.SelectedIndexChanged
         ' The change applies to MinigameList at once, keyed by the selected game type and slot.
+        If cmbMinigameType.SelectedIndex < 0 OrElse cmbMinigame.SelectedIndex < 0 Then Exit Sub
         MinigameList(cmbMinigameType.SelectedIndex).slot(cmbMinigame.SelectedIndex).category = cmbCategory.SelectedIndex
 
     End Sub
 
     Private Sub cmbSubCategory_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbSubCategory.SelectedIndexChanged
+        If cmbMinigameType.SelectedIndex < 0 OrElse cmbMinigame.SelectedIndex < 0 Then Exit Sub
         MinigameList(cmbMinigameType.SelectedIndex).slot(cmbMinigame.SelectedIndex).subcategory = cmbSubCategory.SelectedIndex
     End Sub
 
