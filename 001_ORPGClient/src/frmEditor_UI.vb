@@ -60,9 +60,9 @@ Public Class frmEditor_UI
     Private Sub scrlGUIButton_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles scrlGUIButton.Scroll, scrlGUIButton.ValueChanged
         Me.lblGUIButton.Text = String.Format("Button: {0}", scrlGUIButton.Value)
 
-        ' The colour is decided from the entry the slot points to before the slot is repointed
+        ' The colour is decided from the entry the newly selected index names, before the slot is repointed
         ' below. Red means that entry already has a width.
-        If Buttons(GUIWindow(EditorIndex).button(GUIIndex)).Width > 0 Then
+        If Buttons(scrlGUIButton.Value).Width > 0 Then
             Me.lblUse.ForeColor = Color.Red
         Else
             Me.lblUse.ForeColor = Color.Green
