@@ -66,19 +66,23 @@ Public Class frmFrames
     End Sub
 
     Private Sub txtTimer1_TextChanged(sender As Object, e As EventArgs) Handles txtTimer1.TextChanged
-        Frames(EditorIndex).Timer1 = CLng(txtTimer1.Text)
+        Dim tmpValue As Long
+        If Long.TryParse(txtTimer1.Text, tmpValue) Then Frames(EditorIndex).Timer1 = tmpValue
     End Sub
 
     Private Sub txtTimer2_TextChanged(sender As Object, e As EventArgs) Handles txtTimer2.TextChanged
-        Frames(EditorIndex).Timer2 = CLng(txtTimer2.Text)
+        Dim tmpValue As Long
+        If Long.TryParse(txtTimer2.Text, tmpValue) Then Frames(EditorIndex).Timer2 = tmpValue
     End Sub
 
     Private Sub txtTimer3_TextChanged(sender As Object, e As EventArgs) Handles txtTimer3.TextChanged
-        Frames(EditorIndex).Timer3 = CLng(txtTimer3.Text)
+        Dim tmpValue As Long
+        If Long.TryParse(txtTimer3.Text, tmpValue) Then Frames(EditorIndex).Timer3 = tmpValue
     End Sub
 
     Private Sub txtTimer4_TextChanged(sender As Object, e As EventArgs) Handles txtTimer4.TextChanged
-        Frames(EditorIndex).Timer4 = CLng(txtTimer4.Text)
+        Dim tmpValue As Long
+        If Long.TryParse(txtTimer4.Text, tmpValue) Then Frames(EditorIndex).Timer4 = tmpValue
     End Sub
 
     Private Sub scrlPFrame1_Scroll(sender As Object, e As EventArgs) Handles scrlPFrame1.ValueChanged
