@@ -723,7 +723,7 @@ Partial Class frmItem
         '
         Me.cmbAccessReq.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cmbAccessReq.FormattingEnabled = True
-        Me.cmbAccessReq.Items.AddRange(New Object() {"All Access", "Moderator", "Moderator", "Moderator", "Administrator"})
+        Me.cmbAccessReq.Items.AddRange(New Object() {"All Access", "Moderator", "Access Level 2", "Access Level 3", "Administrator"})
         Me.cmbAccessReq.Location = New System.Drawing.Point(145, 37)
         Me.cmbAccessReq.Name = "cmbAccessReq"
         Me.cmbAccessReq.Size = New System.Drawing.Size(127, 21)
