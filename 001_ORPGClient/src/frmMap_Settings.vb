@@ -6,6 +6,9 @@ Public Class frmMap_Settings
 
     'frmMap_Settings.vb
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
+        For n As Integer = 1 To 50
+            Map.Npc(n) = SavedMapNpc(n)
+        Next
         Close()
         Dispose()
         Visible = False
@@ -16,6 +19,8 @@ Public Class frmMap_Settings
     ''' </summary>
     Public PuzzleQuad As New QuadVector(0, 0, 0, 0)
     Public DrillQuad As New QuadVector(0, 0, 0, 0)
+    ' Map.Npc as it was on load, put back on Cancel.
+    Private SavedMapNpc(50) As Integer
 
     Private Sub frmEditor_MapProperties_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
@@ -40,10 +45,11 @@ Public Class frmMap_Settings
         cmbMapRegion.Items.Clear()
         ' add the names
         For z = 0 To 70
-            ' Empty names are skipped, so a row matches a region number only while no earlier name
-            ' is empty. The SelectedIndex of 0 below throws if every name is empty.
+            ' Empty names get a blank row, so a row always matches a region number.
             If Len(MapRegion(z).name(0)) > 0 Then
                 cmbMapRegion.Items.Add(MapRegion(z).name(0))
+            Else
+                cmbMapRegion.Items.Add("")
             End If
         Next
         cmbMapRegion.SelectedIndex = 0
@@ -52,10 +58,11 @@ Public Class frmMap_Settings
         'nothing can be added to this list
         cmbDrillIndex.Items.Add("Nothing")
         For NPCCount = 1 To 50
-            ' Empty topo names are skipped too, so the stored drill index is a row number, not
-            ' always a topo number.
+            ' Empty topo names still get a row, so the stored drill index is the topo number.
             If MapTopo(NPCCount).Name <> "" Then
                 cmbDrillIndex.Items.Add("#" & NPCCount & " " & MapTopo(NPCCount).Name)
+            Else
+                cmbDrillIndex.Items.Add("#" & NPCCount)
             End If
         Next
         cmbDrillIndex.SelectedIndex = 0
@@ -101,6 +108,7 @@ Public Class frmMap_Settings
         For x = 1 To 50
             ' MapNpcCache mirrors Map.Npc slots 1 to 50; list row r shows slot r + 1.
             MapNpcCache(x) = Map.Npc(x)
+            SavedMapNpc(x) = Map.Npc(x)
             If Map.Npc(x) > 0 Then
                 lstMapNpcs.Items.Add(x & ": " & Npc(Map.Npc(x)).Name)
             Else
@@ -134,7 +142,7 @@ Public Class frmMap_Settings
         lblNightAlpha.Text = $"Night Alpha: {scrlNightAlpha.Value}"
         numInstances.Value = Map.Instance_Max
         numImage.Value = Map.Image
-        ' Map.Region is used as a row of the filtered region list.
+        ' Map.Region is used as a row of the region list.
         cmbMapRegion.SelectedIndex = Map.Region
         cmbDayNight.SelectedIndex = Map.DayNight
         cmbParallax.SelectedIndex = Map.ParallaxType
