@@ -35,9 +35,12 @@ Partial Public Class frmNpc
     Private Sub btnDelQuest_Click(sender As Object, e As EventArgs) Handles btnDelQuest.Click
         With Me.lstQuestList
             If .Items.Count > 0 And .SelectedIndex >= 0 Then
-                ' Clears the slot at the selected row's position before the row is removed, while
-                ' SelectedIndex still points at it.
-                modTypes.Npc(modGlobals.EditorIndex).questList(.SelectedIndex) = 0
+                ' Moves later slots down one and clears the last listed slot before the row is
+                ' removed, while SelectedIndex still points at it.
+                For j As Integer = .SelectedIndex To .Items.Count - 2
+                    modTypes.Npc(modGlobals.EditorIndex).questList(j) = modTypes.Npc(modGlobals.EditorIndex).questList(j + 1)
+                Next
+                modTypes.Npc(modGlobals.EditorIndex).questList(.Items.Count - 1) = 0
                 .Items.RemoveAt(.SelectedIndex)
             End If
         End With
@@ -54,9 +57,9 @@ Partial Public Class frmNpc
         If Me.lstScriptList.Items.Count > 0 Then
             Dim i As Integer
             For i = 0 To Me.lstScriptList.Items.Count - 1
-                ' InStr matches the script name anywhere in an entry's text, so a name that
-                ' appears inside another entry's text is also treated as already added.
-                If InStr((lstScriptList.Items(i)), cmbScript.Items(cmbScript.SelectedIndex)) > 0 Then Exit Sub
+                ' Row i stands for scriptList(i), so the script number stored in each listed
+                ' slot is compared with the selected one.
+                If modTypes.Npc(modGlobals.EditorIndex).scriptList(i).num = cmbScript.SelectedIndex Then Exit Sub
             Next
         End If
         ' As with quests, the slot is the current row count, so row i of the list stands for
@@ -75,12 +78,18 @@ Partial Public Class frmNpc
     Private Sub btnDelScript_Click(sender As Object, e As EventArgs) Handles btnDelScript.Click
         With Me.lstScriptList
             If .Items.Count > 0 And .SelectedIndex >= 0 Then
-                ' All four fields are cleared while SelectedIndex still names the row, because
-                ' RemoveAt below changes it.
-                modTypes.Npc(modGlobals.EditorIndex).scriptList(.SelectedIndex).num = 0
-                modTypes.Npc(modGlobals.EditorIndex).scriptList(.SelectedIndex).interval = 0
-                modTypes.Npc(modGlobals.EditorIndex).scriptList(.SelectedIndex).variable = 0
-                modTypes.Npc(modGlobals.EditorIndex).scriptList(.SelectedIndex).frame = 0
+                ' Later slots move down one and the last listed slot's four fields are cleared
+                ' while SelectedIndex still names the row, because RemoveAt below changes it.
+                For j As Integer = .SelectedIndex To .Items.Count - 2
+                    modTypes.Npc(modGlobals.EditorIndex).scriptList(j).num = modTypes.Npc(modGlobals.EditorIndex).scriptList(j + 1).num
+                    modTypes.Npc(modGlobals.EditorIndex).scriptList(j).interval = modTypes.Npc(modGlobals.EditorIndex).scriptList(j + 1).interval
+                    modTypes.Npc(modGlobals.EditorIndex).scriptList(j).variable = modTypes.Npc(modGlobals.EditorIndex).scriptList(j + 1).variable
+                    modTypes.Npc(modGlobals.EditorIndex).scriptList(j).frame = modTypes.Npc(modGlobals.EditorIndex).scriptList(j + 1).frame
+                Next
+                modTypes.Npc(modGlobals.EditorIndex).scriptList(.Items.Count - 1).num = 0
+                modTypes.Npc(modGlobals.EditorIndex).scriptList(.Items.Count - 1).interval = 0
+                modTypes.Npc(modGlobals.EditorIndex).scriptList(.Items.Count - 1).variable = ""
+                modTypes.Npc(modGlobals.EditorIndex).scriptList(.Items.Count - 1).frame = 0
                 .Items.RemoveAt(.SelectedIndex)
             End If
         End With
