@@ -24,7 +24,7 @@ Public Class frm_SelectIndex
     End Sub
 
     Private Sub btnSelect_Click(sender As Object, e As EventArgs) Handles btnSelect.Click
-        frmQuest.cmbOwner.SelectedIndex = 1
+        If lstIndex.SelectedIndex >= 0 Then frmQuest.cmbOwner.SelectedIndex = lstIndex.SelectedIndex
 
     End Sub
 
