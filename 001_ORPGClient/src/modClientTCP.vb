@@ -46,6 +46,7 @@ Module modClientTCP
             PlayerSocket.BeginConnect(Connection.IP, Connection.Port, New AsyncCallback(AddressOf ConnectCallback), PlayerSocket)
 
         Catch ex As Exception
+            SckConnecting = False
             MsgBox($"Connected: {GetExceptionInfo(ex, "", False)}")
         End Try
     End Sub
@@ -100,6 +101,12 @@ Module modClientTCP
             If numBytesRead Then
                 HandleData(RecData)
                 myStream.BeginRead(asyncBuff, 0, 8192, AddressOf OnReceive, Nothing)
+            Else
+                If InGame Then
+                    Call PlayerLogOut()
+                Else
+                    Call BackToMenu()
+                End If
             End If
         Catch ex As Exception
             If InGame Then

@@ -229,4 +229,18 @@ Public Class StartTests
             If Directory.Exists(made) Then Directory.Delete(made, True)
         Next
     End Sub
+
+    <Fact>
+    Public Sub ServerClosingTheConnectionSendsTheClientBackToTheMenu()
+        Using server As New ServerEnd()
+            InGame = False
+            MenuGUIs = RenderState.Characters
+            server.Peer.Close()
+            Dim waited = Stopwatch.StartNew()
+            While MenuGUIs <> RenderState.Menu AndAlso waited.ElapsedMilliseconds < 5000
+                Threading.Thread.Sleep(50)
+            End While
+            Assert.Equal(CInt(RenderState.Menu), CInt(MenuGUIs))
+        End Using
+    End Sub
 End Class
