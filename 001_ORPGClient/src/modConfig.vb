@@ -35,6 +35,7 @@ Module modConfig
 
             SaveJSON(sPath, Options)
         Catch ex As Exception
+            GetExceptionInfo(ex, "", False)
         End Try
     End Sub
 
