@@ -764,8 +764,8 @@ Module modDataBase
                 value = Projectil(Item(PlayerClasses.Hunter.Arrow(Selected).Num).ProjecTil).Damage
             End If
 
-            ' Agility is always read from the local player (MyIndex), whatever Index is.
-            Dim agili As UInteger = GetPlayerStat(MyIndex, Stats.Agility)
+            ' Agility is read from the player given by Index.
+            Dim agili As UInteger = GetPlayerStat(Index, Stats.Agility)
             ' The square root is truncated before scaling. Example: Agility 50 gives Int(7.07) =
             ' 7, so the multiplier is 1.175, and a base of 100 becomes 117.5, stored as 118.
             GetPlayerCritical = GetPlayerDamage(Index, DamageType.Magical, value) * (1.0 + Int(Math.Sqrt(agili)) * 0.025)
@@ -1419,8 +1419,9 @@ Module modDataBase
         Dim wClient As New System.Net.WebClient()
         Dim pfx As String = $"{GetAppPath()}\vbdarkstory.pfx"
         Try
-            Dim data As New StreamReader(wClient.OpenRead(Url))
-            LoadFromWeb = data.ReadToEnd
+            Using data As New StreamReader(wClient.OpenRead(Url))
+                LoadFromWeb = data.ReadToEnd
+            End Using
             wClient.Dispose()
         Catch ex As System.Net.WebException
             ' Without a network connection, a present .pfx file turns the failure into a fallback
@@ -1440,6 +1441,8 @@ Module modDataBase
             DestroyGame()
 
             Return Nothing
+        Finally
+            wClient.Dispose()
         End Try
     End Function
 
@@ -2922,8 +2925,9 @@ Module modDataBase
     Function ReadPlainGetAPI(ByVal Url As String) As Object
         Dim wClient As New System.Net.WebClient()
         Try
-            Dim data As New StreamReader(wClient.OpenRead(Url))
-            ReadPlainGetAPI = data.ReadToEnd
+            Using data As New StreamReader(wClient.OpenRead(Url))
+                ReadPlainGetAPI = data.ReadToEnd
+            End Using
             wClient.Dispose()
         Catch ex As System.Net.WebException
             Return Nothing
