@@ -283,7 +283,7 @@ Public Class CharacterSprite
                                   GameWindow, , , , , , )
             End Select
         Catch ex As Exception
-
+            Call GetExceptionInfo(ex)
         End Try
     End Sub
 
