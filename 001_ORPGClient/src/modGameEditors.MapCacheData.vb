@@ -179,7 +179,9 @@ Partial Module modGameEditors
 
                         If mapItemNum > 0 Then
                             modTypes.Player(playerNum).Trap.Spell = mapItemNum
-                            CheckPacket(buffer, CType(modTypes.Player(playerNum).Trap.Duration, UShort), SendPacket)
+                            Dim trapDuration As UShort = 0
+                            CheckPacket(buffer, trapDuration, SendPacket)
+                            modTypes.Player(playerNum).Trap.Duration = trapDuration
 
                             CheckPacket(buffer, modTypes.Player(playerNum).Trap.X, SendPacket)
                             CheckPacket(buffer, modTypes.Player(playerNum).Trap.Y, SendPacket)
