@@ -184,9 +184,9 @@ Partial Module modGameEditors
     End Sub
 
     ''' <summary>
-    ''' When sending, n becomes the index of the first slot whose Item is Nothing, and slots 1 to n
-    ''' are written, so if slot 4 is the first empty one, slots 1 to 4 go out. If none of 1 to 100
-    ''' is empty, n stays 0 and no slots are written. When not sending, n starts at 0 before
+    ''' When sending, n becomes the number of slots before the first slot whose Item is Nothing, and slots 1 to n
+    ''' are written, so if slot 4 is the first empty one, slots 1 to 3 go out. If none of 1 to 100
+    ''' is empty, n is 100 and all slots are written. When not sending, n starts at 0 before
     ''' CheckPacket handles it.
     ''' </summary>
     Public Sub CashShopData(ByRef buffer As ByteBuffer, ByVal cashshopnum As Integer, ByVal SendPacket As Boolean)
@@ -196,9 +196,10 @@ Partial Module modGameEditors
             CheckPacket(buffer, .Name, SendPacket)
             CheckPacket(buffer, .Icon, SendPacket)
             If SendPacket = True Then
+                n = 100
                 For i = 1 To 100
                     If CashShop(cashshopnum).Slot(i).Item = Nothing Then
-                        n = i
+                        n = i - 1
                         Exit For
                     End If
                 Next
