@@ -267,20 +267,23 @@ Partial Module modGameEditors
         Dim FileStream As Integer
         Dim i As Integer
         Dim n As Integer, y As Integer
+        Dim missing As Boolean
 
         Try
             For y = 1 To 30
                 FileName = GetAppPath() & "\data files\data\world\" & y & ".DSO"
 
-                ' If any world file is missing, Save_World rewrites all 30 files from the data
-                ' currently in memory before this one is read.
+                ' A missing world file keeps the data in memory; missing files are written only
+                ' after every existing one has been read.
                 If Not FileExist(FileName) Then
-                    Call Save_World()
+                    missing = True
+                    Continue For
                 End If
 
                 With World(y)
                     FileStream = FreeFile()
                     FileOpen(FileStream, FileName, OpenMode.Binary, OpenAccess.Read, OpenShare.Default, -1)
+                    Try
                         FileGetObject(FileStream, .Name)
                         FileGetObject(FileStream, .Files)
                         FileGetObject(FileStream, .Column)
@@ -301,9 +304,12 @@ Partial Module modGameEditors
                                 FileGetObject(FileStream, .Map(i).Status)
                             Next
                         End If
-                    FileClose(FileStream)
+                    Finally
+                        FileClose(FileStream)
+                    End Try
                 End With
             Next
+            If missing Then Call Save_World()
         Catch ex As Exception
             Call GetExceptionInfo(ex, "", False)
         End Try
@@ -326,6 +332,7 @@ Partial Module modGameEditors
                 FileName = GetAppPath() & "\data files\data\world\" & y & ".DSO"
                 FileStream = FreeFile()
                 FileOpen(FileStream, FileName, OpenMode.Binary, OpenAccess.Write, OpenShare.Default, -1)
+                Try
                     FilePutObject(FileStream, World(y).Name)
                     FilePutObject(FileStream, World(y).Files)
                     FilePutObject(FileStream, World(y).Column)
@@ -343,7 +350,9 @@ Partial Module modGameEditors
                             FilePutObject(FileStream, World(y).Map(i).Status)
                         Next
                     End If
-                FileClose(FileStream)
+                Finally
+                    FileClose(FileStream)
+                End Try
             Next
         Catch ex As Exception
             Call GetExceptionInfo(ex, "", False)

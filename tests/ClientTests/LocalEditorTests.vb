@@ -191,6 +191,14 @@ Public Class LocalEditorTests
         World(1).Name = ""
         Load_World()
         Assert.Equal("Aurora", World(1).Name)
+
+        World(3).Name = "Cave"
+        Save_World()
+        File.Delete(DataFile("world/2.DSO"))
+        World(3).Name = ""
+        Load_World()
+        Assert.Equal("Cave", World(3).Name)                 ' a missing world file leaves the later ones as they were
+        Assert.True(File.Exists(DataFile("world/2.DSO")))   ' and is written again
     End Sub
 
     <Fact>
