@@ -106,7 +106,7 @@ Partial Module modGameEditors
 
                 For i = 0 To .chkList.Items.Count - 1
                     ' Checklist row i maps to bool(i + 1), so bool(0) never appears in this list.
-                    .chkList.SetItemCheckState(i, Int(Npc(EditorIndex).bool(i + 1)))
+                    .chkList.SetItemChecked(i, Npc(EditorIndex).bool(i + 1))
                 Next
 
                 'spell
