@@ -421,7 +421,7 @@ Partial Module modGameEditors
         ' These are the tile counts that fit a 1024x768 view at 32 px tiles scaled by GameZoom. At
         ' GameZoom 1 this is 1024/32-1 = 31 and 768/32-1 = 23. Large screens use those fixed
         ' values.
-        If ScreenHeight > 1920 Then
+        If ScreenWidth > 1920 Then
             MAX_MAPX_INT = Int(31)
         Else
             MAX_MAPX_INT = Int((1024 / (32 * GameZoom)) - 1)
