@@ -212,7 +212,7 @@ Public Class frmEditor_Condition
     Private Sub tsmEditLine_Click(sender As Object, e As EventArgs) Handles tsmEditLine.Click
         If lsvLines.SelectedItems.Count = 0 Then Exit Sub
         ' ListView indices are 0-based and script lines are 1-based.
-        ConditionSelectedLine = lsvLines.SelectedItems(0).Index + 1
+        ConditionSelectedLine = CInt(lsvLines.SelectedItems(0).Name)
         EnableEvent(True)
         UpdateSelectLine()
     End Sub
@@ -398,7 +398,7 @@ Public Class frmEditor_Condition
         If lsvLines.SelectedItems.Count <= 0 Then Exit Sub
         ' The selected line is recorded before the EditorIndex check, so it changes even when
         ' nothing is deleted.
-        ConditionSelectedLine = lsvLines.SelectedItems(0).Index + 1
+        ConditionSelectedLine = CInt(lsvLines.SelectedItems(0).Name)
         If EditorIndex = 0 Then Exit Sub
         DelSelectLine()
     End Sub
@@ -409,7 +409,7 @@ Public Class frmEditor_Condition
         Dim IsChoice As Boolean
         Dim LineNum As Integer
 
-        If lsvLines.SelectedItems.Count > 0 Then LineNum = lsvLines.SelectedItems(0).Index + 1
+        If lsvLines.SelectedItems.Count > 0 Then LineNum = CInt(lsvLines.SelectedItems(0).Name)
         With Condition(EditorIndex)
             If .Line(LineNum).Void = ActionType.Choice Then IsChoice = True
             ' Appends at the end when the last line is selected or nothing is selected. With no
@@ -510,7 +510,7 @@ Public Class frmEditor_Condition
             Dim b As Boolean
             If lsvLines.SelectedItems.Count > 0 Then
                 b = True
-                lin = lsvLines.SelectedItems(0).Index + 1
+                lin = CInt(lsvLines.SelectedItems(0).Name)
                 tsmEditLine.Text = "Edit #" & lin
                 If Condition(EditorIndex).Line(lin).BreakPoint Then
                     tsmBreakPoint.Text = "Del BreakPoint"
@@ -549,7 +549,7 @@ Public Class frmEditor_Condition
         If EditorIndex <= 0 Then Exit Sub
 
         Dim Lin As Integer
-        If lsvLines.SelectedItems.Count > 0 Then Lin = lsvLines.SelectedItems(0).Index + 1
+        If lsvLines.SelectedItems.Count > 0 Then Lin = CInt(lsvLines.SelectedItems(0).Name)
         ' Lin stays 0 when no line is selected.
         If Lin <= 0 Then Exit Sub
         ' This only ever sets the flag. The "Del BreakPoint" menu text comes from
@@ -561,7 +561,7 @@ Public Class frmEditor_Condition
     Private Sub tsmMoveUp_Click(sender As Object, e As EventArgs) Handles tsmMoveUp.Click
         Dim i As Integer
         If lsvLines.SelectedItems.Count > 0 Then
-            i = lsvLines.SelectedItems(0).Index + 1
+            i = CInt(lsvLines.SelectedItems(0).Name)
         Else
             MsgBox("Select a line")
             Exit Sub
@@ -590,7 +590,7 @@ Public Class frmEditor_Condition
         Try
             ' SelectedItems(0) throws when nothing is selected. The Catch treats that as "no line
             ' chosen".
-            i = lsvLines.SelectedItems(0).Index + 1
+            i = CInt(lsvLines.SelectedItems(0).Name)
         Catch ex As Exception
             MsgBox("Select a line")
             Exit Sub
@@ -643,7 +643,7 @@ Public Class frmEditor_Condition
         Select Case tsmCopy.Text
             Case "Copy"
                 If lsvLines.SelectedItems.Count <= 0 Then Exit Sub
-                ConditionSelectedLine = lsvLines.SelectedItems(0).Index + 1
+                ConditionSelectedLine = CInt(lsvLines.SelectedItems(0).Name)
                 If EditorIndex = 0 Then Exit Sub
                 ' CopyCondition is a 1-based line number. 0 means nothing is waiting to be pasted.
                 CopyCondition = ConditionSelectedLine

@@ -367,7 +367,6 @@ Partial Module modGameEditors
                     For i = x To 150
                         If i <> x And Condition(EditorIndex).Line(i).Void = 0 Then Exit For
                         Condition(EditorIndex).Line(i) = Condition(EditorIndex).Line(i + 1)
-                        If Condition(EditorIndex).Line(i).NextLine > 0 Then Condition(EditorIndex).Line(i).NextLine -= 1
                     Next
 
                     For i = 1 To 150
@@ -401,9 +400,9 @@ Partial Module modGameEditors
                         lName = i
                     End If
 
-                    .lsvLines.Items.Add(lName)
-                    ' Adds an empty second column now so the loop below can set its text by index.
-                    .lsvLines.Items.Item(i - 1).SubItems.Add("")
+                    .lsvLines.Items.Add(CStr(i), lName, -1)
+                    ' Adds an empty second column now so the loop below can set its text by key.
+                    .lsvLines.Items.Item(CStr(i)).SubItems.Add("")
                 End If
             Next
         End With
@@ -412,7 +411,7 @@ Partial Module modGameEditors
             For i = 1 To 150
                 If Condition(EditorIndex).Line(i).Void Then
                     lName = GetLineName(EditorIndex, i)
-                    frmEditor_Condition.lsvLines.Items.Item(i - 1).SubItems.Item(1).Text = lName
+                    frmEditor_Condition.lsvLines.Items.Item(CStr(i)).SubItems.Item(1).Text = lName
                 End If
             Next
         End With
