@@ -706,7 +706,7 @@ Partial Module modGameEditors
 
                     End If
 
-                    If Condition(Index).Line(Line - 1).ElseCode Then _
+                    If modGlobals.maxChoiceLine <= 0 AndAlso CondPart = "" AndAlso Condition(Index).Line(Line - 1).ElseCode Then _
                             CondPart = " Else"
 
                     Select Case .ActionType
@@ -923,7 +923,10 @@ Partial Module modGameEditors
 
                             Next
 
-                            If ValueStr(1) > 500 OrElse ValueStr(1) <= 0 Then CondPart = "Syntaxis Error: First var reach the max condition."
+                            If ValueStr(1) > 500 OrElse ValueStr(1) <= 0 Then
+                                CondPart = "Syntaxis Error: First var reach the max condition."
+                                Return CondPart
+                            End If
 
                             CondPart &= " SetConditionSprite(" & Condition(ValueStr(1)).Name & ", " &
                                         ValueStr(2) & ", " & ValueStr(3) & ")"
@@ -1021,7 +1024,7 @@ Partial Module modGameEditors
                             If .VarType(2) > 0 Then mobPos = StringToVectorXY(ValueStr(2))
 
                             CondPart &= String.Format(" SpawnMob({0}, {1}, {2})", Npc(NpcNum).name,
-                                            IIf(.VarType(1) = Condition_VarType.GetVector, String.Format("X:{0}, Y:{1}", mobPos.x, mobPos.y), "Random"),
+                                            IIf(.VarType(2) = Condition_VarType.GetVector, String.Format("X:{0}, Y:{1}", mobPos.x, mobPos.y), "Random"),
                                             .Var(3))
 
                         Case Condition_Action.Slide
@@ -1410,8 +1413,10 @@ Partial Module modGameEditors
 
                     Next
 
-                    If .VarType(1) <> Condition_VarType.GetVector Then _
+                    If .VarType(1) <> Condition_VarType.GetVector Then
                         CondPart = " Syntaxis Error: The first var need to be a Vector!"
+                        Return CondPart
+                    End If
 
                     ' Here ActionType holds the number of choice options, not an action. Setting
                     ' the counter makes the following IsChoice rows number themselves downward.
