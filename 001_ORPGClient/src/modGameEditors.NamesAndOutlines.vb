@@ -359,7 +359,7 @@ Partial Module modGameEditors
                             End If
                         Next
                     ElseIf .rdbClass.Checked = True Then
-                        For I = 1 To 254
+                        For I = 1 To 255
                             z = 0
                             ' A quest is listed once for every class slot holding the selected
                             ' class, so it can appear more than once.
