@@ -404,7 +404,12 @@ Partial Module modGameLogic
                                 WeatherParticle(i).Y += 0
                         End Select
                     Case Else
-                        WeatherParticle(i).InUse = Nothing
+                        If WeatherParticle(i).X > (TileView.right * 32) Or WeatherParticle(i).Y > (TileView.bottom * 32) Then
+                            WeatherParticle(i).InUse = False
+                            Exit Select
+                        End If
+
+                        WeatherParticle(i).Y += WeatherParticle(i).Velocity
                 End Select
             End If
         Next
