@@ -102,9 +102,9 @@ Partial Module modGameLogic
     Public Function ConvertCurrency(ByVal Amount As Long) As String
         If Int(Amount) < 10000 Then
             Return Amount.ToString()
-        ElseIf Int(Amount) < 999999 Then ' 999 999
+        ElseIf Int(Amount) <= 999999 Then ' 999 999
             Return String.Format("{0}k", Int(Amount / 1000))
-        ElseIf Int(Amount) < 999999999 Then ' 999m
+        ElseIf Int(Amount) <= 999999999 Then ' 999m
             Return String.Format("{0}m", Int(Amount / 1000000))
         Else
             Return String.Format("{0}b", Int(Amount / 1000000000))
