@@ -13,6 +13,7 @@ Partial Module modGameLogic
 
         'debug
         Dim g As Graphics = frmMainGame.picscreen.CreateGraphics
+        g.Dispose()
         Dim FPSTimer As Long = GetTickCount()
         Dim FPS As Long
         Dim newTime As Long
@@ -430,6 +431,9 @@ Partial Module modGameLogic
                         ' the 100 ms tick, the 30 ms fade runs at most once per pass. The 150
                         ' ms frame step lands about every 200 ms, and the 700 ms life step
                         ' about every 800 ms.
+                        Dim npcTileFadeDue As Boolean = newTime > tmrNpcTileFade
+                        Dim npcTileFrameDue As Boolean = newTime > tmrNpcTileFrame
+                        Dim npcTileLifeDue As Boolean = newTime > tmrNpcTileLife
                         Try
                             If MapNpc_HighIndex > 0 Then
                                 For i = 1 To MapNpc_HighIndex
@@ -438,7 +442,7 @@ Partial Module modGameLogic
                                         For x = 1 To 40
                                             With MapNpc(i).Tile(x)
 
-                                                If newTime > tmrNpcTileFade Then
+                                                If npcTileFadeDue Then
 
                                                     If .Type > TileType.None And .fadeOut Then
                                                         ' Alpha only drops in whole steps of 5 that keep it
@@ -454,7 +458,7 @@ Partial Module modGameLogic
                                                     End If
                                                 End If
 
-                                                If newTime > tmrNpcTileFrame Then
+                                                If npcTileFrameDue Then
                                                     If Not NotValid(.Type, TileType.Crystal) Then
                                                         If .maxFrame > 1 Then
                                                             .frame += 1
@@ -471,7 +475,7 @@ Partial Module modGameLogic
                                                     End If
                                                 End If
 
-                                                If newTime > tmrNpcTileLife Then
+                                                If npcTileLifeDue Then
 
                                                     If .Type > TileType.None Then
                                                         ' A tile's Timer counts life steps. At 5 or below it
