@@ -433,7 +433,7 @@ DestroyProjectil:
 
             Dim rIndex As Integer
             For rIndex = 0 To 5
-                SetBarWidth(BarWidth_Profession(rIndex), BarWidth_Profession_Max(rIndex))
+                SetBarWidth(BarWidth_Profession_Max(rIndex), BarWidth_Profession(rIndex))
             Next
 
             Dim tempPlayer As List(Of Integer) = GetPlayerList()
@@ -622,7 +622,7 @@ DestroyProjectil:
                                 Dim tooWide As Boolean = textX > .GetPos.x + 160
 
                                 If tooWide Then
-                                    If AnimatedText(i).TextCopy.Length - 1 > 0 Then textRemaining = True
+                                    textRemaining = AnimatedText(i).TextCopy.Length - 1 > 0
                                     If Not textRemaining Then
                                         AnimatedText(i).Timer -= GetAlphaWidth(.Text.Substring(.Text.Length - 1, 1), 1)
                                     End If
