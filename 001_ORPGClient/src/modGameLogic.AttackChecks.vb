@@ -249,7 +249,7 @@ Partial Module modGameLogic
                             Return False
                         ElseIf Resource(resNum).toolRequired > 0 _
                             And Resource(resNum).toolRequired <> weapon Then
-                            CreateNumber("Wrong tool!", getColor.Gray, 1, Pos, False, 3)
+                            If shwMessage Then CreateNumber("Wrong tool!", getColor.Gray, 1, Pos, False, 3)
                             Return False
                         End If
                         tempMP = GetResourceMPCost(resNum, Item(weapon).uInt16(MyItemUInt16.mpReduce))
@@ -636,7 +636,7 @@ Partial Module modGameLogic
     ''' </summary>
     Public Function ProcessBlockMove(Index As Integer, Pos As Vector2, Dir As Byte)
         If Map.Puzzle.Count = 0 Then
-            Return False
+            Return True
         End If
         Dim block_x As Integer,
             block_y As Integer,
