@@ -217,8 +217,8 @@ Partial Module modGameLogic
                     If Weapon <= 0 Then
                         GetPlayerMagic = 1
                     Else
-                        GetPlayerMagic = CLng(Magic + GetPlayerStat(playerIndex, Stats.strength, 0, False) * 1.5)
-                        If weaponType <> 0 Then GetPlayerMagic = CLng(GetPlayerMagic * 0.25)
+                        GetPlayerMagic = CLng(Magic + GetPlayerStat(playerIndex, Stats.intelligence, 0, False) * 1.5)
+                        If weaponType <> 1 Then GetPlayerMagic = CLng(GetPlayerMagic * 0.25)
                     End If
             End Select
 
@@ -277,6 +277,7 @@ Partial Module modGameLogic
                 If Weapon = 0 Then
                     GetPlayerRange = 1
                 Else
+                    GetPlayerRange = CLng(GetPlayerRange + (Data + (strength * 0.9 + agility * 0.6) + spellBonus))
                     If weaponType <> 0 Then
                         GetPlayerRange = CLng(GetPlayerRange * 0.25)
                     End If
@@ -472,15 +473,15 @@ Partial Module modGameLogic
 
         Select Case Item(itemId).Type
             Case TypeOfItem.Helmet
-                helmet = Item(itemId).Add_Stat(Stats.endurance)
+                helmet = itemId
             Case TypeOfItem.Armor
-                armor = Item(itemId).Add_Stat(Stats.endurance)
+                armor = itemId
             Case TypeOfItem.Glove
-                gloves = Item(itemId).Add_Stat(Stats.endurance)
+                gloves = itemId
             Case TypeOfItem.Shoes
-                boots = Item(itemId).Add_Stat(Stats.endurance)
+                boots = itemId
             Case TypeOfItem.Shield
-                shield = Item(itemId).Add_Stat(Stats.endurance)
+                shield = itemId
             Case TypeOfItem.Legs
             Case TypeOfItem.Cape
         End Select
