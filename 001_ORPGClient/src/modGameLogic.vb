@@ -1,7 +1,7 @@
 Partial Module modGameLogic
 
     ' Accurate GetTickCount
-    Public Declare Function timeGetTime Lib "winmm.dll" () As Long
+    Public Declare Function timeGetTime Lib "winmm.dll" () As UInteger
 
     ' Used for accurate timer
         Public Function SystemGetTickCount() As Object
