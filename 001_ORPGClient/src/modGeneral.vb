@@ -860,7 +860,7 @@ Module modGeneral
                                                 Case 5, 7, 9
                                                     .Y = ScreenHeight - (GetUISize(i).y / 2) - newScreenPosition.y
                                                 Case 4, 6, 8
-                                                    .Y -= (GetUISize(i).y / 2) - newScreenPosition.y
+                                                    .Y = -(GetUISize(i).y / 2) + newScreenPosition.y
                                             End Select
                                         Else
                                             ' Windows without an anchor keep any non-zero
@@ -1559,7 +1559,7 @@ Module modGeneral
                     For i = 0 To Ar.Length - 1
                         UIList.Add(Ar(i))
                     Next
-                Else
+                ElseIf indexGui > 0 Then
                     UIList.Add(GUI_WINDOW)
                     temp = UIList(0)
                     UIList(0) = GUI_WINDOW
