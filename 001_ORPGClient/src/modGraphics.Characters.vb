@@ -45,7 +45,7 @@ Partial Module modGraphics
         If light2.Position.X > light3.Position.X Then
             x1 = light2.Position.X - light3.Position.X
         Else
-            x1 = light2.Position.X + 8 - light3.Position.X
+            x1 = light2.Position.X - light3.Position.X
         End If
 
         If light2.Position.Y > light3.Position.Y Then
