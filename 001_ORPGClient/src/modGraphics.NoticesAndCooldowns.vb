@@ -283,7 +283,7 @@ clean:
         Try
             ' The window is captured before the checks below, so the image reflects the current
             ' frame.
-            Dim image As New Texture(GameWindow.Size.X, GameWindow.Size.Y)
+            Using image As New Texture(GameWindow.Size.X, GameWindow.Size.Y)
             image.Update(GameWindow)
 
             If IsSteam And SteamAPI.IsSteamRunning = True Then
@@ -307,6 +307,7 @@ clean:
                 End If
                 i += 1
             End While
+            End Using
             Exit Sub
 
         Catch ex As Exception
