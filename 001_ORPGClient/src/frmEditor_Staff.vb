@@ -194,6 +194,7 @@ Public Class frmEditor_Staff
                     TempBitmap1.Save(tmpStream, System.Drawing.Imaging.ImageFormat.Png)
                     PaperDollGFX(Max) = New SFML.Graphics.Texture(tmpStream)
                     tmpStream.Dispose()
+                    TempBitmap1.Dispose()
                 End If
             Next
 

@@ -112,7 +112,7 @@ Partial Module modGraphics
                                             If Not IsNothing(Player(tmpPlayer).ProjecTil) Then
                                                 For k As Integer = 1 To 5
                                                     Try
-                                                        If IsNothing(Player(tmpPlayer).ProjecTil(k)) Then Exit Sub
+                                                        If IsNothing(Player(tmpPlayer).ProjecTil(k)) Then Continue For
                                                         With Player(tmpPlayer).ProjecTil(k)
                                                             ' Only projectiles whose Projectil definition has
                                                             ' Light set give off light.
@@ -526,15 +526,20 @@ Partial Module modGraphics
 
         Try
             If File.Exists(filePath) Then
-                ' The decoded bitmap is kept in the module-level TempBitmap.
+                ' The decoded bitmap is held in the module-level TempBitmap until the texture is built.
                 TempBitmap = DirectCast(Drawing.Bitmap.FromFile(filePath), Drawing.Bitmap)
-                Dim ms As MemoryStream = New MemoryStream()
-                TempBitmap.Save(ms, Imaging.ImageFormat.Png)
+                Try
+                    Using ms As MemoryStream = New MemoryStream()
+                        TempBitmap.Save(ms, Imaging.ImageFormat.Png)
 
-                Dim tmpTexture As Texture = New Texture(ms)
-                ms.Dispose()
+                        Dim tmpTexture As Texture = New Texture(ms)
+                        ms.Dispose()
 
-                Return tmpTexture
+                        Return tmpTexture
+                    End Using
+                Finally
+                    TempBitmap.Dispose()
+                End Try
             End If
         Catch ex As Exception
             GetExceptionInfo(ex, "", False)
