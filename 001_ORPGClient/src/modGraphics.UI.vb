@@ -211,7 +211,7 @@ Partial Module modGraphics
                     ' texture gives indices 0 to 4.
                     ReDim .Offset(CInt(CurrentImage.Size.X / 64))
 
-                    For x = 0 To CurrentImage.Size.X / 64
+                    For x = 0 To (CInt(CurrentImage.Size.X) - 1) \ 64
 
                         Select Case i
                             Case 0, 3
@@ -227,10 +227,11 @@ Partial Module modGraphics
                                     End If
                                 Next
                             Case 1, 2
-                                ' curX and curY are not reset per frame, so when only one of the
-                                ' two scans finds a pixel, the other coordinate keeps the value
-                                ' left by the previous frame or row.
+                                ' curX and curY are reset per frame, so when only one of the
+                                ' two scans finds a pixel, the other coordinate is 0.
                                 Dim hasOffset As Boolean = False
+                                curX = 0
+                                curY = 0
 
                                 ' Rows 1 and 2 scan along pixel row 24 for X and down the centre
                                 ' column for Y. A hit at _x = 20 gives X = -4.
