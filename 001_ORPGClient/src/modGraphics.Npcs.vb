@@ -136,9 +136,9 @@ Partial Module modGraphics
                                 ' second row at y 64, any other from the top-left cell; paperdolls
                                 ' do not follow srcYframe.
                                 If PaperDollGFX(paperdollY).Size.X / 64 = 2 Then
-                                    RenderTexture(PaperDollGFX(paperdollY), position.x, position.y, 0, 64, 64, 64, 64, 64, dfColor, GameWindow)
+                                    RenderTexture(PaperDollGFX(paperdollY), position.x, position.y, 0, 64, 64, 64, 64, 64, dfColor, _RenderWindow)
                                 Else
-                                    RenderTexture(PaperDollGFX(paperdollY), position.x, position.y, 0, 0, 64, 64, 64, 64, dfColor, GameWindow)
+                                    RenderTexture(PaperDollGFX(paperdollY), position.x, position.y, 0, 0, 64, 64, 64, 64, dfColor, _RenderWindow)
                                 End If
                             End If
                         Next
