@@ -222,6 +222,7 @@ Partial Module modGraphics
             Case 4
                 Window.Draw(sprite, New RenderStates(BlendMode.Alpha))
         End Select
+        sprite.Dispose()
     End Sub
 
     Public Sub RenderTextureView(TextureRec As Texture, pos As Vector2, dX As Long, dY As Long, sWidth As Long, sHeight As Long, Width As Long, Height As Long, Colour As Color, Window As RenderWindow, Resize As Vector2f, Optional ByVal Rotation As Long = 0, Optional ByVal pointCenter As Boolean = False)
@@ -287,7 +288,8 @@ Partial Module modGraphics
 
         sprite.Rotation = CSng(Rotation)
 
-        modGlobals.GameWindow.Draw(sprite)
+        convertWindow(Window).Draw(sprite)
+        sprite.Dispose()
     End Sub
     ''' <summary>
     ''' Numbers 2 to 10 map to editor windows. Any other number returns the game window.
@@ -432,6 +434,7 @@ Partial Module modGraphics
             Next
 
         Catch ex As Exception
+            GetExceptionInfo(ex, "", False)
         End Try
     End Sub
 
