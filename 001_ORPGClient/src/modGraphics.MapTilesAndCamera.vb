@@ -12,8 +12,8 @@ Partial Module modGraphics
             If NotValid(tileSprite, GraphicFiles(MyTexture.Tileset).Max) Then Exit Sub
             If IsNothing(Tex_Tileset(tileSprite).TileTexture(0)) Then Exit Sub
 
-            Dim x2 As UShort
-            Dim Y2 As UShort
+            Dim x2 As Integer
+            Dim Y2 As Integer
             Dim spriteNum As Integer
             Dim PuzzleRender As Integer
             Dim MoveX As UShort
@@ -174,7 +174,7 @@ Partial Module modGraphics
 
             If NotValid(tileSprite, GraphicFiles(MyTexture.Tileset).Max) Then Exit Sub
             If IsNothing(Tex_Tileset) Then Exit Sub
-            If IsNothing(UBound(Tex_Tileset) > 1) Then Exit Sub
+            If UBound(Tex_Tileset) < tileSprite Then Exit Sub
 
             Draw_TilesetTexture(tileSprite)
 
@@ -377,7 +377,10 @@ NextLoop:
             Next
             With MapNpc(nTarget)
                 Target = .Num
-                If NotValid(Target, 500) Then Exit Sub
+                If NotValid(Target, 500) Then
+                    GameWindow.SetView(New View(New FloatRect(0, 0, ScreenWidth, ScreenHeight)))
+                    Exit Sub
+                End If
                 If Npc(Target).bool(Npcbool.Boss) Then
                     If (.Vital(1) > 0 And .HPSetTo > 0) Then
                         If Options.Zoom And ServerOption.Demo Then
