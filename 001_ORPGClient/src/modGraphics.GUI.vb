@@ -192,7 +192,7 @@ Partial Module modGraphics
                         x = CInt(ScreenWidth / 2 + ScreenWidth / 4)
 
                         'character base 
-                        RenderTexture(Tex_Demo(18 + DemoQuest.PTwoClass), CInt(ScreenWidth / 2 + 158), CInt(ScreenHeight / 2 - Tex_Demo(18 + DemoQuest.POneClass).Size.X * 1.35 / 2), 0, 0, 656, 775, 486, 574, dfColor, GameWindow, 0, False, False, 0, True, Flip.Normal)
+                        RenderTexture(Tex_Demo(18 + DemoQuest.PTwoClass), CInt(ScreenWidth / 2 + 158), CInt(ScreenHeight / 2 - Tex_Demo(18 + DemoQuest.PTwoClass).Size.X * 1.35 / 2), 0, 0, 656, 775, 486, 574, dfColor, GameWindow, 0, False, False, 0, True, Flip.Normal)
 
                         RenderTexture(Tex_Demo(14 + DemoQuest.PTwoClass), CInt(ScreenWidth / 2 + ScreenWidth / 4 - Tex_Demo(14 + DemoQuest.PTwoClass).Size.X / 2), CInt(ScreenHeight / 2 - 54), 0, 0, 500, 108, 500, 108, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
 
