@@ -284,11 +284,11 @@ CheckDone:
                 Case Lang.Custom
                     'Contains a variable
                     String2Write = IIf(.UIName > 0, GetText(.UIName, Nothing), strVar)
-                    DrawFonte(String2Write, dfColor, Pos.X + (.Width \ 2) - GetFontWidth(String2Write, 4) / 2, Pos.Y + 13, 0, GameWindow, False, fontType, 0, 0, 1.0F)
+                    DrawFonte(String2Write, dfColor, Pos.X + (.Width \ 2) - GetFontWidth(String2Write, fontType) / 2, Pos.Y + 13, 0, GameWindow, False, fontType, 0, 0, 1.0F)
                 Case Else
                     'Contains a variable
                     String2Write = GetText(CInt(Custom), strVar)
-                    DrawFonte(String2Write, dfColor, Pos.X + (.Width \ 2) - (GetFontWidth(String2Write, 4) / 2), Pos.Y + 13, 0, GameWindow, False, fontType, 0, 0, 1.0F)
+                    DrawFonte(String2Write, dfColor, Pos.X + (.Width \ 2) - (GetFontWidth(String2Write, fontType) / 2), Pos.Y + 13, 0, GameWindow, False, fontType, 0, 0, 1.0F)
             End Select
         End With
     End Sub
@@ -322,8 +322,8 @@ CheckDone:
                 X = offSetX : Y = offSetY
             End If
 
-            ' The hit box is 17 pixels scaled by zoom so it matches the drawn button.
-            If IsTriggerBox(New Vector2(GlobalX, GlobalY), New Vector2(offSetX, offSetY), New Vector2(w * ScreenZoom, H * ScreenZoom), False) Then
+            ' The hit box is 17 pixels, scaled by zoom for zooming windows, so it matches the drawn button.
+            If IsTriggerBox(New Vector2(GlobalX, GlobalY), New Vector2(offSetX, offSetY), New Vector2(w * IIf(.Zoom, ScreenZoom, 1), H * IIf(.Zoom, ScreenZoom, 1)), False) Then
                 ' While hovered, the button is drawn only if this window holds the click focus. A
                 ' pressed mouse gives the clicked texture; otherwise the hover texture is used.
                 If WindowUI = ClickOnGUI Then RenderTexture(IIf(mouseState2 > 0, Tex_Buttons_C(49), Tex_Buttons_H(49)), X, Y, 0, 0, w, H, w, H, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
@@ -357,7 +357,7 @@ CheckDone:
             Case ScreenPosition.Center, ScreenPosition.CenterTop, ScreenPosition.CenterBottom 'center
                 offset_X = ScreenWidth / 2 - (Size.X / 2) + X
             Case ScreenPosition.CenterLeft 'left
-                offset_X = SPosition
+                offset_X = X
             Case ScreenPosition.CenterRight, ScreenPosition.RightTop, ScreenPosition.RightBottom 'right
                 offset_X = ScreenWidth - (Size.X / 2) - X
             Case ScreenPosition.LeftTop
@@ -617,7 +617,7 @@ CheckDone:
             Case Else
         End Select
 
-        Return New Vector2(Buttons(MenuGUIs).X, Buttons(MenuGUIs).Y)
+        Return New Vector2(Buttons(buttonNum).X, Buttons(buttonNum).Y)
     End Function
 
     Public Function GetUIPos(ByVal uiNum As UIEnum, Optional isLogic As Boolean = False) As Vector2

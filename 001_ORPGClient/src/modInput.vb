@@ -2496,7 +2496,7 @@ Module modInput
                 height = 17
                 width = 17
 
-                If IsTriggerBox(New Vector2(GlobalX, GlobalY), loc, New Vector2(height * ScreenZoom, width * ScreenZoom), False) = False Then Return False
+                If IsTriggerBox(New Vector2(GlobalX, GlobalY), loc, New Vector2(height * IIf(.Zoom, ScreenZoom, 1), width * IIf(.Zoom, ScreenZoom, 1)), False) = False Then Return False
             End If
 
             Select Case uiNum
