@@ -140,11 +140,8 @@ Partial Module modGraphics
                                             ButtonPic = CashShop(Category(CashCategory).SubCategory(Button - 129)).Icon
                                         End If
                                 End Select
-                                If Button > 0 AndAlso NotDisplaying = False AndAlso ButtonPic > 0 Then
+                                If Button > 0 AndAlso NotDisplaying = False AndAlso ButtonPic > 0 AndAlso ButtonPic <= GraphicFiles(13).Max Then
                                     Dim flipMode As Flip
-                                    If ButtonPic > GraphicFiles(13).Max Then
-                                        Return
-                                    End If
                                     ' From here on W and H are the texture size, not the button's
                                     ' Width and Height. The extras after the With block use
                                     ' whichever values were set last.
@@ -282,8 +279,7 @@ Partial Module modGraphics
                                     Case 4
                                         sString = GetKeyName(HotbarKeys.UI10)
                                         If signalAchievement Then DrawSignal(X + 24, Y - 1)
-                                    Case 7
-                                    Case 8
+                                    Case 7, 8
                                         sString = GetKeyName(HotbarKeys.UI15)
                                     Case Else
                                         sString = ""
