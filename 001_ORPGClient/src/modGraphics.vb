@@ -109,10 +109,10 @@ Partial Module modGraphics
         ' Only the first Case that lists a sprite runs, so a sprite already listed in an earlier
         ' Case is not affected by adding it to a later one.
         Select Case sprite
+            Case 73, 79, 104, 213
+                If uiIndex = UIEnum.SHOP Or uiIndex = UIEnum.GUI_GAMEMENU Then Tex_UI(sprite).Default = True
             Case 1, 2, 4, 7, 8, 14 To 17, 18 To 19, 21, 23, 26, 30 To 31, 35, 37, 39, 221, 41 To 43, 49, 51 To 55, 57, 57 To 60, 64 To 65, 67, 70, 72 To 77, 79 To 80, 90 To 91, 93, 96, 99, 167, 102 To 105, 119, 121, 123, 135 To 140, 144, 146 To 151, 153 To 154, 161, 166, 168, 170, 174, 176, 71, 169, 129 To 134, 177, 180 To 181, 185 To 186, 213, 172, 142 To 143, 152, 155 To 160, 214
                 If uiIndex = UIEnum.GUI_GAMEMENU Then Tex_UI(sprite).Default = True
-            Case 73, 79, 104, 213
-                If uiIndex = UIEnum.SHOP Then Tex_UI(sprite).Default = True
             Case 9, 188
                 If uiIndex = UIEnum.RANK Or uiIndex = UIEnum.EVENTS Then Tex_UI(sprite).Default = True
             Case 36, 187
@@ -209,9 +209,9 @@ Partial Module modGraphics
     End Sub
     Public Sub DisposeTileTexture()
         If IsNothing(Tex_Tileset) Then Exit Sub
-        ' Only tileset slots 0 and 1 are walked; the bound checks stop early when Tex_Tileset or a
+        ' Every tileset slot is walked; the bound checks stop early when Tex_Tileset or a
         ' TileTexture array is shorter.
-        For i As Integer = 0 To 1
+        For i As Integer = 0 To UBound(Tex_Tileset)
             If i > UBound(Tex_Tileset) Then Exit For
             For j As Integer = 0 To 3
                 If IsNothing(Tex_Tileset(i).TileTexture) Then Exit For
@@ -233,6 +233,8 @@ Partial Module modGraphics
             DisposeTileTexture()
 
             DisposeTexture(Tex_Bars, MyTexture.Bar)
+            DisposeTexture(Tex_Resources, MyTexture.resource)
+            DisposeTexture(AnimationsGFX, MyTexture.animation)
             DisposeTexture(Tex_Fonts, MyTexture.Font)
             DisposeTexture(Tex_Misc, MyTexture.Misc)
             DisposeTexture(Tex_MapAnim, MyTexture.MapAnimation)
