@@ -64,7 +64,7 @@ Module modGraphicsEditor
                 EditorNPC_Item.Display()
                 Exit Sub
             End If
-            EditorNPC_Item.Clear(frmNpc.picSprite.BackColor.ToSFMLColor)
+            EditorNPC_Item.Clear(frmNpc.picNPCDrop.BackColor.ToSFMLColor)
             RenderTexture(Tex_UI(171).graphic.texture, 0, 0, 0, 0, Tex_UI(171).graphic.texture.Size.X, Tex_UI(171).graphic.texture.Size.Y, Tex_UI(171).graphic.texture.Size.X, Tex_UI(171).graphic.texture.Size.Y, dfColor, EditorNPC_Item)
             ' Animation frames sit side by side, 32 px each. For example, Animation 2 gives source
             ' x 64.
@@ -581,6 +581,8 @@ Module modGraphicsEditor
 
             EditorQuestTalk_Face.Display()
         Catch ex As Exception
+        Finally
+            g.Dispose()
         End Try
 
     End Sub
@@ -662,6 +664,8 @@ Module modGraphicsEditor
             RenderTexture(Tex_White, GetPlayerX(MyIndex) * 8, GetPlayerY(MyIndex) * 8, 0, 0, 9, 9, 9, 9, ColorRGBA(255, 255, 0, 255), EditorMap_Screen)
             EditorMap_Screen.Display()
         Catch ex As Exception
+        Finally
+            g.Dispose()
         End Try
 
     End Sub
@@ -686,6 +690,7 @@ Module modGraphicsEditor
             End If
         End With
         EditorMap_Atributes.Display()
+        g.Dispose()
     End Sub
 
     ''' <summary>
