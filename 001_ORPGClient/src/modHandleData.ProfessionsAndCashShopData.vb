@@ -507,6 +507,7 @@ Partial Module modHandleData
                         ' A new nonzero ID that differs from the stored one is an add. Anything
                         ' else reports removal of the previously stored award and clears its flag.
                         If ID > 0 And PlayerInfo.FavAwards(i).Num <> ID Then
+                            If PlayerInfo.FavAwards(i).Num > 0 Then PlayerFavAwards(PlayerInfo.FavAwards(i).Num) = False
                             targetindex = ID
                             PlayerFavAwards(targetindex) = True
                         Else
