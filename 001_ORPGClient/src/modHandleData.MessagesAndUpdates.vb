@@ -797,13 +797,13 @@ Partial Module modHandleData
     Private Sub Packet_UpdateAnimation(ByVal data() As Byte)
 
         Dim animationNum As Integer
-        Dim Buffer As ByteBuffer = New ByteBuffer
         Try
-            Buffer.WriteBytes(data)
-            If Buffer.ReadLong() <> ServerPackets.SUpdateAnimation Then Exit Sub
-            CheckPacket(Buffer, animationNum)
-            AnimationData(Buffer, animationNum)
-            Buffer = Nothing
+            Using Buffer = New ByteBuffer()
+                Buffer.WriteBytes(data)
+                If Buffer.ReadLong() <> ServerPackets.SUpdateAnimation Then Exit Sub
+                CheckPacket(Buffer, animationNum)
+                AnimationData(Buffer, animationNum)
+            End Using
         Catch ex As Exception
             MsgBox(GetExceptionInfo(ex).ToString)
 
