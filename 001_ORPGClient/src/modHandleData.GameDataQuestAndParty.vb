@@ -744,7 +744,7 @@ Partial Module modHandleData
                             End If
                         Next
                     End If
-                    If ServerOption.Demo And Not Party.Member(i).index = MyIndex Then
+                    If ServerOption.Demo And Not pindex = MyIndex Then
                         DemoQuest.PTwoPotion = bf.ReadUShort
                     End If
                 ElseIf tipo = True Then
