@@ -1473,9 +1473,9 @@ Module modInput
 
         With GUIWindow(GUI_WINDOW)
             Dim X As Integer, Y As Integer
-            Dim buttonID As UShort = .button(i)
+            Dim buttonID As Integer = .button(i)
 
-            If buttonID > -1 And Buttons(buttonID).PicNum <= GraphicFiles(13).Max Then
+            If buttonID > -1 AndAlso Buttons(buttonID).PicNum <= GraphicFiles(13).Max Then
                 Dim ButtonPOS As New Vector2()
                 Select Case .Zoom
                     Case True
@@ -1532,7 +1532,7 @@ Module modInput
             Dim i As Integer, btn As UShort
 
             For i = 1 To maxButtons
-                If .button(i) > 0 And Buttons(.button(i)).PicNum <= GraphicFiles(13).Max Then
+                If .button(i) > 0 AndAlso Buttons(.button(i)).PicNum <= GraphicFiles(13).Max Then
                     btn = .button(i)
 
                     Dim X As Integer, Y As Integer, ButtonPOS As New Vector2()
