@@ -124,6 +124,9 @@ Module modJSON
         Catch ex As Newtonsoft.Json.JsonSerializationException
             GetExceptionInfo(ex, "", False)
             Return False
+        Catch ex As Newtonsoft.Json.JsonReaderException
+            GetExceptionInfo(ex, "", False)
+            Return False
         End Try
     End Function
 
