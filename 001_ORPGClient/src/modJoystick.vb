@@ -24,6 +24,7 @@ Module modJoystick
         Public wYmax As Integer 'UINT
         Public wZmin As Integer 'UINT
         Public wZmax As Integer 'UINT
+        Public wButton As Integer 'UINT
         Public wPeriodMin As Integer 'UINT
         Public wPeriodMax As Integer 'UINT
         Public wRmin As Integer 'UINT
@@ -33,10 +34,9 @@ Module modJoystick
         Public wVmin As Integer 'UINT
         Public wVmax As Integer 'UINT
         Public wCaps As Integer 'UINT
-        Public wMaxButtons As Integer 'UINT
-        Public wButton As Integer 'UINT
         Public wMaxAxes As Integer 'UINT
         Public wNumAxes As Integer 'UINT
+        Public wMaxButtons As Integer 'UINT
         'NT 4.0 -- WINVER >= 0x0400
         <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=32)> Public szRegKey As String
         <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=260)> Public szOEMVxD As String
