@@ -1193,12 +1193,13 @@ Send:
                     Dim Filenum As Integer = FreeFile()
 
                     FileOpen(Filenum, file, OpenMode.Binary)
-
-                    ' Message then Tutorial, the same order Save_FileLanguage writes them.
-                    FileGetObject(Filenum, Language(i).Text(j).Message)
-                    FileGetObject(Filenum, Language(i).Text(j).Tutorial)
-
-                    FileClose(Filenum)
+                    Try
+                        ' Message then Tutorial, the same order Save_FileLanguage writes them.
+                        FileGetObject(Filenum, Language(i).Text(j).Message)
+                        FileGetObject(Filenum, Language(i).Text(j).Tutorial)
+                    Finally
+                        FileClose(Filenum)
+                    End Try
                 Next
             Next
 
@@ -1227,10 +1228,12 @@ Send:
                     Filenum = FreeFile()
 
                     FileOpen(Filenum, file, OpenMode.Binary, OpenAccess.Write)
-
-                    FilePutObject(Filenum, Language(i).Text(j).Message)
-                    FilePutObject(Filenum, Language(i).Text(j).Tutorial)
-                    FileClose(Filenum)
+                    Try
+                        FilePutObject(Filenum, Language(i).Text(j).Message)
+                        FilePutObject(Filenum, Language(i).Text(j).Tutorial)
+                    Finally
+                        FileClose(Filenum)
+                    End Try
                 Next
             Next
 
@@ -1243,8 +1246,8 @@ Send:
     ''' <summary>
     ''' The loop starts at 1, so only English and Portuguese dialogue are read and the "espanol"
     ''' case is never reached. Each file mssg1 to mssg255 holds the shared Name followed by 25
-    ''' Message/Sprite pairs. There is no Try here, so a missing or unreadable file raises to the
-    ''' caller.
+    ''' Message/Sprite pairs. No exception is caught here, so a missing or unreadable file raises to
+    ''' the caller.
     ''' </summary>
     Public Sub LoadFileQuestTalk()
 
@@ -1263,17 +1266,18 @@ Send:
 
                 Filenum = FreeFile()
                 FileOpen(Filenum, file, OpenMode.Binary)
+                Try
+                    ' Name is not stored per language, so the Portuguese file, read last, decides the
+                    ' value that is kept.
+                    FileGetObject(Filenum, QuestTalk(j).Name)
+                    For k = 1 To 25
+                        FileGetObject(Filenum, QuestTalk(j).Lang(i).Message(k))
+                        FileGetObject(Filenum, QuestTalk(j).Lang(i).Sprite(k))
 
-                ' Name is not stored per language, so the Portuguese file, read last, decides the
-                ' value that is kept.
-                FileGetObject(Filenum, QuestTalk(j).Name)
-                For k = 1 To 25
-                    FileGetObject(Filenum, QuestTalk(j).Lang(i).Message(k))
-                    FileGetObject(Filenum, QuestTalk(j).Lang(i).Sprite(k))
-
-                Next
-
-                FileClose(Filenum)
+                    Next
+                Finally
+                    FileClose(Filenum)
+                End Try
             Next
         Next
     End Sub
@@ -1300,15 +1304,17 @@ Send:
                     Filenum = FreeFile()
                     FileOpen(Filenum, file, OpenMode.Binary, OpenAccess.Write)
 
-                    FilePutObject(Filenum, QuestTalk(j).Name)
-                    For k = 1 To 25
-                        ' Message then Sprite for each k, matching the read order in
-                        ' LoadFileQuestTalk.
-                        FilePutObject(Filenum, QuestTalk(j).Lang(i).Message(k))
-                        FilePutObject(Filenum, QuestTalk(j).Lang(i).Sprite(k))
-                    Next
-
-                    FileClose(Filenum)
+                    Try
+                        FilePutObject(Filenum, QuestTalk(j).Name)
+                        For k = 1 To 25
+                            ' Message then Sprite for each k, matching the read order in
+                            ' LoadFileQuestTalk.
+                            FilePutObject(Filenum, QuestTalk(j).Lang(i).Message(k))
+                            FilePutObject(Filenum, QuestTalk(j).Lang(i).Sprite(k))
+                        Next
+                    Finally
+                        FileClose(Filenum)
+                    End Try
                 Next
             Next
         Catch ex As Exception
