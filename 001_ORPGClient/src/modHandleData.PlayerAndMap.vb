@@ -729,6 +729,8 @@ Partial Module modHandleData
             MapLoadStatus = "Despues Done"
         Catch ex As Exception
             Dim exc = GetExceptionInfo(ex, "", False)
+            GettingMap = False
+            CanMoveNow = True
         End Try
     End Sub
 

@@ -194,11 +194,13 @@ Module modMap
                 Call PlayMusic(MapRegion(Map.Region).music.name, 0.9)
             End If
 
-            ' An exception earlier in this method leaves both flags as they were.
+            ' An exception earlier in this method sets both flags in the handler below.
             GettingMap = False
             CanMoveNow = True
         Catch ex As Exception
             GetExceptionInfo(ex)
+            GettingMap = False
+            CanMoveNow = True
         End Try
     End Sub
 
