@@ -76,9 +76,9 @@ Module modNPC
         Dim result As Boolean = False
 
         ' Higher speed shrinks the roll range, so a 1 comes up more often; speed 10 gives rand(1,
-        ' 30). From speed 25 up, the upper bound is 0 or below.
+        ' 30). From speed 25 up, the upper bound is held at 1.
         MaxCrit = Npc(npcId).int(_Npc.SPEED) * 2
-        CritChance = rand(1, 50 - MaxCrit)
+        CritChance = rand(1, Math.Max(1, 50 - MaxCrit))
 
         If CritChance = 1 Then
             result = True
