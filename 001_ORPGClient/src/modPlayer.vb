@@ -636,6 +636,7 @@ Public Module modPlayer
 
         Catch ex As NullReferenceException
         Catch ex As Exception
+            GetExceptionInfo(ex, "", False)
         End Try
     End Sub
 
