@@ -124,6 +124,7 @@ Module modProfessions
 
 
         Catch ex As Exception
+            GetExceptionInfo(ex, "", False)
         End Try
     End Sub
 
