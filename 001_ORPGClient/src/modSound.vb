@@ -45,7 +45,7 @@ Module modSound
                 End If
             Else
 
-                If MusicPlayer.Volume <> MusicPlayer.Volume / 100 Then
+                If MusicPlayer.Volume <> Options.MVolume / 100 Then
                     MusicPlayer.Volume = Options.MVolume / 100
                 End If
 
@@ -130,8 +130,8 @@ Module modSound
 
                             'Notice: this metod wait a integer par that represent the sound number in the map for later cast the clsSound to associate with the sound that comes from the file
                             If .Data4 <> Nothing Or .Data4 <> "" Then
-                                MapSoundCount += 1
-                                CreateMapSound(MapSoundCount, .Data4, x, y, .Data1, 0, False, False)
+                                Dim nextSound As Integer = MapSoundCount + 1
+                                CreateMapSound(nextSound, .Data4, x, y, .Data1, 0, False, False)
                             End If
 
                     End Select
@@ -252,8 +252,8 @@ Module modSound
 
             '// Check Sound Path from file
             If Options.Sound = False Or FileExist(Application.StartupPath & "\data Files\sound\" & fileName) = False Then Exit Function
-            ' Only names containing ".wav" are played. Every path returns 0, and the slot used is
-            ' not returned.
+            ' Only names containing ".wav" are played. A played sound returns the slot used, and
+            ' every other path returns 0.
             If Not fileName.Contains(".wav") Then Return Nothing
 
             Dim Sonido As UShort,
@@ -319,6 +319,8 @@ Module modSound
                 Sound(SoundIndex).Volume = soundVolume
 
             End If
+
+            Return SoundIndex
 
         Catch ex As Exception
             GetExceptionInfo(ex)
@@ -674,6 +676,7 @@ Module modSound
 
                                         '// When the sound is playing again recover from inactivity
                                         If .SoundIndex = 0 Then
+                                            .SoundIndex = PlaySound2(.SoundHandle)
                                             If .getTick = 0 Then
                                                 If .SoundIndex > 0 Then
                                                     '//Extend the time for accomplish the animation
@@ -689,6 +692,7 @@ Module modSound
                                                 ClearMapSound(i)
                                             Else
                                                 StopSound(.SoundIndex)
+                                                .SoundIndex = 0
                                             End If
                                         End If
 
@@ -741,6 +745,7 @@ Module modSound
     End Sub
 
     Public Sub ClearSoundEngine()
+        If Not IsNothing(MySoundEngine) Then MySoundEngine.StopAllSounds() : MySoundEngine.Dispose()
         MySoundEngine = New ISoundEngine()
     End Sub
 

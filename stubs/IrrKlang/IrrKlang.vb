@@ -4,6 +4,8 @@
 Namespace IrrKlang
 
     Public Class ISoundEngine
+        Implements IDisposable
+
         Private ReadOnly sourceNames As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
 
         Public Property SoundVolume As Single = 1
@@ -27,6 +29,14 @@ Namespace IrrKlang
             If Not sourceNames.Contains(soundFilename) AndAlso Not IO.File.Exists(soundFilename) Then Return Nothing
             Return New ISound()
         End Function
+
+        Public Sub StopAllSounds()
+            ' Nothing is playing to stop.
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            sourceNames.Clear()
+        End Sub
     End Class
 
     Public Class ISoundSource
