@@ -385,6 +385,12 @@ Module modStaff
         End With
     End Sub
 
+    ' Reads the number from a "#n name" combo entry.
+    Private Function WikiComboNumber(entry As Object) As Integer
+        Dim text As String = entry.ToString()
+        Return Integer.Parse(text.Substring(1, text.IndexOf(" "c) - 1))
+    End Function
+
 #End Region
 
     Public Function CanOpenStaffEditor(Type As Byte) As Boolean
@@ -504,11 +510,12 @@ Module modStaff
                             RenderTexture(Tex_White, SpriteCenter - 300, SpriteTop, 0, 0, 800, 400, 800, 400, getColor.Black, GameWindow)
 
                             If .cmbWikiItem.SelectedIndex > 0 Then
-                                If Item(.cmbWikiItem.SelectedIndex).Pic > 0 AndAlso
-                                    Not Item(.cmbWikiItem.SelectedIndex).Rarity = 2 Then
-                                    RenderTexture(Tex_Item(Item(.cmbWikiItem.SelectedIndex).Pic), SpriteCenter - 50, SpriteTop, 0, 0, 32, 32, 32, 32, dfColor, GameWindow)
-                                    DrawFonte(Item(.cmbWikiItem.SelectedIndex).Name, dfColor, SpriteCenter + 32, SpriteTop + 8, 0, GameWindow)
-                                    DrawItemDescription(.cmbWikiItem.SelectedIndex, SpriteCenter - 250, SpriteTop + 8)
+                                Dim wikiItem As Integer = WikiComboNumber(.cmbWikiItem.SelectedItem)
+                                If Item(wikiItem).Pic > 0 AndAlso
+                                    Not Item(wikiItem).Rarity = 2 Then
+                                    RenderTexture(Tex_Item(Item(wikiItem).Pic), SpriteCenter - 50, SpriteTop, 0, 0, 32, 32, 32, 32, dfColor, GameWindow)
+                                    DrawFonte(Item(wikiItem).Name, dfColor, SpriteCenter + 32, SpriteTop + 8, 0, GameWindow)
+                                    DrawItemDescription(wikiItem, SpriteCenter - 250, SpriteTop + 8)
                                 End If
                             End If
 
@@ -527,17 +534,18 @@ Module modStaff
                             End If
 
                             If .cmbWikiRecipe.SelectedIndex > 0 Then
-                                If Crafting(.cmbWikiRecipe.SelectedIndex).Reward > 0 Then
-                                    RenderTexture(Tex_Item(Item(Crafting(.cmbWikiRecipe.SelectedIndex).Reward).Pic), SpriteCenter - 50, SpriteTop + 130, 0, 0, 32, 32, 32, 32, dfColor, GameWindow)
-                                    DrawFonte(Item(Crafting(.cmbWikiRecipe.SelectedIndex).Reward).Name, dfColor, SpriteCenter + 32, SpriteTop + 132, 0, GameWindow)
+                                Dim wikiRecipe As Integer = WikiComboNumber(.cmbWikiRecipe.SelectedItem)
+                                If Crafting(wikiRecipe).Reward > 0 Then
+                                    RenderTexture(Tex_Item(Item(Crafting(wikiRecipe).Reward).Pic), SpriteCenter - 50, SpriteTop + 130, 0, 0, 32, 32, 32, 32, dfColor, GameWindow)
+                                    DrawFonte(Item(Crafting(wikiRecipe).Reward).Name, dfColor, SpriteCenter + 32, SpriteTop + 132, 0, GameWindow)
 
                                     ' A recipe has three requirement lines, 12 pixels apart. With
                                     ' x = 1 the line sits at SpriteTop + 119.
                                     For x As Long = 1 To 3
-                                        DrawFonte(IIf(Crafting(.cmbWikiRecipe.SelectedIndex).ItemReq(x) > 0,
-                                                Item(Crafting(.cmbWikiRecipe.SelectedIndex).ItemReq(x)).Name, "None"), dfColor,
+                                        DrawFonte(IIf(Crafting(wikiRecipe).ItemReq(x) > 0,
+                                                Item(Crafting(wikiRecipe).ItemReq(x)).Name, "None"), dfColor,
                                               SpriteCenter + 225, SpriteTop + 107 + (x * 12), 0, GameWindow)
-                                        DrawFonte("x" & Crafting(.cmbWikiRecipe.SelectedIndex).ItemVal(x).ToString(), dfColor,
+                                        DrawFonte("x" & Crafting(wikiRecipe).ItemVal(x).ToString(), dfColor,
                                                   SpriteCenter + 185, SpriteTop + 107 + (x * 12), 0, GameWindow)
                                     Next
                                 End If
