@@ -892,13 +892,15 @@ Module modText
                     End If
                     i -= 1
                 Loop
-                ' The centre comes from picscreen's width, but ConvertMapX below still applies to
-                ' it.
+                ' The centre comes from picscreen's width, so the map conversion below is not
+                ' applied to it.
                 X = frmMainGame.picscreen.Width \ 2 - (Len(Trim(ActionMsg(Index).Message)) \ 2) * 8
                 Y = 425
         End Select
-        X = ConvertMapX(CInt(X))
-        Y = ConvertMapY(CInt(Y))
+        If ActionMsg(Index).Type <> 2 Then
+            X = ConvertMapX(CInt(X))
+            Y = ConvertMapY(CInt(Y))
+        End If
         If GetTickCount() < ActionMsg(Index).Created + Time Then
             DrawText(0, ActionMsg(Index).Message, New Vector2(X, Y), SFML.Graphics.Color.Red, GameWindow)
         Else
@@ -1226,7 +1228,7 @@ Module modText
 
             With RightLog(Index)
 
-                If .Timer = 0 Then Exit Sub
+                If .Timer = 0 Then Exit Try
 
                 ' At zoom 1 entries start 125 px right of the window; at higher zoom they start 60
                 ' px times the zoom.
@@ -1559,9 +1561,9 @@ Module modText
                     If countLine(y) > 0 Then
                         ' The break goes after the character at the recorded position, so the
                         ' character that overflowed stays on the earlier line. Each later position
-                        ' is shifted by inserted, which grows by one per break.
+                        ' is shifted by inserted, which grows by two per break.
                         Str = Str.Insert(countLine(y) + 1 + inserted, vbCrLf)
-                        inserted += 1
+                        inserted += 2
                     Else
                         Exit For
                     End If
@@ -1731,11 +1733,12 @@ Module modText
                 If separedPos = 1 Then
                     myString = "0" & myString
                     separedPos += 1
+                    charCount += 1
                 End If
 
                 doPart = Int(myString.Remove((separedPos) - 1, (myString.Length - separedPos) + 1))
 
-                ' charCount is taken before any leading 0 is added, so "30;" (three characters,
+                ' charCount also counts any leading 0 added above, so "30;" (three characters,
                 ' with an x of two digits) is recognised as missing y.
                 If Len(doPart.ToString) + 1 = charCount Then
                     myString &= "0"
