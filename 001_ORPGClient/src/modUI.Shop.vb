@@ -113,11 +113,11 @@ Module modUI_Shop
                                             hairSprite = hairSprite
                                         End If
                                     End If
-                                    ' The preview is drawn only for a real sprite and a
-                                    ' non-Original colour. These are the same entries that
-                                    ' Input_Shop refuses to select and that DrawShopItemDesc shows
-                                    ' no tooltip for.
-                                    If hairSprite > 0 And hairColor <> getColor.Original Then
+                                    ' The preview is drawn only for a real sprite and, in a
+                                    ' Barber, a non-Original colour. This skips the same entries
+                                    ' that Input_Shop refuses to select and that DrawShopItemDesc
+                                    ' shows no tooltip for.
+                                    If hairSprite > 0 And (shopKind <> ShopType.Barber Or hairColor <> getColor.Original) Then
                                         RenderTexture(Tex_Player(Player(MyIndex).GetSprite).head, col - 16, Yc - 8, 0, 0, (32 * 2), 19 * 2, (32 * 2), 19 * 2, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                                         ' The body takes the hair colour except for race 1, which
                                         ' keeps dfColor. The same rule applies in the large
