@@ -155,8 +155,8 @@ Module modUI_Achievements
                                 Text = $"{PlayerAwards(i).Count}/{Awards(i).Level(PlayerAwards(i).Level).Required}"
                             End If
                         Else
-                            ' Level is 0 here, so the requirement comes from Level(0).
-                            Text = $"0/{Awards(i).Level(PlayerAwards(i).Level).Required}"
+                            ' Level is 0 here, so the requirement comes from Level(1).
+                            Text = $"0/{Awards(i).Level(1).Required}"
                         End If
                         DrawFonte(Text, dfColor, AlignCenter(Text, TempX + 19, 8), TempY + 20, FontType.light_normal, GameWindow, False, 8, 0, 0, 1.0F)
                     End If
@@ -167,8 +167,9 @@ Module modUI_Achievements
             DrawFonte($"{PlayerMaxAwards}/255", ColorRGBA(90, 20, 77, 255), AlignCenter($"{PlayerMaxAwards}/255", tmpBox.X + 56, 3), tmpBox.Y + 408, FontType.light_normal, GameWindow, False, 3, 0, 0, 1.0F)
             DrawFonte($"AP: {Player(MyIndex).GetAchievementPoints()}", ColorRGBA(90, 20, 77, 255), AlignCenter($"AP: {Player(MyIndex).GetAchievementPoints()}", tmpBox.X + 124, 3), tmpBox.Y + 408, FontType.light_normal, GameWindow, False, 3, 0, 0, 1.0F)
 
-            If SelectedAwardSlot = 255 Then
+            If SelectedAwardSlot > 0 Then
                 Start = PlayerAwards(SelectedAwardSlot).Level
+                If Start = 0 Then Start = 1
                 RenderTexture(Tex_UI(UITexture.ACHIEVEMENTS_INFO).graphic.texture, tmpBox.X + Tex_UI(tmpPic).graphic.texture.Size.X + 2, tmpBox.Y + 10, 0, 0, Tex_UI(UITexture.ACHIEVEMENTS_INFO).graphic.texture.Size.X, Tex_UI(UITexture.ACHIEVEMENTS_INFO).graphic.texture.Size.Y, Tex_UI(UITexture.ACHIEVEMENTS_INFO).graphic.texture.Size.X, Tex_UI(UITexture.ACHIEVEMENTS_INFO).graphic.texture.Size.Y, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                 RenderTexture(Tex_Awards(Awards(SelectedAwardSlot).Level(Start).Icon), tmpBox.X + Tex_UI(tmpPic).graphic.texture.Size.X + 11, tmpBox.Y + 37, 0, 0, 64, 64, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                 DrawText(1, Awards(SelectedAwardSlot).Name, New Vector2(tmpBox.X + Tex_UI(tmpPic).graphic.texture.Size.X + 8, tmpBox.Y + 12), dfColor, GameWindow, 0, 0, 13)
