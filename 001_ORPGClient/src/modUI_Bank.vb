@@ -203,7 +203,7 @@ Module modUI_Bank
         End If
 
 
-        If SelectedBankSlot = 0 And InShop > 0 And Not InTrade Then Exit Sub
+        If SelectedBankSlot = 0 Or InShop > 0 Or InTrade Then Exit Sub
 
         ' Withdrawing is blocked while the item properties window is open.
         If GUIWindow(UIEnum.GUI_DESCRIPTION).Visible Then
