@@ -122,9 +122,9 @@ Module modUI_Choices
 
                     Next
                 Catch ex As NullReferenceException
-                    ' A NullReferenceException restarts the pass from answer 1; only a pass that
-                    ' finishes reaches Exit Do.
-                    Continue Do
+                    ' A NullReferenceException ends this pass; the answers are drawn again on
+                    ' the next frame.
+                    Exit Do
                 End Try
                 Exit Do
             Loop

@@ -135,6 +135,11 @@ Public Class WorldTests
         Receive(ServerPackets.SSendChoice, False, CByte(ChoiceEnum.DIALOG_YESNO_MSG), False, 0US, 0US, 0US, "Will you help?")
         Assert.Equal(2, CInt(Choice.Max))
         ChoiceKeySelect = 1
+        Dim kept = Tex_UI
+        ReDim Tex_UI(233)
+        Dim frame = Task.Run(Sub() DrawUI_Choices(0, 0, Nothing))
+        Assert.True(frame.Wait(5000))           ' the chosen answer's highlight, with no map animation loaded, ends the frame
+        Tex_UI = kept
         modUI_Joystick.KeyAction(HotbarKeys.ControlGet)
         Dim answer = server.Expect(ClientPackets.CSendChoice)
         answer.ReadBoolean()
