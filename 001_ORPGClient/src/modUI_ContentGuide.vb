@@ -66,7 +66,7 @@ Module modUI_ContentGuide
                         ' Entry i counts as complete at level 10 * page. A lower level gives a
                         ' partial or empty bar.
                         If Player(MyIndex).GetLevel() < 10 * (page) Then
-                            If addXP = barWidth Then
+                            If Player(MyIndex).GetLevel() >= 10 * (page - 1) Then
                                 ' Worked example: at level 23, tNL = (23 - 20) / 50 = 0.06, and
                                 ' addXP = 0.06 / 0.2 * 50 = 15 pixels.
                                 Dim tNL As Double = ((Player(MyIndex).GetLevel() - Int(Player(MyIndex).GetLevel() * 0.1) * 10) / barWidth)
