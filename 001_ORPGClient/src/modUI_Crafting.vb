@@ -28,9 +28,9 @@ Module modUI_Crafting
         Dim itemColor As Color
         Dim cColor As Color
         Dim j As Integer
-        ' Effect lines are stored from index 1, so descText holds at most four of them. Index 0 is
+        ' Effect lines are stored from index 1, so descText holds at most six of them. Index 0 is
         ' unused.
-        Dim descText(4) As String
+        Dim descText(6) As String
         Dim textNum As Integer
         Dim tMsg As String
         Dim craftData(255) As Vector2
@@ -368,22 +368,22 @@ Module modUI_Crafting
                         ' A three-ingredient recipe with one ingredient short has foundCount 2 and
                         ' slot 1 filled, so it falls through to count 0.
                         If foundCount = 1 And .ItemReq(2) = 0 Then
-                            PlayerCraft(i).count = Math.Floor(requirements(1) / .ItemVal(1))
+                            PlayerCraft(i).count = Math.Floor(requirements(1) / CraftAmount(.ItemReq(1), .ItemVal(1)))
                         ElseIf foundCount = 2 And .ItemReq(1) = 0 Then
                             ' With slot 1 empty the found ingredients sit in slots 2 and 3, so
                             ' their per-craft counts are moved into slots 1 and 2 before taking
                             ' the smaller. Holding 9 and 4 with ItemVal 2 and 1 gives 4 and 4, so
                             ' count 4.
-                            requirements(1) = Math.Floor(requirements(2) / .ItemVal(2))
-                            requirements(2) = Math.Floor(requirements(3) / .ItemVal(3))
+                            requirements(1) = Math.Floor(requirements(2) / CraftAmount(.ItemReq(2), .ItemVal(2)))
+                            requirements(2) = Math.Floor(requirements(3) / CraftAmount(.ItemReq(3), .ItemVal(3)))
                             PlayerCraft(i).count = IIf(requirements(1) < requirements(2), requirements(1), requirements(2))
                         ElseIf foundCount = 3 Then
                             ' Each held count is divided by its per-craft amount and floored, and
                             ' count becomes the smallest. Holding 10, 7 and 9 with ItemVal 2, 3
                             ' and 1 gives 5, 2 and 9, so count 2.
-                            requirements(1) = Math.Floor(requirements(1) / .ItemVal(1))
-                            requirements(2) = Math.Floor(requirements(2) / .ItemVal(2))
-                            requirements(3) = Math.Floor(requirements(3) / .ItemVal(3))
+                            requirements(1) = Math.Floor(requirements(1) / CraftAmount(.ItemReq(1), .ItemVal(1)))
+                            requirements(2) = Math.Floor(requirements(2) / CraftAmount(.ItemReq(2), .ItemVal(2)))
+                            requirements(3) = Math.Floor(requirements(3) / CraftAmount(.ItemReq(3), .ItemVal(3)))
                             If requirements(1) < requirements(2) Then
                                 PlayerCraft(i).count = IIf(requirements(1) < requirements(3), requirements(1), requirements(3))
                             Else
@@ -402,6 +402,11 @@ Module modUI_Crafting
             GetExceptionInfo(ex, "")
         End Try
     End Sub
+
+    Private Function CraftAmount(ByVal itemNum As Long, ByVal val As Long) As Long
+        If Not Item(itemNum).Stackable And val = 0 Then Return 1
+        Return val
+    End Function
 
     Public Function IsCraftSlot(ByVal X As Integer, ByVal Y As Integer) As Integer
         Dim i As Integer
