@@ -90,7 +90,7 @@ Module modUI_Currency
                 ' Setting Name here stops the item-name fallback below, which would read the stat
                 ' column as an item.
                 Name = GetEnumName(GetStatType(tmpCurrencyStat), GetType(modEnumerations.Stats))
-                Name = Name.Replace(Name(0).ToString(), Name(0).ToString.ToUpper())
+                Name = Name(0).ToString.ToUpper() & Name.Substring(1)
                 showText = GetText(546, GetStatName(GetStatType(tmpCurrencyStat)))
             Case 10 ' store
                 Icon = GetInvItemNum(tmpCurrencyItem)
