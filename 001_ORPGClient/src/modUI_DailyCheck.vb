@@ -160,8 +160,8 @@ Module modUI_DailyCheck
         If Not DailyCheckPlayerDate.Year <= 1 Then
             Dim xDiff As Integer = GetDayDifference(DailyCheckPlayerDate, dailyCheckDate)
             If xDiff < 28 Then
-                ' Only the day of the month is compared with the last claim date.
-                If DateAndTime.Now.Day = DailyCheckPlayerDate.Day Then
+                ' The full calendar date is compared with the last claim date.
+                If DateAndTime.Now.Date = DailyCheckPlayerDate.Date Then
                     CheckLogMsg(GetText(lang_interface.dailyClaimAlreadyClaimed), getColor.Red)
                     Exit Sub
                 End If
