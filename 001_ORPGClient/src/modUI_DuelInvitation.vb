@@ -102,6 +102,8 @@ Module modUI_DuelInvitation
                     MinAt = (MinAt * 10) / 100
                 Case Else
                     str = "0"
+                    MaxAt = 0
+                    MinAt = 0
             End Select
 
             ' A zero or negative result in either value is shown as the fixed text "1-6".
