@@ -39,7 +39,7 @@ Module modUI_Emojis
         If EmojiPage > 1 Then i = ((EmojiPage - 1) * 100) + 1 Else i = 1
 
         ' All 100 slots are drawn, even if some are empty.
-        For ii As Integer = i To (EmojiPage * MAX_EMOJISPERPAGE)
+        For ii As Integer = i To Math.Min(CInt(EmojiPage) * MAX_EMOJISPERPAGE, MAX_EMOJIS)
             DrawEmojiIcon(ii, GetEmoticonPosition(ii, False).X, GetEmoticonPosition(ii, False).Y)
         Next
 
@@ -216,7 +216,7 @@ Module modUI_Emojis
             Dim i As Integer
             If EmojiPage > 1 Then i = ((EmojiPage - 1) * 100) + 1 Else i = 1
 
-            For ii As Integer = i To (EmojiPage * MAX_EMOJISPERPAGE)
+            For ii As Integer = i To Math.Min(CInt(EmojiPage) * MAX_EMOJISPERPAGE, MAX_EMOJIS)
                 ' The first empty Command ends the page, so slots after a gap are never tested.
                 If String.IsNullOrEmpty(Emoticons(ii).Command) Then Exit For
 
@@ -250,8 +250,8 @@ Module modUI_Emojis
             ElseIf IsTriggerBox(New Vector2(curCursor.X, curCursor.Y), GetEmojiButtons(True, True), New Vector2(17 * ScreenZoom, 19 * ScreenZoom)) Then
                 ' Moves to the next page only when its first slot exists and has an image, so
                 ' paging stops at the first empty page. From page 1, this checks emoji 101.
-                If (EmojiPage * MAX_EMOJISPERPAGE) + 1 <= MAX_EMOJIS Then
-                    If Emoticons((EmojiPage * MAX_EMOJISPERPAGE) + 1).Image > 0 Then
+                If (CInt(EmojiPage) * MAX_EMOJISPERPAGE) + 1 <= MAX_EMOJIS Then
+                    If Emoticons((CInt(EmojiPage) * MAX_EMOJISPERPAGE) + 1).Image > 0 Then
                         EmojiPage = EmojiPage + 1
                     End If
                 End If

@@ -305,9 +305,18 @@ Public Class WorldTests
 
             Receive(ServerPackets.ShowEmoticon, False, 1US, 2US)
             Assert.Equal(2, CInt(Player(1).Emoticon.Num))
+
+            Emoticons(201).Command = "/wave" : Emoticons(201).IsDefault = True
+            EmojiPage = 3                                   ' the last page
+            ShowEmojis = True
+            icon = GetEmoticonPosition(201, True)
+            GlobalX = icon.x + 5
+            GlobalY = icon.y + 5
+            Assert.True(Input_Emojis())
+            Assert.Equal("/wave", server.Expect(ClientPackets.PlayerCommand).ReadString())
         Finally
-            ShowEmojis = False
-            Emoticons(1).Command = "" : Emoticons(2).Command = ""
+            ShowEmojis = False : EmojiPage = 1
+            Emoticons(1).Command = "" : Emoticons(2).Command = "" : Emoticons(201).Command = ""
         End Try
     End Sub
 
