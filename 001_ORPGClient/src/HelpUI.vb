@@ -59,9 +59,9 @@ Public Class HelpUI
     Private Sub MouseWheel(ByVal dirDown As Boolean)
         If dirDown = True Then
             ' Down is allowed only while Scroll is below MaxHelpItems - 4 and Scroll + MaxHelpList
-            ' is below MaxHelpItems.
+            ' is below MaxHelpItems + 1.
             If Scroll < modUI_Help.MaxHelpItems - 4 Then
-                If Scroll + modUI_Help.MaxHelpList < modUI_Help.MaxHelpItems Then
+                If Scroll + modUI_Help.MaxHelpList < modUI_Help.MaxHelpItems + 1 Then
                     Scroll += 1S
                 End If
             End If

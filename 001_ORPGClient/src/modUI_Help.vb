@@ -95,7 +95,7 @@ Module modUI_Help
 
         DrawUITitle(UIEnum.HELP, New Vector2(X, Y), Lang.Custom)
 
-        For I = 1 To MaxHelpItems
+        For I = 1 To MaxHelpItems + 1
             If I > UI_Help.Scroll And I < UI_Help.Scroll + MaxHelpList + 1 Then
 
                 ButtonColor = IIf(HelpSelected = I, getColor.Yellow, dfColor)
@@ -106,7 +106,7 @@ Module modUI_Help
             End If
         Next
 
-        DrawScrollBar(New Vector2(X + 208, Y + 54), ColorRGBA(90, 20, 77, 255), UI_Help.Scroll, MaxHelpList + 1, 225)
+        DrawScrollBar(New Vector2(X + 208, Y + 54), ColorRGBA(90, 20, 77, 255), UI_Help.Scroll, MaxHelpList + 2, 225)
 
     End Sub
 
@@ -160,9 +160,9 @@ Module modUI_Help
                     Dim Y As Integer
                     Select Case myButton
                         Case 1
-                            For i = 1 To MaxHelpItems
+                            For i = 1 To MaxHelpItems + 1
 
-                                If i > UI_Help.Scroll - (i - UI_Help.Scroll) And i < UI_Help.Scroll + MaxHelpItems + 1 Then
+                                If i > UI_Help.Scroll And i < UI_Help.Scroll + MaxHelpList + 1 Then
 
                                     ' These positions mirror DrawUI_Help scaled by ScreenZoom.
                                     ' Keep both in step.
@@ -202,10 +202,10 @@ Module modUI_Help
                                     UI_Help.Scroll -= 1
                                 End If
                             Case GUIWindow(UIEnum.HELP).button(2)
-                                ' Scroll + 14 < 29 stops the scroll at 15, where the last row is I
-                                ' = 29.
+                                ' Scroll + 14 < 30 stops the scroll at 16, where the last row is I
+                                ' = 30.
                                 If UI_Help.Scroll < MaxHelpItems - 4 Then
-                                    If UI_Help.Scroll + MaxHelpList < MaxHelpItems Then
+                                    If UI_Help.Scroll + MaxHelpList < MaxHelpItems + 1 Then
 
                                         UI_Help.Scroll += 1
 
