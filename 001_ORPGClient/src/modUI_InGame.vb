@@ -33,10 +33,10 @@ Public Class SpinnerWheel
         End If
 
         If clicked Then
-            ' Only targets 0 to 72 can match, because rotation wraps after 360. Fast steps of
-            ' 5 also land on every multiple of 5, so the wheel may stop before it slows.
-            If rotation = rotationResult * 5 Then
-                rotation = rotationResult * 5
+            ' Targets wrap after a full turn. The check waits for the steps of 1, so the wheel
+            ' always slows before it stops.
+            If loadingResult AndAlso rotation > 0 AndAlso rotation Mod MAX_SPINNERWHEEL_VALUE = (rotationResult * 5) Mod MAX_SPINNERWHEEL_VALUE Then
+                rotation = (rotationResult * 5) Mod MAX_SPINNERWHEEL_VALUE
                 result = True
             End If
         End If

@@ -109,7 +109,11 @@ Public Class SocialTests
         For i = 1 To 72
             interfaceSpinnerWheelInstance.Rotate()
         Next
-        Assert.True(interfaceSpinnerWheelInstance.result)    ' it turned to 2 x 5 degrees and stopped
+        Assert.False(interfaceSpinnerWheelInstance.result)   ' a full fast turn comes first
+        For i = 1 To 11
+            interfaceSpinnerWheelInstance.Rotate()
+        Next
+        Assert.True(interfaceSpinnerWheelInstance.result)    ' then it slowed to 2 x 5 degrees and stopped
         CloseUI(UIEnum.SPINNERWHEEL)
         GraphicFiles(13).Max = kept
     End Sub
