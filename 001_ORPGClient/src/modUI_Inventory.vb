@@ -502,6 +502,7 @@ Continue_Next:
                 ' start of the list.
                 For r As Integer = 1 To items_row
                     class_icon = New Vector2(0, 0)
+                    classitem = 0
                     RenderTexture(Tex_UI(148).graphic.texture, position.x, position.y + 4 + ((r - 1) * 32), 0, 118, 195, 32, 195, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
 
                     DrawItemIcon(RandomItem(randomnum).item(r - 1).num, New Vector2(position.x + 6, position.y + 4 + ((r - 1) * 32)), dfColor, 0, Nothing, 0, Flip.Normal, False)
@@ -847,7 +848,7 @@ Continue_Next:
 
                             If .Speed > 0 Then
                                 s = s + 1
-                                AddDescStat(stat(s), "SPD: ", $"{ .Range - (.Speed / 1000)}", dfColor)
+                                AddDescStat(stat(s), "SPD: ", $"{ .Speed / 1000}", dfColor)
                             End If
                         End With
                     End If
