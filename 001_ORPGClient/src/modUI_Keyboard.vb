@@ -227,6 +227,7 @@ Module modUI_Keyboard
             If joystickBool = True Then
                 IsAdjustingJoystick = False
             End If
+            IsAdjustingJoystick = False
             IsAdjustingKey = False
             TempKey = 0
             Exit Sub
