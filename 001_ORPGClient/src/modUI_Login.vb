@@ -51,6 +51,7 @@ Module modUI_Login
 
             End If
         Catch ex As Exception
+            System.Diagnostics.Trace.WriteLine(ex.ToString())
 
         End Try
 
