@@ -160,7 +160,7 @@ Module modUI_MiniGames
         End Select
 
         Dim story As Byte, tutorial As Byte
-        level = GetTranslatedText(ContentGuide(story).Category(tutorial).Name)
+        If level Is Nothing Then level = GetTranslatedText(ContentGuide(story).Category(tutorial).Name)
 
         Return ""
     End Function
