@@ -297,8 +297,9 @@ Module modUI_Minimap
             Draw_ServerHour(mapX, mapY)
         Catch ex As Exception
             GetExceptionInfo(ex)
+        Finally
+            SetGameView(False, GetScreenView(UIEnum.MINIMAP))
         End Try
-        SetGameView(False, GetScreenView(UIEnum.MINIMAP))
     End Sub
 
     ''' <summary>
