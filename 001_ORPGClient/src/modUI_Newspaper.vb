@@ -174,6 +174,8 @@ Module modUI_Newspaper
             Newspaper.Cover.Texture = New Texture(ms)
         Catch ex As Exception
 
+        Finally
+            WebClient.Dispose()
         End Try
     End Sub
 
@@ -305,7 +307,7 @@ Module modUI_Newspaper
                     End If
                 Next
 
-                DrawText(2, "Ranking", New Vector2(FontAlignCenter(GetText(444, Nothing), startPos.x + 70, 25, 1), startPos.y + 333), ColorRGBA(0, 0, 0, 255), GameWindow, 0, 0, 23)
+                DrawText(2, GetText(444, Nothing), New Vector2(FontAlignCenter(GetText(444, Nothing), startPos.x + 70, 25, 1), startPos.y + 333), ColorRGBA(0, 0, 0, 255), GameWindow, 0, 0, 23)
 
                 RenderTexture(Tex_Item(531), startPos.x + 93, startPos.y + 329 - 10, 0, 0, 64, 64, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
                 RenderTexture(Tex_Item(264), startPos.x + 237, startPos.y + 331 - 10, 0, 0, 64, 64, 32, 32, dfColor, GameWindow, 0, False, False, 0, False, Flip.Normal)
