@@ -83,12 +83,13 @@ Module modUI_Party
                     If ORPGClient.modTypes.Player(PartyIndex).map = ORPGClient.modTypes.Player(ORPGClient.modGlobals.MyIndex).GetMap() Then
 
                         For ii = 1 To 2 'all vitals
+                            Size.X = 0
                             If GetPlayerVital(PartyIndex, ii) > 0 Then
                                 If ORPGClient.modTypes.Player(PartyIndex).MaxVital(ii) > 0 Then
                                     ' Size.X is reused here as the bar width, scaled to 124
                                     ' pixels. For example, 50 of 200 gives 31. When the vital or
-                                    ' its maximum is zero, the width is not recomputed and the
-                                    ' earlier value, capped at 124, is used.
+                                    ' its maximum is zero, the width stays 0, and any width
+                                    ' is capped at 124.
                                     Size.X = CInt(ORPGClient.modTypes.Player(PartyIndex).vital(ii) / 124 / (ORPGClient.modTypes.Player(PartyIndex).MaxVital(ii) / 124) * 124)
                                 End If
                             End If
@@ -203,11 +204,12 @@ Module modUI_Party
                     If Player(PartyIndex).map = Player(MyIndex).GetMap() Then
                         If Not (Player(PartyIndex).IsAlive()) Then nameColor = getColor.Gray
 
+                        xpoint = 0
                         If GetPlayerVital(PartyIndex, modEnumerations.Vitals.HP) > 0 Then
                             If Player(PartyIndex).MaxVital(1) > 0 Then
                                 ' The HP width is scaled to the 74-pixel bar. For example, 300 of
-                                ' 400 gives 56. When HP or max HP is zero, xpoint keeps its
-                                ' earlier value and is capped at 74.
+                                ' 400 gives 56. When HP or max HP is zero, xpoint stays 0,
+                                ' and any width is capped at 74.
                                 xpoint = CInt(Player(PartyIndex).vital(1) / v / (Player(PartyIndex).MaxVital(1) / v) * v)
                             End If
                         End If
