@@ -269,7 +269,7 @@ Module modUI_PlayerInfo
                 Next
             End If
         Catch ex As Exception
-
+            GetExceptionInfo(ex)
         End Try
     End Sub
 
