@@ -319,6 +319,8 @@ SkipDrawing:
             Desc(0) = $"{Spell(spellId).CDTime} {GetText(143, CStr(IIf(Spell(spellId).CDTime > 1, "s", "")))}"
         ElseIf Spell(spellId).Type = 5 Or Spell(spellId).Type = 21 Then
             Desc(0) = $"{Item(equipedWeapon).Speed * 0.001} {GetText(143, CStr(IIf(Not (Item(equipedWeapon).Speed * 0.001 = 1), "s", "")))}"
+        Else
+            Desc(0) = ""
         End If
         DrawFonte(Desc(0), dfColor, X + 82, Y + 77)
 
@@ -374,6 +376,8 @@ SkipDrawing:
 
                                             Desc2Text(endTradeBase) = "VITAL: "
                                             Desc2Value(endTradeBase) = Math.Round((Spell(6).Vital + Math.Sqrt(GetPlayerStat(MyIndex, Spell(6).Stat) * 2.5)))
+                                        Case Else
+                                            endTradeBase -= 1
                                     End Select
                                 Case SpellType.Topo
                                     endTradeBase += 1
@@ -470,8 +474,8 @@ SkipDrawing:
                             End If
                         Case 6
                             If .BuffType > 0 Or .Int(0) > 0 Then
-                                Select Case Projectil(Spell(spellId).Int(0)).Int(1) Or .BuffType
-                                    Case BuffTypeEnum.Poison
+                                Select Case BuffTypeEnum.Poison
+                                    Case Projectil(Spell(spellId).Int(0)).Int(1), .BuffType
                                         endTradeBase += 1
                                         Desc2Text(endTradeBase) = "POISON EFFECT: "
                                         Desc2Value(endTradeBase) = $"{Spell(spellId).Int(5)}%"
