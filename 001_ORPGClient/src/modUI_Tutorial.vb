@@ -41,7 +41,7 @@ Module modUI_Tutorial
 
             sText = ReplaceTags(sText, Nothing)
 
-            If String.IsNullOrEmpty(sText) Then Exit Sub
+            If String.IsNullOrEmpty(sText) Then Exit Try
 
             Dim i As Integer
             lines = sText.Length / 42
