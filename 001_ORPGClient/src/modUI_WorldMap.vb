@@ -215,7 +215,7 @@ Module modUI_WorldMap
         If open > 0 And close > 0 Then
             ' For example, "[AB]Forest" gives open 1 and close 4, and Remove(0, 4) leaves
             ' "Forest".
-            Name = Name.Remove(open - 1, close)
+            Name = Name.Remove(open - 1, close - open + 1)
         End If
 
         Return Name
