@@ -212,6 +212,7 @@ Module modFiles
             FileClose(F)
 
         Catch ex As Exception
+            If F > 0 Then FileClose(F)
             GetExceptionInfo(ex, System.Reflection.MethodBase.GetCurrentMethod().Name, True)
         End Try
     End Sub

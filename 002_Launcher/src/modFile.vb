@@ -61,12 +61,13 @@ Module modFile
     ' Load the version file
     '
     Public Sub Load_Version()
+        Dim fileNum As Integer = 0
         Try
             ' VersionDir comes from data.bin and is joined to the app path with no separator, so
             ' Load_Data must run first and the stored VersionDir must start with one.
             Dim FilePath As String = String.Format("{0}{1}", modLanguage.GetAppPath, Launcher.VersionDir)
 
-            Dim fileNum As Integer = FreeFile()
+            fileNum = FreeFile()
             FileOpen(fileNum, FilePath, OpenMode.Binary, OpenAccess.Read)
 
             ' Read with FileGetObject because Save_Version writes with FilePutObject; the two
@@ -76,6 +77,7 @@ Module modFile
         Catch ex As Exception
             ' On any failure the main form is disposed and ClientVersion keeps whatever value it
             ' had before.
+            If fileNum > 0 Then FileClose(fileNum)
             frmMain.Dispose()
             Return
         End Try
@@ -133,6 +135,7 @@ Module modFile
     ' Load the launcher binary file
     '
     Public Sub Load_Data()
+        Dim fileNum As Integer = 0
         Try
             'get full app path
             Dim Data As String = String.Format("{0}\data.bin", modLanguage.GetAppPath)
@@ -142,7 +145,7 @@ Module modFile
             End If
 
             'get free file
-            Dim fileNum As Integer = FreeFile()
+            fileNum = FreeFile()
             ' Each FileGetObject consumes the next stored value, so the reads below must follow
             ' exactly the same order and counts as the writes in Save_Data.
             FileOpen(fileNum, Data, OpenMode.Binary, OpenAccess.Read)
@@ -187,6 +190,7 @@ Module modFile
 
             FileClose(fileNum)
         Catch ex As Exception
+            If fileNum > 0 Then FileClose(fileNum)
             frmMain.Dispose()
             Return
         End Try
@@ -196,10 +200,11 @@ Module modFile
     ' Save the launcher binary file
     '
     Public Sub Save_Data()
+        Dim fileNum As Integer = 0
         Try
             Dim Data As String = String.Format("{0}\data.bin", modLanguage.GetAppPath)
 
-            Dim fileNum As Integer = FreeFile()
+            fileNum = FreeFile()
             ' Field order must match Load_Data. The arrays must already hold 3, 256 and 3 entries,
             ' as Load_Data leaves them; otherwise indexing throws and the Catch disposes the form.
             FileOpen(fileNum, Data, OpenMode.Binary, OpenAccess.Write)
@@ -232,6 +237,7 @@ Module modFile
 
             FileClose(fileNum)
         Catch ex As Exception
+            If fileNum > 0 Then FileClose(fileNum)
             frmMain.Dispose()
             Return
         End Try
