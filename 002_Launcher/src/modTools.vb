@@ -22,7 +22,7 @@ Module modTools
                                         ex.StackTrace,
                                         Environment.NewLine))
 
-        strBuilder.Append(String.Format("{0} {1} ", Date.Today.ToString("MMMM"), Now.Date.ToLocalTime()))
+        strBuilder.Append(String.Format("{0} {1} ", Date.Today.ToString("MMMM"), Now))
 
         For Each oSF As StackFrame In trace.GetFrames
             If (oSF.GetFileLineNumber > 0) Then
