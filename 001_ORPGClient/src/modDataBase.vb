@@ -1422,7 +1422,6 @@ Module modDataBase
             Using data As New StreamReader(wClient.OpenRead(Url))
                 LoadFromWeb = data.ReadToEnd
             End Using
-            wClient.Dispose()
         Catch ex As System.Net.WebException
             ' Without a network connection, a present .pfx file turns the failure into a fallback
             ' value: 1 for a version request and False otherwise. Only when it is absent is the

@@ -533,7 +533,6 @@ Partial Module modGraphics
                         TempBitmap.Save(ms, Imaging.ImageFormat.Png)
 
                         Dim tmpTexture As Texture = New Texture(ms)
-                        ms.Dispose()
 
                         Return tmpTexture
                     End Using
