@@ -74,11 +74,10 @@ Module modUI_Crafting
                     reqCount = 0
                     For j = 1 To 3
                         If Crafting(L).ItemReq(j) > 0 Then
-                            itemAmount = Crafting(L).ItemVal(j)
                             ' A non-stackable ingredient with ItemVal 0 still needs one item. The
                             ' same rule is used when drawing the ingredients and when counting
                             ' crafts.
-                            If Not Item(Crafting(L).ItemReq(j)).Stackable And itemAmount = 0 Then itemAmount += 1
+                            itemAmount = CraftAmount(Crafting(L).ItemReq(j), Crafting(L).ItemVal(j))
                             ' HasItem gets True as its second argument only when the ingredient is
                             ' a bag.
                             count = HasItem(Crafting(L).ItemReq(j), Item(Crafting(L).ItemReq(j)).Type = ItemType.BAG)
@@ -137,8 +136,7 @@ Module modUI_Crafting
                     ' draw ingredients
                     For i = 1 To 3
                         If .ItemReq(i) > 0 Then
-                            itemAmount = .ItemVal(i)
-                            If Not Item(.ItemReq(i)).Stackable And itemAmount = 0 Then itemAmount += 1
+                            itemAmount = CraftAmount(.ItemReq(i), .ItemVal(i))
                             count = HasItem(.ItemReq(i), Item(.ItemReq(i)).Type = ItemType.BAG)
                             tMsg = count & "/" & itemAmount
                             ' Each ingredient is coloured by its own check: green when enough is
@@ -355,8 +353,7 @@ Module modUI_Crafting
                         requirements = New UShort(3) {}
                         For j As Long = 1 To 3
                             If .ItemReq(j) > 0 Then
-                                amount = .ItemVal(j)
-                                If Not Item(.ItemReq(j)).Stackable And amount = 0 Then amount += 1
+                                amount = CraftAmount(.ItemReq(j), .ItemVal(j))
                                 requirements(j) = HasItem(.ItemReq(j), Item(.ItemReq(j)).Type = ItemType.BAG)
                                 ' An ingredient held below its amount is left out of foundCount,
                                 ' but its held count stays in requirements.
@@ -403,6 +400,7 @@ Module modUI_Crafting
         End Try
     End Sub
 
+    ' What one craft takes of an ingredient: its ItemVal, or 1 for a non-stackable one with ItemVal 0.
     Private Function CraftAmount(ByVal itemNum As Long, ByVal val As Long) As Long
         If Not Item(itemNum).Stackable And val = 0 Then Return 1
         Return val
