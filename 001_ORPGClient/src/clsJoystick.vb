@@ -37,9 +37,9 @@ Public Class clsJoystick
                     cont += 1
                 Next
 
-                ' The first detection connects index 0. Later calls only move IDJoystick to the
-                ' remembered device's new index and keep the old value if it is gone.
-                If IDJoystick < 0 Then
+                ' The first detection connects index 0, and so does a call after the remembered device
+                ' is gone. Other calls only move IDJoystick to the remembered device's new index.
+                If IDJoystick < 0 OrElse Array.IndexOf(GUIDArray, tmpGUID) < 0 Then
                     IDJoystick = 0
                     ConnectJoystick(form, 0)
                 Else
@@ -138,7 +138,7 @@ Public Class clsJoystick
         Name = dispo.Information.InstanceName
     End Sub
     Public Sub UpdateJoystick()
-        If IDJoystick > 0 Then
+        If IDJoystick > -1 Then
             Dim attachedTest As Boolean = dinput.IsDeviceAttached(GUIDArray(IDJoystick))
             If Not attachedTest Then
                 CreateLogMsg("Please connect a Controller", getColor.Red)

@@ -71,6 +71,8 @@ Public Class frmEditor_Moderation
                 Send_AdminTask(ADMINTASK.JAIL, CInt(numAmount.Value), txtPlayerName.Text)
             Case 3
                 Send_AdminTask(ADMINTASK.MUTE, CInt(numAmount.Value), txtPlayerName.Text)
+            Case 4
+                Send_AdminTask(ADMINTASK.remove_Item, CInt(numAmount.Value), txtPlayerName.Text)
         End Select
     End Sub
 End Class

@@ -188,11 +188,11 @@ Public Class frmEditor_Staff
                         PaperDollGFX(Max) = LoadTextureFromImage(fileName)
                 End Select
 
-                If (IsNothing(Tex_Item(Max))) Then
+                If (IsNothing(If(sName = 7, PaperDollGFX(Max), Tex_Item(Max)))) Then
                     TempBitmap1 = Image.FromFile(fileName)
                     tmpStream = New IO.MemoryStream()
                     TempBitmap1.Save(tmpStream, System.Drawing.Imaging.ImageFormat.Png)
-                    PaperDollGFX(Max) = New SFML.Graphics.Texture(tmpStream)
+                    If sName = 7 Then PaperDollGFX(Max) = New SFML.Graphics.Texture(tmpStream) Else Tex_Item(Max) = New SFML.Graphics.Texture(tmpStream)
                     tmpStream.Dispose()
                     TempBitmap1.Dispose()
                 End If

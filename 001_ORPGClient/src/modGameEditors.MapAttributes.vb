@@ -243,7 +243,7 @@ Partial Module modGameEditors
 
             ' draw buttons
             For x = 1 To 50
-                If GUIWindow(Index).button(x) > -1 And Buttons(GUIWindow(Index).button(x)).PicNum <= GraphicFiles(MyTexture.Button).Max Then
+                If GUIWindow(Index).button(x) > -1 AndAlso Buttons(GUIWindow(Index).button(x)).PicNum <= GraphicFiles(MyTexture.Button).Max Then
                     i = GUIWindow(Index).button(x)
                     ' A button index of 0 marks an empty slot and is skipped.
                     If i = 0 Then

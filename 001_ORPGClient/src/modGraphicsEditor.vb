@@ -683,6 +683,8 @@ Module modGraphicsEditor
             ElseIf .optLight.Checked Then
                 RenderTexture(Tex_White, GetPlayerX(MyIndex) * 8, GetPlayerY(MyIndex) * 8, 0, 0, 9, 9, 9, 9, dfColor, EditorMap_Screen)
                 Dim idx = 156
+                ' The light fills the preview box, centred on the tile drawn at (32, 32).
+                multie = .picAtributes.Width / Tex_UI(idx).graphic.texture.Size.X
                 Dim width As Integer = Tex_UI(idx).graphic.texture.Size.X * multie
                 Dim height As Integer = Tex_UI(idx).graphic.texture.Size.Y * multie
                 RenderTexture(Tex_UI(idx).graphic.texture, 0, 0, 0, 0, width, height, Tex_UI(idx).graphic.texture.Size.X, Tex_UI(idx).graphic.texture.Size.Y, ColorRGBA(0, 0, 0, 255), EditorMap_Atributes)

@@ -789,9 +789,10 @@ Partial Module modHandleData
                         .Vital(Vitals.HP) = buffer.ReadLong()
                         .HPSetTo = buffer.ReadLong()
 
-                        ' Here the minimap scale is 4, so tile (10, 3) becomes (40, 12).
-                        MiniMapNPC(i).X = .Pos.x * 4
-                        MiniMapNPC(i).Y = .Pos.y * 4
+                        ' The minimap scale is 5, as in the creature move handler, so tile (10, 3)
+                        ' becomes (50, 15).
+                        MiniMapNPC(i).X = .Pos.x * 5
+                        MiniMapNPC(i).Y = .Pos.y * 5
                     End With
                 Next
             End Using

@@ -87,13 +87,19 @@ Module modUI_DuelInvitation
 
             Select Case Player(pIndex).GetClass()
                 Case 1
+                    MaxAt = (GetPlayerDamage(pIndex) * 30) / 100
                     MaxAt = (MaxAt * 5) / 100 'Knight
+                    MinAt = GetPlayerDamage(pIndex)
                     MinAt = (MinAt * 10) / 100
                 Case 2
+                    MaxAt = (GetPlayerDamage(pIndex) * 30) / 100
                     MaxAt = (MaxAt * 5) / 100 'Stalker
+                    MinAt = GetPlayerDamage(pIndex)
                     MinAt = (MinAt * 10) / 100
                 Case 3
+                    MaxAt = (GetPlayerMagic(pIndex) * 30) / 100
                     MaxAt = (MaxAt * 5) / 100 'Mage
+                    MinAt = GetPlayerMagic(pIndex)
                     MinAt = (MinAt * 8) / 100
                 Case 4
                     MaxAt = (GetPlayerRange(pIndex, 1, 0) * 30) / 100 'Archer

@@ -106,7 +106,7 @@ Module modUI_Hunter
                 For i = 1 To 50
                     Dim b = HandleMouseUpByWindow(UIEnum.ARROWS, i, bClick)
                     Select Case b
-                        Case GUIWindow(UIEnum.ARROWS).button(1) To GUIWindow(UIEnum.ARROWS).button(3)
+                        Case GUIWindow(UIEnum.ARROWS).button(1) To GUIWindow(UIEnum.ARROWS).button(4)
                             ' Buttons are consecutive IDs, so the offset from button(1) gives the
                             ' quiver slot. For example, button(1) gives slot 0.
                             Selected = CByte(b - GUIWindow(UIEnum.ARROWS).button(1))

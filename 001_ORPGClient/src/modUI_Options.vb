@@ -359,7 +359,7 @@ Module modUI_Options
             For i = 1 To 50
                 ' Slot values of -1 are skipped, and so are buttons whose picture number is past
                 ' the loaded GUI graphics.
-                If .button(i) > -1 And Buttons(.button(i)).PicNum <= GraphicFiles(MyTexture.Button).Max Then
+                If .button(i) > -1 AndAlso Buttons(.button(i)).PicNum <= GraphicFiles(MyTexture.Button).Max Then
                     Dim tempIndex = .button(i)
 
                     Dim X = getScreenPositionX(UIEnum.OPTIONS) + Buttons(tempIndex).X

@@ -983,18 +983,16 @@ Si:
             End If
 
             'guardar en JSOn
-            If QuestLog.Count > 0 Then
-                OptionsQuestLog.Player(playerQuestLogTemp).QuestList = Nothing
-                ' The stored array has 7 slots, 0 to 6. Slot 0 stays unused and pinned entries
-                ' fill slots 1 to Count.
-                OptionsQuestLog.Player(playerQuestLogTemp).QuestList = New Integer(6) {}
-                For i As Integer = 1 To QuestLog.Count
-                    If Not i > UBound(OptionsQuestLog.Player(playerQuestLogTemp).QuestList) Then
-                        OptionsQuestLog.Player(playerQuestLogTemp).QuestList(i) = QuestLog(i - 1)
-                    End If
-                Next
-                saveOptionsQuestLog(False)
-            End If
+            OptionsQuestLog.Player(playerQuestLogTemp).QuestList = Nothing
+            ' The stored array has 7 slots, 0 to 6. Slot 0 stays unused and pinned entries
+            ' fill slots 1 to Count.
+            OptionsQuestLog.Player(playerQuestLogTemp).QuestList = New Integer(6) {}
+            For i As Integer = 1 To QuestLog.Count
+                If Not i > UBound(OptionsQuestLog.Player(playerQuestLogTemp).QuestList) Then
+                    OptionsQuestLog.Player(playerQuestLogTemp).QuestList(i) = QuestLog(i - 1)
+                End If
+            Next
+            saveOptionsQuestLog(False)
 
 
         Catch ex As NullReferenceException

@@ -325,20 +325,17 @@ Module modUI_QuestLog
                                                         Return True
                                                     End If
                                                     QuestLog.RemoveAt(i - 1)
-                                                    If QuestLog.Count > 0 Then
-                                                        ' The saved list is rebuilt from scratch with seven
-                                                        ' slots, 0 to 6, filled from index 1. Index 0 stays
-                                                        ' unused and entries past 6 are dropped. It is
-                                                        ' rewritten only while entries remain.
-                                                        OptionsQuestLog.Player(playerQuestLogTemp).QuestList = Nothing
-                                                        ReDim OptionsQuestLog.Player(playerQuestLogTemp).QuestList(6)
-                                                        For j As Integer = 1 To QuestLog.Count
-                                                            If j <= UBound(OptionsQuestLog.Player(playerQuestLogTemp).QuestList) Then
-                                                                OptionsQuestLog.Player(playerQuestLogTemp).QuestList(j) = QuestLog(j - 1)
-                                                            End If
-                                                        Next j
-                                                        saveOptionsQuestLog(False)
-                                                    End If
+                                                    ' The saved list is rebuilt from scratch with seven
+                                                    ' slots, 0 to 6, filled from index 1. Index 0 stays
+                                                    ' unused and entries past 6 are dropped.
+                                                    OptionsQuestLog.Player(playerQuestLogTemp).QuestList = Nothing
+                                                    ReDim OptionsQuestLog.Player(playerQuestLogTemp).QuestList(6)
+                                                    For j As Integer = 1 To QuestLog.Count
+                                                        If j <= UBound(OptionsQuestLog.Player(playerQuestLogTemp).QuestList) Then
+                                                            OptionsQuestLog.Player(playerQuestLogTemp).QuestList(j) = QuestLog(j - 1)
+                                                        End If
+                                                    Next j
+                                                    saveOptionsQuestLog(False)
                                                 End If
                                                 Return True
                                             End If

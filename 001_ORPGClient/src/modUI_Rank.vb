@@ -84,9 +84,10 @@ Module modUI_Rank
                 tmpPaperdoll(i).color = dfColor
             Next
 
-            For i = 1 To 16
-                ' Empty slots draw nothing.
-                If Item(tmpPaperdoll(i - 1).sprite).Type = ItemType.NoneType Then
+            ' i - 1 runs over the slots filled above, 1 to 16.
+            For i = 2 To 17
+                ' Empty slots draw nothing, but the body slot still draws the body and head below.
+                If Item(tmpPaperdoll(i - 1).sprite).Type = ItemType.NoneType AndAlso i - 1 <> PaperdollList(direction).Body Then
                     Continue For
                 End If
                 Dim itemNum As Integer = 0

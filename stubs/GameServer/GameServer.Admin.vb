@@ -533,7 +533,7 @@ Partial Public Class GameServer
 
     ''' <summary>AdminTask (the client's AdminTask enum): B task; I32 var1; Str var2.</summary>
     Private Sub OnAdminTask(s As Session, m As Message)
-        If Not IsStaff(s, If({6, 9, 10, 11}.Contains(CInt(m("task"))), ModAccess, AdminAccess)) Then Return
+        If Not IsStaff(s, If({6, 9, 10, 11, 12}.Contains(CInt(m("task"))), ModAccess, AdminAccess)) Then Return
         Dim c = s.Character
         Dim var1 = CInt(m("var1"))
         Dim var2 = CStr(m("var2"))
@@ -609,6 +609,12 @@ Partial Public Class GameServer
             Case 11                                   ' Bring: the player comes to the admin
                 t = Target(s, var2)
                 If t IsNot Nothing Then Warp(t, c.Map, c.X, c.Y)
+            Case 12                                   ' remove_Item: the player's inventory slot var1 is emptied
+                t = Target(s, var2)
+                If t Is Nothing OrElse t.Character.Inventory Is Nothing OrElse var1 < 1 OrElse var1 > 49 Then Return
+                t.Character.Inventory(var1) = New InvSlot
+                Store.SaveAccounts()
+                SendInvSlot(t, var1)
         End Select
     End Sub
 

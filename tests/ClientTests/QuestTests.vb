@@ -47,28 +47,43 @@ Public Class QuestTests
         Receive(ServerPackets.SPlayerQuest, 0US, 1US, 1US, False, 1US, CByte(1), CByte(1), 0)
 
         Assert.Equal(New Integer() {1}, QuestLog.ToArray())
-        Dim saved = Newtonsoft.Json.JsonConvert.DeserializeObject(Of OptionsQuestLogRec)(IO.File.ReadAllText(Application.StartupPath & "\data files\questlog.json"))
-        Assert.Equal(1, saved.Player(playerQuestLogTemp).QuestList(1))
+        Assert.Equal(1, SavedQuestList()(1))
     End Sub
 
-    ''' <summary>A story quest can't be taken off the log below level 10 (its remove box is refused).</summary>
+    ''' <summary>The local character's tracked quests as questlog.json holds them.</summary>
+    Private Shared Function SavedQuestList() As Integer()
+        Return Newtonsoft.Json.JsonConvert.DeserializeObject(Of OptionsQuestLogRec)(IO.File.ReadAllText(Application.StartupPath & "\data files\questlog.json")).Player(playerQuestLogTemp).QuestList
+    End Function
+
+    ''' <summary>
+    ''' A story quest can't be taken off the log below level 10 (its remove box is refused); from level 10 the box takes
+    ''' it off, and questlog.json, which held it, no longer does, though it was the last one tracked.
+    ''' </summary>
     <Fact>
-    Public Sub StoryQuestStaysInTheLogBelowLevelTen()
+    Public Sub StoryQuestLeavesTheLogOnlyFromLevelTenAndIsNoLongerSaved()
         Receive(ServerPackets.SPlayerQuest, 0US, 0US, 1US, 1US, CByte(1), CByte(1), 0)
         QuestLog = New List(Of Integer) From {1}
+        OptionsQuestLog.Player(playerQuestLogTemp).QuestList(1) = 1
+        saveOptionsQuestLog(False)
         Dim pos = GetUIPos(UIEnum.QUESTLOG)
         GlobalX = CInt(pos.x) + 2 : GlobalY = CInt(pos.y - If(CanShowMinimap(), 0, 133) * ScreenZoom + (32 - 12) * ScreenZoom) + 2
 
         Assert.True(Input_QuestLogMenu(1, 1))
 
         Assert.Equal(New Integer() {1}, QuestLog.ToArray())
+        Player(1).SetLevel(10)
+        Assert.True(Input_QuestLogMenu(1, 1))
+        Assert.Empty(QuestLog)
+        Assert.Equal(0, SavedQuestList()(1))
     End Sub
 
-    ''' <summary>A double click on a quest in the book's in-progress tab takes it off the log.</summary>
+    ''' <summary>A double click on a quest in the book's in-progress tab takes it off the log and out of questlog.json.</summary>
     <Fact>
     Public Sub BookDoubleClickUntracksAnInProgressQuest()
         Receive(ServerPackets.SPlayerQuest, 0US, 0US, 1US, 1US, CByte(1), CByte(1), 0)
         QuestLog = New List(Of Integer) From {1}
+        OptionsQuestLog.Player(playerQuestLogTemp).QuestList(1) = 1
+        saveOptionsQuestLog(False)
         QuestTabSelected = 1
         LoadShippedFontData()                                    ' the names' widths
         Try
@@ -78,6 +93,7 @@ Public Class QuestTests
             UI_QuestBook.MouseInput(MOUSE.Left, InputTypes.DoubleClick)
 
             Assert.Empty(QuestLog)
+            Assert.Equal(0, SavedQuestList()(1))
         Finally
             QuestTabSelected = 0
             FontData(1).Font = New Byte(255) {}
