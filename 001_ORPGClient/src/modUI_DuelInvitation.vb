@@ -87,19 +87,19 @@ Module modUI_DuelInvitation
 
             Select Case Player(pIndex).GetClass()
                 Case 1
-                    MaxAt = (GetPlayerDamage(pIndex) * 30) / 100
-                    MaxAt = (MaxAt * 5) / 100 'Knight
                     MinAt = GetPlayerDamage(pIndex)
+                    MaxAt = (MinAt * 30) / 100
+                    MaxAt = (MaxAt * 5) / 100 'Knight
                     MinAt = (MinAt * 10) / 100
                 Case 2
-                    MaxAt = (GetPlayerDamage(pIndex) * 30) / 100
-                    MaxAt = (MaxAt * 5) / 100 'Stalker
                     MinAt = GetPlayerDamage(pIndex)
+                    MaxAt = (MinAt * 30) / 100
+                    MaxAt = (MaxAt * 5) / 100 'Stalker
                     MinAt = (MinAt * 10) / 100
                 Case 3
-                    MaxAt = (GetPlayerMagic(pIndex) * 30) / 100
-                    MaxAt = (MaxAt * 5) / 100 'Mage
                     MinAt = GetPlayerMagic(pIndex)
+                    MaxAt = (MinAt * 30) / 100
+                    MaxAt = (MaxAt * 5) / 100 'Mage
                     MinAt = (MinAt * 8) / 100
                 Case 4
                     MaxAt = (GetPlayerRange(pIndex, 1, 0) * 30) / 100 'Archer
