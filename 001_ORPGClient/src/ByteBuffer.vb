@@ -383,7 +383,7 @@ Public Class ByteBuffer
         End Try
     End Function
 
-    Public Function ReadUShort(Optional ByVal peek As Boolean = True) As Short
+    Public Function ReadUShort(Optional ByVal peek As Boolean = True) As UShort
 
         If Buff.Count > readpos Then
             If buffUpdated Then

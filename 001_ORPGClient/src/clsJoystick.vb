@@ -152,8 +152,6 @@ Public Class clsJoystick
         Catch exp As SlimDX.DirectInput.DirectInputException
             Try
                 If Joystick.Acquire.IsFailure Then
-                    Joystick.Acquire()
-                Else
                     MsgBox("Error: " & exp.Message)
                 End If
             Catch exp2 As Exception

@@ -807,8 +807,8 @@ Public Class frmEditor_Condition
     Private Sub BtnClone_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnClone.Click
         Dim strIndex As String = InputBox(String.Format("Selecciona el numero de evento donde vas a clonar el evento #{0} {1}:", EditorIndex, Condition(EditorIndex).Name), "Clonar Evento", "0", -1, -1)
 
-        ' InputBox returns an empty string on Cancel, which also exits here.
-        If String.IsNullOrEmpty(strIndex) Or Not IsNumeric(strIndex) Then
+        ' InputBox returns an empty string on Cancel, which also exits here, as does a number with no condition.
+        If String.IsNullOrEmpty(strIndex) Or Not IsNumeric(strIndex) OrElse Int(strIndex) < 0 OrElse Int(strIndex) > UBound(Condition) Then
             Exit Sub
         End If
 

@@ -207,7 +207,7 @@ Public Class frmEditor_Staff
 
     Private Sub btnExportEN_Click(sender As Object, e As EventArgs) Handles btnExportEN.Click
         If MsgBox($"¿Quieres exportar el archivo {StaffEditorIndex}_{IIf(optEspañol.Checked, "es", "en")}?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
-            SaveCacheTranslation(StaffEditorIndex, MyLanguage.ES)
+            SaveCacheTranslation(StaffEditorIndex, IIf(optEspañol.Checked, MyLanguage.ES, MyLanguage.EN))
         End If
     End Sub
 

@@ -198,6 +198,8 @@ Public Class frmMain
         Dim sFilePath As String
         Dim sExtractLoc As String
         Try
+            'A failed download is reported and not extracted
+            If e.Error IsNot Nothing Then Throw e.Error
             sFilePath = String.Format("{0}\{1}.zip", GetAppPath, ClientVersion + 1)
             sExtractLoc = String.Format("{0}\", GetAppPath)
             If LastDownload <> ClientVersion + 1 Then
@@ -401,8 +403,8 @@ Jump:
                 Try
                     theEntry = stream.GetNextEntry
                 Catch ex As Exception
-
-                    theEntry = Nothing
+                    'A damaged archive fails the extract like a damaged entry does
+                    Throw
                 End Try
 
                 If Not IsNothing(theEntry) Then
@@ -439,11 +441,13 @@ Jump:
             Windows.Forms.Application.Exit()
         End Try
 
-        ClientVersion += 1
-        Save_Version()
+        'Only an extract that ran to its end moves the version on and removes the archive
+        If WhileExtract Then
+            ClientVersion += 1
+            Save_Version()
+            File.Delete(zipFileName)
+        End If
         WhileExtract = False
-
-        File.Delete(zipFileName)
     End Sub
 
     Private Shared Function IsInsideFolder(ByVal baseDir As String, ByVal entryName As String) As Boolean

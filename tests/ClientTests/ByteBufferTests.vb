@@ -11,6 +11,7 @@ Public Class ByteBufferTests
         buffer.WriteBoolean(True)
         buffer.WriteString("hola mundo")
         buffer.WriteShort(-300)
+        buffer.WriteUShort(40000)
 
         Dim reader As New ByteBuffer
         reader.WriteBytes(buffer.ToArray())
@@ -20,6 +21,7 @@ Public Class ByteBufferTests
         Assert.True(reader.ReadBoolean())
         Assert.Equal("hola mundo", reader.ReadString())
         Assert.Equal(CShort(-300), reader.ReadShort())
+        Assert.Equal(40000US, reader.ReadUShort())
         Assert.Equal(0, reader.Length())
     End Sub
 End Class

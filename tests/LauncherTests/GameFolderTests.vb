@@ -82,4 +82,45 @@ Public Class GameFolderTests
             End Try
         End Using
     End Sub
+
+    ' The launcher is at version 2 and its patch 3.zip arrives as patch, or not at all where that is Nothing; the
+    ' version file is returned once it has changed, or 5 s after the patch was asked for.
+    Private Shared Function VersionAfterPatch(patch As Byte()) As Integer
+        Dim versionTwo = File.ReadAllBytes(VersionFile)
+        BitConverter.GetBytes(2).CopyTo(versionTwo, 2)
+        File.WriteAllBytes(VersionFile, versionTwo)
+        Using web As New WebAnswer(100, Function(url) If(url.EndsWith("/3.zip"), patch,
+                                            Encoding.ASCII.GetBytes(If(url.EndsWith("/version.txt"), "3", "False"))))
+            Try
+                Start("Launcher.exe", web)
+                Dim until = DateTime.Now.AddSeconds(30)
+                Do Until BitConverter.ToInt32(File.ReadAllBytes(VersionFile), 2) <> 2 OrElse DateTime.Now > until
+                    If web.Asked.Contains("http://www.game.example/downloads/update/3.zip") AndAlso until > DateTime.Now.AddSeconds(5) Then until = DateTime.Now.AddSeconds(5)
+                    Thread.Sleep(200)
+                Loop
+                Return BitConverter.ToInt32(File.ReadAllBytes(VersionFile), 2)
+            Finally
+                StopStarted()
+                File.Delete(Path.Combine(Folder, "3.zip"))
+            End Try
+        End Using
+    End Function
+
+    ' A patch cut short after its first file: the launcher reports the damaged archive and does not record the version.
+    ' A patch that cannot be downloaded is reported and leaves the version as it was.
+    <Fact>
+    Public Sub PatchThatFailsIsNotRecordedAsInstalled()
+        Dim saved = File.ReadAllBytes(VersionFile)
+        Dim patchDir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        Dim whole = File.ReadAllBytes(UpdateTests.MakePatch(patchDir, "first.txt", "second.txt"))
+        Dim cut = Encoding.GetEncoding(28591).GetString(whole).IndexOf("PK" & ChrW(3) & ChrW(4), 1) + 4
+        Try
+            Assert.NotEqual(3, VersionAfterPatch(whole.Take(cut).ToArray()))
+            Assert.Equal(2, VersionAfterPatch(Nothing))
+        Finally
+            File.WriteAllBytes(VersionFile, saved)
+            File.Delete(Path.Combine(Folder, "first.txt"))
+            Directory.Delete(patchDir, True)
+        End Try
+    End Sub
 End Class

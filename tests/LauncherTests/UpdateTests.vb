@@ -19,9 +19,14 @@ Public Class UpdateTests
     End Function
 
     ' On an error the launcher stops at a message box, so the extract runs on its own thread and a stop fails the test.
-    Private Shared Sub Extract(zipPath As String, extractDir As String)
+    ' With closeMidway the user closes the launcher's window at the extract's first pause.
+    Private Shared Sub Extract(zipPath As String, extractDir As String, Optional closeMidway As Boolean = False)
         Dim worker As New Thread(Sub()
-                                     Using form As New frmMain()
+                                     Using form As New frmMain(), closer As New System.Windows.Forms.Timer With {.Interval = 1, .Enabled = closeMidway}
+                                         AddHandler closer.Tick, Sub()
+                                                                     closer.Stop()
+                                                                     form.Dispose()
+                                                                 End Sub
                                          form.ExtractArchive(zipPath, extractDir)
                                      End Using
                                  End Sub) With {.IsBackground = True}
@@ -45,6 +50,20 @@ Public Class UpdateTests
         modFile.Load_Version()
         Assert.Equal(2, modGlobals.ClientVersion)
         File.Delete(modLanguage.GetAppPath() & modGlobals.Launcher.VersionDir)
+        Directory.Delete(game, True)
+    End Sub
+
+    <Fact>
+    Public Sub WindowClosedMidExtractKeepsTheVersionAndTheArchive()
+        Dim game As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
+        Dim zipPath = MakePatch(game, Enumerable.Range(1, 200).Select(Function(i) $"file{i}.txt").ToArray())
+        modGlobals.Launcher.VersionDir = "\test-version-" & Guid.NewGuid().ToString("N") & ".bin"
+        modGlobals.ClientVersion = 1
+        modGlobals.LastVer = 2
+        Extract(zipPath, game & "\", closeMidway:=True)
+        Assert.False(File.Exists(Path.Combine(game, "file200.txt")), "the window was closed after the extract")
+        Assert.True(File.Exists(zipPath))
+        Assert.False(File.Exists(modLanguage.GetAppPath() & modGlobals.Launcher.VersionDir))
         Directory.Delete(game, True)
     End Sub
 

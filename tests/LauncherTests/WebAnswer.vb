@@ -17,7 +17,7 @@ Friend NotInheritable Class WebAnswer
     ''' <summary>The proxy's address, for a program started with http_proxy.</summary>
     Public ReadOnly Address As String
 
-    ''' <summary>Answers the next count requests with reply(requested URL).</summary>
+    ''' <summary>Answers the next count requests with reply(requested URL), or with 404 Not Found where that is Nothing.</summary>
     Public Sub New(count As Integer, reply As Func(Of String, Byte()))
         Listener.Start()
         Address = "http://" & Listener.LocalEndpoint.ToString()
@@ -32,9 +32,9 @@ Friend NotInheritable Class WebAnswer
                                           Asked.Add(url)
                                       End SyncLock
                                       Dim body = reply(url)
-                                      Dim head = Encoding.ASCII.GetBytes(String.Format("HTTP/1.1 200 OK{0}Content-Length: {1}{0}Connection: close{0}{0}", vbCrLf, body.Length))
+                                      Dim head = Encoding.ASCII.GetBytes(String.Format("HTTP/1.1 {2}{0}Content-Length: {1}{0}Connection: close{0}{0}", vbCrLf, If(body?.Length, 0), If(body Is Nothing, "404 Not Found", "200 OK")))
                                       stream.Write(head, 0, head.Length)
-                                      stream.Write(body, 0, body.Length)
+                                      If body IsNot Nothing Then stream.Write(body, 0, body.Length)
                                   End Using
                               Next
                           End Sub)
