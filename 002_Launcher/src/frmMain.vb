@@ -399,13 +399,8 @@ Jump:
                     If Not IsNothing(strmWriter) Then strmWriter.Close()
                 End If
 
-                'Search for next file
-                Try
-                    theEntry = stream.GetNextEntry
-                Catch ex As Exception
-                    'A damaged archive fails the extract like a damaged entry does
-                    Throw
-                End Try
+                'Search for next file; a damaged archive fails the extract like a damaged entry does
+                theEntry = stream.GetNextEntry
 
                 If Not IsNothing(theEntry) Then
                     progressFTP = String.Format("Extracting {0}", theEntry.Name)
